@@ -1,0 +1,62 @@
+Partial Class frmDetail
+    Inherits Syvoza.slCommun.frmMain
+
+    Friend WithEvents cmd_StatCASyntVente As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StatCAEvolution As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StatCAVendeur As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator8 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_CaisseAvoirs As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_CaisseAcomptes As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_CaisseSortie As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_CaisseChequeDiff As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_CaisseTB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator9 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonSeparator10 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ToolsMail As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ToolsNewMail As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_ToolsConfig As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpAide As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_HelpContents As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator14 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_HelpWebSyvoza As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_HelpMailSupport As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator15 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_HelpTrace As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_HelpAbout As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbTabEtiq As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rbGrpEtiq As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_EtiqChoose As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1111 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_EtiqPreview As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_EtiqPrint As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1211 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_EtiqEditList As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_EtiqClear As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1311 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_EtiqEdit As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbTabFidel As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rbGrpFidelRecherche As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonSeparator141 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_FidelRech As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_FidelRechExt As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_FidelEditor As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieLivrRetro As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbGrpStatVente As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents cmd_StatVConsultation As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StatVRepartition As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StatVHitParade As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_StatVHistorique As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_FidelDefaultModel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator12 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_ToolsPurge As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonStyleMenu As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonToggleGroup2 As C1.Win.C1Ribbon.RibbonToggleGroup
+    Friend WithEvents Office2007BlueStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents Office2007SilverStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents Office2007BlackStyleButton As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonSeparator13 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents cmd_StockConsultMod As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents cmd_SaisieCommandeCB As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ContextMenuInfos As System.Windows.Forms.ContextMenuStrip
+
+End Class

@@ -1,0 +1,60 @@
+Partial Class cBaseImportFacture
+    Inherits cBaseImport
+
+    'Component overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+    Friend WithEvents DSFact As C1.Data.C1DataSet
+    Friend WithEvents dvImportFact As C1.Data.C1DataView
+
+#Region " Component Designer generated code "
+
+    'Required by the Component Designer
+    Private components As System.ComponentModel.IContainer
+
+    ' NOTE: The following procedure is required by the Component Designer
+    ' It can be modified using the Component Designer.
+    ' Do not modify it using the code editor.
+    <DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.DSFact = New C1.Data.C1DataSet()
+        Me.dvImportFact = New C1.Data.C1DataView()
+        CType(Me.DSFact, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dvImportFact, System.ComponentModel.ISupportInitialize).BeginInit()
+        '
+        'DSFact
+        '
+        Me.DSFact.BindingContextCtrl = Me
+        Me.DSFact.DataLibrary = "slDataLibrary"
+        Me.DSFact.DataLibraryUrl = ""
+        Me.DSFact.DataSetDef = "DSImportFact"
+        Me.DSFact.EnforceConstraints = False
+        Me.DSFact.FillOnRequest = False
+        Me.DSFact.Locale = New System.Globalization.CultureInfo("fr-FR")
+        Me.DSFact.Name = "DSFact"
+        Me.DSFact.SchemaClassName = "Syvoza.slDataLibrary.DataClass"
+        Me.DSFact.SchemaDef = Nothing
+        '
+        'dvImportFact
+        '
+        Me.dvImportFact.BindingContextCtrl = Me
+        Me.dvImportFact.DataSet = Me.DSFact
+        Me.dvImportFact.TableName = ""
+        Me.dvImportFact.TableViewName = "ImportFact"
+        '
+        'cBaseImportFacture
+        '
+        Me.Name = "cBaseImportFacture"
+        CType(Me.DSFact, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dvImportFact, System.ComponentModel.ISupportInitialize).EndInit()
+
+    End Sub
+
+#End Region
+
+End Class
