@@ -29,17 +29,17 @@ Public NotInheritable Class SyvozaMessage
 
 
     'Résultat avec un intervalle de boutons
-    Public Overloads Shared Function Show(ByVal text As String, ByVal caption As String, ByVal buttons As SyvozaMessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+    Public Overloads Shared Function Show(ByVal text As String, ByVal caption As String, Optional ByVal buttons As SyvozaMessageBoxButtons = SyvozaMessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Error) As DialogResult
         Using m As New frmMessageBox
             Return m.ShowDialog(text, caption, buttons, icon)
         End Using
     End Function
-    Public Overloads Shared Function Show(ByVal line1 As String, ByVal line2 As String, ByVal caption As String, ByVal buttons As SyvozaMessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+    Public Overloads Shared Function Show(ByVal line1 As String, ByVal line2 As String, ByVal caption As String, Optional ByVal buttons As SyvozaMessageBoxButtons = SyvozaMessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Error) As DialogResult
         Using m As New frmMessageBox
             Return m.ShowDialog(line1 & vbCrLf & line2, caption, buttons, icon)
         End Using
     End Function
-    Public Overloads Shared Function Show(ByVal line1 As String, ByVal line2 As String, ByVal line3 As String, ByVal caption As String, ByVal buttons As SyvozaMessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+    Public Overloads Shared Function Show(ByVal line1 As String, ByVal line2 As String, ByVal line3 As String, ByVal caption As String, Optional ByVal buttons As SyvozaMessageBoxButtons = SyvozaMessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Error) As DialogResult
         Using m As New frmMessageBox
             Return m.ShowDialog(line1 & vbCrLf & line2 & vbCrLf & line3, caption, buttons, icon)
         End Using

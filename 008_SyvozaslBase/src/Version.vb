@@ -4,6 +4,10 @@
 Public Enum TypeTVA As Byte
     National = 0
     Export = 1
+    International = Export
+    AucuneTVA = Export
+    tvaHT = Export
+    tvaTTC = National
 End Enum
 
 Public Enum TypeRegl
@@ -35,6 +39,10 @@ Public Enum TypeRetro
     PrixReventeExpediteur3 = 6
     PrixReventeExpediteur4 = 7
     PrixReventeExpediteur5 = 8
+    NonSpecifie = NonDefini
+    cTrAvecMarge = AvecMarge
+    Remise = AvecMarge
+    TypeRetro1 = PrixReventeExpediteur1
 End Enum
 
 ''' <summary>
@@ -61,4 +69,16 @@ End Enum
     VentesDiff = 32768
     ModificationAjoutVente = 65536
     VisuPAMMag = 131072
+    Caisses = 262144
+    ChangerCaisse = 524288
+    InfoCaisse = 1048576
+    CreateBL = 2097152
+    CreateBR = 4194304
+    Detail = 8388608
+    Read = 16777216
+    Write = 33554432
+    acAnyAdmin = 67108864
+    cUaRetrocession = 134217728
+    uaSommaire = 268435456
+    Admin = Administration
 End Enum

@@ -12,14 +12,20 @@ Public Class frmStatus
         db
         cardMachine
         print
+        Traitement
+        MiscImg
+        slPortableDevice
     End Enum
+
+    Private _displayImage As StatusImageEnum = StatusImageEnum.exec
 
 #Region "Propriétés"
     Public Property DisplayImage() As StatusImageEnum
         Get
-            Return DisplayImage
+            Return _displayImage
         End Get
         Set(ByVal value As StatusImageEnum)
+            _displayImage = value
             Select Case value
                 Case StatusImageEnum.connect
                     pbStatus.Image = My.Resources.connect
@@ -33,6 +39,12 @@ Public Class frmStatus
                     pbStatus.Image = My.Resources.card_machine
                 Case StatusImageEnum.print
                     pbStatus.Image = My.Resources.Print
+                Case StatusImageEnum.Traitement
+                    pbStatus.Image = My.Resources.Traitement
+                Case StatusImageEnum.MiscImg
+                    pbStatus.Image = My.Resources.MiscImg
+                Case StatusImageEnum.slPortableDevice
+                    pbStatus.Image = My.Resources.slPortableDevice
             End Select
             ' Places the label 6 px right of the picture with a 10 px right margin. For example, a
             ' picture at 10 with width 32 gives label Left 48, and on a 300 px form the label

@@ -22,8 +22,9 @@ Namespace C1.Win.C1Ribbon
             End Get
             Set(value As VisualStyle)
                 _vs = value
-                Dim c As Color = StyleColor(value)
-                If Not c.IsEmpty Then BackColor = c
+                For Each c As Control In Controls
+                    If TypeOf c Is C1Ribbon Then DirectCast(c, C1Ribbon).VisualStyle = value
+                Next
             End Set
         End Property
 
