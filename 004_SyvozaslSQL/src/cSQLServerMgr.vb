@@ -36,11 +36,17 @@ Public Class cSQLServerMgr
         restoreError
         shrinkError
         connectivityError
+        SQLOK = noError
+        OK = noError
+        SQLServerError = connectionError
+        SQLNotInstalled = connectivityError
     End Enum
 
     Public Enum userTypeEnum
         admin
         standard
+        AdminDB = admin
+        BackupUser = standard
     End Enum
 
     Public Property LastError() As String
