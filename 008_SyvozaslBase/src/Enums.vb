@@ -69,3 +69,56 @@ End Enum
 ''' Appelé par cAccessRightsMgr à chaque changement de niveau.
 ''' </summary>
 Public Delegate Sub LevelChanges(ByVal level As AccessLevel)
+
+''' <summary>Type des contacts de FournMag écrits par l'import : 1 = fournisseur.</summary>
+Public Enum typeContact
+    _INCONNU = 0
+    _CLIENT_ADEBITER = 1
+End Enum
+
+''' <summary>Type FournMag des clients (ni fournisseur 1 ni magasin 2).</summary>
+Public Enum TypePersonne
+    tpsFantome = 0
+    tpsClient = 3
+End Enum
+
+Public Enum EtatCommande
+    Activate = 0
+    Suspendu = 1
+    Attente = 2
+End Enum
+
+''' <summary>Sens de l'arrondi des prix de vente d'un fournisseur (FournMag.formule_arrondi).</summary>
+Public Enum SensArrondi
+    Aucun = 0
+    _EGAL = 1
+    _VERS_INFERIEUR = 2
+    _VERS_SUPERIEUR = 3
+    Superieur = _VERS_SUPERIEUR
+End Enum
+
+''' <summary>Type d'arrondi des prix de vente (FournMag.type_arrondi).</summary>
+Public Enum TypeArrondi
+    Aucun = 0
+    _ARRONDI_A_UNITES = 1
+    _ARRONDI_A_VOLONTE = 2
+    _ARRONDI_SUPERIEUR_AU_DIXIEME = 3
+    _ARRONDI_SUPERIEUR_AU_CENTIME = 4
+    _PAS_ARRONDI = Aucun
+    AuCentime = _ARRONDI_SUPERIEUR_AU_CENTIME
+End Enum
+
+
+''' <summary>Type des factures et avoirs (FactureAvoir.type).</summary>
+Public Enum TypeFact
+    Facture = 0
+    Avoir = 1
+    FactureInterne = 2
+    AvoirInterne = 3
+    FactureClient = 4
+    AvoirClient = 5
+    Facture_fournisseur = Facture
+    Avoir_fournisseur = Avoir
+    Facture_interne = FactureInterne
+    Avoir_interne = AvoirInterne
+End Enum

@@ -16,6 +16,10 @@ Public Module Utils
         Public Sub New(ByVal message As String, ByVal inner As Exception)
             MyBase.New(message, inner)
         End Sub
+        ''' <summary>Ajoute une valeur de contexte (module, fichier…), reprise par GetFullExceptionText.</summary>
+        Public Sub AddParam(ByVal name As String, ByVal value As Object)
+            Data(name) = If(value Is Nothing, "", value.ToString)
+        End Sub
     End Class
 
     ''' <summary>
@@ -39,6 +43,7 @@ Public Module Utils
             If level > 0 Then sb.AppendLine("---- Exception interne " & level & " ----")
             sb.AppendLine("Type: " & ex.GetType().FullName)
             sb.AppendLine("Message: " & ex.Message)
+            For Each k As Object In ex.Data.Keys : sb.AppendLine(k & ": " & CStr(ex.Data(k))) : Next
             If ex.Source IsNot Nothing Then sb.AppendLine("Source: " & ex.Source)
             If ex.StackTrace IsNot Nothing Then sb.AppendLine("Pile: " & vbCrLf & ex.StackTrace)
             ex = ex.InnerException

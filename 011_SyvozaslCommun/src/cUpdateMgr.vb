@@ -313,13 +313,13 @@ Public Class cUpdateMgr : Implements IDisposable
 
     ' GetMajorVersion returns the version until the first '.'
     Private Shared Function GetMajorVersion(ByVal version As String) As String
-        Return Utils.SubstringBeforeFirst(version, ".")
+        Return slBase.Utils.SubstringBeforeFirst(version, ".")
     End Function
 
     ' GetMinorVersion returns the version between the first and the second '.'
     Private Shared Function GetMinorVersion(ByVal version As String) As String
-        Dim s As String = Utils.SubstringAfterFirst(version, ".")
-        Return Utils.SubstringBeforeFirst(s, ".")
+        Dim s As String = slBase.Utils.SubstringAfterFirst(version, ".")
+        Return slBase.Utils.SubstringBeforeFirst(s, ".")
     End Function
 
 #End Region

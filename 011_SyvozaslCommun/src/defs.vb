@@ -34,6 +34,10 @@ Public Module defs
         STAT_VENTE = 2
         STAT_AV = 3                 ' vente arts achetés cette année
         STAT_VA = 4                 ' vente arts achetés antérieurement
+        Achats = STAT_ACHAT
+        Ventes = STAT_VENTE
+        CAchats = STAT_AV
+        CVentes = STAT_VA
     End Enum
 
     Public Enum TypePeriodeEnum

@@ -11,6 +11,9 @@ Public Class frmExtendedMessage
         Information
         Title
         Trace
+        Warning = Attention
+        Alert = Attention
+        [Error] = Fatal
     End Enum
     Private normalFont As Font
     Private normalColor As Color

@@ -40,6 +40,10 @@ Public Class frmGraph
     End Sub
 
 
+    Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal ypFormat As String)
+        ucGraph1.SetData(xp, yp, ypFormat, 0)
+    End Sub
+
     Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal ypFormat As String, ByVal serieNumber As Integer)
         ucGraph1.SetData(xp, yp, ypFormat, serieNumber)
     End Sub

@@ -103,8 +103,8 @@ Public Class ucDateRange
                 ' the two must agree.
                 dtpAu.Value = CDate(My.Resources.TxtLastDayOfYear & Today.Year)
             Case "m"c
-                dtpDu.Value = Utils.FirstDayOfMonth(Today)
-                dtpAu.Value = Utils.LastDayOfMonth(Today)
+                dtpDu.Value = slBase.Utils.FirstDayOfMonth(Today)
+                dtpAu.Value = slBase.Utils.LastDayOfMonth(Today)
             Case "s"c
                 ' DayOfWeek counts Sunday as 0. On a Wednesday (3) the start is the Sunday 3 days
                 ' back and the end is the Sunday 4 days ahead.

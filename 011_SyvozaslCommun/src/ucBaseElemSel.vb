@@ -1,0 +1,97 @@
+''' <summary>
+''' Choix des éléments d'une recherche (magasins, clients…) : un libellé, la sélection en cours et
+''' un bouton qui ouvre le dialogue de choix du sélecteur (un seul élément si SingleSelection).
+''' </summary>
+Public Class ucBaseElemSel
+    Inherits UserControl
+
+    Protected Friend lblTitle As New Label With {.Name = "lblTitle", .Text = "Magasins", .Location = New Point(0, 4), .Size = New Size(70, 16)}
+    Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(72, 4), .Size = New Size(170, 16), .AutoEllipsis = True, .ForeColor = Color.Blue}
+    Protected Friend WithEvents btSelect As New Button With {.Name = "btSelect", .Text = "...", .Location = New Point(246, 0), .Size = New Size(28, 22)}
+    Private m_selector As cBaseElemSel
+
+    Public Event ElemChanged As EventHandler
+
+    Public Sub New()
+        Size = New Size(276, 24)
+        Controls.AddRange(New Control() {lblTitle, lblSel, btSelect})
+    End Sub
+
+    ''' <summary>Sélecteur dont la sélection est affichée et modifiée (gMagSelector par défaut).</summary>
+    Public Property Selector() As cBaseElemSel
+        Get
+            Return If(m_selector, gMagSelector)
+        End Get
+        Set(ByVal value As cBaseElemSel)
+            m_selector = value
+            RefreshSelection()
+        End Set
+    End Property
+
+    Public Property SingleSelection As Boolean
+
+    Public Property Title() As String
+        Get
+            Return lblTitle.Text
+        End Get
+        Set(ByVal value As String)
+            lblTitle.Text = value
+        End Set
+    End Property
+
+    Public Property LabelVisibility() As Boolean
+        Get
+            Return lblTitle.Visible
+        End Get
+        Set(ByVal value As Boolean)
+            lblTitle.Visible = value
+        End Set
+    End Property
+
+    Public Property MonoSelectionId() As Integer
+        Get
+            Return Selector.SelectedElemId
+        End Get
+        Set(ByVal value As Integer)
+            Selector.MonoSelection = value
+            RefreshSelection()
+        End Set
+    End Property
+
+    Public ReadOnly Property MonoSelectionName() As String
+        Get
+            Return Selector.SelectedElemName
+        End Get
+    End Property
+
+    ''' <summary>En sélection simple, garde un seul élément (le premier sélectionné).</summary>
+    Public Sub InitSelectionMode()
+        If SingleSelection AndAlso Selector.SelectedElemCount <> 1 AndAlso Selector.ElemCount > 0 Then
+            Selector.MonoSelection = If(Selector.SelectedElemCount > 0, Selector.SelectedElemId, CInt(Selector.ElemList()(0)("id")))
+        End If
+        RefreshSelection()
+    End Sub
+
+    ''' <summary>Réécrit la sélection simple en cours là où les vues la lisent.</summary>
+    Public Sub StoreMonoSelection()
+        Selector.MonoSelection = Selector.SelectedElemId
+    End Sub
+
+    Public Sub RefreshSelection()
+        If Selector IsNot Nothing Then lblSel.Text = Selector.Title
+    End Sub
+
+    Private Sub btSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSelect.Click
+        Dim ok As Boolean
+        If SingleSelection Then
+            Dim name As String = "", id As Integer
+            ok = Selector.SelectOneElem(name, id, Title)
+        Else
+            ok = Selector.SelectMultiElem(Title)
+        End If
+        If ok Then
+            RefreshSelection()
+            RaiseEvent ElemChanged(Me, EventArgs.Empty)
+        End If
+    End Sub
+End Class

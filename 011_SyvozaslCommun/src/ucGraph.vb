@@ -1,0 +1,137 @@
+Imports C1.Win.C1Chart
+
+''' <summary>
+''' Graphique d'une ou deux séries (barres, puis courbe) avec titre, axes, légende, libellés
+''' d'info-bulle et valeurs cachées par point, sur un C1Chart.
+''' </summary>
+Public Class ucGraph
+    Inherits ucBasePanelControl
+
+    Private WithEvents chart As New C1Chart With {.Dock = DockStyle.Fill}
+    Private ReadOnly tip As New ToolTip
+    Private tooltipLabels As String()
+    Private ReadOnly hidden As New List(Of KeyValuePair(Of String, String()))
+    Private legend As String()
+    Private ReadOnly xs(1) As Array, ys(1) As Array
+    Private xTitle As String = "", yTitle As String = "", ypFormat As String = "", legendVisible As Boolean
+
+    Public Sub New()
+        Controls.Add(chart)
+    End Sub
+
+    Private Sub SetSerie(ByVal xp As Array, ByVal yp As Array, ByVal serieNumber As Integer)
+        xs(serieNumber) = xp : ys(serieNumber) = yp
+        With chart.ChartGroups(serieNumber).ChartData.SeriesList(0)
+            .X.CopyDataIn(xp)
+            .Y.CopyDataIn(yp)
+        End With
+        chart.Invalidate()
+    End Sub
+
+    Public Sub SetData(ByVal xp As Integer(), ByVal yp As Integer(), ByVal serieNumber As Integer)
+        SetSerie(xp, yp, serieNumber)
+    End Sub
+    Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal serieNumber As Integer)
+        SetSerie(xp, yp, serieNumber)
+    End Sub
+    Public Sub SetData(ByVal xp As String(), ByVal yp As Integer(), ByVal serieNumber As Integer)
+        SetSerie(xp, yp, serieNumber)
+    End Sub
+    ''' <summary>ypFormat : format .NET des valeurs dans les info-bulles ("c", "g"…).</summary>
+    Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal ypFormat As String, ByVal serieNumber As Integer)
+        Me.ypFormat = ypFormat
+        SetSerie(xp, yp, serieNumber)
+    End Sub
+
+    ''' <summary>Abscisse et valeur (formatée) du point index de la série serieNumber.</summary>
+    Public Function GetPoint(ByVal serieNumber As Integer, ByVal index As Integer) As String
+        Return String.Format("{0} : {1}", xs(serieNumber).GetValue(index), String.Format("{0:" & ypFormat & "}", ys(serieNumber).GetValue(index)))
+    End Function
+
+    Public Function PointCount(ByVal serieNumber As Integer) As Integer
+        Return If(ys(serieNumber) Is Nothing, 0, ys(serieNumber).Length)
+    End Function
+
+    Public Sub SetTooltipLabel(ByVal xpText As String())
+        tooltipLabels = xpText
+    End Sub
+
+    Public Sub AddHiddenData(ByVal title As String, ByVal y1p As String())
+        hidden.Add(New KeyValuePair(Of String, String())(title, y1p))
+    End Sub
+    Public Sub AddHiddenData(ByVal title1 As String, ByVal y1p As String(), ByVal title2 As String, ByVal y2p As String())
+        AddHiddenData(title1, y1p)
+        AddHiddenData(title2, y2p)
+    End Sub
+    Public Sub AddHiddenData(ByVal title1 As String, ByVal y1p As String(), ByVal title2 As String, ByVal y2p As String(), ByVal title3 As String, ByVal y3p As String())
+        AddHiddenData(title1, y1p, title2, y2p)
+        AddHiddenData(title3, y3p)
+    End Sub
+
+    ''' <summary>Texte de l'info-bulle du point index : libellé, valeur et valeurs cachées.</summary>
+    Public Function PointTooltip(ByVal index As Integer) As String
+        Dim sb As New System.Text.StringBuilder
+        If tooltipLabels IsNot Nothing AndAlso index < tooltipLabels.Length Then sb.AppendLine(tooltipLabels(index))
+        sb.Append(GetPoint(0, index))
+        For Each h In hidden
+            If index < h.Value.Length Then sb.AppendLine().AppendFormat("{0} : {1}", h.Key, h.Value(index))
+        Next
+        Return sb.ToString()
+    End Function
+
+    Private Sub chart_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles chart.MouseMove
+        Dim g, s, p As Integer
+        If chart.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, g, s, p) Then
+            tip.SetToolTip(chart, PointTooltip(p))
+        Else
+            tip.SetToolTip(chart, "")
+        End If
+    End Sub
+
+    Public Sub SetTitle(ByVal text As String)
+        chart.Header.Text = text
+    End Sub
+    Public Function GetTitle() As String
+        Return chart.Header.Text
+    End Function
+
+    Public Sub SetAxesText(ByVal xtext As String, ByVal ytext As String)
+        xTitle = xtext
+        yTitle = ytext
+    End Sub
+
+    ''' <summary>Libellés de l'axe X verticaux (le C1Chart de remplacement les laisse horizontaux).</summary>
+    Public Property AxisXRotated As Boolean
+
+    Public Sub RotateAxisX()
+        AxisXRotated = True
+    End Sub
+
+    Public Sub ShowLegend()
+        legendVisible = True
+    End Sub
+    Public Sub HideLegend()
+        legendVisible = False
+    End Sub
+    Public Sub SetLegendText(ByVal ParamArray legendText As String())
+        legend = legendText
+    End Sub
+
+    ' Titres des axes et légende dessinés par-dessus le graphique.
+    Private Sub chart_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles chart.Paint
+        e.Graphics.DrawString(yTitle, Font, Brushes.Black, 2, 2)
+        Dim sz As SizeF = e.Graphics.MeasureString(xTitle, Font)
+        e.Graphics.DrawString(xTitle, Font, Brushes.Black, chart.Width - sz.Width - 2, chart.Height - sz.Height - 2)
+        If legendVisible AndAlso legend IsNot Nothing Then
+            Dim colors() As Brush = {Brushes.SteelBlue, Brushes.DarkRed}
+            For i As Integer = 0 To Math.Min(legend.Length, 2) - 1
+                e.Graphics.FillRectangle(colors(i), chart.Width - 120, 4 + i * 16, 10, 10)
+                e.Graphics.DrawString(legend(i), Font, Brushes.Black, chart.Width - 106, 2 + i * 16)
+            Next
+        End If
+    End Sub
+
+    Public Function GetChart() As C1Chart
+        Return chart
+    End Function
+End Class

@@ -1,0 +1,495 @@
+-- Stored procedures (added with the tasks of the jobs that call them).
+
+-- Connection layer: version of each poste, read and set through cProcExec (011/cUpdateMgr on a
+-- connection of its own, 001/frmVersion). opt = 1 when the administration requires another version.
+CREATE PROCEDURE SetPosteVersion @idPoste int, @version nvarchar(10)
+AS
+UPDATE Poste SET version = @version WHERE id = @idPoste
+GO
+CREATE PROCEDURE GetPosteVersionInfo @idPoste int, @currentVersion nvarchar(10) OUTPUT, @reqVersion nvarchar(10) OUTPUT, @opt int OUTPUT
+AS
+SELECT @currentVersion = version, @reqVersion = reqVersion,
+       @opt = CASE WHEN reqVersion IS NOT NULL AND reqVersion <> ISNULL(version, '') THEN 1 ELSE 0 END
+FROM Poste WHERE id = @idPoste
+GO
+
+-- slCommun (011/ucDateRange.Store, InitStore): period of the user, read by the period views (toD = last day + 1).
+CREATE PROCEDURE SetDateFilter @uid int, @fromD datetime, @toD datetime
+AS
+DELETE FROM DateFilter WHERE uid = @uid
+INSERT INTO DateFilter (uid, fromD, toD) VALUES (@uid, @fromD, @toD)
+GO
+
+-- Backup server (006/cBackup, run on the application database): full and log backups of @DBName
+-- into @BackupDir (ending with a separator) as <DBName>_<n>.bak / <DBName>_log_<n>.trn, n going
+-- round 1..@Retention from the msdb history, so at most @Retention files are kept per database.
+CREATE PROCEDURE SyvozaBackupFull @DBName nvarchar(128), @BackupDir nvarchar(260), @Retention int
+AS
+DECLARE @n int, @file nvarchar(400)
+IF @Retention IS NULL OR @Retention < 1 SET @Retention = 1
+SELECT @n = COUNT(*) FROM msdb.dbo.backupset WHERE database_name = @DBName AND type = 'D'
+SET @file = @BackupDir + @DBName + '_' + CAST(@n % @Retention + 1 AS nvarchar(10)) + '.bak'
+BACKUP DATABASE @DBName TO DISK = @file WITH INIT
+GO
+CREATE PROCEDURE SyvozaBackupLog @DBName nvarchar(128), @BackupDir nvarchar(260), @Retention int
+AS
+DECLARE @n int, @file nvarchar(400)
+IF @Retention IS NULL OR @Retention < 1 SET @Retention = 1
+SELECT @n = COUNT(*) FROM msdb.dbo.backupset WHERE database_name = @DBName AND type = 'L'
+SET @file = @BackupDir + @DBName + '_log_' + CAST(@n % @Retention + 1 AS nvarchar(10)) + '.trn'
+BACKUP LOG @DBName TO DISK = @file WITH INIT
+GO
+-- Before each backup (006) and after imports: refreshes the statistics of the database.
+CREATE PROCEDURE OptimizeDatabase
+AS
+EXEC sp_updatestats
+GO
+
+-- Administration (001/frmAdmin): number of articles of model @idMod (0 = DIVERS). The Options menu
+-- opens once the DIVERS article exists (created with the tables, again by Import_InsertArticleDivers).
+CREATE PROCEDURE CountArtMod @idMod int, @cntArt int OUTPUT
+AS
+SELECT @cntArt = COUNT(*) FROM Article WHERE idMod = @idMod
+GO
+-- Administration "Initialiser la base" (001) and import (010): put back the reserved DIVERS rows (id 0).
+CREATE PROCEDURE Import_InitializeMiscTables
+AS
+IF NOT EXISTS (SELECT 1 FROM TypeRemise WHERE id = 0)
+    INSERT INTO TypeRemise (id, nom, visible) VALUES (0, 'DIVERS', 0)
+IF NOT EXISTS (SELECT 1 FROM Vendeur WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Vendeur ON
+    INSERT INTO Vendeur (id, nom, prenom, initiale, idMag, actif) VALUES (0, 'DIVERS', '', '', 0, 1)
+    SET IDENTITY_INSERT Vendeur OFF
+END
+GO
+CREATE PROCEDURE Import_InitCategTables
+AS
+IF NOT EXISTS (SELECT 1 FROM Categorie WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Categorie ON
+    INSERT INTO Categorie (id, nom, idTVA) VALUES (0, 'DIVERS', 1)
+    SET IDENTITY_INSERT Categorie OFF
+END
+IF NOT EXISTS (SELECT 1 FROM SousCategorie WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT SousCategorie ON
+    INSERT INTO SousCategorie (id, nom, idCat) VALUES (0, 'DIVERS', 0)
+    SET IDENTITY_INSERT SousCategorie OFF
+END
+GO
+CREATE PROCEDURE Import_InitFournTables
+AS
+IF NOT EXISTS (SELECT 1 FROM FournMag WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT FournMag ON
+    INSERT INTO FournMag (id, type, raison_sociale) VALUES (0, 1, 'DIVERS')
+    SET IDENTITY_INSERT FournMag OFF
+END
+GO
+CREATE PROCEDURE Import_InitModelTables
+AS
+IF NOT EXISTS (SELECT 1 FROM Gamme WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Gamme ON
+    INSERT INTO Gamme (id, nom) VALUES (0, 'DIVERS')
+    SET IDENTITY_INSERT Gamme OFF
+END
+IF NOT EXISTS (SELECT 1 FROM Grille WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Grille ON
+    INSERT INTO Grille (id, nom) VALUES (0, 'DIVERS')
+    SET IDENTITY_INSERT Grille OFF
+END
+IF NOT EXISTS (SELECT 1 FROM Couleur WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Couleur ON
+    INSERT INTO Couleur (id, nom) VALUES (0, 'DIVERS')
+    SET IDENTITY_INSERT Couleur OFF
+END
+IF NOT EXISTS (SELECT 1 FROM Taille WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Taille ON
+    INSERT INTO Taille (id, nom) VALUES (0, 'DIVERS')
+    SET IDENTITY_INSERT Taille OFF
+END
+IF NOT EXISTS (SELECT 1 FROM Critere WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Critere ON
+    INSERT INTO Critere (id, nom) VALUES (0, 'DIVERS')
+    SET IDENTITY_INSERT Critere OFF
+END
+IF NOT EXISTS (SELECT 1 FROM Model WHERE id = 0)
+BEGIN
+    SET IDENTITY_INSERT Model ON
+    INSERT INTO Model (id, nom, idSCat, idFourn, idGri1, visible) VALUES (0, 'DIVERS', 0, 0, 0, 1)
+    SET IDENTITY_INSERT Model OFF
+END
+GO
+CREATE PROCEDURE Import_InsertArticleDivers
+AS
+IF NOT EXISTS (SELECT 1 FROM Article WHERE id = 0)
+    INSERT INTO Article (id, idMod, idCoul, idTail, idLong) VALUES (0, 0, 0, 0, 0)
+GO
+-- Administration (001/frmAccess): password and rights of one access level.
+CREATE PROCEDURE StoreAccess @level int, @password nvarchar(8), @rights int
+AS
+IF EXISTS (SELECT 1 FROM Access WHERE level = @level)
+    UPDATE Access SET password = @password, rights = @rights WHERE level = @level
+ELSE
+    INSERT INTO Access (level, password, rights) VALUES (@level, @password, @rights)
+GO
+
+-- slBons (023): numbering, orders, delivery notes, stock moves and the operations log.
+CREATE PROCEDURE CalculateNumBon @type int, @idSrc int, @numero int OUTPUT
+AS
+IF NOT EXISTS (SELECT 1 FROM NumBons WHERE type = @type AND idSrc = @idSrc)
+    INSERT INTO NumBons (type, idSrc, numero) VALUES (@type, @idSrc, 0)
+UPDATE NumBons SET numero = numero + 1 WHERE type = @type AND idSrc = @idSrc
+SELECT @numero = numero FROM NumBons WHERE type = @type AND idSrc = @idSrc
+GO
+CREATE PROCEDURE AddBC @idFourn int, @idMag int, @numero nvarchar(20), @dateCom datetime, @remise float, @obs nvarchar(300), @id int OUTPUT, @dateLiv datetime = NULL
+AS
+INSERT INTO Commande (idFourn, idMag, numero, dateCom, dateLiv, remise, obs, etat)
+VALUES (@idFourn, @idMag, @numero, @dateCom, @dateLiv, @remise, @obs, 0)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE AddLigneBC @idCom int, @idArt bigint, @quantite int, @prixAchat money, @prixVente money, @prixAchatExpediteur money
+AS
+INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat, prixVente, prixAchatExpediteur)
+VALUES (@idCom, @idArt, @quantite, @quantite, @prixAchat, @prixVente, @prixAchatExpediteur)
+GO
+CREATE PROCEDURE AddBL @type int, @idMag int, @idFourn int, @numero nvarchar(10), @dateLivr datetime, @pointe bit, @totAtypique money, @remise float, @comRetro float, @obs nvarchar(300), @id int OUTPUT, @idFact int = NULL
+AS
+INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr, pointe, idFact, totAtypique, remise, comRetro, obs)
+VALUES (@type, @idMag, @idFourn, @numero, @dateLivr, @pointe, @idFact, @totAtypique, @remise, @comRetro, @obs)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE AddLigneBL @idLivr int, @idArt bigint, @quantite int, @PA money, @PV money, @PAExp money
+AS
+INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) VALUES (@idLivr, @idArt, @quantite, @PA, @PV, @PAExp)
+GO
+-- Stock of the note's store: + (or - when @sortieStock), and the opposite in the destination store
+-- (idFourn) when @applyMagDest; @updatePA: weighted purchase price and sale price of the lines.
+CREATE PROCEDURE AddStockFromBL @idBL int, @sortieStock bit, @applyMagDest bit, @updatePA bit
+AS
+DECLARE @idMag int, @idDest int, @sens int
+SELECT @idMag = idMag, @idDest = idFourn FROM Livraison WHERE id = @idBL
+SET @sens = 1
+IF @sortieStock = 1 SET @sens = -1
+INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idMag FROM LigneLivr ll
+WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idMag)
+IF @updatePA = 1
+    UPDATE StockMag SET prixAchatMoy = CASE WHEN StockMag.quantite + t.q > 0 AND StockMag.quantite > 0
+            THEN (StockMag.quantite * StockMag.prixAchatMoy + t.pt) / (StockMag.quantite + t.q) ELSE t.pa END, prixVente = t.pv
+    FROM (SELECT idArt, SUM(quantite) AS q, SUM(quantite * PA) AS pt, MAX(PA) AS pa, MAX(PV) AS pv FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
+    WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idMag
+UPDATE StockMag SET quantite = StockMag.quantite + @sens * t.q
+FROM (SELECT idArt, SUM(quantite) AS q FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
+WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idMag
+IF @applyMagDest = 1 AND @idDest <> @idMag
+BEGIN
+    INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idDest FROM LigneLivr ll
+    WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idDest)
+    UPDATE StockMag SET quantite = StockMag.quantite - @sens * t.q
+    FROM (SELECT idArt, SUM(quantite) AS q FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
+    WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idDest
+END
+GO
+-- A delivery note (not yet numbered) with the remaining quantities of an order, which are then
+-- delivered. Supplier order: same store and supplier; order to a store: from that store
+-- (idMag) to the ordering store (idFourn); customer order: to the customer.
+CREATE PROCEDURE CopyBCToBL @idBC int, @CheckStock bit, @idBL int OUTPUT
+AS
+DECLARE @typeFourn int, @idMag int, @idFourn int, @type int
+SELECT @typeFourn = f.type, @idMag = c.idMag, @idFourn = c.idFourn FROM Commande c JOIN FournMag f ON f.id = c.idFourn WHERE c.id = @idBC
+SET @type = 1
+IF @typeFourn = 2 SET @type = 3
+IF @typeFourn = 3 SET @type = 5
+IF @typeFourn = 2
+    INSERT INTO Livraison (type, idMag, idFourn, dateLivr, remise, obs, idCom) SELECT @type, idFourn, idMag, GETDATE(), remise, obs, id FROM Commande WHERE id = @idBC
+ELSE
+    INSERT INTO Livraison (type, idMag, idFourn, dateLivr, remise, obs, idCom) SELECT @type, idMag, idFourn, GETDATE(), remise, obs, id FROM Commande WHERE id = @idBC
+SET @idBL = SCOPE_IDENTITY()
+INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp)
+SELECT @idBL, idArt, quantiteRest, prixAchat, prixVente, prixAchatExpediteur FROM LigneCom WHERE idCom = @idBC AND quantiteRest > 0
+UPDATE LigneCom SET quantiteRest = 0 WHERE idCom = @idBC
+GO
+-- Deletes a note; the order it came from gets back the quantities of the note.
+CREATE PROCEDURE DeleteBL @idBon int
+AS
+UPDATE LigneCom SET quantiteRest = LigneCom.quantiteRest + t.q
+FROM (SELECT l.idCom, ll.idArt, SUM(ll.quantite) AS q FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr WHERE l.id = @idBon GROUP BY l.idCom, ll.idArt) t
+WHERE LigneCom.idCom = t.idCom AND LigneCom.idArt = t.idArt
+DELETE FROM LigneLivr WHERE idLivr = @idBon
+DELETE FROM LigneLivrLibre WHERE idLivr = @idBon
+DELETE FROM Livraison WHERE id = @idBon
+GO
+CREATE PROCEDURE DeleteBC @idBon int
+AS
+DELETE FROM LigneCom WHERE idCom = @idBon
+DELETE FROM Commande WHERE id = @idBon
+GO
+CREATE PROCEDURE AddLog @idMag int, @operation nvarchar(100), @montant money, @quantite int, @typeOp int, @idInterne int
+AS
+INSERT INTO [Log] (idMag, date, nomLieu, operation, montant, quantite, idInterne, typeOp)
+SELECT @idMag, GETDATE(), raison_sociale, @operation, @montant, @quantite, @idInterne, @typeOp FROM FournMag WHERE id = @idMag
+GO
+
+-- Import (010): stores and suppliers by legacy position / name (-1 = unknown), store count.
+CREATE PROCEDURE Import_GetMagIdFromPos @pos int, @id int OUTPUT
+AS
+SET @id = -1
+SELECT @id = id FROM FournMag WHERE type = 2 AND pos = @pos
+GO
+CREATE PROCEDURE Import_GetFournMagFromName @name nvarchar(50), @id int OUTPUT, @type int OUTPUT
+AS
+SET @id = -1
+SET @type = -1
+SELECT @id = id, @type = type FROM FournMag WHERE raison_sociale = @name
+GO
+CREATE PROCEDURE countMag @count int OUTPUT
+AS
+SELECT @count = COUNT(*) FROM FournMag WHERE type = 2
+GO
+-- Import (010): suppliers and customers left without a name and unused by the catalogue; delete of all contacts.
+CREATE PROCEDURE Import_DeleteEmptyFourn
+AS
+DELETE FROM FournMag WHERE id <> 0 AND type <> 2 AND (LTRIM(raison_sociale) = '' OR raison_sociale = NCHAR(168))
+    AND id NOT IN (SELECT idFourn FROM Model)
+GO
+CREATE PROCEDURE Import_DeleteFournMag
+AS
+DELETE FROM FournMag WHERE id <> 0
+GO
+-- Import (010, categ.dat): category of legacy position @pos (@cnt 0 = created, 1 = renamed) with a grid
+-- and a range of its name; subcategories, colours and sizes at their letter position (1 = A).
+CREATE PROCEDURE Import_AddCategorie @pos int, @nom nvarchar(50), @id int OUTPUT, @cnt int OUTPUT
+AS
+DECLARE @idGri int, @idGam int
+SET @id = NULL
+SELECT @id = idCat FROM ImportCat WHERE pos = @pos
+IF @id IS NULL
+BEGIN
+    INSERT INTO Categorie (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+    INSERT INTO ImportCat (pos, idCat) VALUES (@pos, @id)
+    INSERT INTO Grille (nom) VALUES (@nom)
+    SET @idGri = SCOPE_IDENTITY()
+    INSERT INTO Cat_Gri (idCat, idGri) VALUES (@id, @idGri)
+    INSERT INTO Gamme (nom) VALUES (@nom)
+    SET @idGam = SCOPE_IDENTITY()
+    INSERT INTO Cat_Gam (idCat, idGam) VALUES (@id, @idGam)
+    SET @cnt = 0
+END
+ELSE
+BEGIN
+    UPDATE Categorie SET nom = @nom WHERE id = @id
+    SET @cnt = 1
+END
+GO
+CREATE PROCEDURE Import_AddSousCategorie @pos int, @idCat int, @nom nvarchar(50)
+AS
+DECLARE @id int
+SET @id = NULL
+SELECT @id = s.id FROM ImportSCat i JOIN SousCategorie s ON s.id = i.id WHERE i.posSCat = @pos AND s.idCat = @idCat
+IF @id IS NULL
+BEGIN
+    INSERT INTO SousCategorie (nom, idCat) VALUES (@nom, @idCat)
+    SET @id = SCOPE_IDENTITY()
+    INSERT INTO ImportSCat (id, posSCat, idCat_Imp) SELECT @id, @pos, pos FROM ImportCat WHERE idCat = @idCat
+END
+ELSE
+    UPDATE SousCategorie SET nom = @nom WHERE id = @id
+GO
+CREATE PROCEDURE Import_AddCouleur @pos int, @idCat int, @nom nvarchar(50)
+AS
+DECLARE @id int
+SET @id = NULL
+SELECT @id = id FROM Couleur WHERE nom = @nom
+IF @id IS NULL
+BEGIN
+    INSERT INTO Couleur (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+DELETE FROM ImportCoul WHERE pos = @pos AND idCat = @idCat
+INSERT INTO ImportCoul (id, pos, idCat) VALUES (@id, @pos, @idCat)
+INSERT INTO gam_coul (idGam, idCoul) SELECT c.idGam, @id FROM Cat_Gam c
+WHERE c.idCat = @idCat AND NOT EXISTS (SELECT 1 FROM gam_coul g WHERE g.idGam = c.idGam AND g.idCoul = @id)
+GO
+CREATE PROCEDURE Import_AddTaille @pos int, @idCat int, @nom nvarchar(50)
+AS
+DECLARE @id int
+SET @id = NULL
+SELECT @id = id FROM Taille WHERE nom = @nom
+IF @id IS NULL
+BEGIN
+    INSERT INTO Taille (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+DELETE FROM ImportTail WHERE pos = @pos AND idCat = @idCat
+INSERT INTO ImportTail (id, pos, idCat) VALUES (@id, @pos, @idCat)
+INSERT INTO Gri_Tail (idGri, idTail, rang) SELECT c.idGri, @id, @pos FROM Cat_Gri c
+WHERE c.idCat = @idCat AND NOT EXISTS (SELECT 1 FROM Gri_Tail g WHERE g.idGri = c.idGri AND g.idTail = @id)
+GO
+CREATE PROCEDURE Import_DeleteCategAndCo
+AS
+DELETE FROM ImportCoul
+DELETE FROM ImportTail
+DELETE FROM ImportSCat
+DELETE FROM ImportCat
+DELETE FROM gam_coul
+DELETE FROM Gri_Tail
+DELETE FROM Cat_Gri
+DELETE FROM Cat_Gam
+DELETE FROM SousCategorie WHERE id <> 0
+DELETE FROM Categorie WHERE id <> 0
+DELETE FROM Couleur WHERE id <> 0
+DELETE FROM Taille WHERE id <> 0
+DELETE FROM Grille WHERE id <> 0
+DELETE FROM Gamme WHERE id <> 0
+GO
+-- Import (010): models (cModelMgr) and their criteria.
+CREATE PROCEDURE Import_AddModel @nom nvarchar(50), @idSCat int, @idFourn int, @idGri1 int, @visible int, @obs nvarchar(300), @id int OUTPUT
+AS
+INSERT INTO Model (nom, idSCat, idFourn, idGri1, visible, obs) VALUES (@nom, @idSCat, @idFourn, @idGri1, @visible, @obs)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddCritere @nom nvarchar(50), @id int OUTPUT
+AS
+SET @id = NULL
+SELECT @id = id FROM Critere WHERE nom = @nom
+IF @id IS NULL
+BEGIN
+    INSERT INTO Critere (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE Import_AddModCrit @idMod int, @idCrit int
+AS
+IF NOT EXISTS (SELECT 1 FROM Mod_Crit WHERE idMod = @idMod AND idCrit = @idCrit)
+    INSERT INTO Mod_Crit (idMod, idCrit) VALUES (@idMod, @idCrit)
+GO
+CREATE PROCEDURE RenameModel @id int, @nouveauNom nvarchar(50)
+AS
+UPDATE Model SET nom = @nouveauNom WHERE id = @id
+GO
+CREATE PROCEDURE Import_DeleteModCrit @idMod int
+AS
+DELETE FROM Mod_Crit WHERE idMod = @idMod
+GO
+CREATE PROCEDURE Import_DeleteModel
+AS
+DELETE FROM Mod_Crit
+DELETE FROM ImportMod
+DELETE FROM Model WHERE id <> 0
+DELETE FROM Critere WHERE id <> 0
+GO
+-- Import (010): articles (@cnt 0 = created, 1 = changed), stocks and alarm thresholds per store.
+CREATE PROCEDURE Import_AddArticle @id bigint, @idMod int, @idCoul int, @idTail int, @cnt int OUTPUT
+AS
+IF EXISTS (SELECT 1 FROM Article WHERE id = @id)
+BEGIN
+    UPDATE Article SET idMod = @idMod, idCoul = @idCoul, idTail = @idTail WHERE id = @id
+    SET @cnt = 1
+END
+ELSE
+BEGIN
+    INSERT INTO Article (id, idMod, idCoul, idTail, idLong) VALUES (@id, @idMod, @idCoul, @idTail, 0)
+    SET @cnt = 0
+END
+GO
+CREATE PROCEDURE Import_DeleteArticle
+AS
+DELETE FROM Article WHERE id <> 0
+GO
+CREATE PROCEDURE Import_AddStock @idArt bigint, @idMag int, @qtt int, @pam money, @pv money, @pvs money, @cnt int OUTPUT
+AS
+IF EXISTS (SELECT 1 FROM StockMag WHERE idArt = @idArt AND idMag = @idMag)
+BEGIN
+    UPDATE StockMag SET quantite = @qtt, prixAchatMoy = @pam, prixVente = @pv, prixVenteSolde = @pvs WHERE idArt = @idArt AND idMag = @idMag
+    SET @cnt = 1
+END
+ELSE
+BEGIN
+    INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente, prixVenteSolde) VALUES (@idArt, @idMag, @qtt, @pam, @pv, @pvs)
+    SET @cnt = 0
+END
+GO
+CREATE PROCEDURE Import_ChangeStock @idArt bigint, @idMag int, @qtt int, @pam money, @pv money, @pvs money, @cnt int OUTPUT
+AS
+EXEC Import_AddStock @idArt, @idMag, @qtt, @pam, @pv, @pvs, @cnt OUTPUT
+GO
+CREATE PROCEDURE Import_DeleteStock
+AS
+DELETE FROM StockMag
+GO
+CREATE PROCEDURE Import_SetAlarm @idArt bigint, @idMag int, @qte int
+AS
+IF EXISTS (SELECT 1 FROM StockMag WHERE idArt = @idArt AND idMag = @idMag)
+    UPDATE StockMag SET alarm1 = @qte WHERE idArt = @idArt AND idMag = @idMag
+ELSE
+    INSERT INTO StockMag (idArt, idMag, alarm1) VALUES (@idArt, @idMag, @qte)
+GO
+-- Import (010): customers' countries and payment modes, wholesale prices.
+CREATE PROCEDURE Import_AddPays @nom nvarchar(50), @libelle nvarchar(max), @id int OUTPUT
+AS
+INSERT INTO Pays (nom, libelle) VALUES (@nom, LEFT(@libelle, 50))
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddRegl @nom nvarchar(50), @id int OUTPUT
+AS
+SET @id = NULL
+SELECT @id = id FROM ModeReglClient WHERE nom = @nom
+IF @id IS NULL
+BEGIN
+    INSERT INTO ModeReglClient (nom) VALUES (@nom)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE Import_AddPrixRevente @idArt bigint, @pr1 money, @pr2 money, @pr3 money, @pr4 money, @pr5 money
+AS
+DELETE FROM PrixRevente WHERE idArt = @idArt
+INSERT INTO PrixRevente (idArt, pr1, pr2, pr3, pr4, pr5) VALUES (@idArt, @pr1, @pr2, @pr3, @pr4, @pr5)
+GO
+
+-- Catalogue (007): categories, size grids and colour ranges.
+CREATE PROCEDURE CountGamGri @count int OUTPUT
+AS
+DECLARE @nbGri int
+SELECT @nbGri = COUNT(*) FROM Grille WHERE id <> 0
+SELECT @count = COUNT(*) FROM Gamme WHERE id <> 0
+IF @nbGri = 0 SET @count = 0
+GO
+CREATE PROCEDURE AddCateg @nom nvarchar(50), @idTVA int, @id int OUTPUT
+AS
+INSERT INTO Categorie (nom, idTVA) VALUES (@nom, @idTVA)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE RenameCateg @id int, @nom nvarchar(50)
+AS
+UPDATE Categorie SET nom = @nom WHERE id = @id
+GO
+CREATE PROCEDURE AddGri @nom nvarchar(50), @id int OUTPUT
+AS
+INSERT INTO Grille (nom) VALUES (@nom)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE RenameGrille @id int, @nom nvarchar(50)
+AS
+UPDATE Grille SET nom = @nom WHERE id = @id
+GO
+CREATE PROCEDURE AddGam @nom nvarchar(50), @id int OUTPUT
+AS
+INSERT INTO Gamme (nom) VALUES (@nom)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE RenameGamme @id int, @nom nvarchar(50)
+AS
+UPDATE Gamme SET nom = @nom WHERE id = @id
+GO
+-- Articles of size @idTail in the models whose grid is @idGri.
+CREATE PROCEDURE CountArtTailGri @idTail int, @idGri int, @cnt int OUTPUT
+AS
+SELECT @cnt = COUNT(*) FROM Article a JOIN Model m ON m.id = a.idMod WHERE a.idTail = @idTail AND m.idGri1 = @idGri
+GO
