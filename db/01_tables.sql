@@ -531,3 +531,48 @@ CREATE TABLE FidelPrintQueue (
     idFidel int NOT NULL,
     opt int NOT NULL)
 GO
+
+-- slCaisse (024): till ticket lines (idArt 0 = DIVERS), payment types of TicketReglement (1 espèces,
+-- 2 chèque, 3 carte, 4 avoir/acompte, 5 chèque différé), deferred cheques' due dates, services
+-- (alterations), special (non-stock) articles, the customer and price of a deferred sale and the
+-- card name of a card payment (cGlobalOptions.CardList).
+CREATE TABLE TicketLigne (
+    id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_TicketLigne PRIMARY KEY,
+    idTicket int NOT NULL, idArt bigint NOT NULL CONSTRAINT DF_TicketLigne_idArt DEFAULT 0,
+    idVendeur int NOT NULL CONSTRAINT DF_TicketLigne_idVendeur DEFAULT 0,
+    quantite int NOT NULL CONSTRAINT DF_TicketLigne_quantite DEFAULT 1,
+    prixVente money NOT NULL CONSTRAINT DF_TicketLigne_pv DEFAULT 0,
+    prixAchat money NOT NULL CONSTRAINT DF_TicketLigne_pa DEFAULT 0,
+    remise money NOT NULL CONSTRAINT DF_TicketLigne_remise DEFAULT 0)
+GO
+CREATE TABLE TypeReglement (id int NOT NULL CONSTRAINT PK_TypeReglement PRIMARY KEY, nom nvarchar(30) NOT NULL)
+GO
+INSERT INTO TypeReglement (id, nom) VALUES (1, 'Espèces')
+INSERT INTO TypeReglement (id, nom) VALUES (2, 'Chèque')
+INSERT INTO TypeReglement (id, nom) VALUES (3, 'Carte bancaire')
+INSERT INTO TypeReglement (id, nom) VALUES (4, 'Avoir / acompte')
+INSERT INTO TypeReglement (id, nom) VALUES (5, 'Chèque différé')
+GO
+CREATE TABLE ChequeDiff (
+    id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_ChequeDiff PRIMARY KEY,
+    idMag int NOT NULL, dateEch datetime NOT NULL, nom nvarchar(50) NULL,
+    montant money NOT NULL CONSTRAINT DF_ChequeDiff_montant DEFAULT 0)
+GO
+CREATE TABLE Service (
+    id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_Service PRIMARY KEY,
+    idMag int NOT NULL, dateDepot datetime NOT NULL, dateRetrait datetime NULL,
+    client nvarchar(50) NULL, description nvarchar(100) NULL,
+    montant money NOT NULL CONSTRAINT DF_Service_montant DEFAULT 0)
+GO
+CREATE TABLE ArticleSpecial (
+    id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_ArticleSpecial PRIMARY KEY,
+    nom nvarchar(50) NOT NULL, prix money NOT NULL CONSTRAINT DF_ArticleSpecial_prix DEFAULT 0,
+    actif bit NOT NULL CONSTRAINT DF_ArticleSpecial_actif DEFAULT 1)
+GO
+ALTER TABLE VenteDiffDetail ADD client nvarchar(50) NULL, prixVente money NULL
+GO
+ALTER TABLE TicketReglement ADD carte nvarchar(20) NULL
+GO
+-- Accounting export (cOptCompta, slCommun): account number of each store and key ("ca", "esp", "ch", "di", a card name).
+CREATE TABLE OptCompta (idMag int NOT NULL, cle nvarchar(20) NOT NULL, numCompte int NOT NULL, CONSTRAINT PK_OptCompta PRIMARY KEY (idMag, cle))
+GO

@@ -352,3 +352,20 @@ CREATE VIEW RechInventLogDetail AS
 SELECT i.id, i.dateOp, i.description, m.raison_sociale AS raison_Sociale, d.idArt, d.ecart
 FROM InventLog i JOIN InventLogDetail d ON d.idLog = i.id LEFT JOIN FournMag m ON m.id = i.idMag
 GO
+-- slCaisse (024): each till session with its sales count (tickets without options 2, 4, 8) and its
+-- payments by type over the tickets not cancelled (option 2); total = types 1, 2, 3 and 5.
+CREATE VIEW CaisseTotaux AS
+SELECT c.id AS idCaisse, c.idMag, m.raison_sociale AS nomMag, c.date, c.closed,
+    COUNT(DISTINCT CASE WHEN t.optionTicket & 14 = 0 THEN t.id END) AS nbrVentes,
+    SUM(CASE WHEN r.idTypeRegl = 1 THEN r.montant ELSE 0 END) AS especes,
+    SUM(CASE WHEN r.idTypeRegl = 2 THEN r.montant ELSE 0 END) AS cheque,
+    SUM(CASE WHEN r.idTypeRegl = 3 THEN r.montant ELSE 0 END) AS carte,
+    SUM(CASE WHEN r.idTypeRegl = 4 THEN r.montant ELSE 0 END) AS avoir,
+    SUM(CASE WHEN r.idTypeRegl = 5 THEN r.montant ELSE 0 END) AS chequeDiff,
+    SUM(CASE WHEN r.idTypeRegl IN (1, 2, 3, 5) THEN r.montant ELSE 0 END) AS total
+FROM Caisse c
+LEFT JOIN FournMag m ON m.id = c.idMag
+LEFT JOIN Ticket t ON t.idCaisse = c.id AND t.optionTicket & 2 = 0
+LEFT JOIN TicketReglement r ON r.idTicket = t.id
+GROUP BY c.id, c.idMag, m.raison_sociale, c.date, c.closed
+GO

@@ -401,7 +401,7 @@ END
 GO
 CREATE PROCEDURE Import_DeleteArticle
 AS
-DELETE FROM Article WHERE id <> 0
+DELETE FROM Article WHERE id <> 0 AND id NOT IN (SELECT idArt FROM LigneCom)
 GO
 CREATE PROCEDURE Import_AddStock @idArt bigint, @idMag int, @qtt int, @pam money, @pv money, @pvs money, @cnt int OUTPUT
 AS
@@ -492,4 +492,325 @@ GO
 CREATE PROCEDURE CountArtTailGri @idTail int, @idGri int, @cnt int OUTPUT
 AS
 SELECT @cnt = COUNT(*) FROM Article a JOIN Model m ON m.id = a.idMod WHERE a.idTail = @idTail AND m.idGri1 = @idGri
+GO
+-- slCaisse (024): payment line correction, special articles, merging two salespersons.
+CREATE PROCEDURE ChangeTicketReglement @id int, @idTypeRegl int, @montant money
+AS
+UPDATE TicketReglement SET idTypeRegl = @idTypeRegl, montant = @montant WHERE id = @id
+GO
+CREATE PROCEDURE AddArticleSpecial @nom nvarchar(50), @prix money, @id int OUTPUT
+AS
+INSERT INTO ArticleSpecial (nom, prix) VALUES (@nom, @prix)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE ChangeArticleSpecial @id int, @nom nvarchar(50), @prix money, @actif bit
+AS
+UPDATE ArticleSpecial SET nom = @nom, prix = @prix, actif = @actif WHERE id = @id
+GO
+CREATE PROCEDURE MergeVendeurs @idSrc int, @idDest int
+AS
+UPDATE StatVendeur SET idVendeur = @idDest WHERE idVendeur = @idSrc
+UPDATE StatVente SET idVend = @idDest WHERE idVend = @idSrc
+UPDATE TicketLigne SET idVendeur = @idDest WHERE idVendeur = @idSrc
+UPDATE Pointage SET idVendeur = @idDest WHERE idVendeur = @idSrc
+UPDATE Vendeur SET actif = 0 WHERE id = @idSrc
+GO
+
+-- Import (010): targets, expenses, traces, discount messages, credit notes and deposits, label queue,
+-- salesperson and store statistics; the *Month deletes clear one store's rows from @dateDebut to @dateFin.
+CREATE PROCEDURE Import_AddObjectif @idMag int, @date datetime, @montant money
+AS
+INSERT INTO Objectif (idMag, date, montant) VALUES (@idMag, @date, @montant)
+GO
+CREATE PROCEDURE Import_DeleteObjectifMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM Objectif WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteObjectif
+AS
+DELETE FROM Objectif
+GO
+CREATE PROCEDURE AddDepense @idMag int, @date datetime, @motif nvarchar(20), @montant money
+AS
+INSERT INTO Depense (idMag, date, motif, montant) VALUES (@idMag, @date, @motif, @montant)
+GO
+CREATE PROCEDURE Import_DeleteDepenseMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM Depense WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteDepense
+AS
+DELETE FROM Depense
+GO
+CREATE PROCEDURE Import_AddLog @idMag int, @lieu nvarchar(50), @date datetime, @operation nvarchar(100), @montant money, @quantite int, @idInterne int
+AS
+INSERT INTO [Log] (idMag, date, nomLieu, operation, montant, quantite, idInterne, typeOp)
+VALUES (@idMag, @date, @lieu, @operation, @montant, @quantite, @idInterne, 0)
+GO
+CREATE PROCEDURE Import_DeleteLogMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM [Log] WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteLog
+AS
+DELETE FROM [Log]
+GO
+CREATE PROCEDURE Import_DeleteTypeRemise
+AS
+DELETE FROM TypeRemise WHERE id <> 0
+GO
+CREATE PROCEDURE Import_AddAvAc @idMag int, @montant money, @client nvarchar(50), @dateAvAc datetime, @idArt bigint
+AS
+INSERT INTO AvAc (idMag, montant, client, dateAvAc, idArt) VALUES (@idMag, @montant, @client, @dateAvAc, @idArt)
+GO
+CREATE PROCEDURE Import_DeleteAvAc
+AS
+DELETE FROM AvAc
+GO
+CREATE PROCEDURE Import_AddEtiqPrint @idMag int, @idArt bigint, @quantite int, @pa money, @pv money, @pvs money
+AS
+INSERT INTO EtiqPrintQueue (idMag, idArt, quantite, pa, pv, pvs) VALUES (@idMag, @idArt, @quantite, @pa, @pv, @pvs)
+GO
+CREATE PROCEDURE Import_DeleteEtiqPrint
+AS
+DELETE FROM EtiqPrintQueue
+GO
+CREATE PROCEDURE Import_AddVendeur @initiale nvarchar(10), @prenom nvarchar(50), @idMag int, @id int OUTPUT
+AS
+SET @id = NULL
+SELECT @id = id FROM Vendeur WHERE nom = @prenom AND initiale = @initiale AND idMag = @idMag
+IF @id IS NULL
+BEGIN
+    INSERT INTO Vendeur (nom, prenom, initiale, idMag) VALUES (@prenom, @prenom, @initiale, @idMag)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE Import_AddStatVendeur @idMag int, @date datetime, @idVend int, @totVente money, @remise money, @nbrVente int, @nbrArticle int,
+    @reelTotVente money, @reelNbrVente int, @reelNbrArticle int
+AS
+INSERT INTO StatVendeur (idMag, date, idVendeur, totVente, remise, nbrVente, nbrArticle, reelTotVente, reelNbrVente, reelNbrArticle)
+VALUES (@idMag, @date, @idVend, @totVente, @remise, @nbrVente, @nbrArticle, @reelTotVente, @reelNbrVente, @reelNbrArticle)
+GO
+CREATE PROCEDURE Import_DeleteStatVendeurMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM StatVendeur WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteStatVendeur
+AS
+DELETE FROM StatVendeur
+GO
+CREATE PROCEDURE AddStatMag @idMag int, @date datetime, @totVente money, @totAchat money, @totremise money, @especes money, @cheque money,
+    @carte money, @depense money, @nbrVente int, @nbrArticle int, @reelTotVente money, @reelNbrVente int, @reelNbrArticle int, @totVenteHT money
+AS
+INSERT INTO StatMag (idMag, date, totVente, totAchat, totremise, especes, cheque, carte, depense, nbrVente, nbrArticle, reelTotVente, reelNbrVente, reelNbrArticle, totVenteHT)
+VALUES (@idMag, @date, @totVente, @totAchat, @totremise, @especes, @cheque, @carte, @depense, @nbrVente, @nbrArticle, @reelTotVente, @reelNbrVente, @reelNbrArticle, @totVenteHT)
+GO
+CREATE PROCEDURE Import_DeleteStatMagMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM StatMag WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteStatMag
+AS
+DELETE FROM StatMag
+GO
+
+-- Import (010): delivery notes of the legacy files, logged in ImportLivr (fichier MMYYS, pos < 0 supplier,
+-- > 0 internal) so that a partial import can replace them; @id -1 when the article is unknown.
+CREATE PROCEDURE Import_AddBL @type int, @idMag int, @idFourn int, @numero nvarchar(10), @date datetime, @remise float, @pointe bit,
+    @comRetro float, @obs nvarchar(300), @totAtyp money, @id int OUTPUT
+AS
+INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr, pointe, totAtypique, remise, comRetro, obs)
+VALUES (@type, @idMag, @idFourn, @numero, @date, @pointe, @totAtyp, @remise, @comRetro, @obs)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddLigneBL @idLivr int, @idArt bigint, @quantite int, @PA money, @PV money, @PAExp money = 0, @id int OUTPUT
+AS
+SET @id = -1
+IF EXISTS (SELECT 1 FROM Article WHERE id = @idArt)
+BEGIN
+    INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) VALUES (@idLivr, @idArt, @quantite, @PA, @PV, @PAExp)
+    SET @id = SCOPE_IDENTITY()
+END
+GO
+CREATE PROCEDURE Import_AddImportBL @fichier nvarchar(6), @pos int, @idLivr int, @bonClient bit = 0
+AS
+DELETE FROM ImportLivr WHERE fichier = @fichier AND pos = @pos AND bonClient = @bonClient
+INSERT INTO ImportLivr (fichier, pos, idLivr, bonClient) VALUES (@fichier, @pos, @idLivr, @bonClient)
+GO
+CREATE PROCEDURE Import_CheckArt @idArt bigint, @count int OUTPUT
+AS
+SELECT @count = COUNT(*) FROM Article WHERE id = @idArt
+GO
+CREATE PROCEDURE Import_DeleteLivr @bonClient bit = 0
+AS
+DELETE FROM LigneLivr WHERE idLivr IN (SELECT idLivr FROM ImportLivr WHERE bonClient = @bonClient)
+DELETE FROM LigneLivrLibre WHERE idLivr IN (SELECT idLivr FROM ImportLivr WHERE bonClient = @bonClient)
+DELETE FROM Livraison WHERE id IN (SELECT idLivr FROM ImportLivr WHERE bonClient = @bonClient)
+DELETE FROM ImportLivr WHERE bonClient = @bonClient
+GO
+CREATE PROCEDURE Import_DeleteFacture @bonClient bit = 0
+AS
+UPDATE Livraison SET idFact = NULL WHERE idFact IN (SELECT idFact FROM ImportFact WHERE bonClient = @bonClient)
+DELETE FROM EchFact WHERE idFact IN (SELECT idFact FROM ImportFact WHERE bonClient = @bonClient)
+DELETE FROM FactureAvoir WHERE id IN (SELECT idFact FROM ImportFact WHERE bonClient = @bonClient)
+DELETE FROM ImportFact WHERE bonClient = @bonClient
+GO
+-- Import (010): orders (comretro 1 = customer orders) of a store and period, or all of them.
+CREATE PROCEDURE Import_DeleteComPeriode @bonClient int, @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM LigneCom WHERE idCom IN (SELECT id FROM Commande WHERE comretro = @bonClient AND idMag = @idMag
+    AND dateCom >= @dateDebut AND dateCom < DATEADD(day, 1, @dateFin))
+DELETE FROM Commande WHERE comretro = @bonClient AND idMag = @idMag AND dateCom >= @dateDebut AND dateCom < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteCom @bonClient int = 0
+AS
+DELETE FROM LigneCom WHERE idCom IN (SELECT id FROM Commande WHERE comretro = @bonClient)
+DELETE FROM Commande WHERE comretro = @bonClient
+GO
+-- Import (010): purchase and sales statistics. The tables have no secondary index to switch off during
+-- the load: DisableIndex only checks the table, EnableIndex refreshes the statistics.
+CREATE PROCEDURE DisableIndex @tableName nvarchar(50)
+AS
+IF @tableName NOT IN ('StatAchat', 'StatVente') RAISERROR('Table inconnue', 16, 1)
+GO
+CREATE PROCEDURE EnableIndex @tableName nvarchar(50)
+AS
+IF @tableName NOT IN ('StatAchat', 'StatVente') RAISERROR('Table inconnue', 16, 1)
+ELSE EXEC sp_updatestats
+GO
+CREATE PROCEDURE getModFromArt @idArt bigint, @idMod int OUTPUT, @idCoul int OUTPUT, @idTail int OUTPUT, @idLong int OUTPUT
+AS
+SELECT @idMod = idMod, @idCoul = idCoul, @idTail = idTail, @idLong = idLong FROM Article WHERE id = @idArt
+GO
+CREATE PROCEDURE Import_AddStatAchat @idMag int, @idArt bigint, @idMod int, @idCoul int, @idTail int, @date datetime, @pa money, @pv money, @qtt int
+AS
+INSERT INTO StatAchat (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+VALUES (@idMag, @idArt, @idMod, @idCoul, @idTail, @date, @pa, @pv, @qtt)
+GO
+CREATE PROCEDURE Import_AddStatVente @idVend int, @heure nvarchar(10), @idMag int, @idArt bigint, @idMod int, @idCoul int, @idTail int,
+    @date datetime, @pa money, @pv money, @qtt int
+AS
+INSERT INTO StatVente (idVend, heure, idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+VALUES (@idVend, @heure, @idMag, @idArt, @idMod, @idCoul, @idTail, @date, @pa, @pv, @qtt)
+GO
+CREATE PROCEDURE Import_DeleteStatAchatMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM StatAchat WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteStatVenteMonth @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM StatVente WHERE idMag = @idMag AND date >= @dateDebut AND date < DATEADD(day, 1, @dateFin)
+GO
+CREATE PROCEDURE Import_DeleteStatAchat
+AS
+DELETE FROM StatAchat
+GO
+CREATE PROCEDURE Import_DeleteStatVente
+AS
+DELETE FROM StatVente
+GO
+-- Import (010): loyalty cards; a card number already used gets the next free one (@found 1), a customer
+-- already carded (nom, prenom) fails on IX_CarteFidel.
+CREATE PROCEDURE AddFidel @id int OUTPUT, @idMag int, @intitule int, @nom nvarchar(20), @prenom nvarchar(20), @tel nvarchar(15), @mobile nvarchar(15),
+    @adr nvarchar(50), @adr2 nvarchar(50), @cp nvarchar(10), @ville nvarchar(20), @pays nvarchar(20), @moisNaiss smallint, @anneeNaiss smallint,
+    @dateCreation nvarchar(10), @obs nvarchar(500), @nbrPass int, @nbrArt int, @totMontant money, @found int OUTPUT
+AS
+SET @found = 0
+IF EXISTS (SELECT 1 FROM CarteFidel WHERE id = @id)
+BEGIN
+    SELECT @id = MAX(id) + 1 FROM CarteFidel
+    SET @found = 1
+END
+INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, tel, mobile, adr, adr2, cp, ville, pays, moisNaiss, anneeNaiss, dateCreation, obs, nbrPass, nbrArt, totMontant)
+VALUES (@id, @idMag, @intitule, @nom, @prenom, @tel, @mobile, @adr, @adr2, @cp, @ville, @pays, @moisNaiss, @anneeNaiss,
+    CASE WHEN @dateCreation = '' THEN NULL ELSE CONVERT(datetime, @dateCreation, 103) END, @obs, @nbrPass, @nbrArt, @totMontant)
+GO
+CREATE PROCEDURE AddFidelDetail @idCarteFid int, @date nvarchar(10), @description nvarchar(100), @idMag int, @qte int, @pVente money, @pVendu money, @utilise bit
+AS
+INSERT INTO CarteFidelDetail (idCarteFid, idMag, date, description, qte, pVente, pVendu, utilise)
+VALUES (@idCarteFid, @idMag, CONVERT(datetime, @date, 103), @description, @qte, @pVente, @pVendu, @utilise)
+GO
+CREATE PROCEDURE Import_DeleteFidel
+AS
+DELETE FROM CarteFidelDetail
+DELETE FROM CarteFidel
+GO
+-- Invoices and credit notes (010 import, 003 entry): the invoice, its due date and its removal.
+CREATE PROCEDURE AddFact @type int, @numero nvarchar(10), @date datetime, @montant money, @montantht money, @ech int, @tva1 money, @tva2 money,
+    @tva3 money, @tva4 money, @tva5 money, @remise float, @escompte float, @taxePara money, @transportHT money, @transportTVA money,
+    @tvaFixe bit, @etat int = 0, @qtt int = 0, @id int OUTPUT
+AS
+INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht, ech, montanttva1, montanttva2, montanttva3, montanttva4, montanttva5,
+    remise, escompte, taxePara, transportHT, transportTVA, tvaFixe, etat, qtt)
+VALUES (@type, @numero, @date, @montant, @montantht, @ech, @tva1, @tva2, @tva3, @tva4, @tva5, @remise, @escompte, @taxePara, @transportHT,
+    @transportTVA, @tvaFixe, @etat, @qtt)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE DeleteFacture @idBon int
+AS
+UPDATE Livraison SET idFact = NULL WHERE idFact = @idBon
+DELETE FROM EchFact WHERE idFact = @idBon
+DELETE FROM FactureAvoir WHERE id = @idBon
+GO
+-- Import (010): invoices logged in ImportFact, linked to the delivery notes they name (file MMYYS and record).
+CREATE PROCEDURE Import_AddEchFact @idFact int, @date datetime, @montant money
+AS
+INSERT INTO EchFact (idFact, dateEch, montant) VALUES (@idFact, @date, @montant)
+GO
+CREATE PROCEDURE Import_AddImportFact @fichier nvarchar(6), @idFact int, @interne bit, @bonClient bit = 0
+AS
+INSERT INTO ImportFact (fichier, idFact, interne, bonClient) VALUES (@fichier, @idFact, @interne, @bonClient)
+GO
+CREATE PROCEDURE Import_FindBL @fichier nvarchar(6), @pos int, @bonClient bit = 0, @idLivr int OUTPUT
+AS
+SET @idLivr = -1
+SELECT @idLivr = idLivr FROM ImportLivr WHERE fichier = @fichier AND pos = @pos AND bonClient = @bonClient
+GO
+CREATE PROCEDURE Import_LinkFactBL @idLivr int, @idFact int, @invertPosMag bit
+AS
+UPDATE Livraison SET idFact = NULLIF(@idFact, 0) WHERE id = @idLivr
+IF @invertPosMag = 1
+    UPDATE Livraison SET idMag = idFourn, idFourn = idMag WHERE id = @idLivr
+GO
+-- Import (010): the agent of a customer order, kept as the customer's agent.
+CREATE PROCEDURE Import_AddAgent @nomAgent nvarchar(50), @idClient int
+AS
+DECLARE @id int
+SET @id = NULL
+SELECT @id = id FROM Agent WHERE nom = @nomAgent
+IF @id IS NULL
+BEGIN
+    INSERT INTO Agent (nom, idClient) VALUES (@nomAgent, @idClient)
+    SET @id = SCOPE_IDENTITY()
+END
+UPDATE FournMag SET idAgent = @id WHERE id = @idClient
+GO
+-- Import (010): free line of the delivery note made for a customer invoice without notes.
+CREATE PROCEDURE Import_AddLigneBLLibre @idLivr int, @qte int, @libelle nvarchar(50), @prix money, @PA money
+AS
+INSERT INTO LigneLivrLibre (idLivr, qte, libelle, prix, PA) VALUES (@idLivr, @qte, @libelle, @prix, @PA)
+GO
+-- Import (010): one closed till per store and day (a new import of the day replaces it), its tickets and payments.
+CREATE PROCEDURE Import_AddCaisse @idMag int, @date datetime, @id int OUTPUT
+AS
+DELETE FROM TicketReglement WHERE idTicket IN (SELECT t.id FROM Ticket t JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date = @date)
+DELETE FROM Ticket WHERE idCaisse IN (SELECT id FROM Caisse WHERE idMag = @idMag AND date = @date)
+DELETE FROM Caisse WHERE idMag = @idMag AND date = @date
+INSERT INTO Caisse (idMag, date, closed) VALUES (@idMag, @date, 1)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddTicket @idCaisse int, @id int OUTPUT
+AS
+INSERT INTO Ticket (idCaisse) VALUES (@idCaisse)
+SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddTicketReglement @idTicket int, @idTypeRegl int, @montant money
+AS
+INSERT INTO TicketReglement (idTicket, idTypeRegl, montant) VALUES (@idTicket, @idTypeRegl, @montant)
+GO
+CREATE PROCEDURE Import_DeleteCaisse
+AS
+DELETE FROM TicketReglement
+DELETE FROM Ticket
+DELETE FROM Caisse
 GO

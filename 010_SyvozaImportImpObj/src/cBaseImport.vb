@@ -313,7 +313,7 @@ Public Class cBaseImport
     End Sub
     ' Returns the month/Year of the fileName
     Protected Function GetFileMonthYear(ByVal fileName As String) As String
-        Dim shortFile As String = cTools.SubstringAfter(fileName, "\")
+        Dim shortFile As String = IO.Path.GetFileName(fileName)
         ' The part after the backslash must hold the month at positions 2-3 and a two-digit
         ' year at 4-5, or Substring or CType throws. Years above 80 are taken as 19xx, others
         ' as 20xx: "0395" gives "03/1995", and "0724" gives "07/2024".
@@ -379,7 +379,7 @@ Public Class cBaseImport
     End Sub
     ' Raise an event an exception error
     Protected Friend Sub DoRaiseException(ByVal ee As System.Exception)
-        Dim ie As New Syvoza.slTools.cTools.SyvozaException("Erreur d'execution ...", ee)
+        Dim ie As New Syvoza.slBase.Utils.SyvozaException("Erreur d'execution ...", ee)
         ie.AddParam("Module", Me.shortDesc)
         ie.AddParam("Fichier", Me.currentFileName)
         ie.AddParam("Enregistrement", Me.currentRecordNumber)

@@ -108,7 +108,7 @@ Public Class cBaseImportBL
                     ' nbrBon is the running grid row index, not a count of notes. The second
                     ' InsertNode argument is the tree level: 0 is a file, 1 a note, 2 a line.
                     .Rows.InsertNode(nbrBon, 0)
-                    Dim txt As String = cTools.SubstringAfter(Me.currentFileName, "\")
+                    Dim txt As String = IO.Path.GetFileName(Me.currentFileName)
                     .Item(nbrBon, 0) = txt
                     txt = cTools.SubstringBefore(txt, ".")
                     ' Characters 2–3 of the base file name must parse as a month number from 1 to
@@ -558,7 +558,7 @@ Public Class cBaseImportBL
 
         ' The file key is the base name without its first two characters. DeleteBL builds it the
         ' same way, and the two must match.
-        fichier = cTools.SubstringAfter(Me.currentFileName, "\")
+        fichier = IO.Path.GetFileName(Me.currentFileName)
         fichier = cTools.SubstringBefore(fichier, ".").Substring(2)
         Me.spAddImportBL.ChangeParamValue("fichier", fichier)
         Me.spAddImportBL.ChangeParamValue("idLivr", idx)
@@ -604,7 +604,7 @@ Public Class cBaseImportBL
         Dim fichier As String, filter As String
         Dim i As Integer
 
-        fichier = cTools.SubstringAfter(fileName, "\")
+        fichier = IO.Path.GetFileName(fileName)
         fichier = cTools.SubstringBefore(fichier, ".").Substring(2)
         If modeImport = ModeImportEnum.Fournisseur Then
             ' Only rows with bonClient = 0 are deleted, and only those whose pos sign matches the

@@ -100,7 +100,7 @@ Public Class cBaseImportFacture
                     ' is a file, 1 an invoice, 2 a delivery-note line.
                     fgResult.Rows.InsertNode(iMonth, 0)
 
-                    currentString = SubstringAfter(currentFileName, "\")
+                    currentString = IO.Path.GetFileName(currentFileName)
                     fgResult(iMonth, 0) = currentString
                     currentString = SubstringBefore(currentString, ".")
                     ' Characters 2–3 of the base name give the month and 4–5 the year; e.g. AB0321
@@ -506,7 +506,7 @@ Public Class cBaseImportFacture
 
             Dim curFileName As String
 
-            curFileName = SubstringAfter(currentFileName, "\")
+            curFileName = IO.Path.GetFileName(currentFileName)
             ' Dropping the first two characters gives the key stored as fichier, e.g. AB0321.DAT
             ' gives 0321. DeleteFact derives it the same way and must stay in step.
             curFileName = SubstringBefore(curFileName, ".").Substring(2)
@@ -557,7 +557,7 @@ Public Class cBaseImportFacture
         Dim count As Integer
         Dim range As String
 
-        curFileName = SubstringAfter(fileName, "\")
+        curFileName = IO.Path.GetFileName(fileName)
         curFileName = SubstringBefore(curFileName, ".").Substring(2)
 
         If modeImport = ModeImportEnum.Interne Then

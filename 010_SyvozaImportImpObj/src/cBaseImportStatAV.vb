@@ -353,9 +353,9 @@ Public Class cBaseImportStatAV
                 ' keeps the file row so an error can also mark its parent.
                 fgResult.Rows.InsertNode(currentRow, 0)
                 Dim idModel As Integer
-                Dim dateFileName As String = cTools.SubstringAfter(currentFileName, "\")
+                Dim dateFileName As String = IO.Path.GetFileName(currentFileName)
 
-                fgResult(currentRow, 0) = cTools.SubstringAfter(currentFileName, "\")
+                fgResult(currentRow, 0) = IO.Path.GetFileName(currentFileName)
                 ' Characters 3-4 of the file name give the month number and characters 5-6 are
                 ' appended. For example, "xx0523" gives MonthName(5) followed by " 23". A
                 ' non-numeric month throws and ends the whole display.

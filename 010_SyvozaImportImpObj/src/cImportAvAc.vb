@@ -84,7 +84,7 @@ Public Class cImportAvAc
                 Do While OpenNextFile
                     crow += 1
                     fgResult.Rows.InsertNode(crow, 0)
-                    fgResult.Item(crow, 0) = SubstringAfter(currentFileName, "\")
+                    fgResult.Item(crow, 0) = IO.Path.GetFileName(currentFileName)
                     currentRecordNumber = 1
                     Try
                         Do

@@ -91,7 +91,7 @@ Public Class cImportBC
                     idx += 1
                     ' Tree levels are 0 for a file, 1 for an order and 2 for an order line.
                     .Rows.InsertNode(idx, 0)
-                    .Item(idx, 0) = SubstringAfter(currentFileName, "\")
+                    .Item(idx, 0) = IO.Path.GetFileName(currentFileName)
                     rootNodeID = idx
                     currentRecordNumber = 1
                     numCom = 0
@@ -322,7 +322,7 @@ Public Class cImportBC
             dvLigCom.RowStateFilter = DataViewRowStateEnum.CurrentRows
             ' A missing article only skips this order with a warning and still returns True. Any
             ' other error is raised and returns False.
-            If ExceptionContains(ex, "FK_LigneCom_Article") Then
+            If cTools.ExceptionContains(ex, "FK_LigneCom_Article") Then
                 DoAddWarning("Article inexistant dans le Bon n°" & com.num.Substring(0, com.sNum) & "Position:" & currentRecordNumber & ". Bon non créé", warningLevelEnum.Information)
             Else
                 DoRaiseException(ex)

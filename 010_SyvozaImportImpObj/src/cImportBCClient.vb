@@ -177,7 +177,7 @@ Public Class cImportBCClient
             DSCom.Update()
             addedRecords += 1
         Catch ex As Exception
-            dvLigCom.RowStateFilter = C1.Data.DataViewRowStateEnum.Deleted
+            dvLigCom.RowStateFilter = C1.Data.DataViewRowStateEnum.Added
             While dvLigCom.Count
                 dvLigCom.Item(0).Delete()
             End While

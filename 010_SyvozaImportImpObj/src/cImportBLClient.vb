@@ -23,7 +23,7 @@ Partial Public Class cImportBLClient
         Me.dvImportLiv.Sort = "idLivr"
         ' A bad file or record is logged and the import moves on, unless this flag is set back
         ' to True.
-        Me.defs.importMgr.stopOnFatalError = False
+        defs.importMgr.stopOnFatalError = False
     End Sub
 
     Private idMag As Integer
@@ -42,7 +42,7 @@ Partial Public Class cImportBLClient
     Public Overrides Sub Import()
         MyBase.Import()
 
-        If InitMultipleFiles(Me.defs.pieceDir) Then
+        If InitMultipleFiles(defs.pieceDir) Then
 
             Dim BLClient As CLivClient
             Dim mont As Double
@@ -72,7 +72,7 @@ Partial Public Class cImportBLClient
 
             ' In partial mode, slips already imported from these files are deleted first, so
             ' importing them again does not duplicate them.
-            If Me.defs.importMgr.isPartial Then
+            If defs.importMgr.isPartial Then
                 Me.DoAddWarning("Etape 1: Effacement des bons dans la plage de dates", defs.warningLevelEnum.Information)
                 ' The import log must be loaded before DeleteBL filters dvImportLiv.
                 DSLivr.Fill()
@@ -95,7 +95,7 @@ Partial Public Class cImportBLClient
                     ' read unless stopOnFatalError is set.
                     If Me.idMag < 0 Then
                         Me.DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", currentFileName, ControlChars.NewLine), defs.warningLevelEnum.Fatal)
-                        If Me.defs.importMgr.stopOnFatalError Then
+                        If defs.importMgr.stopOnFatalError Then
                             Exit While
                         End If
                     End If
@@ -146,8 +146,8 @@ Partial Public Class cImportBLClient
                                     Me.FillLivraisonRow(BLClient)
                                 Catch ex As Exception
                                     Me.DoRaiseException(ex)
-                                    If Me.defs.importMgr.stopOnFatalError Then
-                                        Me.defs.importMgr.stopNow = True
+                                    If defs.importMgr.stopOnFatalError Then
+                                        defs.importMgr.stopNow = True
                                         Exit Do
                                     End If
                                 End Try
@@ -157,7 +157,7 @@ Partial Public Class cImportBLClient
                             ' record's position in the file.
                             Me.currentRecordNumber += 1
 
-                            If Me.defs.importMgr.stopNow Then Exit Do
+                            If defs.importMgr.stopNow Then Exit Do
 
                             ' Gives up the rest of the time slice to other threads between
                             ' records.
@@ -167,10 +167,10 @@ Partial Public Class cImportBLClient
                     Catch se As IO.IOException
                     Catch ex As Exception
                         Me.DoRaiseException(ex)
-                        If Me.defs.importMgr.stopOnFatalError Then Exit While
+                        If defs.importMgr.stopOnFatalError Then Exit While
                     End Try
 
-                    If Me.defs.importMgr.stopNow Then Exit While
+                    If defs.importMgr.stopNow Then Exit While
                 End While
 
             Catch ex As Exception
@@ -247,7 +247,7 @@ Partial Public Class cImportBLClient
 
         ' The file key is the 4 characters after the 2-letter prefix of the file name. For
         ' example, "bg0512.dat" gives "0512". DeleteBL must derive the same key.
-        desDate = cTools.SubstringAfter(currentFileName, "\")
+        desDate = IO.Path.GetFileName(currentFileName)
         desDate = cTools.SubstringBefore(desDate, ".").Substring(2)
         spAddImportBL.ChangeParamValue("fichier", desDate.Substring(0, 4))
         spAddImportBL.ChangeParamValue("idLivr", bonId.Value)
@@ -290,7 +290,7 @@ Partial Public Class cImportBLClient
     End Function
 
     Private Sub DeleteBL(ByVal fileName As String)
-        Dim fileNo As String = cTools.SubstringAfter(fileName, "\")
+        Dim fileNo As String = IO.Path.GetFileName(fileName)
         fileNo = cTools.SubstringBefore(fileNo, ".").Substring(2, 4)
 
         ' The key must match the one written by FillLivraisonRow.

@@ -61,7 +61,7 @@ Public Class cImportClient
     Public Overrides Sub Display(ByVal lsvResult As System.Windows.Forms.ListView, _
                         ByVal fgResult As C1FlexGrid)
 
-        If My.Computer.FileSystem.FileExists(defs.rootDir & "\" & fileMask) Then
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(defs.rootDir, fileMask)) Then
 
         End If
     End Sub
@@ -73,7 +73,7 @@ Public Class cImportClient
 
         MyBase.Import()
 
-        If My.Computer.FileSystem.FileExists(defs.rootDir & "\" & currentFileName) Then
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(defs.rootDir, currentFileName)) Then
             If Not OpenSingleFile() Then
                 DoAddWarning("Impossible de trouver le fichier des clients", defs.warningLevelEnum.Fatal)
                 Exit Sub

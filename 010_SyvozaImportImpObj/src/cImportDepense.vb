@@ -84,7 +84,7 @@ Public Class cImportDepense
                     ' Each file gets one level-0 node, and its records are inserted as level-1
                     ' nodes below it.
                     fgResult.Rows.InsertNode(numRow, 0)
-                    fgResult(numRow, 0) = slTools.cTools.SubstringAfter(Me.currentFileName, "\")
+                    fgResult(numRow, 0) = IO.Path.GetFileName(Me.currentFileName)
 
                     ' Here the counter advances only for displayed lines, so "Ligne n" numbers the
                     ' shown rows, not the positions in the file.

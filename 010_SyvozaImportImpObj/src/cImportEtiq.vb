@@ -77,7 +77,7 @@ Public Class cImportEtiq
                     ' The preview does no store lookup, so a file whose store is unknown is still
                     ' listed.
                     fgResult.Rows.InsertNode(numRow, 0)
-                    fgResult(numRow, 0) = slTools.cTools.SubstringAfter(Me.currentFileName, "\")
+                    fgResult(numRow, 0) = IO.Path.GetFileName(Me.currentFileName)
 
                     Me.currentRecordNumber = 1
                     Try

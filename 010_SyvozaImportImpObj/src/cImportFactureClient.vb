@@ -201,7 +201,7 @@ Public Class cImportFactureClient
                 spAddFact.ChangeParamValue("etat", 1)
             ' Unknown state: the record is skipped before anything is written.
             Case Else
-                DoAddWarning(String.Format("Etat de facture inconnu:{0}. Fichier {1} Numéro: {2}", fact.etat, cTools.SubstringAfter(currentFileName, "\"), fact.num.Substring(0, fact.sNum)), defs.warningLevelEnum.Information)
+                DoAddWarning(String.Format("Etat de facture inconnu:{0}. Fichier {1} Numéro: {2}", fact.etat, IO.Path.GetFileName(currentFileName), fact.num.Substring(0, fact.sNum)), defs.warningLevelEnum.Information)
                 Exit Sub
         End Select
 
@@ -338,7 +338,7 @@ Public Class cImportFactureClient
             End If
 
             Dim fichier As String
-            fichier = cTools.SubstringAfter(currentFileName, "\")
+            fichier = IO.Path.GetFileName(currentFileName)
             ' The file name after the backslash, cut at the dot and without its first two
             ' characters: ...\fg2103.dat gives 2103. DeleteFact builds the same key.
             fichier = cTools.SubstringBefore(fichier, ".").Substring(2)
@@ -390,7 +390,7 @@ Public Class cImportFactureClient
         Dim fichier As String
         Dim i As Integer
 
-        fichier = cTools.SubstringAfter(fileName, "\")
+        fichier = IO.Path.GetFileName(fileName)
         ' Must match the key written by spAddImportFact, or no rows are found.
         fichier = cTools.SubstringBefore(fichier, ".").Substring(2)
 

@@ -121,7 +121,7 @@ Public Class cImportFidel
                 ' argument is the tree level: 0 for a file, 1 for a card, 2 for a purchase line.
                 ' Column 0 shows the file name, the record number or "Ligne n" to match.
                 fgResult.Rows.InsertNode(counter, 0)
-                fgResult.Item(counter, 0) = slTools.cTools.SubstringAfter(Me.currentFileName, "\")
+                fgResult.Item(counter, 0) = IO.Path.GetFileName(Me.currentFileName)
                 Me.currentRecordNumber = 1
                 Try
 
@@ -661,7 +661,7 @@ Public Class cImportFidel
     End Sub
 
     Public Overrides Sub Delete()
-        Me.DoAddWarning("Effacement des cartes de fidélité ...", Syvoza.Import.defs.warningLevelEnum.Information)
+        Me.DoAddWarning("Effacement des cartes de fidélité ...", defs.warningLevelEnum.Information)
         ' Takes no parameters, so which cards are removed is decided by Import_DeleteFidel.
         Dim exec As New cProcExec("Import_DeleteFidel")
         exec.Exec()

@@ -94,7 +94,7 @@ Public Class cImportMgr
                 Try
                     currentImportClass.Import()
                 Catch ex As Exception
-                    Global.import.ExceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(ex))
+                    Global.Syvoza.Import.ImpObj.import.ExceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(ex))
                     SyvozaMessage.Show("Une erreur fatale est survenue dans le module " & currentClassName, _
                                         "Contactez Syvoza pour plus d'information.", "Importation des données")
                     Application.Exit()
@@ -110,7 +110,7 @@ Public Class cImportMgr
             importForm.ImportFinished()
         Catch ex As Exception
             ' Handle the exception.
-            Dim handler As New cTools.GlobalExceptionHandler()
+            Dim handler As New slBase.Utils.GlobalExceptionHandler()
             handler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(ex))
         End Try
     End Sub
@@ -177,7 +177,7 @@ Public Class cImportMgr
             displayForm.DisplayFinished()
         Catch ex As Exception
             ' Handle the exception.
-            Dim handler As New cTools.GlobalExceptionHandler()
+            Dim handler As New slBase.Utils.GlobalExceptionHandler()
             handler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(ex))
         End Try
     End Sub
@@ -230,10 +230,10 @@ Public Class cImportMgr
             Try
                 currentImportClass.Delete()
             Catch ex As Exception
-                Dim syvozaEx As New cTools.SyvozaException("Erreur d'execution ...", ex)
+                Dim syvozaEx As New slBase.Utils.SyvozaException("Erreur d'execution ...", ex)
                 syvozaEx.AddParam("Module", strCurrentClass)
                 deleteForm.AddWarningLine("Arrêt suite à une exception.", defs.warningLevelEnum.Exception)
-                Global.import.ExceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(syvozaEx))
+                Global.Syvoza.Import.ImpObj.import.ExceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(syvozaEx))
             End Try
 
             If strCurrentClass <> "cImportCategorie" Then currentImportClass = Nothing

@@ -227,10 +227,10 @@ Public Class cImportModele
             partialImport = False
         End If
         If partialImport Then
-            currentFileName = defs.stockDir & "\import.ctl"
+            currentFileName = IO.Path.Combine(defs.stockDir, "import.ctl")
             recordLength = Len(sRefPartiel)
         Else
-            currentFileName = defs.stockDir & "\stockref.dat"
+            currentFileName = IO.Path.Combine(defs.stockDir, "stockref.dat")
             recordLength = Len(sRef)
         End If
         If Not MyBase.OpenSingleFile() Then

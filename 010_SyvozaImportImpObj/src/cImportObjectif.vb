@@ -85,12 +85,12 @@ Partial Public Class cImportObjectif : Inherits cBaseImport
                 While Me.OpenNextFile() = True
                     line += 1
                     fgResult.Rows.InsertNode(line, 0)
-                    fgResult(line, 0) = cTools.SubstringAfter(Me.currentFileName, "\")
+                    fgResult(line, 0) = IO.Path.GetFileName(Me.currentFileName)
                     '
                     ' Mettre en forme le nom de la semaine
                     ' Le nom du fichier est ob[aa][mois][semaine]
                     ' 
-                    s = cTools.SubstringAfter(Me.currentFileName, "\")
+                    s = IO.Path.GetFileName(Me.currentFileName)
                     ' Characters 2-3 of the name are passed to MonthName and characters 4-5 are
                     ' appended. Example: ob0312.sta gives the name of month 3 followed by " 12".
                     ' Characters 2-3 must be a number from 1 to 13. A shorter or non-numeric name

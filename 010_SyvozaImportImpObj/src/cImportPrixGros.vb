@@ -51,7 +51,7 @@ Public Class cImportPrixGros
     Public Overrides Sub Display(ByVal lsvResult As System.Windows.Forms.ListView, _
                                  ByVal fgResult As C1FlexGrid)
 
-        If My.Computer.FileSystem.FileExists(defs.rootDir & "\" & currentFileName) Then
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(defs.rootDir, currentFileName)) Then
 
             If Not OpenSingleFile() Then
                 DoAddWarning("Impossible de trouver le fichier des prix de vente de gros", defs.warningLevelEnum.Fatal)
@@ -120,7 +120,7 @@ Public Class cImportPrixGros
     End Sub
 
     Public Overrides Sub Import()
-        If My.Computer.FileSystem.FileExists(defs.rootDir & "\" & currentFileName) Then
+        If My.Computer.FileSystem.FileExists(IO.Path.Combine(defs.rootDir, currentFileName)) Then
             If Not OpenSingleFile() Then
                 DoAddWarning("Impossible de trouver le fichier des prix de vente de gros", defs.warningLevelEnum.Fatal)
                 Exit Sub

@@ -120,7 +120,7 @@ Public Class cImportSplCom
                     crow += 1
                     ' Level 0 node for the file; its records are inserted below it at level 1.
                     fgResult.Rows.InsertNode(crow, 0)
-                    fgResult.Item(crow, 0) = SubstringAfter(currentFileName, "\")
+                    fgResult.Item(crow, 0) = IO.Path.GetFileName(currentFileName)
                     currentRecordNumber = 1
                     Try
                         ' This loop has no end test. It stops on stopNow, or when a read

@@ -102,12 +102,12 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
                 While Me.OpenNextFile() = True
                     line += 1
                     fgResult.Rows.InsertNode(line, 0)
-                    fgResult(line, 0) = cTools.SubstringAfter(Me.currentFileName, "\")
+                    fgResult(line, 0) = IO.Path.GetFileName(Me.currentFileName)
                     '
                     ' Mettre en forme le nom de la semaine
                     ' Le nom du fichier est jt[aa][mois][semaine]
                     ' 
-                    s = cTools.SubstringAfter(Me.currentFileName, "\")
+                    s = IO.Path.GetFileName(Me.currentFileName)
                     ' Example: jt0312.sta gives the name of month 3 followed by " 12". Characters
                     ' 2-3 must be a number from 1 to 13. A shorter or non-numeric name throws and
                     ' ends the display of all remaining files.

@@ -68,8 +68,8 @@ Public Class cImportStatVendeur
                         lineNbr = lineNbr + 1
                         'empiler
                         .Rows.InsertNode(lineNbr, 0)
-                        .Item(lineNbr, 0) = cTools.SubstringAfter(currentFileName, "\")
-                        Dim fileName As String = cTools.SubstringAfter(currentFileName, "\")
+                        .Item(lineNbr, 0) = IO.Path.GetFileName(currentFileName)
+                        Dim fileName As String = IO.Path.GetFileName(currentFileName)
                         ' Characters 2-3 of the file name give the month number and characters 4-5
                         ' the two-digit year. A name like vd0724... shows month 7 and "24". A
                         ' non-numeric month throws, and the outer Catch then stops all remaining

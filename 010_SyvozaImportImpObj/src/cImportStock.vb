@@ -82,7 +82,7 @@ Public Class cImportStock
         'Ouverture des fichiers
         For id = 0 To Me.nbrMag - 1
             'Ouverture du Stock
-            theFileName = defs.stockDir & "\stock" & getStrFromMag(id + 1) & ".dat"
+            theFileName = IO.Path.Combine(defs.stockDir, "stock" & getStrFromMag(id + 1) & ".dat")
             ' Arrays declared with bound nbrMag hold nbrMag + 1 slots; only 0 to nbrMag - 1 get
             ' handles, and unused slots stay 0.
             fileLength = commonFunc.OpenFile(theFileName, recordLength, theFiles(id))
@@ -148,7 +148,7 @@ Public Class cImportStock
         theStockRec = New CStockRefPartiel
         Dim theRec As ValueType = theStockRec
 
-        currentFileName = defs.stockDir & "\import.ctl"
+        currentFileName = IO.Path.Combine(defs.stockDir, "import.ctl")
 
         recordLength = Len(theStockRec)
         If Not (OpenSingleFile()) Then
@@ -247,7 +247,7 @@ Public Class cImportStock
         recordLength = Len(theStockRec)
         For id = 0 To Me.nbrMag - 1
             'Ouverture du Stock
-            theFileName = defs.stockDir & "\stock" & getStrFromMag(id + 1) & ".dat"
+            theFileName = IO.Path.Combine(defs.stockDir, "stock" & getStrFromMag(id + 1) & ".dat")
             fileLength = commonFunc.OpenFile(theFileName, recordLength, theFiles(id))
             If (fileLength < 0) Then
                 DoAddWarning("Ouverture de " & theFileName & " Impossible", defs.warningLevelEnum.Fatal)
@@ -278,7 +278,7 @@ Public Class cImportStock
         theStockRefRec = New CStockRef
         theRecRef = theStockRefRec
         recordLength = Len(theStockRefRec)
-        fileLength = commonFunc.OpenFile(defs.stockDir & "\stockref.dat", recordLength, theStockRefFile)
+        fileLength = commonFunc.OpenFile(IO.Path.Combine(defs.stockDir, "stockref.dat"), recordLength, theStockRefFile)
         If (fileLength < 0) Then
             DoAddWarning("Ouverture de stockref.dat Impossible", defs.warningLevelEnum.Fatal)
             Me.CloseFiles(theFiles)
@@ -362,7 +362,7 @@ Public Class cImportStock
         theStockRec = New CStockRefPartiel
         theRec = theStockRec
 
-        currentFileName = defs.stockDir & "\import.ctl"
+        currentFileName = IO.Path.Combine(defs.stockDir, "import.ctl")
         recordLength = Len(theStockRec)
         If Not (OpenSingleFile()) Then
             DoAddWarning("Impossible de trouver le fichier des stocks partiels", defs.warningLevelEnum.Fatal)

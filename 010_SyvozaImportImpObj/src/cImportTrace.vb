@@ -29,7 +29,6 @@ Public Class cImportTrace
         defs.importMgr.stopOnFatalError = False
     End Sub
 
-    Public Event SetImportFileList(ByVal fileList As ArrayList)
 
 
     Public Overrides Sub Display(ByVal lsvResult As System.Windows.Forms.ListView, ByVal fgResult As C1.Win.C1FlexGrid.C1FlexGrid)
@@ -59,7 +58,7 @@ Public Class cImportTrace
                 While OpenNextFile()
                     nbRows += 1
                     .Rows.InsertNode(nbRows, 0)
-                    .Item(nbRows, 0) = cTools.SubstringAfter(currentFileName, "\")
+                    .Item(nbRows, 0) = IO.Path.GetFileName(currentFileName)
                     currentRecordNumber = 1
 
                     ' on passe toutes les lignes si Import Partiel activé

@@ -19,8 +19,8 @@ Public Module commonFunc
     Public Function OpenFile(ByVal aFileName As String, ByVal aRecLength As Integer, ByRef aFileNum As Integer) As Long
         Dim FileSize As Long
         Dim fName As String
-        If aFileName.IndexOf("\"c) = -1 Then
-            fName = rootDir + "\" + aFileName
+        If aFileName.IndexOf("\"c) = -1 AndAlso Not IO.Path.IsPathRooted(aFileName) Then
+            fName = IO.Path.Combine(rootDir, aFileName)
         Else
             fName = aFileName
         End If
@@ -39,7 +39,7 @@ Public Module commonFunc
             aFileNum = 0
             Return -1
         Catch ex As Exception
-            Dim openEx As New cTools.SyvozaException("Ouverture de fichier impossible", ex)
+            Dim openEx As New slBase.Utils.SyvozaException("Ouverture de fichier impossible", ex)
             openEx.AddParam("theFile", fName)
             Throw openEx
         End Try
@@ -151,7 +151,7 @@ Public Module commonFunc
         Dim prefix As String
         Try
             If gIsFileNameFormatable Then
-                prefix = cTools.SubstringAfter(fileName, "\").Substring(2)
+                prefix = IO.Path.GetFileName(fileName).Substring(2)
                 prefix = cTools.SubstringBefore(prefix, ".")
                 Return "Mag " & prefix.Substring(4) & " - " & MonthName(CInt(prefix.Substring(0, 2)), True) & " " & prefix.Substring(2, 2)
             End If
@@ -227,7 +227,7 @@ Public Module commonFunc
     Private Function ExtractMagPos(ByVal fileName As String, ByVal sizeBefore As Integer) As Integer
         Dim lastDot, beginNo As Integer
         lastDot = fileName.LastIndexOf("."c)
-        beginNo = fileName.LastIndexOf("\"c) + sizeBefore + 1
+        beginNo = fileName.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}) + sizeBefore + 1
         If beginNo >= lastDot Then Return -1
         Return GetMagFromStr(fileName.Substring(beginNo, lastDot - beginNo))
     End Function
@@ -281,11 +281,11 @@ Public Module commonFunc
     ''' Depends on rootDir, which is set by InitializeDirectories.
     ''' </summary>
     Public Sub RemoveStockCtl()
-        System.IO.File.Delete(rootDir & "\" & importStockFile)
+        System.IO.File.Delete(IO.Path.Combine(rootDir, importStockFile))
     End Sub
 
     Public Function StockCtlExists() As Boolean
-        Return System.IO.File.Exists(rootDir & "\" & importStockFile)
+        Return System.IO.File.Exists(IO.Path.Combine(rootDir, importStockFile))
     End Function
 
     Public Function InitializeDirectories() As Boolean
@@ -302,7 +302,7 @@ Public Module commonFunc
             pieceDir = rootDir
             statDir = rootDir
         Else
-            directoryFile = rootDir & "\dir" & CInt(System.Environment.GetEnvironmentVariable("poste")) & ".prm"
+            directoryFile = IO.Path.Combine(rootDir, "dir" & CInt(System.Environment.GetEnvironmentVariable("poste")) & ".prm")
             If File.Exists(directoryFile) Then
                 Try
                     sourceFile = FreeFile()
@@ -334,14 +334,14 @@ Public Module commonFunc
                 pieceDir = rootDir
                 statDir = rootDir
                 ' With no per-workstation file, rootDir must itself hold stockref.dat.
-                If Not File.Exists(stockDir & "\stockref.dat") Then
+                If Not File.Exists(IO.Path.Combine(stockDir, "stockref.dat")) Then
                     SyvozaMessage.Show(String.Format("Erreur lors de la lecture de {0}\stockref.dat.", stockDir), "Verifiez que la variable d'environement poste est definie si vous avez configuré les partitions dans l'application detail", "Erreur d'environnement", CType(0, SyvozaMessageBoxButtons), MessageBoxIcon.Error)
                     Return False
                 End If
             End If
         End If
-        If Not My.Computer.FileSystem.DirectoryExists(Application.StartupPath & "\Traces") Then
-            My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\Traces")
+        If Not My.Computer.FileSystem.DirectoryExists(IO.Path.Combine(Application.StartupPath, "Traces")) Then
+            My.Computer.FileSystem.CreateDirectory(IO.Path.Combine(Application.StartupPath, "Traces"))
         End If
         Return True
     End Function

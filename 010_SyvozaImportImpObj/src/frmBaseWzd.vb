@@ -62,9 +62,9 @@ Public Class frmBaseWzd
         wizardMgr.PreviousDialog(Me)
     End Sub
 #End Region
-    Private Sub frmBaseWzd_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
-        ' Every close request is cancelled, so the title-bar button and Alt+F4 never close a
-        ' wizard step.
-        e.Cancel = True   'disable close button
+    Private Sub frmBaseWzd_Closing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' A user's close request is cancelled, so the title-bar button and Alt+F4 never close a
+        ' wizard step; Application.Exit still closes it.
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)   'disable close button
     End Sub
 End Class

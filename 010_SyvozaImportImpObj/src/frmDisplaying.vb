@@ -189,7 +189,7 @@ Public Class frmDisplaying
 
     Public Sub SaveWarning(ByVal importStr As String)
         ' For importStr "abc" this writes Traces\abc_affichage.rtf under the application folder.
-        tbWarning.SaveFile(Application.StartupPath & "\Traces" & "\" & importStr & "_affichage.rtf")
+        tbWarning.SaveFile(IO.Path.Combine(Application.StartupPath, "Traces", importStr & "_affichage.rtf"))
     End Sub
 
     Private Sub btRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRefresh.Click

@@ -40,7 +40,7 @@ Public Class frmImportFull : Inherits frmBaseWzd
             ' With nothing checked, Nothing is returned instead of a step name, so the wizard does
             ' not move on.
             If chkLstImport.CheckedItems.Count = 0 Then
-                slTools.SyvozaMessage.Show("Sélectionnez au moins 1 composant", "Import")
+                slBase.SyvozaMessage.Show("Sélectionnez au moins 1 composant", "Import")
                 Return Nothing
             End If
             defs.importMgr.importClassSelection.Clear()

@@ -93,7 +93,7 @@ Public Class frmImportPartial
         ' With nothing selected, the dates and isPartial are left untouched and no next step is
         ' named.
         If defs.importMgr.importClassSelection.Count() = 0 Then
-            slTools.SyvozaMessage.Show("Sélectionnez au moins 1 composant", "Import")
+            slBase.SyvozaMessage.Show("Sélectionnez au moins 1 composant", "Import")
             OnNext = Nothing
         Else
             ' The dates are set for any non-empty selection, including stock master data alone.

@@ -50,7 +50,7 @@ Public Class frmImporting
 
 		' The report file is named from the time the step is shown, so each run gets its own file
 		' under Traces.
-		fatalErrorLogFile = String.Format("{0}\Traces\{1:yyyy_MM_dd_HH_mm_ss}.txt", Application.StartupPath, Now)
+		fatalErrorLogFile = IO.Path.Combine(Application.StartupPath, "Traces", String.Format("{0:yyyy_MM_dd_HH_mm_ss}.txt", Now))
 
 		If defs.withThread Then
 			defs.importThread = New Threading.Thread(AddressOf defs.importMgr.RunImportThread)
@@ -273,9 +273,9 @@ Public Class frmImporting
 
 	Private Sub ThreadSaveWarning(ByVal importStr As String)
 		If defs.importMgr.isPartial Then
-			tbWarning.SaveFile(Application.StartupPath + "\Traces\" + importStr + "_partiel.rtf")
+			tbWarning.SaveFile(IO.Path.Combine(Application.StartupPath, "Traces", importStr + "_partiel.rtf"))
 		Else
-			tbWarning.SaveFile(Application.StartupPath + "\Traces\" + importStr + "_complet.rtf")
+			tbWarning.SaveFile(IO.Path.Combine(Application.StartupPath, "Traces", importStr + "_complet.rtf"))
 		End If
 	End Sub
 

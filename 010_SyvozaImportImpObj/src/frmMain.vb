@@ -48,6 +48,8 @@ Public Class frmMain
 
       ' Pour la mise a jour des points de vente et des prix d'achat
       Call commonFunc.InitMagPosStoredProc()
+      categClass = New cImportCategorie()
+      caisseClass = New cImportCaisse()
 
       Me.lblDB.Text = gTxMgr.cx.Database
       Me.lblImportDir.Text = rootDir

@@ -33,13 +33,13 @@ Public Class frmOptions
     Private Sub btOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOK.Click
         Dim needRestart As Boolean = False
         If tbPath.Text = "" Then
-            slTools.SyvozaMessage.Show("Vous devez entrer un chemin complet pour la base de Detail1", "Importation", _
-                                       slTools.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Hand)
+            slBase.SyvozaMessage.Show("Vous devez entrer un chemin complet pour la base de Detail1", "Importation", _
+                                       slBase.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Hand)
             Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
-        ElseIf Not IO.File.Exists(tbPath.Text & "\categ.dat") Then
-            slTools.SyvozaMessage.Show("Le répertoire sélectionné ne contient pas l'application Detail", "Importation", _
-                                       slTools.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf Not IO.File.Exists(IO.Path.Combine(tbPath.Text, "categ.dat")) Then
+            slBase.SyvozaMessage.Show("Le répertoire sélectionné ne contient pas l'application Detail", "Importation", _
+                                       slBase.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
         End If
@@ -53,15 +53,15 @@ Public Class frmOptions
 
         ' Writes windet.prm into the chosen folder on every accepted OK.
         Dim i As Integer = FreeFile()
-        FileOpen(i, tbPath.Text & "\windet.prm", OpenMode.Binary, OpenAccess.Write)
+        FileOpen(i, IO.Path.Combine(tbPath.Text, "windet.prm"), OpenMode.Binary, OpenAccess.Write)
         FilePut(i, "WinDet (alias DetailII) is installed")
         FileClose(i)
 
         ' This compares before pathDB is overwritten below. An empty previous path never forces a
         ' restart.
         If importOptMgr.pathDB <> "" AndAlso importOptMgr.pathDB <> tbPath.Text Then
-            slTools.SyvozaMessage.Show("Le répertoire des données à changé. L'application d'import doit être redémarrée pour prendre en compte les modifications", "Redémarrage", _
-                                       slTools.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            slBase.SyvozaMessage.Show("Le répertoire des données à changé. L'application d'import doit être redémarrée pour prendre en compte les modifications", "Redémarrage", _
+                                       slBase.SyvozaMessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             needRestart = True
         End If
         ' Saved before any exit, so the new folder is kept for the next start.

@@ -1,13 +1,13 @@
 Public Module import
 
-    Private tr As slTools.CBaseTrace
-    Public ExceptionHandler As New slTools.cTools.GlobalExceptionHandler
+    Private tr As slBase.CBaseTrace
+    Public ExceptionHandler As New slBase.Utils.GlobalExceptionHandler
 
     Public Sub MainDLLEntry(CmdArgs() As String)
         ' Hooked before Application.Run so exceptions on the UI thread reach ExceptionHandler.
         AddHandler Application.ThreadException, AddressOf OnThreadException
         Try
-            tr = slTools.CBaseTrace.GetTracePtr()
+            tr = slBase.CBaseTrace.GetTracePtr()
             tr.TraceFunctionEntry(False)
             Application.EnableVisualStyles()
             Application.DoEvents()
@@ -23,12 +23,12 @@ Public Module import
             End If
         Catch exT As Exception
             ' Other exceptions are wrapped and sent to the same handler.
-            Dim ex As New slTools.cTools.SyvozaException("Exception Générale Import", exT)
+            Dim ex As New slBase.Utils.SyvozaException("Exception Générale Import", exT)
             ExceptionHandler.OnThreadException(New Threading.ThreadExceptionEventArgs(ex))
         End Try
         ' Reached on both the normal and the failed path, closing the trace last.
         tr.TraceFunctionExit()
-        slTools.CBaseTrace.Close()
+        slBase.CBaseTrace.Close()
     End Sub
 
     Private Sub OnThreadException(ByVal sender As Object, ByVal t As System.Threading.ThreadExceptionEventArgs)

@@ -1,0 +1,305 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.slBase
+Imports Syvoza.slConnect
+Imports Syvoza.slCommun
+Imports Syvoza.slCaisse
+Imports Xunit
+
+''' <summary>Syvoza.slCaisse : les fenêtres et classes des caisses ouvertes par Détail, sur la base de test.</summary>
+Public Class CaisseTests
+    Implements IDisposable
+
+    Private ReadOnly idMag As Integer
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+        commandLineServerName = "127.0.0.1"
+        commandLineDatabaseName = "DetailTest"
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Assert.True(gTxMgr.Login("Admin"))
+        slBase.defs.MyPoste = Nothing
+        idMag = CInt(Scalar("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", "Caisse" & Guid.NewGuid.ToString("N").Substring(0, 10)))
+        gMagSelector = New cMagSel
+        gMagSelector.MonoSelection = idMag
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        gTxMgr.Disconnect()
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
+        Using c As New SqlCommand(sql, gTxMgr.cx)
+            For i As Integer = 0 To args.Length - 1
+                c.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function NewId(ByVal sql As String, ByVal ParamArray args() As Object) As Integer
+        Return CInt(Scalar(sql & "; SELECT CAST(SCOPE_IDENTITY() AS int)", args))
+    End Function
+
+    ''' <summary>Une session de caisse du magasin avec un ticket par montant (espèces, sauf le dernier en carte).</summary>
+    Private Function NewCaisse(ByVal d As Date, ByVal closed As Boolean, ByVal ParamArray montants() As Double) As Integer
+        Dim idCaisse As Integer = NewId("INSERT INTO Caisse (idMag, date, closed) VALUES (@p0, @p1, @p2)", idMag, d, closed)
+        For i As Integer = 0 To montants.Length - 1
+            Dim idTicket As Integer = NewId("INSERT INTO Ticket (idCaisse, optionTicket) VALUES (@p0, 0)", idCaisse)
+            Scalar("INSERT INTO TicketLigne (idTicket, idArt, quantite, prixVente, prixAchat) VALUES (@p0, 1, 1, @p1, @p2)", idTicket, montants(i), montants(i) / 2)
+            Scalar("INSERT INTO TicketReglement (idTicket, idTypeRegl, montant) VALUES (@p0, @p1, @p2)", idTicket, If(i = montants.Length - 1, 3, 1), montants(i))
+        Next
+        Return idCaisse
+    End Function
+
+    ''' <summary>Ouvre form, lance la recherche sur aujourd'hui, lit la grille puis ferme.</summary>
+    Private Shared Function Search(ByVal form As Form, ByVal show As Func(Of DialogResult)) As C1FlexGrid
+        Dim grid As C1FlexGrid = Nothing
+        Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                           Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "ucDateSel")
+                                           range.StartDate(Today) : range.EndDate(Today)
+                                           SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                                           grid = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                           SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                                       End Sub)
+            show()
+        End Using
+        Return grid
+    End Function
+
+    ' J-002-53
+    <Fact>
+    Public Sub CaisseStat_SessionWithTwoTickets_ShowsTotal_AndCaisseInfo()
+        Dim idCaisse As Integer = NewCaisse(Today, False, 30, 20.5)
+        Using f As New frmCaisseStat
+            Dim g As C1FlexGrid = Search(f, Function() f.ShowDialog())
+            Assert.Equal(3, g.Rows.Count)
+            Assert.Equal(2, CInt(g(1, 4)))
+            Assert.Equal(30.0, CDbl(g(1, 5)))
+            Assert.Equal(20.5, CDbl(g(1, 7)))
+            Assert.Equal(50.5, CDbl(g(1, 10)))
+            Assert.Equal(50.5, CDbl(g(2, 10)))
+        End Using
+        Dim info As New cCaisseInfo(idCaisse)
+        Assert.Equal(2, info.nbrVentes)
+        Assert.Equal(2, info.nbrPieces)
+        Assert.Equal(50.5, info.PVReel)
+        Assert.Equal(2.0, info.marge)
+        Assert.Equal(2, info.nbrPassage)
+    End Sub
+
+    ' J-002-54
+    <Fact>
+    Public Sub CaisseEdit_CorrectsPaymentLine()
+        Dim idCaisse As Integer = NewCaisse(Today, True, 12, 8)
+        Dim info As String = Nothing
+        Using f As New frmCaisseEdit
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                               info = SlBaseTests.Ctl(Of Label)(dlg, "lblInfo").Text
+                                               g(1, 2) = "Chèque"
+                                               g(1, 3) = 14.0
+                                               SlBaseTests.Ctl(Of Button)(dlg, "btSave").PerformClick()
+                                               dlg.Close()
+                                           End Sub)
+                Assert.Equal(DialogResult.OK, f.ShowDialog(idMag, Today.ToShortDateString))
+            End Using
+        End Using
+        Assert.StartsWith("Ventes : 2", info)
+        Dim first As Integer = CInt(Scalar("SELECT MIN(r.id) FROM TicketReglement r JOIN Ticket t ON t.id = r.idTicket WHERE t.idCaisse = @p0", idCaisse))
+        Assert.Equal(2, CInt(Scalar("SELECT idTypeRegl FROM TicketReglement WHERE id = @p0", first)))
+        Assert.Equal(14D, CDec(Scalar("SELECT montant FROM TicketReglement WHERE id = @p0", first)))
+    End Sub
+
+    ' J-002-54
+    <Fact>
+    Public Sub ExportComptable_TwoClosedSessions_WritesTheirLines()
+        Dim c1 As Integer = NewCaisse(Today.AddDays(-1), True, 10, 5)
+        Dim c2 As Integer = NewCaisse(Today, True, 7)
+        Dim opt As New cOptCompta
+        opt.SetNumCompte(idMag, "ca", 706000)
+        opt.SetNumCompte(idMag, "esp", 530000)
+        opt.Save()
+        Dim label As String = "T" & idMag
+        Using exp As New cExportComptable
+            exp.Export(New ArrayList From {c1, c2}, label)
+        End Using
+        Dim lines() As String = IO.File.ReadAllLines(cExportComptable.ExportFile(label))
+        IO.File.Delete(cExportComptable.ExportFile(label))
+        Assert.Equal(6, lines.Length)
+        Assert.Equal(Today.AddDays(-1).ToString("dd/MM/yyyy") & ";530000;" & String.Format("Caisse {0} du {1}", gMagSelector.ElemName(idMag), Today.AddDays(-1).ToShortDateString) & ";10.00;0.00", lines(1))
+        Assert.EndsWith(";0.00;15.00", lines(3))
+        Assert.StartsWith(Today.ToString("dd/MM/yyyy") & ";0;", lines(4))
+        Assert.StartsWith(Today.ToString("dd/MM/yyyy") & ";706000;", lines(5))
+    End Sub
+
+    ' J-002-19
+    <Fact>
+    Public Sub RechArtSpec_NewArticle_IsSaved()
+        Dim nom As String = "Retouche" & idMag
+        Using f As New frmRechArtSpec
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                               SlBaseTests.Ctl(Of Button)(dlg, "btNew").PerformClick()
+                                               g(g.Rows.Count - 1, 1) = nom
+                                               g(g.Rows.Count - 1, 2) = 12.5
+                                               SlBaseTests.Ctl(Of Button)(dlg, "btSave").PerformClick()
+                                               dlg.Close()
+                                           End Sub)
+                f.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(12.5D, CDec(Scalar("SELECT prix FROM ArticleSpecial WHERE nom = @p0 AND actif = 1", nom)))
+    End Sub
+
+    ' J-002-57
+    <Fact>
+    Public Sub AvAc_ShowsDepositsOrCreditNotes()
+        Scalar("INSERT INTO AvAc (idMag, idArt, montant, client, dateAvAc) VALUES (@p0, -1, 15, 'DUPONT_1', @p1)", idMag, Now)
+        Scalar("INSERT INTO AvAc (idMag, idArt, montant, client, dateAvAc) VALUES (@p0, 0, 40, 'MARTIN_2', @p1)", idMag, Now)
+        Using f As New frmAvAc
+            Dim g As C1FlexGrid = Search(f, Function() f.ShowDialog(True))
+            Assert.Equal(3, g.Rows.Count)
+            Assert.Equal("MARTIN_2", CStr(g(1, 3)))
+            Assert.Equal(40.0, CDbl(g(2, 4)))
+        End Using
+    End Sub
+
+    ' J-002-58
+    <Fact>
+    Public Sub VentesDiff_ShowsDeferredSale()
+        Scalar("INSERT INTO VenteDiffDetail (idArt, idMag, date, quantite, client, prixVente) VALUES (0, @p0, @p1, 2, 'DURAND', 10)", idMag, Now)
+        Using f As New frmVentesDiff
+            Dim g As C1FlexGrid = Search(f, Function() f.ShowDialog())
+            Assert.Equal("DURAND", CStr(g(1, 3)))
+            Assert.Equal("DIVERS", CStr(g(1, 5)))
+            Assert.Equal(20.0, CDbl(g(1, 9)))
+        End Using
+    End Sub
+
+    ' J-002-59
+    <Fact>
+    Public Sub SortieCaisse_ShowsWithdrawals()
+        Scalar("INSERT INTO Depense (idMag, date, motif, montant) VALUES (@p0, @p1, 'Timbres', 8.4)", idMag, Today)
+        Scalar("INSERT INTO Depense (idMag, date, motif, montant) VALUES (@p0, @p1, 'Café', 3)", idMag, Today)
+        Using f As New frmSortieCaisse
+            Dim g As C1FlexGrid = Search(f, Function() f.ShowDialog())
+            Assert.Equal(4, g.Rows.Count)
+            Assert.Equal(11.4, CDbl(g(3, 4)), 6)
+        End Using
+    End Sub
+
+    ' J-002-60
+    <Fact>
+    Public Sub EchChqDiff_SumsChequesByMonth()
+        Dim nextMonth As New Date(Today.AddMonths(1).Year, Today.AddMonths(1).Month, 10)
+        Scalar("INSERT INTO ChequeDiff (idMag, dateEch, nom, montant) VALUES (@p0, @p1, 'A', 100)", idMag, nextMonth)
+        Scalar("INSERT INTO ChequeDiff (idMag, dateEch, nom, montant) VALUES (@p0, @p1, 'B', 50)", idMag, nextMonth.AddDays(5))
+        Dim g As C1FlexGrid = Nothing
+        Using f As New frmEchChqDiff
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                                               g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                               dlg.Close()
+                                           End Sub)
+                f.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(150.0, CDbl(g(2, 5)))
+        Assert.Equal(150.0, CDbl(g(3, 5)))
+    End Sub
+
+    ' J-002-61
+    <Fact>
+    Public Sub RechService_ShowsServices()
+        Scalar("INSERT INTO Service (idMag, dateDepot, client, description, montant) VALUES (@p0, @p1, 'LEROY', 'Ourlet', 9)", idMag, Now)
+        Using f As New frmRechService
+            Dim g As C1FlexGrid = Search(f, Function() f.ShowDialog())
+            Assert.Equal("Ourlet", CStr(g(1, 5)))
+            Assert.Null(g(1, 3))
+            Assert.Equal(9.0, CDbl(g(2, 6)))
+        End Using
+    End Sub
+
+    ' J-002-63
+    <Fact>
+    Public Sub MergeVendeurs_MovesStatisticsToSecond()
+        Dim v1 As Integer = NewId("INSERT INTO Vendeur (nom, prenom) VALUES (@p0, 'A')", "Fus" & idMag)
+        Dim v2 As Integer = NewId("INSERT INTO Vendeur (nom, prenom) VALUES (@p0, 'B')", "Fus" & idMag)
+        Scalar("INSERT INTO StatVendeur (idMag, idVendeur, date, totVente, nbrVente) VALUES (@p0, @p1, @p2, 100, 3)", idMag, v1, Today)
+        Using f As New frmMergeVendeurs
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               If TypeOf dlg Is frmMergeVendeurs Then
+                                                   SlBaseTests.Ctl(Of ComboBox)(dlg, "cbSrc").SelectedValue = v1
+                                                   SlBaseTests.Ctl(Of ComboBox)(dlg, "cbDest").SelectedValue = v2
+                                                   dlg.BeginInvoke(New Action(AddressOf SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick))
+                                               Else
+                                                   SlBaseTests.Ctl(Of Button)(dlg, "bt1").PerformClick()
+                                               End If
+                                           End Sub)
+                Assert.Equal(DialogResult.OK, f.ShowDialog())
+            End Using
+        End Using
+        Assert.Equal(100D, CDec(Scalar("SELECT SUM(totVente) FROM StatVendeur WHERE idVendeur = @p0", v2)))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM StatVendeur WHERE idVendeur = @p0", v1)))
+        Assert.False(CBool(Scalar("SELECT actif FROM Vendeur WHERE id = @p0", v1)))
+    End Sub
+    <Fact>
+    Public Sub CaisseInfo_CancelledAndNonSaleTickets_AndDiversArticles()
+        Dim idCaisse As Integer = NewCaisse(Today, False, 30)
+        Dim t As Integer = CInt(Scalar("SELECT MIN(id) FROM Ticket WHERE idCaisse = @p0", idCaisse))
+        Scalar("INSERT INTO TicketLigne (idTicket, idArt, quantite, prixVente, remise) VALUES (@p0, 0, 2, 5, 1)", t)
+        For Each opt As Integer In New Integer() {2, 4}
+            Dim tk As Integer = NewId("INSERT INTO Ticket (idCaisse, optionTicket) VALUES (@p0, @p1)", idCaisse, opt)
+            Scalar("INSERT INTO TicketLigne (idTicket, idArt, quantite, prixVente) VALUES (@p0, 1, 1, 50)", tk)
+        Next
+        Dim info As New cCaisseInfo(idCaisse)
+        Assert.Equal(1, info.nbrVentes)
+        Assert.Equal(3, info.nbrPieces)
+        Assert.Equal(1, info.nbrPiecesReel)
+        Assert.Equal(30.0, info.PVReel)
+        Assert.Equal(1.0, info.remise)
+        Assert.Equal(2, info.nbrPassage)
+    End Sub
+
+    <Fact>
+    Public Sub CaisseEdit_NoSessionThatDay_ReturnsCancel()
+        Dim message As String = Nothing
+        Using f As New frmCaisseEdit
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               message = SlBaseTests.Ctl(Of Label)(dlg, "lblMessage").Text
+                                               dlg.Close()
+                                           End Sub)
+                Assert.Equal(DialogResult.Cancel, f.ShowDialog(idMag, Today.AddDays(-400).ToShortDateString))
+            End Using
+        End Using
+        Assert.Equal("Aucune caisse pour ce magasin à cette date.", message)
+    End Sub
+
+    <Fact>
+    Public Sub MergeVendeurs_SameSalesperson_IsRefused()
+        Dim v1 As Integer = NewId("INSERT INTO Vendeur (nom, prenom) VALUES (@p0, 'C')", "Fus" & idMag)
+        Dim message As String = Nothing
+        Using f As New frmMergeVendeurs
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               If TypeOf dlg Is frmMergeVendeurs Then
+                                                   SlBaseTests.Ctl(Of ComboBox)(dlg, "cbSrc").SelectedValue = v1
+                                                   SlBaseTests.Ctl(Of ComboBox)(dlg, "cbDest").SelectedValue = v1
+                                                   dlg.BeginInvoke(New Action(Sub()
+                                                                                  SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                                                                                  dlg.Close()
+                                                                              End Sub))
+                                               Else
+                                                   message = SlBaseTests.Ctl(Of Label)(dlg, "lblMessage").Text
+                                                   dlg.Close()
+                                               End If
+                                           End Sub)
+                Assert.Equal(DialogResult.Cancel, f.ShowDialog())
+            End Using
+        End Using
+        Assert.Equal("Choisissez deux vendeurs différents.", message)
+        Assert.True(CBool(Scalar("SELECT actif FROM Vendeur WHERE id = @p0", v1)))
+    End Sub
+End Class
