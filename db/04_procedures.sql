@@ -180,20 +180,20 @@ IF @sortieStock = 1 SET @sens = -1
 INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idMag FROM LigneLivr ll
 WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idMag)
 IF @updatePA = 1
-    UPDATE StockMag SET prixAchatMoy = CASE WHEN StockMag.quantite + t.q > 0 AND StockMag.quantite > 0
-            THEN (StockMag.quantite * StockMag.prixAchatMoy + t.pt) / (StockMag.quantite + t.q) ELSE t.pa END, prixVente = t.pv
-    FROM (SELECT idArt, SUM(quantite) AS q, SUM(quantite * PA) AS pt, MAX(PA) AS pa, MAX(PV) AS pv FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
-    WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idMag
-UPDATE StockMag SET quantite = StockMag.quantite + @sens * t.q
-FROM (SELECT idArt, SUM(quantite) AS q FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
-WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idMag
+    UPDATE StockMag SET prixAchatMoy = CASE WHEN quantite > 0
+            THEN (quantite * prixAchatMoy + (SELECT SUM(ll.quantite * ll.PA) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt))
+                / (quantite + (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt))
+            ELSE (SELECT MAX(ll.PA) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt) END,
+        prixVente = (SELECT MAX(ll.PV) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt)
+    WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
+UPDATE StockMag SET quantite = quantite + @sens * (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt)
+WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
 IF @applyMagDest = 1 AND @idDest <> @idMag
 BEGIN
     INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idDest FROM LigneLivr ll
     WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idDest)
-    UPDATE StockMag SET quantite = StockMag.quantite - @sens * t.q
-    FROM (SELECT idArt, SUM(quantite) AS q FROM LigneLivr WHERE idLivr = @idBL GROUP BY idArt) t
-    WHERE StockMag.idArt = t.idArt AND StockMag.idMag = @idDest
+    UPDATE StockMag SET quantite = quantite - @sens * (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt)
+    WHERE idMag = @idDest AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
 END
 GO
 -- A delivery note (not yet numbered) with the remaining quantities of an order, which are then
@@ -218,9 +218,8 @@ GO
 -- Deletes a note; the order it came from gets back the quantities of the note.
 CREATE PROCEDURE DeleteBL @idBon int
 AS
-UPDATE LigneCom SET quantiteRest = LigneCom.quantiteRest + t.q
-FROM (SELECT l.idCom, ll.idArt, SUM(ll.quantite) AS q FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr WHERE l.id = @idBon GROUP BY l.idCom, ll.idArt) t
-WHERE LigneCom.idCom = t.idCom AND LigneCom.idArt = t.idArt
+UPDATE LigneCom SET quantiteRest = quantiteRest + (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBon AND ll.idArt = LigneCom.idArt)
+WHERE idCom = (SELECT idCom FROM Livraison WHERE id = @idBon) AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBon)
 DELETE FROM LigneLivr WHERE idLivr = @idBon
 DELETE FROM LigneLivrLibre WHERE idLivr = @idBon
 DELETE FROM Livraison WHERE id = @idBon
@@ -813,4 +812,400 @@ AS
 DELETE FROM TicketReglement
 DELETE FROM Ticket
 DELETE FROM Caisse
+GO
+
+-- Detail (002): suppliers/categories and customers present (ribbon tabs).
+CREATE PROCEDURE CountFournCat @count int OUTPUT
+AS
+SET @count = 0
+IF EXISTS (SELECT 1 FROM FournMag WHERE type = 1 AND id <> 0) SELECT @count = COUNT(*) FROM Categorie WHERE id <> 0
+GO
+CREATE PROCEDURE CountClient @count int OUTPUT
+AS
+SELECT @count = COUNT(*) FROM FournMag WHERE type = 3
+GO
+-- Detail (002): stock thresholds of one level set to 0 in the user's selected stores.
+CREATE PROCEDURE CleanSeuil @level int
+AS
+IF @level = 1 UPDATE StockMag SET alarm1 = 0 WHERE idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
+IF @level = 2 UPDATE StockMag SET alarm2 = 0 WHERE idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
+IF @level = 3 UPDATE StockMag SET alarm3 = 0 WHERE idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
+GO
+-- @idMag = 0: the user's selected stores (dtStock frmHistArt).
+CREATE PROCEDURE GetStockArt @idArt bigint, @idMag int, @qtt int OUTPUT
+AS
+SELECT @qtt = COALESCE(SUM(quantite), 0) FROM StockMag WHERE idArt = @idArt
+    AND (idMag = @idMag OR (@idMag = 0 AND idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())))
+GO
+CREATE PROCEDURE CountFidelPrint @opt int, @cnt int OUTPUT
+AS
+SELECT @cnt = COUNT(*) FROM FidelPrintQueue WHERE opt = @opt
+GO
+-- Detail (002) frmPointeuseDetail: punches added or moved at the central office.
+CREATE PROCEDURE AddPointage @idVendeur int, @evtType int, @evtDate datetime, @evtMag int, @evt nvarchar(255)
+AS
+INSERT INTO Pointage (idVendeur, evtType, evtDate, evtMag, evt) VALUES (@idVendeur, @evtType, @evtDate, @evtMag, @evt)
+GO
+CREATE PROCEDURE ChangePointage @idVendeur int, @evtType int, @evtDate datetime, @newEvtDate datetime, @evtMag int, @evt nvarchar(255)
+AS
+UPDATE Pointage SET evtDate = @newEvtDate, evt = @evt WHERE idVendeur = @idVendeur AND evtType = @evtType AND evtDate = @evtDate AND evtMag = @evtMag
+GO
+-- Detail (002) till dashboard: per store with a till on the day, takings (types 1, 2, 3, 5 of the
+-- tickets not cancelled), sales (tickets without options 2, 4, 8), closed flag and the day's target.
+CREATE PROCEDURE CaisseStatus @dateJour varchar(10) = NULL
+AS
+DECLARE @d datetime
+IF @dateJour IS NULL SET @d = CONVERT(datetime, CONVERT(varchar(10), GETDATE(), 103), 103)
+ELSE SET @d = CONVERT(datetime, @dateJour, 103)
+SELECT m.raison_sociale,
+    CAST(COALESCE((SELECT SUM(r.montant) FROM TicketReglement r INNER JOIN Ticket t ON t.id = r.idTicket WHERE t.idCaisse = c.id AND t.optionTicket & 2 = 0 AND r.idTypeRegl IN (1, 2, 3, 5)), 0) AS decimal(19, 2)),
+    CAST((SELECT COUNT(*) FROM Ticket t WHERE t.idCaisse = c.id AND t.optionTicket & 14 = 0) AS int),
+    c.closed, c.idMag,
+    CAST(COALESCE((SELECT SUM(o.montant) FROM Objectif o WHERE o.idMag = c.idMag AND o.date = c.date), 0) AS decimal(19, 2))
+FROM Caisse c INNER JOIN FournMag m ON m.id = c.idMag
+WHERE c.date = @d
+ORDER BY m.raison_sociale
+GO
+-- Detail (002) frmCaisseValidStats: the tills of the user's stored period and stores, by day; a
+-- till is validated when its store has a StatMag row for its day, with misc. sales when a line
+-- sells article 0.
+CREATE PROCEDURE GetCaissePrepStat
+AS
+SELECT c.id, c.idMag, COALESCE(m.raison_sociale, ''), c.date, c.closed,
+    CAST(CASE WHEN EXISTS (SELECT 1 FROM StatMag s WHERE s.idMag = c.idMag AND s.date = c.date) THEN 1 ELSE 0 END AS bit),
+    CAST(CASE WHEN EXISTS (SELECT 1 FROM TicketLigne l INNER JOIN Ticket t ON t.id = l.idTicket WHERE t.idCaisse = c.id AND l.idArt = 0) THEN 1 ELSE 0 END AS bit)
+FROM Caisse c
+INNER JOIN DateFilter df ON df.uid = USER_ID() AND c.date >= df.fromD AND c.date < df.toD
+INNER JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = c.idMag
+LEFT JOIN FournMag m ON m.id = c.idMag
+ORDER BY c.date, m.raison_sociale
+GO
+CREATE PROCEDURE GetCaissePrepStatInfo @idCaisse int, @closed bit OUTPUT, @hasStats bit OUTPUT, @hasDivers bit OUTPUT
+AS
+SELECT @closed = closed FROM Caisse WHERE id = @idCaisse
+SET @hasStats = 0
+IF EXISTS (SELECT 1 FROM StatMag s INNER JOIN Caisse c ON s.idMag = c.idMag AND s.date = c.date WHERE c.id = @idCaisse) SET @hasStats = 1
+SET @hasDivers = 0
+IF EXISTS (SELECT 1 FROM TicketLigne l INNER JOIN Ticket t ON t.id = l.idTicket WHERE t.idCaisse = @idCaisse AND l.idArt = 0) SET @hasDivers = 1
+GO
+CREATE PROCEDURE DeleteStatCaisse @idCaisse int
+AS
+DECLARE @idMag int, @d datetime
+SELECT @idMag = idMag, @d = date FROM Caisse WHERE id = @idCaisse
+DELETE FROM StatVente WHERE idMag = @idMag AND date >= @d AND date < DATEADD(day, 1, @d)
+DELETE FROM StatMag WHERE idMag = @idMag AND date >= @d AND date < DATEADD(day, 1, @d)
+DELETE FROM StatVendeur WHERE idMag = @idMag AND date >= @d AND date < DATEADD(day, 1, @d)
+GO
+CREATE PROCEDURE AddStatVenteFromCaisse @idCaisse int
+AS
+INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, idVend, date, prixAchat, prixVente, quantite)
+SELECT c.idMag, l.idArt, a.idMod, a.idCoul, a.idTail, l.idVendeur, c.date, l.prixAchat, l.prixVente, l.quantite
+FROM TicketLigne l INNER JOIN Ticket t ON t.id = l.idTicket INNER JOIN Caisse c ON c.id = t.idCaisse INNER JOIN Article a ON a.id = l.idArt
+WHERE c.id = @idCaisse AND t.optionTicket & 14 = 0 AND l.idArt <> 0
+GO
+CREATE PROCEDURE GetCaisseTotReglDep @idCaisse int, @esp money OUTPUT, @chq money OUTPUT, @cb money OUTPUT, @depenses money OUTPUT
+AS
+SELECT @esp = COALESCE(SUM(CASE WHEN r.idTypeRegl = 1 THEN r.montant ELSE 0 END), 0),
+    @chq = COALESCE(SUM(CASE WHEN r.idTypeRegl IN (2, 5) THEN r.montant ELSE 0 END), 0),
+    @cb = COALESCE(SUM(CASE WHEN r.idTypeRegl = 3 THEN r.montant ELSE 0 END), 0)
+FROM TicketReglement r INNER JOIN Ticket t ON t.id = r.idTicket WHERE t.idCaisse = @idCaisse AND t.optionTicket & 2 = 0
+SELECT @depenses = COALESCE(SUM(d.montant), 0) FROM Depense d INNER JOIN Caisse c ON c.idMag = d.idMag AND d.date >= c.date AND d.date < DATEADD(day, 1, c.date) WHERE c.id = @idCaisse
+GO
+CREATE PROCEDURE AddStatMagFromCaisse @idCaisse int, @totVente money, @totAchat money, @totremise money, @especes money, @cheque money, @carte money, @depense money,
+    @nbrVente int, @nbrArticle int, @reelTotVente money, @reelNbrVente int, @reelNbrArticle int, @totVenteHT money, @nbrPassage int
+AS
+INSERT INTO StatMag (idMag, date, totVente, totAchat, totremise, especes, cheque, carte, depense, nbrVente, nbrArticle, reelTotVente, reelNbrVente, reelNbrArticle, totVenteHT, nbrPassage)
+SELECT idMag, date, @totVente, @totAchat, @totremise, @especes, @cheque, @carte, @depense, @nbrVente, @nbrArticle, @reelTotVente, @reelNbrVente, @reelNbrArticle, @totVenteHT, @nbrPassage
+FROM Caisse WHERE id = @idCaisse
+GO
+CREATE PROCEDURE AddStatVendeurFromCaisse @idCaisse int
+AS
+INSERT INTO StatVendeur (idMag, idVendeur, date, totVente, remise, nbrVente, nbrArticle, reelTotVente, reelNbrVente, reelNbrArticle)
+SELECT c.idMag, l.idVendeur, c.date, SUM(l.quantite * l.prixVente - l.remise), SUM(l.remise), COUNT(DISTINCT t.id), SUM(l.quantite),
+    SUM(CASE WHEN l.idArt <> 0 THEN l.quantite * l.prixVente - l.remise ELSE 0 END),
+    COUNT(DISTINCT CASE WHEN l.idArt <> 0 THEN t.id END), SUM(CASE WHEN l.idArt <> 0 THEN l.quantite ELSE 0 END)
+FROM TicketLigne l INNER JOIN Ticket t ON t.id = l.idTicket INNER JOIN Caisse c ON c.id = t.idCaisse
+WHERE c.id = @idCaisse AND t.optionTicket & 14 = 0
+GROUP BY c.idMag, l.idVendeur, c.date
+GO
+-- Detail (002) frmDelete: purge of one store's records over a period (@from, @to: dd/MM/yyyy,
+-- end day included); @cnt = the records found, deleted too when @doIt = 1.
+CREATE PROCEDURE PurgeCaisses @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Caisse WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM TicketReglement WHERE idTicket IN (SELECT t.id FROM Ticket t INNER JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND date >= @d1 AND date < @d2)
+    DELETE FROM TicketLigne WHERE idTicket IN (SELECT t.id FROM Ticket t INNER JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND date >= @d1 AND date < @d2)
+    DELETE FROM Ticket WHERE idCaisse IN (SELECT c.id FROM Caisse c WHERE c.idMag = @idMag AND date >= @d1 AND date < @d2)
+    DELETE FROM Caisse WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+END
+GO
+CREATE PROCEDURE PurgeVentesAnnul @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Ticket t INNER JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date >= @d1 AND c.date < @d2 AND t.optionTicket & 2 <> 0
+IF @doIt = 1
+BEGIN
+    DELETE FROM TicketReglement WHERE idTicket IN (SELECT t.id FROM Ticket t INNER JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date >= @d1 AND c.date < @d2 AND t.optionTicket & 2 <> 0)
+    DELETE FROM TicketLigne WHERE idTicket IN (SELECT t.id FROM Ticket t INNER JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date >= @d1 AND c.date < @d2 AND t.optionTicket & 2 <> 0)
+    DELETE FROM Ticket WHERE optionTicket & 2 <> 0 AND idCaisse IN (SELECT c.id FROM Caisse c WHERE c.idMag = @idMag AND c.date >= @d1 AND c.date < @d2)
+END
+GO
+CREATE PROCEDURE PurgeBC @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Commande WHERE idMag = @idMag AND idFourn IN (SELECT id FROM FournMag WHERE type = 1) AND dateCom >= @d1 AND dateCom < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM LigneCom WHERE idCom IN (SELECT c.id FROM Commande c WHERE c.idMag = @idMag AND c.idFourn IN (SELECT id FROM FournMag WHERE type = 1) AND dateCom >= @d1 AND dateCom < @d2)
+    DELETE FROM Commande WHERE idMag = @idMag AND idFourn IN (SELECT id FROM FournMag WHERE type = 1) AND dateCom >= @d1 AND dateCom < @d2
+END
+GO
+CREATE PROCEDURE PurgeBL @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Livraison WHERE idMag = @idMag AND type IN (1, 2) AND dateLivr >= @d1 AND dateLivr < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM LigneLivr WHERE idLivr IN (SELECT c.id FROM Livraison c WHERE c.idMag = @idMag AND c.type IN (1, 2) AND dateLivr >= @d1 AND dateLivr < @d2)
+    DELETE FROM Livraison WHERE idMag = @idMag AND type IN (1, 2) AND dateLivr >= @d1 AND dateLivr < @d2
+END
+GO
+CREATE PROCEDURE PurgeBLI @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Livraison WHERE idMag = @idMag AND type IN (3, 4) AND dateLivr >= @d1 AND dateLivr < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM LigneLivr WHERE idLivr IN (SELECT c.id FROM Livraison c WHERE c.idMag = @idMag AND c.type IN (3, 4) AND dateLivr >= @d1 AND dateLivr < @d2)
+    DELETE FROM Livraison WHERE idMag = @idMag AND type IN (3, 4) AND dateLivr >= @d1 AND dateLivr < @d2
+END
+GO
+CREATE PROCEDURE PurgeBLClient @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Livraison WHERE idMag = @idMag AND type IN (5, 6, 7) AND dateLivr >= @d1 AND dateLivr < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM LigneLivr WHERE idLivr IN (SELECT c.id FROM Livraison c WHERE c.idMag = @idMag AND c.type IN (5, 6, 7) AND dateLivr >= @d1 AND dateLivr < @d2)
+    DELETE FROM LigneLivrLibre WHERE idLivr IN (SELECT c.id FROM Livraison c WHERE c.idMag = @idMag AND c.type IN (5, 6, 7) AND dateLivr >= @d1 AND dateLivr < @d2)
+    DELETE FROM Livraison WHERE idMag = @idMag AND type IN (5, 6, 7) AND dateLivr >= @d1 AND dateLivr < @d2
+END
+GO
+CREATE PROCEDURE PurgeFact @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM FactureAvoir WHERE type IN (0, 1) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM EchFact WHERE idFact IN (SELECT c.id FROM FactureAvoir c WHERE c.type IN (0, 1) AND c.id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2)
+    DELETE FROM FactureAvoir WHERE type IN (0, 1) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+    UPDATE Livraison SET idFact = NULL WHERE idMag = @idMag AND idFact NOT IN (SELECT id FROM FactureAvoir)
+END
+GO
+CREATE PROCEDURE PurgeFactInt @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM FactureAvoir WHERE type IN (2, 3) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM EchFact WHERE idFact IN (SELECT c.id FROM FactureAvoir c WHERE c.type IN (2, 3) AND c.id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2)
+    DELETE FROM FactureAvoir WHERE type IN (2, 3) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+    UPDATE Livraison SET idFact = NULL WHERE idMag = @idMag AND idFact NOT IN (SELECT id FROM FactureAvoir)
+END
+GO
+CREATE PROCEDURE PurgeFactClient @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM FactureAvoir WHERE type IN (4, 5) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+IF @doIt = 1
+BEGIN
+    DELETE FROM EchFact WHERE idFact IN (SELECT c.id FROM FactureAvoir c WHERE c.type IN (4, 5) AND c.id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2)
+    DELETE FROM FactureAvoir WHERE type IN (4, 5) AND id IN (SELECT idFact FROM Livraison WHERE idMag = @idMag) AND dateFact >= @d1 AND dateFact < @d2
+    UPDATE Livraison SET idFact = NULL WHERE idMag = @idMag AND idFact NOT IN (SELECT id FROM FactureAvoir)
+END
+GO
+CREATE PROCEDURE PurgeStatsAchats @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM StatAchat WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM StatAchat WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeStatsVentes @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM StatVente WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM StatVente WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeStatsMags @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM StatMag WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM StatMag WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeStatsVendeurs @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM StatVendeur WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM StatVendeur WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeDepenses @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM Depense WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM Depense WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeFidel @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM CarteFidelDetail WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM CarteFidelDetail WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+CREATE PROCEDURE PurgeLogs @doIt bit, @from varchar(10), @to varchar(10), @idMag int, @cnt int OUTPUT
+AS
+DECLARE @d1 datetime, @d2 datetime
+SET @d1 = CONVERT(datetime, @from, 103)
+SET @d2 = DATEADD(day, 1, CONVERT(datetime, @to, 103))
+SELECT @cnt = COUNT(*) FROM [Log] WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+IF @doIt = 1 DELETE FROM [Log] WHERE idMag = @idMag AND date >= @d1 AND date < @d2
+GO
+-- dtBons2 (003): invoices, credit notes and customer documents
+-- Links a note to an invoice (@num: invoice number of the note when given).
+CREATE PROCEDURE UpdateBL @idBL int, @idFact int, @num nvarchar(10) = ''
+AS
+UPDATE Livraison SET idFact = @idFact WHERE id = @idBL
+GO
+CREATE PROCEDURE UpdateFact @id int, @numero nvarchar(10), @ech int, @date datetime, @etat int = 0
+AS
+UPDATE FactureAvoir SET numero = @numero, ech = @ech, dateFact = @date, etat = @etat WHERE id = @id
+GO
+CREATE PROCEDURE UpdateFactTot @id int, @montant money, @montantht money, @tva1 money, @tva2 money, @tva3 money, @tva4 money, @tva5 money,
+    @remise float, @escompte float, @taxePara money, @transportHT money, @transportTVA money, @tvaFixe bit
+AS
+UPDATE FactureAvoir SET montant = @montant, montantht = @montantht, montanttva1 = @tva1, montanttva2 = @tva2, montanttva3 = @tva3,
+    montanttva4 = @tva4, montanttva5 = @tva5, remise = @remise, escompte = @escompte, taxePara = @taxePara, transportHT = @transportHT,
+    transportTVA = @transportTVA, tvaFixe = @tvaFixe
+WHERE id = @id
+GO
+-- Invoicing terms of a destination (discount, early-payment discount, VAT mode, transport).
+CREATE PROCEDURE GetFactTalonInfo @idDest int, @pRemise decimal(18, 4) OUTPUT, @pEscompte decimal(18, 4) OUTPUT, @typeTVA int OUTPUT,
+    @transportMontant decimal(18, 4) OUTPUT, @transportPTotal decimal(18, 4) OUTPUT, @transportMontantPiece decimal(18, 4) OUTPUT,
+    @transportTVA decimal(18, 4) OUTPUT
+AS
+SELECT @pRemise = COALESCE(remise, 0), @pEscompte = COALESCE(pEscompte, 0), @typeTVA = COALESCE(typeTVA, 0),
+    @transportMontant = COALESCE(transportMontant, 0), @transportPTotal = COALESCE(transportPTotal, 0),
+    @transportMontantPiece = COALESCE(transportMontantPiece, 0), @transportTVA = COALESCE(transportTVA, 0)
+FROM FournMag WHERE id = @idDest
+GO
+CREATE PROCEDURE CleanEchFact @idFact int
+AS
+DELETE FROM EchFact WHERE idFact = @idFact
+GO
+CREATE PROCEDURE AddEchFact @idFact int, @dateEch datetime, @montant money
+AS
+INSERT INTO EchFact (idFact, dateEch, montant) VALUES (@idFact, @dateEch, @montant)
+GO
+CREATE PROCEDURE AddLigneBLLibre @idLivr int, @libelle nvarchar(50), @qte int, @prix money
+AS
+INSERT INTO LigneLivrLibre (idLivr, libelle, qte, prix) VALUES (@idLivr, @libelle, @qte, @prix)
+GO
+CREATE PROCEDURE UpdateBCComRetro @idBC int, @comRetro float
+AS
+UPDATE Commande SET comretro = @comRetro WHERE id = @idBC
+GO
+CREATE PROCEDURE UpdateBLRemise @idBL int, @remise float
+AS
+UPDATE Livraison SET remise = @remise WHERE id = @idBL
+GO
+CREATE PROCEDURE UpdateBLComRetro @idBL int, @comRetro float
+AS
+UPDATE Livraison SET comRetro = @comRetro WHERE id = @idBL
+GO
+-- Sales statistics of a customer note (returns count negative).
+CREATE PROCEDURE AddStatVFromBL @idBL int, @sortieStock bit
+AS
+INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+SELECT l.idMag, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV * (1 - l.remise / 100),
+    CASE WHEN @sortieStock = 1 THEN ll.quantite ELSE -ll.quantite END
+FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL
+GO
+CREATE PROCEDURE DeleteStatVFromBL @idBL int
+AS
+DELETE FROM StatVente WHERE EXISTS (SELECT 1 FROM Livraison l JOIN LigneLivr ll ON ll.idLivr = l.id
+    WHERE l.id = @idBL AND StatVente.idMag = l.idMag AND StatVente.idArt = ll.idArt AND StatVente.date = l.dateLivr)
+GO
+-- Purchase statistics (stock movements) of a note: out of the store when @sortieStock.
+CREATE PROCEDURE AddStatAFromBL @idBL int, @sortieStock bit, @clientMode bit, @applyMagDest bit
+AS
+INSERT INTO StatAchat (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+SELECT l.idMag, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV, CASE WHEN @sortieStock = 1 THEN -ll.quantite ELSE ll.quantite END
+FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL
+IF @applyMagDest = 1
+    INSERT INTO StatAchat (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+    SELECT l.idFourn, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV, CASE WHEN @sortieStock = 1 THEN ll.quantite ELSE -ll.quantite END
+    FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL
+GO
+-- Stock: a model's stock in one store, or in the user's selected stores (@idMag = 0).
+CREATE PROCEDURE GetStockMod @idMod int, @idCoul int, @idMag int, @qtt int OUTPUT
+AS
+SELECT @qtt = COALESCE(SUM(s.quantite), 0) FROM StockMag s JOIN Article a ON a.id = s.idArt
+WHERE a.idMod = @idMod AND (@idCoul = 0 OR a.idCoul = @idCoul)
+    AND (s.idMag = @idMag OR (@idMag = 0 AND s.idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())))
+GO
+-- Thresholds of a model's articles in one store, or in the selected stores when @idMag is not given.
+-- @numSeuil lists the levels by their digits: 13 sets thresholds 1 and 3.
+CREATE PROCEDURE UpdateSeuil @idMod int, @idMag int = NULL, @numSeuil int, @value int
+AS
+UPDATE StockMag SET
+    alarm1 = CASE WHEN @numSeuil % 10 = 1 OR (@numSeuil / 10) % 10 = 1 OR @numSeuil / 100 = 1 THEN @value ELSE alarm1 END,
+    alarm2 = CASE WHEN @numSeuil % 10 = 2 OR (@numSeuil / 10) % 10 = 2 OR @numSeuil / 100 = 2 THEN @value ELSE alarm2 END,
+    alarm3 = CASE WHEN @numSeuil % 10 = 3 OR (@numSeuil / 10) % 10 = 3 OR @numSeuil / 100 = 3 THEN @value ELSE alarm3 END
+WHERE idArt IN (SELECT id FROM Article WHERE idMod = @idMod)
+    AND (idMag = @idMag OR (@idMag IS NULL AND idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())))
+GO
+CREATE PROCEDURE UpdateSeuilResult @idMod int, @idMag int, @numSeuil int, @value int OUTPUT
+AS
+SELECT @value = COALESCE(MAX(CASE @numSeuil WHEN 1 THEN s.alarm1 WHEN 2 THEN s.alarm2 ELSE s.alarm3 END), 0)
+FROM StockMag s JOIN Article a ON a.id = s.idArt WHERE a.idMod = @idMod AND s.idMag = @idMag
+GO
+CREATE PROCEDURE UpdateSeuilArt @idArt bigint, @idMag int, @alarm1 int, @alarm2 int, @alarm3 int
+AS
+UPDATE StockMag SET alarm1 = @alarm1, alarm2 = @alarm2, alarm3 = @alarm3 WHERE idArt = @idArt AND idMag = @idMag
+GO
+CREATE PROCEDURE GetModFromArtVisible @idArt bigint, @idMod int OUTPUT, @idCoul int OUTPUT, @idTail int OUTPUT, @idLong int OUTPUT
+AS
+SELECT @idMod = a.idMod, @idCoul = a.idCoul, @idTail = a.idTail, @idLong = a.idLong
+FROM Article a JOIN Model m ON m.id = a.idMod WHERE a.id = @idArt AND m.visible = 1
 GO

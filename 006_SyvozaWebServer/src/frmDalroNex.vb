@@ -348,7 +348,7 @@ Public Class frmDalroNex
     Private Sub RestartApp()
         ' On attend que l'application soit totalement fermer.
         Threading.Thread.Sleep(2000)
-        Dim shellResult = Shell("""" + System.Windows.Forms.Application.StartupPath + "\DalroNex.exe"" " + commandLineArgs, AppWinStyle.NormalFocus)
+        Dim shellResult = Shell("""" + IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "DalroNex.exe") + """ " + commandLineArgs, AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub mnuTrayStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTrayStart.Click

@@ -75,7 +75,9 @@ Partial Public Class Session
             Case "UPDATE" : allow.Add("SET")
             Case "WITH" : allow.AddRange({"SELECT", "INSERT", "UPDATE", "DELETE"})
             Case "DECLARE" : If i + 2 < t.Count AndAlso t(i + 1).Kind <> TK.Var Then allow.Add("SELECT")
-            Case "ALTER" : If i + 1 < t.Count AndAlso t(i + 1).U = "TABLE" Then allow.AddRange({"ALTER", "DROP"})
+            Case "ALTER"
+                If i + 1 < t.Count AndAlso t(i + 1).U = "TABLE" Then allow.AddRange({"ALTER", "DROP"})
+                If i + 1 < t.Count AndAlso t(i + 1).U = "DATABASE" Then allow.Add("SET")
         End Select
         Dim d = 0, cs = 0, k2 = i + 1
         While k2 < t.Count
@@ -521,7 +523,8 @@ Partial Public Class Session
             col = cmd.ExecuteScalar()
         End Using
         If col Is Nothing Then Return
-        Exec0($"SELECT setval(pg_get_serial_sequence({Lit(tb.ToLowerInvariant())}, {Lit(CStr(col))}), GREATEST((SELECT max({Q(CStr(col))}) FROM {Q(tb)}), 1))")
+        Dim sq = $"pg_get_serial_sequence({Lit(tb.ToLowerInvariant())}, {Lit(CStr(col))})"
+        Exec0($"SELECT setval({sq}, m) FROM (SELECT max({Q(CStr(col))}) m FROM {Q(tb)}) x, pg_sequences s WHERE format('%I.%I', s.schemaname, s.sequencename)::regclass = {sq}::regclass AND (m > s.last_value OR (s.last_value IS NULL AND m >= s.start_value))")
     End Sub
 
     Private Sub RaiseError(t As List(Of Tok), f As Frame)
@@ -906,6 +909,10 @@ Partial Public Class Session
                     Else
                         For Each a In SplitArgs(t, st, t.Count - 1) : DropDatabase(t(a(0)).Text) : Next
                     End If
+                ElseIf t.FindIndex(Function(x) x.U = "RECOVERY") > 0 Then
+                    Dim n = t(k + 1).Text, r = t.FindIndex(Function(x) x.U = "RECOVERY")
+                    If Not DbExists(n) Then Throw New TsqlError(5011, $"User does not have permission to alter database '{n}', the database does not exist, or the database is not in a state that allows access checks.", 14)
+                    AdminExec($"ALTER DATABASE {Q(n)} SET tsql.recovery = {Lit(t(r + 1).U)}")
                 End If
             Case "LOGIN"
                 Dim n = t(k + 1).Text
@@ -1023,6 +1030,14 @@ Partial Public Class Session
         Dim dk = t.FindIndex(Function(x) x.U = "DISK")
         Dim file = If(dk > 0, t(dk + 2).Text, "")
         If t(0).U = "BACKUP" Then
+            If t(1).U = "LOG" Then
+                Using cmd As New NpgsqlCommand("SELECT _recovery(oid)::text FROM pg_database WHERE datname = lower(@n)", Pg)
+                    cmd.Parameters.AddWithValue("n", t(2).Text)
+                    Dim rm = cmd.ExecuteScalar()
+                    If rm Is Nothing Then Throw New TsqlError(911, $"Database '{t(2).Text}' does not exist. Make sure that the name is entered correctly.")
+                    If CStr(rm) = "SIMPLE" Then Throw New TsqlError(4208, "The statement BACKUP LOG is not allowed while the recovery model is SIMPLE. Use BACKUP DATABASE or change the recovery model using ALTER DATABASE.")
+                End Using
+            End If
             If dk < 0 Then Return
             Backup(t(2).Text, t(1).U = "LOG", file)
         ElseIf t(1).U = "DATABASE" Then

@@ -6,6 +6,7 @@ Public Module Program
     Public ReadOnly Trace As Boolean = Environment.GetEnvironmentVariable("SQLSERVER_TRACE") = "1"
     Private ReadOnly Ready As New HashSet(Of String)
     Public ReadOnly Names As New Dictionary(Of String, Dictionary(Of String, String))
+    Private ReadOnly Gen As New Dictionary(Of String, Integer), Loaded As New Dictionary(Of String, Integer)
 
     Public Sub Main(args As String())
         Dim port = CInt(If(args.Length > 0, args(0), If(ConfigurationManager.AppSettings("Port"), "1433")))
@@ -42,9 +43,11 @@ Public Module Program
     End Function
 
     Public Function Open(db As String) As NpgsqlConnection
+        Dim g = 0, lg = 0
+        SyncLock Ready : Gen.TryGetValue(db.ToLowerInvariant(), g) : Loaded.TryGetValue(db.ToLowerInvariant(), lg) : End SyncLock
         Dim c As New NpgsqlConnection(ConnString(db))
         c.Open()
-        EnsureSetup(c, db.ToLowerInvariant())
+        EnsureSetup(c, db.ToLowerInvariant(), g, lg <> g)
         Return c
     End Function
 
@@ -73,19 +76,22 @@ Public Module Program
         SyncLock Ready
             Ready.Remove(db.ToLowerInvariant())
             Names.Remove(db.ToLowerInvariant())
+            Dim g = 0 : Gen.TryGetValue(db.ToLowerInvariant(), g) : Gen(db.ToLowerInvariant()) = g + 1
         End SyncLock
     End Sub
 
-    ' the helper objects every database needs (types, operators and functions of T-SQL)
-    Private Sub EnsureSetup(c As NpgsqlConnection, db As String)
+    ' the helper objects every database needs (types, operators and functions of T-SQL); a connection opened
+    ' before Npgsql's cached types were reloaded since the database was recreated (generation g) reloads them
+    Private Sub EnsureSetup(c As NpgsqlConnection, db As String, g As Integer, stale As Boolean)
         SyncLock Ready
+            If stale AndAlso Ready.Contains(db) Then c.ReloadTypes()
+            If stale Then Loaded(db) = g
             If Ready.Contains(db) Then Return
             Using cmd As New NpgsqlCommand("SELECT to_regclass('_tsql_setup') IS NOT NULL", c)
-                If CBool(cmd.ExecuteScalar()) Then cmd.CommandText = "SELECT COALESCE(max(v), 0) FROM _tsql_setup" Else cmd.CommandText = "SELECT 0"
-                If CInt(cmd.ExecuteScalar()) <> CInt(SetupVersion) Then
-                    cmd.CommandText = SetupSql : cmd.ExecuteNonQuery()
-                    c.ReloadTypes()
-                End If
+                If CBool(cmd.ExecuteScalar()) Then cmd.CommandText = "SELECT CASE WHEN to_regproc('_recovery') IS NULL THEN 0 ELSE COALESCE(max(v), 0) END FROM _tsql_setup" Else cmd.CommandText = "SELECT 0"
+                Dim setup = CInt(cmd.ExecuteScalar()) <> CInt(SetupVersion)
+                If setup Then cmd.CommandText = SetupSql : cmd.ExecuteNonQuery()
+                If setup OrElse stale Then c.ReloadTypes()
             End Using
             Using cmd As New NpgsqlCommand(CastHack, c)
                 cmd.ExecuteNonQuery()
@@ -179,7 +185,8 @@ CREATE OR REPLACE VIEW sys_indexes AS SELECT i.indexrelid::integer AS index_id, 
 CREATE OR REPLACE VIEW sysindexes AS SELECT object_id AS id, name FROM sys_indexes;
 CREATE OR REPLACE VIEW sys_columns AS SELECT attrelid::integer AS object_id, attname::citext AS name, attnum::integer AS column_id FROM pg_attribute WHERE attnum > 0 AND NOT attisdropped;
 CREATE OR REPLACE VIEW syscolumns AS SELECT object_id AS id, name, column_id AS colid FROM sys_columns;
-CREATE OR REPLACE VIEW sys_databases AS SELECT datname::citext AS name, oid::integer AS database_id FROM pg_database WHERE datname NOT IN ('template0', 'template1', 'postgres');
+CREATE OR REPLACE FUNCTION _recovery(oid) RETURNS citext AS $$ SELECT COALESCE((SELECT substr(c, 15) FROM pg_db_role_setting, unnest(setconfig) c WHERE setdatabase = $1 AND setrole = 0 AND c LIKE 'tsql.recovery=%'), 'FULL')::citext $$ LANGUAGE sql STABLE;
+CREATE OR REPLACE VIEW sys_databases AS SELECT datname::citext AS name, oid::integer AS database_id, _recovery(oid) AS recovery_model_desc, CASE _recovery(oid) WHEN 'FULL' THEN 1 WHEN 'BULK_LOGGED' THEN 2 ELSE 3 END AS recovery_model FROM pg_database WHERE datname NOT IN ('template0', 'template1', 'postgres');
 CREATE OR REPLACE VIEW sysdatabases AS SELECT name, database_id AS dbid FROM sys_databases;
 CREATE TABLE IF NOT EXISTS _tsql_principals(name citext PRIMARY KEY, type citext);
 CREATE OR REPLACE VIEW sys_server_principals AS SELECT rolname::citext AS name, 'S'::citext AS type, oid::integer AS principal_id FROM pg_roles WHERE rolname NOT LIKE 'pg\_%' UNION ALL SELECT 'sa', 'S', 1;

@@ -393,9 +393,14 @@ Public Module Translator
                 End If
             End If
         Next
+        Dim inFrom = baseName IsNot Nothing
         If baseName Is Nothing Then baseName = target
         Dim tbl = EmitTok(baseName, ctx), refr = If(tAlias IsNot Nothing, Q(tAlias), tbl)
         Dim fromSql = Emit(t, fromAt + 1, whereAt - 1, ctx)
+        If Not inFrom Then ' the target is not in the FROM list: PostgreSQL's UPDATE … FROM / DELETE … USING as they are
+            Dim w = If(whereAt < t.Count, " WHERE " & Emit(t, whereAt + 1, t.Count - 1, ctx), "")
+            Return If(isUpd, "UPDATE " & tbl & " " & StripSetQualifiers(t, ctx, p + 1, fromAt - 1) & " FROM ", "DELETE FROM " & tbl & " USING ") & fromSql & w
+        End If
         Dim cond = "_u.ctid = " & refr & ".ctid"
         If whereAt < t.Count Then cond &= " AND (" & Emit(t, whereAt + 1, t.Count - 1, ctx) & ")"
         If isUpd Then
