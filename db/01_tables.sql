@@ -576,3 +576,6 @@ GO
 -- Accounting export (cOptCompta, slCommun): account number of each store and key ("ca", "esp", "ch", "di", a card name).
 CREATE TABLE OptCompta (idMag int NOT NULL, cle nvarchar(20) NOT NULL, numCompte int NOT NULL, CONSTRAINT PK_OptCompta PRIMARY KEY (idMag, cle))
 GO
+-- Statistics (dtStat, 026): a till line may sell a special (out-of-stock) article, counted by frmStatArticlesSpeciaux.
+ALTER TABLE TicketLigne ADD idArtSpecial int NULL
+GO

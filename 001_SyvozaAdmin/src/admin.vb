@@ -35,8 +35,8 @@ Public Module Admin
 
         tr.TraceFunctionEntry(True)
 
-        s = "osql -S " & gDBConfigMgr.server & " -d " & database
-        s = s & " -U sa -P " & SA_PWD
+        s = "osql -S " & Chr(34) & gDBConfigMgr.server & Chr(34) & " -d " & database
+        s = s & " -U sa -P " & Chr(34) & SA_PWD & Chr(34)
         s = s & " -n -Q " & Chr(34) & sqlCommand & Chr(34)
 
         ' Only the copy with the password text swapped for "SA_PWD" reaches the trace.
@@ -55,8 +55,12 @@ Public Module Admin
         shortName = Space(255)
 
         ' The API returns 0 on failure, which makes the result empty. It only resolves files that
-        ' exist.
-        p = GetShortPathName(fileName, shortName, 255)
+        ' exist. Without kernel32 (Mono on Linux) the long name is kept.
+        Try
+            p = GetShortPathName(fileName, shortName, 255)
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Return fileName
+        End Try
 
         GetShortFullFileName = Left(shortName, p)
     End Function
@@ -105,8 +109,8 @@ Public Module Admin
         output.Close()
         input.Close()
 
-        s = "osql -S " & gDBConfigMgr.server & " -d " & gDBConfigMgr.database
-        s = s & " -U sa -P " & SA_PWD
+        s = "osql -S " & Chr(34) & gDBConfigMgr.server & Chr(34) & " -d " & gDBConfigMgr.database
+        s = s & " -U sa -P " & Chr(34) & SA_PWD & Chr(34)
         ' The Unicode file is written above before this call, because the short name of a missing
         ' file cannot be resolved. -b stops on the first error and sets the exit code.
         s = s & " -b -p -i " & Chr(34) & GetShortFullFileName(outputFile) & Chr(34)
@@ -135,7 +139,7 @@ Public Module Admin
     ''' </summary>
     Private Function BuildTmpUnicodeFileName(ByVal sqlScript As String) As String
         'utiliser un fichier tempo 
-        BuildTmpUnicodeFileName = Path.GetTempPath() & "\" & SubstringAfter(sqlScript, "\") & "u"
+        BuildTmpUnicodeFileName = Path.GetTempPath() & "\" & Path.GetFileName(sqlScript) & "u"
     End Function
 
 End Module

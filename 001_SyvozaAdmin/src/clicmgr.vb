@@ -127,10 +127,10 @@ Public Class cLicMgr
     End Function
 
     Private Sub StoreLicense(ByVal cryptedLicStr As String)
-        Global.Admin.adminOpt.licenseString = cryptedLicStr
+        adminOpt.licenseString = cryptedLicStr
     End Sub
 
     Private Function ReadLicense() As String
-        Return Global.Admin.adminOpt.licenseString
+        Return adminOpt.licenseString
     End Function
 End Class

@@ -50,7 +50,7 @@ Public Class frmAccess
         aidx = AccessLevel.admin
         Do
             For ridx = 1 To fgAccess.Rows.Count - 1
-                fgAccess.Item(ridx, aidx) = defs.gAccessRights.HasAccess(aidx, CType(fgAccess.Item(ridx, colDef.id), UserAccess))
+                fgAccess.Item(ridx, aidx) = slBase.defs.gAccessRights.HasAccess(aidx, CType(fgAccess.Item(ridx, colDef.id), UserAccess))
             Next
             aidx += 1
         Loop Until aidx > AccessLevel.formation
@@ -58,11 +58,11 @@ Public Class frmAccess
         fgAccess.Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, 0)
         fgAccess.AutoSizeCols()
         fgAccess.Select(1, 1)
-        oldAdminPass = defs.gAccessRights.GetPassword(AccessLevel.admin)
+        oldAdminPass = slBase.defs.gAccessRights.GetPassword(AccessLevel.admin)
         Me.tbPass1.Text = oldAdminPass
-        Me.tbPass2.Text = defs.gAccessRights.GetPassword(AccessLevel.modif)
-        Me.tbPass3.Text = defs.gAccessRights.GetPassword(AccessLevel.creation)
-        Me.tbPass4.Text = defs.gAccessRights.GetPassword(AccessLevel.formation)
+        Me.tbPass2.Text = slBase.defs.gAccessRights.GetPassword(AccessLevel.modif)
+        Me.tbPass3.Text = slBase.defs.gAccessRights.GetPassword(AccessLevel.creation)
+        Me.tbPass4.Text = slBase.defs.gAccessRights.GetPassword(AccessLevel.formation)
     End Sub
 
 
@@ -72,14 +72,14 @@ Public Class frmAccess
         Dim ProcExec As New Syvoza.slConnect.cProcExec("StoreAccess")
 
         ProcExec.AddParam("level", AccessLevel.admin)
-        ProcExec.AddParam("password", CType(defs.gAccessRights.PassTable(AccessLevel.admin), String), 8, ParameterDirection.Input)
-        ProcExec.AddParam("rights", defs.gAccessRights.MaxRightsValue)
+        ProcExec.AddParam("password", CType(slBase.defs.gAccessRights.PassTable(AccessLevel.admin), String), 8, ParameterDirection.Input)
+        ProcExec.AddParam("rights", slBase.defs.gAccessRights.MaxRightsValue)
         ProcExec.Exec()
         aidx = AccessLevel.modif
         Do
             ProcExec.ChangeParamValue("level", aidx)
-            ProcExec.ChangeParamValue("password", (CType(defs.gAccessRights.PassTable(aidx), String)))
-            ProcExec.ChangeParamValue("rights", defs.gAccessRights.RightsTable(aidx))
+            ProcExec.ChangeParamValue("password", (CType(slBase.defs.gAccessRights.PassTable(aidx), String)))
+            ProcExec.ChangeParamValue("rights", slBase.defs.gAccessRights.RightsTable(aidx))
             ProcExec.Exec()
             aidx += 1
         Loop Until aidx > AccessLevel.formation
@@ -129,15 +129,15 @@ Public Class frmAccess
         aidx = AccessLevel.admin
         Do
             For ridx = 1 To fgAccess.Rows.Count - 1
-                defs.gAccessRights.SetAccess(aidx, CType(fgAccess.Item(ridx, colDef.id), UserAccess), CBool(fgAccess.Item(ridx, aidx)))
+                slBase.defs.gAccessRights.SetAccess(aidx, CType(fgAccess.Item(ridx, colDef.id), UserAccess), CBool(fgAccess.Item(ridx, aidx)))
             Next
             aidx += 1
         Loop Until aidx > AccessLevel.formation
 
-        defs.gAccessRights.ChangePassword(AccessLevel.admin, Me.tbPass1.Text)
-        defs.gAccessRights.ChangePassword(AccessLevel.modif, Me.tbPass2.Text)
-        defs.gAccessRights.ChangePassword(AccessLevel.creation, Me.tbPass3.Text)
-        defs.gAccessRights.ChangePassword(AccessLevel.formation, Me.tbPass4.Text)
+        slBase.defs.gAccessRights.ChangePassword(AccessLevel.admin, Me.tbPass1.Text)
+        slBase.defs.gAccessRights.ChangePassword(AccessLevel.modif, Me.tbPass2.Text)
+        slBase.defs.gAccessRights.ChangePassword(AccessLevel.creation, Me.tbPass3.Text)
+        slBase.defs.gAccessRights.ChangePassword(AccessLevel.formation, Me.tbPass4.Text)
 
         SaveAccessRights()
     End Sub

@@ -62,9 +62,9 @@ Public Class frmAdmin
         If (My.Application.CommandLineArgs.Contains("-S") AndAlso My.Application.CommandLineArgs.Contains("-d")) Then
             slConnect.defs.gDBConfigMgr.saveOptionsToFile = False
             i = My.Application.CommandLineArgs.IndexOf("-S")
-            commandLineServerName = My.Application.CommandLineArgs.Item(i + 1)
+            slConnect.defs.commandLineServerName = My.Application.CommandLineArgs.Item(i + 1)
             i = My.Application.CommandLineArgs.IndexOf("-d")
-            commandLineDatabaseName = My.Application.CommandLineArgs.Item(i + 1)
+            slConnect.defs.commandLineDatabaseName = My.Application.CommandLineArgs.Item(i + 1)
         End If
 
         slConnect.defs.gDBConfigMgr.LoadOptions()
@@ -715,7 +715,7 @@ Public Class frmAdmin
     End Sub
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles mnuHelpAbout.Click
-        Using f As New frmAbout
+        Using f As New slCommun.frmAbout
             f.ShowDialog(Me)
         End Using
     End Sub

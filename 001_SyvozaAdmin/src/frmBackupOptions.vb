@@ -44,6 +44,8 @@ Public Class frmBackupOptions
             Else
                 cbBackupPoste1.SelectedValue = CInt(GetSetting("Syvoza", dbName, "BackupPoste1", "0"))
             End If
+            ' A stored workstation that no longer exists falls back to the first entry as well.
+            If cbBackupPoste1.SelectedIndex < 0 Then cbBackupPoste1.SelectedIndex = 0
         End If
     End Sub
     Private Sub ChangeBackupDirectory()

@@ -15,6 +15,12 @@ Public Enum TypeBon
     BL = Livraison : BonLivraison = Livraison
     BR = Retour : BonRetour = Retour
     CommandeInterne = InterRetro
+    BRClient = 11
+    BLCdeClient = 12
+    BLAtyp = Livraison : BRAtyp = Retour : FactAtyp = Facture : AvoirAtyp = Avoir : bcClient = CommandeClient
+    BonLivraisonClient = BLClient : BonRetourClient = BRClient : FactureClient = Facture : AvoirClient = Avoir : TounFactureClient = Facture
+    FactureInterne = Facture : AvoirInterne = Avoir : FactureAvoirInterne = Facture : tbFact = Facture
+    Achat = Modele : eVTE_COM = Modele : Vente = CommandeClient : ePVC = CommandeClient : Location = InterRetro : eCVDir = InterRetro : cRet = InterRetro
 End Enum
 
 ''' <summary>Type d'un bon de livraison (colonne type de Livraison). Les entrées et sorties de stock sont des bons internes d'un magasin vers lui-même.</summary>
@@ -29,6 +35,8 @@ Public Enum TypeBonLivraison
     BonRetour = Retour
     Internes = LivraisonInterne
     ParReference = LivraisonInterne : Commande = LivraisonInterne : Importe = Livraison : BonCommande = BLClient
+    blClientARetourner = 6
+    cBLLibre = 7
 End Enum
 
 ''' <summary>Origine d'un bon : fournisseur (magasin), interne entre magasins, client.</summary>
@@ -38,6 +46,7 @@ Public Enum ModeBon
     Client = 2
     Externe = Magasin
     Base = Client
+    CommandeClient = Client : BLClient = Client : Emetteur = Interne : mbRech = Magasin
 End Enum
 
 ''' <summary>Opération du journal (colonne typeOp de Log ; 6 n'est pas montré).</summary>
@@ -53,6 +62,9 @@ Public Enum TypeOperation
     BonPreparation = 8
     Inventaire = 9
     Erasement = suppression
+    cSaisieFact = CreationFact : TvaVenteFact = CreationFact : Facturation = CreationFact : Sortie = CreationLivraison
+    opEnlèvement = suppression : FactureAvoirInterneDelete = suppression
+    articleDeleteOp = suppression : mvstNegatif = suppression
 End Enum
 
 ''' <summary>Compteur de numéros de bons (colonne type de NumBons).</summary>

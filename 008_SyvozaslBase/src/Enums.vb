@@ -121,4 +121,8 @@ Public Enum TypeFact
     Avoir_fournisseur = Avoir
     Facture_interne = FactureInterne
     Avoir_interne = AvoirInterne
+    Fact = Facture : tfFact = Facture : cFacture = Facture : Vente = Facture : tfAvoir = Avoir : Divers = Avoir
+    FactInterne = FactureInterne : FactureInt = FactureInterne : BLI = FactureInterne : BonTransfertFact = FactureInterne
+    AvoirInt = AvoirInterne : AvoirI = AvoirInterne : BonTransfertFactAvoir = AvoirInterne
+    TounFacture = FactureClient : FactureBase = FactureClient : FactureLibre = FactureClient : AvoirBase = AvoirClient : AvoirLibre = AvoirClient
 End Enum

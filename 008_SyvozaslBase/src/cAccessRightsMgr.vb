@@ -136,7 +136,7 @@ Public Class cAccessRightsMgr
     End Function
 
     Private Function FindLevel(ByVal password As String) As AccessLevel
-        If String.IsNullOrEmpty(password) Then Return AccessLevel.None
+        If String.IsNullOrEmpty(password) Then Return If(passwords.All(AddressOf String.IsNullOrEmpty), AccessLevel.admin, AccessLevel.None)
         For l As AccessLevel = AccessLevel.admin To AccessLevel.formation
             If String.Equals(passwords(CInt(l)), password, StringComparison.CurrentCultureIgnoreCase) Then Return l
         Next

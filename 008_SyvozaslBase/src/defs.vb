@@ -17,7 +17,7 @@ End Module
 ''' <summary>
 ''' Informations du poste de travail courant (MyPoste).
 ''' </summary>
-Public Class cPoste
+Partial Public Class cPoste
     Public Property PosteId As Integer
     Public Property PosteName As String
     ''' <summary>Expéditeur proposé pour les rapports d'erreur.</summary>

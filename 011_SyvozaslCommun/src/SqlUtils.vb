@@ -43,8 +43,9 @@ Public Module SqlUtils
         End Try
     End Function
 
-    ''' <summary>Comme ExecuteCommand, dans une transaction validée si tout passe, annulée sinon.</summary>
+    ''' <summary>Comme ExecuteCommand, dans la transaction ouverte, sinon dans une transaction validée si tout passe, annulée sinon.</summary>
     Public Function ExecuteCommandInTransaction(ByVal sql As String) As String
+        If gTxMgr.tx IsNot Nothing Then Return ExecuteCommand(sql)
         gTxMgr.StartTransaction()
         Dim err As String = ExecuteCommand(sql)
         If err Is Nothing Then gTxMgr.CommitTransaction() Else gTxMgr.RollbackTransaction()

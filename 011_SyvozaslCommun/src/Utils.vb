@@ -33,6 +33,46 @@ Public Module Utils
         Return 0
     End Function
 
+    ''' <summary>Vrai si la licence enregistrée par l'Administration (options "AdminConfig") est la licence de démonstration.</summary>
+    Public Function IsDemoMode() As Boolean
+        Dim o As Object = slConfigMgr.ConfigurationManager.Read("AdminConfig")
+        Return o IsNot Nothing AndAlso CStr(o.licenseString) = "DEMO"
+    End Function
+
+    ''' <summary>Dossier des images des modèles du poste (réglage "ImageDirectory" de la base, comme pour l'Administration).</summary>
+    Public Function ImageDirectory() As String
+        Return GetSetting("Syvoza", "DB" & gDBConfigMgr.database, "ImageDirectory", Application.StartupPath & "\Images")
+    End Function
+
+    ''' <summary>Logo du magasin (logo.png, .jpg, .bmp ou .gif du dossier des images), Nothing s'il n'y en a pas.</summary>
+    Public Function GetLogoImage() As Image
+        For Each ext As String In {".png", ".jpg", ".bmp", ".gif"}
+            Dim f As String = IO.Path.Combine(ImageDirectory(), "logo" & ext)
+            If IO.File.Exists(f) Then Return New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(f)))
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Note dans la trace le runtime .NET (ou Mono) qui fait tourner le programme.</summary>
+    Public Sub DetectFramework()
+        Dim mono As Type = Type.GetType("Mono.Runtime")
+        Dim desc As String = If(mono Is Nothing, ".NET Framework", CStr(mono.GetMethod("GetDisplayName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)))
+        CBaseTrace.GetTracePtr().TraceMsg(String.Format("Framework : {0} (CLR {1})", desc, Environment.Version), TraceLevel.Info)
+    End Sub
+
+    ' Magasins absents de la vue du poste (magView), lus par frmMain.InitListMagBloques.
+    Friend listMagBloques As New List(Of Integer)
+
+    ''' <summary>Faux, après un message, si le magasin idMag est bloqué pour ce poste.</summary>
+    Public Function CanCreateCommandeInterne(ByVal idMag As Integer) As Boolean
+        If Not listMagBloques.Contains(idMag) Then Return True
+        Using c As New SqlCommand("SELECT raison_sociale FROM FournMag WHERE id = @id", gTxMgr.cx, gTxMgr.tx)
+            c.Parameters.AddWithValue("@id", idMag)
+            SyvozaMessage.Show(String.Format("Le magasin « {0} » n'est pas accessible depuis ce poste.", c.ExecuteScalar()), "Impossible de créer une commande interne vers ce magasin.", "Commande interne")
+        End Using
+        Return False
+    End Function
+
     Public Function HasPrinterInstalled() As Boolean
         Try
             Return PrinterSettings.InstalledPrinters.Count > 0
@@ -53,6 +93,7 @@ Public Module Utils
 
     ''' <summary>Charge les mots de passe et droits des niveaux depuis la table Access.</summary>
     Public Sub LoadAccessRights()
+        If Not gTxMgr.isConnected Then Exit Sub
         Using c As New SqlCommand("SELECT level, password, rights FROM Access", gTxMgr.cx, gTxMgr.tx)
             Using r As SqlDataReader = c.ExecuteReader()
                 While r.Read()
@@ -131,17 +172,13 @@ Public Module Utils
         If extra > 0 Then g.Cols(col).Width += extra
     End Sub
 
-    ''' <summary>Saisie d'un nom absent de la colonne "nom" de dv ; Nothing si abandon.</summary>
+    ''' <summary>Saisie d'un nom absent de dv (trié sur sa colonne de nom) ; Nothing si abandon.</summary>
     Public Function GetInputCheck(ByVal prompt As String, ByVal maxLen As Integer, ByVal dv As C1.Data.C1DataView, Optional ByVal init As String = "") As String
         Dim s As String = init
         Do
             s = slBase.Utils.GetInput(prompt, maxLen, s)
             If s Is Nothing Then Return Nothing
-            Dim exists As Boolean = False
-            For i As Integer = 0 To dv.Count - 1
-                If String.Equals(CStr(dv(i)("nom")), s, StringComparison.CurrentCultureIgnoreCase) Then exists = True
-            Next
-            If Not exists Then Return s
+            If dv.Find(s) < 0 Then Return s
             SyvozaMessage.Show(String.Format("Le nom « {0} » existe déjà.", s), "Erreur de saisie")
         Loop
     End Function

@@ -6,6 +6,7 @@ Imports Syvoza.slConnect
 ''' d'une carte) : table OptCompta, lue à la création, écrite par Save ; 0 = pas de compte.
 ''' </summary>
 Public Class cOptCompta
+    Implements IDisposable
     Private ReadOnly comptes As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
 
     Public Sub New()
@@ -23,6 +24,10 @@ Public Class cOptCompta
 
     Public Sub SetNumCompte(ByVal idMag As Integer, ByVal cle As String, ByVal num As Integer)
         comptes(idMag & "|" & cle) = num
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        comptes.Clear()
     End Sub
 
     Public Sub Save()

@@ -1,9 +1,14 @@
 Imports System.Data.SqlClient
+Imports Syvoza.slBase
 Imports Syvoza.slConnect
 
-''' <summary>Droits d'un poste : les bits de Poste.options.</summary>
+''' <summary>Droits d'un poste : les bits de Poste.options. Sans argument (Administration) : les droits de chaque poste ou magasin par id.</summary>
 Public Class cBaseAdminOptMgr
     Protected options As Integer
+    Protected ReadOnly rights As New Dictionary(Of Integer, Integer)
+
+    Protected Sub New()
+    End Sub
 
     Public Sub New(ByVal idPoste As Integer)
         Using c As New SqlCommand("SELECT options FROM Poste WHERE id = @id", gTxMgr.cx, gTxMgr.tx)
@@ -16,13 +21,84 @@ Public Class cBaseAdminOptMgr
     Public Function HasRight(ByVal right As Integer) As Boolean
         Return (options And right) = right
     End Function
+
+    Public Function HasRight(ByVal id As Integer, ByVal right As Object) As Boolean
+        Dim v As Integer
+        rights.TryGetValue(id, v)
+        Return (v And CInt(right)) = CInt(right)
+    End Function
+
+    Public Sub SetRight(ByVal id As Integer, ByVal right As Object, ByVal value As Boolean)
+        Dim v As Integer
+        rights.TryGetValue(id, v)
+        rights(id) = If(value, v Or CInt(right), v And Not CInt(right))
+    End Sub
+
+    ''' <summary>Chaque droit de PosteAccess avec son libellé.</summary>
+    Protected Shared Sub GetRightStrings(ByVal h As Hashtable)
+        Dim labels As New Dictionary(Of String, String) From {{"AdminGlobal", "Administration globale"}, {"BR_STOCK_NEG", "Livraisons clients avec stock négatif"},
+            {"SuiviStock", "Suivi des stocks"}, {"TltHistorique", "Historique des ventes"}, {"JPO", "Journées portes ouvertes"}, {"ngManagerStockLimit", "Seuils de stock (gérant)"}, {"acSyvoza", "Accès Syvoza"}}
+        For Each a As PosteAccess In [Enum].GetValues(GetType(PosteAccess))
+            Dim t As String = Nothing
+            h(a) = If(labels.TryGetValue(a.ToString, t), t, a.ToString)
+        Next
+    End Sub
 End Class
 
-''' <summary>Droits du poste de détail.</summary>
+''' <summary>Droits des postes de détail (Poste.options).</summary>
 Public Class cDetailAdminOptMgr
     Inherits cBaseAdminOptMgr
     Public Sub New(ByVal idPoste As Integer)
         MyBase.New(idPoste)
+    End Sub
+
+    Public Sub New()
+        Using c As New SqlCommand("SELECT id, options FROM Poste WHERE idMag IS NULL", gTxMgr.cx, gTxMgr.tx), r As SqlDataReader = c.ExecuteReader()
+            While r.Read()
+                rights(r.GetInt32(0)) = r.GetInt32(1)
+            End While
+        End Using
+    End Sub
+
+    Public Shared Sub GetPosteRightStrings(ByVal h As Hashtable)
+        GetRightStrings(h)
+    End Sub
+
+    Public Sub Save()
+        For Each kv In rights
+            Using c As New SqlCommand("UPDATE Poste SET options = @o WHERE id = @id", gTxMgr.cx, gTxMgr.tx)
+                c.Parameters.AddWithValue("@o", kv.Value)
+                c.Parameters.AddWithValue("@id", kv.Key)
+                c.ExecuteNonQuery()
+            End Using
+        Next
+    End Sub
+End Class
+
+''' <summary>Droits des caisses de chaque magasin (GlobalOptions "CaisseAccess&lt;idMag&gt;").</summary>
+Public Class cCaisseAdminOptMgr
+    Inherits cBaseAdminOptMgr
+
+    Public Sub New()
+        Using c As New SqlCommand("SELECT nom, valeur FROM GlobalOptions WHERE nom LIKE 'CaisseAccess%'", gTxMgr.cx, gTxMgr.tx), r As SqlDataReader = c.ExecuteReader()
+            While r.Read()
+                rights(CInt(Val(CStr(r(0)).Substring(12)))) = CInt(Val(If(r.IsDBNull(1), "0", CStr(r(1)))))
+            End While
+        End Using
+    End Sub
+
+    Public Shared Sub GetCaisseRightStrings(ByVal h As Hashtable)
+        GetRightStrings(h)
+    End Sub
+
+    Public Sub Save()
+        For Each kv In rights
+            Using c As New SqlCommand("DELETE FROM GlobalOptions WHERE nom = @n; INSERT INTO GlobalOptions (nom, valeur) VALUES (@n, @v)", gTxMgr.cx, gTxMgr.tx)
+                c.Parameters.AddWithValue("@n", "CaisseAccess" & kv.Key)
+                c.Parameters.AddWithValue("@v", CStr(kv.Value))
+                c.ExecuteNonQuery()
+            End Using
+        Next
     End Sub
 End Class
 

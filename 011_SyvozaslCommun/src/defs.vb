@@ -52,6 +52,7 @@ Public Module defs
         ModePortrait
         ModeLandscape
         ModeAuto
+        landscape = ModeLandscape : Horizontal_LMR = ModeLandscape
     End Enum
 
     Public Class CPrintOpt

@@ -19,6 +19,7 @@ Public Class frmMain
     Protected Friend sbpMessage As New RibbonLabel With {.Name = "sbpMessage", .Visible = False}
     Protected Friend sbpImage As New RibbonLabel With {.Name = "sbpImage", .Text = "Synchronisation...", .Visible = False}
     Protected WithEvents myTransferMgr As cTransferMgr
+    Protected Friend tbNotifier As New frmTaskbarNotifier
     Private syncThread As Thread
 
     Public Sub New()
@@ -139,6 +140,46 @@ Public Class frmMain
         Else
             sbpImage.Visible = False
         End If
+    End Sub
+
+    ''' <summary>Magasins bloqués pour ce poste : ceux que sa vue (magView) ne montre pas.</summary>
+    Protected Sub InitListMagBloques()
+        Utils.listMagBloques.Clear()
+        Using c As New SqlCommand("SELECT id FROM FournMag WHERE type = @type AND id NOT IN (SELECT idMag FROM magView WHERE idPoste = @idPoste)", gTxMgr.cx, gTxMgr.tx)
+            c.Parameters.AddWithValue("@type", CInt(DestType.Magasin))
+            c.Parameters.AddWithValue("@idPoste", MyPoste.PosteId)
+            Using r As SqlDataReader = c.ExecuteReader()
+                While r.Read()
+                    Utils.listMagBloques.Add(r.GetInt32(0))
+                End While
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Télécharge du serveur (dossier Images) les images mises en file pour ce poste ou pour tous les postes.</summary>
+    Protected Sub StartImageFileTransfer()
+        Dim files As New List(Of String)
+        Using c As New SqlCommand("SELECT fichier FROM FileTransfer WHERE type = @type AND idPoste IN (@idPoste, -2)", gTxMgr.cx, gTxMgr.tx)
+            c.Parameters.AddWithValue("@type", CInt(cTransferMgr.transferType.stk))
+            c.Parameters.AddWithValue("@idPoste", MyPoste.PosteId)
+            Using r As SqlDataReader = c.ExecuteReader()
+                While r.Read()
+                    files.Add(r.GetString(0))
+                End While
+            End Using
+        End Using
+        cTransferMgr.DeleteFileTransfer(MyPoste.PosteId, cTransferMgr.transferType.stk)
+        Dim url As String = "http://" & gGlobalOptions.ServerName & ":3454/Images/", dir As String = Utils.ImageDirectory()
+        Dim t As New Thread(Sub()
+                                For Each f As String In files
+                                    Try
+                                        My.Computer.Network.DownloadFile(url & Uri.EscapeDataString(f), IO.Path.Combine(dir, f), "", "", False, 100000, True)
+                                    Catch ex As Exception
+                                        CBaseTrace.GetTracePtr().TraceMsg("Transfert de l'image " & f & ": " & ex.Message, TraceLevel.Error)
+                                    End Try
+                                Next
+                            End Sub) With {.IsBackground = True}
+        t.Start()
     End Sub
 
     ''' <summary>Écrit un message à un autre poste.</summary>

@@ -13,7 +13,8 @@ Public Class ucGraph
     Private ReadOnly hidden As New List(Of KeyValuePair(Of String, String()))
     Private legend As String()
     Private ReadOnly xs(1) As Array, ys(1) As Array
-    Private xTitle As String = "", yTitle As String = "", ypFormat As String = "", legendVisible As Boolean
+    Private xTitle As String = "", yTitle As String = "", y2Title As String = "", ypFormat As String = "", legendVisible As Boolean
+    Private legendDot As String()
 
     Public Sub New()
         Controls.Add(chart)
@@ -41,6 +42,36 @@ Public Class ucGraph
     Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal ypFormat As String, ByVal serieNumber As Integer)
         Me.ypFormat = ypFormat
         SetSerie(xp, yp, serieNumber)
+    End Sub
+
+    ''' <summary>Valeurs de la colonne col de dv en série serieNumber ; labelCol donne les libellés de l'axe X.</summary>
+    Public Sub BindSeries(ByVal dv As DataView, ByVal col As String, ByVal serieNumber As Integer, Optional ByVal labelCol As String = Nothing)
+        Dim rows = dv.Cast(Of DataRowView)()
+        Dim y As Double() = rows.Select(Function(r) If(IsDBNull(r(col)), 0.0, CDbl(r(col)))).ToArray()
+        Dim x As Array = If(labelCol IsNot Nothing, rows.Select(Function(r) CStr(r(labelCol))).ToArray(), If(xs(0), Enumerable.Range(1, y.Length).Select(Function(i) CStr(i)).ToArray()))
+        SetSerie(x, y, serieNumber)
+    End Sub
+
+    ''' <summary>Série en points sur son propre axe (l'axe Y2 du graphique, sa seconde série).</summary>
+    Public Sub BindSeriesDot(ByVal dv As DataView, ByVal col As String, ByVal serieNumber As Integer)
+        BindSeries(dv, col, 1 + serieNumber)
+    End Sub
+
+    Public Sub SetAxisYFormat(ByVal format As String)
+        ypFormat = format
+    End Sub
+
+    Public Sub SetAxeDotText(ByVal text As String)
+        y2Title = text
+    End Sub
+
+    Public Sub SetLegendDotText(ByVal legendText As String())
+        legendDot = legendText
+    End Sub
+
+    ''' <summary>Le graphique prend le fond du contrôle, sans fond propre derrière son titre.</summary>
+    Public Sub NoHeaderBackground()
+        chart.BackColor = BackColor
     End Sub
 
     ''' <summary>Abscisse et valeur (formatée) du point index de la série serieNumber.</summary>
@@ -122,11 +153,13 @@ Public Class ucGraph
         e.Graphics.DrawString(yTitle, Font, Brushes.Black, 2, 2)
         Dim sz As SizeF = e.Graphics.MeasureString(xTitle, Font)
         e.Graphics.DrawString(xTitle, Font, Brushes.Black, chart.Width - sz.Width - 2, chart.Height - sz.Height - 2)
-        If legendVisible AndAlso legend IsNot Nothing Then
+        e.Graphics.DrawString(y2Title, Font, Brushes.Black, chart.Width - e.Graphics.MeasureString(y2Title, Font).Width - 2, 2)
+        If legendVisible AndAlso (legend IsNot Nothing OrElse legendDot IsNot Nothing) Then
             Dim colors() As Brush = {Brushes.SteelBlue, Brushes.DarkRed}
-            For i As Integer = 0 To Math.Min(legend.Length, 2) - 1
+            Dim all As String() = If(legend, {}).Take(If(legendDot Is Nothing, 2, 1)).Concat(If(legendDot, {})).ToArray()
+            For i As Integer = 0 To Math.Min(all.Length, 2) - 1
                 e.Graphics.FillRectangle(colors(i), chart.Width - 120, 4 + i * 16, 10, 10)
-                e.Graphics.DrawString(legend(i), Font, Brushes.Black, chart.Width - 106, 2 + i * 16)
+                e.Graphics.DrawString(all(i), Font, Brushes.Black, chart.Width - 106, 2 + i * 16)
             Next
         End If
     End Sub

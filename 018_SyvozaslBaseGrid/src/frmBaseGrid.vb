@@ -77,14 +77,14 @@ Public Class frmBaseGrid
 
     Public Sub New()
         initializingForm = True
-        gbResult.Controls.Add(fgResult)
-        szDialog.Controls.AddRange(New Control() {gbResult, btPrint, btClose})
+        ClientSize = New Size(640, 440)
         Controls.Add(szDialog)
         Controls.Add(C1StatusBar1)
+        gbResult.Controls.Add(fgResult)
+        szDialog.Controls.AddRange(New Control() {gbResult, btPrint, btClose})
         C1StatusBar1.LeftPaneItems.Add(statusText)
         fgResult.ContextMenuStrip = New ContextMenuStrip
         fgResult.ContextMenuStrip.Items.AddRange(New ToolStripItem() {mnuPrint, mnuExport, mnuCustom1})
-        ClientSize = New Size(640, 440)
         FormBorderStyle = FormBorderStyle.Sizable
         MaximizeBox = True
         CancelButton = btClose

@@ -45,6 +45,9 @@ Namespace C1.Win.C1Input
         Public Property ShowClearButton As Boolean = True
         Public Property ImeMode As ImeMode
         Public ReadOnly Property UIStrings As New UIStrings
+        Public Shared Widening Operator CType(c As DropDownCalendar) As MonthCalendar
+            Return c.Month
+        End Operator
         Public Property ShowToday As Boolean
             Get
                 Return Month.ShowToday
@@ -285,6 +288,8 @@ Namespace C1.Win.C1Input
                 Dim changed = Not Object.Equals(v, _value)
                 _value = v
                 If Not TextDetached Then Text = Fmt.ToText(v, 0, Nothing)
+                Dim b = DataBindings("Value"), m = If(b Is Nothing OrElse Not b.IsBinding, Nothing, b.BindingManagerBase)
+                If changed AndAlso Not _init AndAlso m IsNot Nothing AndAlso m.Position >= 0 AndAlso Not Object.Equals(Fmt.Convert(m.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(m.Current), _type), v) Then b.WriteValue()
                 If changed AndAlso Not _init Then RaiseEvent ValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
