@@ -251,8 +251,8 @@ LEFT JOIN FournMag f ON f.id = c.idFourn LEFT JOIN FournMag m ON m.id = c.idMag
 GO
 CREATE VIEW RechStockCom AS
 SELECT idLigne, idCom, idArt, idMag, nomMag, idFourn, nomFourn, idMod, nomMod, idCat, cat, idSCat, SCat, idCoul, couleur AS nomCoul,
-    typeFourn AS type, numero, dateCom, dateLiv, qteCom, qteRest, PACom, idFourn AS idExp
-FROM LigneComInfo WHERE typeFourn IN (1, 2)
+    (SELECT type FROM FournMag WHERE id = idMag) AS type, numero, dateCom, dateLiv, qteCom, qteRest, PACom, idFourn AS idExp
+FROM LigneComInfo WHERE typeFourn IN (1, 2) AND idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
 CREATE VIEW RechStockComGC AS
 SELECT idLigne, idCom, idArt, idFourn AS idMag, nomFourn AS nomMag, idFournMod AS idFourn, fourn AS nomFourn, idMod, nomMod, idCat, cat, idSCat, SCat,
@@ -261,7 +261,7 @@ FROM LigneComInfo WHERE typeFourn NOT IN (1, 2)
 GO
 CREATE VIEW RepartStockComFournMag AS
 SELECT idLigne, idFourn, nomFourn, idMag, nomMag, idMod, idCat, idSCat, qteCom, qteRest, PACom, PARest, dateCom, dateLiv, idFourn AS idExp
-FROM LigneComInfo WHERE typeFourn IN (1, 2)
+FROM LigneComInfo WHERE typeFourn IN (1, 2) AND idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
 CREATE VIEW RepartStockComGC AS
 SELECT idLigne, idFourn AS idMag, nomFourn AS nomMag, idFournMod AS idFourn, idMod, idCat, idSCat, qteCom, qteRest, PACom, PARest, dateCom, dateLiv, idMag AS idExp
@@ -289,7 +289,7 @@ SELECT idLigne, idCom, idArt, idMod, idCoul, couleur, idTail, taille, idLong, lo
 FROM LigneComInfo WHERE typeFourn NOT IN (1, 2)
 GO
 
--- Stock thresholds (StockMag.alarm1..3) with the quantities still on order.
+-- Stock thresholds (StockMag.alarm1..3) with the quantities still on order; searches: stores.
 CREATE VIEW RechSeuilCom2 AS
 SELECT lc.idArt, c.idMag, a.idFourn, a.idCat, a.idSCat, a.idMod, SUM(lc.quantiteRest) AS qteRest
 FROM LigneCom lc JOIN Commande c ON c.id = lc.idCom JOIN ArtInfo a ON a.idArt = lc.idArt
@@ -305,11 +305,13 @@ CREATE VIEW RechSeuil2 AS
 SELECT s.idArt, s.idMag, m.raison_sociale AS nomMag, a.idFourn, a.fourn, a.idCat, a.cat, a.idSCat, a.SCat, a.idMod, a.nomMod,
     a.couleur, a.taille, a.longueur, s.prixAchatMoy AS pam, s.quantite AS Qtt, s.alarm1, s.alarm2, s.alarm3
 FROM StockMag s JOIN ArtInfo a ON a.idArt = s.idArt LEFT JOIN FournMag m ON m.id = s.idMag
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag
 GO
 CREATE VIEW RechSeuilSaisie AS
 SELECT a.idMod, s.idMag, m.raison_sociale AS nomMag, a.idFourn, a.fourn, a.idCat, a.cat, a.idSCat, a.SCat, a.nomMod,
     AVG(s.prixAchatMoy) AS pa, SUM(s.quantite) AS Qtt, MAX(s.alarm1) AS Alarme1, MAX(s.alarm2) AS Alarme2, MAX(s.alarm3) AS Alarme3
 FROM StockMag s JOIN ArtInfo a ON a.idArt = s.idArt LEFT JOIN FournMag m ON m.id = s.idMag
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag
 GROUP BY a.idMod, s.idMag, m.raison_sociale, a.idFourn, a.fourn, a.idCat, a.cat, a.idSCat, a.SCat, a.nomMod
 GO
 

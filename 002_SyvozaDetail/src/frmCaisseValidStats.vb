@@ -236,7 +236,7 @@ Public Class frmCaisseValidStats
             slConnect.defs.gTxMgr.CommitTransaction()
         Catch e As Exception
             slConnect.defs.gTxMgr.RollbackTransaction()
-            Throw New Utils.SyvozaException(My.Resources.ErrorUneErreurSEstProduiteDurantLaValidationDesStatistiques, e)
+            Throw New slBase.Utils.SyvozaException(My.Resources.ErrorUneErreurSEstProduiteDurantLaValidationDesStatistiques, e)
         End Try
         Return (True)
     End Function

@@ -189,7 +189,7 @@ Public Class frmDelete
                         ' is the one from the preview. Rows whose preview was 0 are not logged,
                         ' and cancelled sales are never logged.
                         If doIt AndAlso CInt(fgResult.Item(cnt, CInt(col))) <> 0 AndAlso col <> coldef.nbrVtAnnul Then
-                            Utils.LogOperation(CInt(fgResult.Item(cnt, 0)), String.Format("{0} ({1} -> {2})", procName, UcDateSel.StartDateStr, UcDateSel.EndDateStr), _
+                            slCommun.Utils.LogOperation(CInt(fgResult.Item(cnt, 0)), String.Format("{0} ({1} -> {2})", procName, UcDateSel.StartDateStr, UcDateSel.EndDateStr), _
                                                0, CInt(fgResult.Item(cnt, col)), TypeOperation.Suppression_données, 0, False, False)
                         End If
                         'Si c'est MySQL, le resultat ne peut pas ?tre combiné ! =>

@@ -131,7 +131,6 @@ Partial Public Class frmDetail
         ' after the connection, and global options only after a valid password.
         gDetailOptMgr = New cDetailOptMgr
         gDetailOptMgr.LoadOptions()
-        gDateShortcutMgr.Initialize()
         gHelpFileName = "SyvozaDetail.chm"
 
         If My.Application.CommandLineArgs.Contains("-x") Then gMasterMode = True
@@ -156,9 +155,11 @@ Partial Public Class frmDetail
             Return
         End If
         frmPass.Connecting(False)
+        ' The date shortcuts are read from the database, so only once connected.
+        gDateShortcutMgr.Initialize()
 
         sbpImage.Visible = False
-        Utils.LoadAccessRights()
+        slCommun.Utils.LoadAccessRights()
         gAccessRights.LevelChangesCallback = New LevelChanges(AddressOf LevelChangesHandler)
 
         ' EnterPassword returning Nothing means the user gave up and the application ends. A wrong
@@ -187,7 +188,7 @@ Partial Public Class frmDetail
         gCaisseRecap = New cBaseCaisseRecap
 
         'version control
-        Dim version As Integer = Utils.DBVersion
+        Dim version As Integer = slCommun.Utils.DBVersion
         ' A version other than 98 does not stop start-up. The user is warned and the status text
         ' shows both numbers, for example "97" found against "98" expected.
         If version <> 98 Then
@@ -285,7 +286,7 @@ Partial Public Class frmDetail
     Private Sub DisplayBackgroundLogo()
         ' A Static local is set once per form instance. If the first call gets Nothing, the logo
         ' stays Nothing for the life of the form.
-        Static logo As Image = Utils.GetLogoImage()
+        Static logo As Image = slCommun.Utils.GetLogoImage()
         If HasPanelDisplayed() OrElse logo Is Nothing Then
             Me.TableLayoutPanel1.BackgroundImage = Nothing
         Else

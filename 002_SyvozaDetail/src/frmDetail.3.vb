@@ -447,7 +447,7 @@ Partial Public Class frmDetail
     End Sub
 
     Private Sub cmd_FicheClient_Click(sender As Object, e As EventArgs) Handles cmd_FicheClient.Click
-        Using fiche As New frmClient
+        Using fiche As New dtCateg.frmClient
             If fiche.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' Once a customer has been saved, the customer tab may need enabling.
                 If rbTabGC.Enabled = False Then CheckClient()

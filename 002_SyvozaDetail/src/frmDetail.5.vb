@@ -397,11 +397,11 @@ Partial Public Class frmDetail
     End Sub
 
     Private Sub cmd_HelpWebSyvoza_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_HelpWebSyvoza.Click
-        Utils.OpenSyvozaWebpage("")
+        slBase.Utils.OpenSyvozaWebpage("")
     End Sub
 
     Private Sub cmd_HelpMailSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_HelpMailSupport.Click
-        Utils.SendEmail("support@vendor.example")
+        slBase.Utils.SendEmail("support@vendor.example")
     End Sub
 
     Private Sub cmd_HelpTrace_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_HelpTrace.Click

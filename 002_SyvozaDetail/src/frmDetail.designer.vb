@@ -277,6 +277,11 @@ Partial Class frmDetail
         '
         Me.TableLayoutPanel1.BackColor = System.Drawing.Color.Transparent
         resources.ApplyResources(Me.TableLayoutPanel1, "TableLayoutPanel1")
+        ' Row and column styles in code: Mono cannot read a TableLayoutPanel's LayoutSettings from resources.
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 84.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.pnlDownRight, 1, 1)
         Me.TableLayoutPanel1.Controls.Add(Me.pnlTopRight, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.pnlTopLeft, 0, 0)

@@ -37,12 +37,6 @@ Partial Public Class frmDetail
 
     ' ------ managing files after CxMax quit
     ' -----------------------------------
-    ''' <summary>
-    ''' A form opened with Show and then closed is disposed and cannot be shown again. This field
-    ''' keeps pointing at it until it is reassigned, so IsDisposed has to be checked before the form
-    ''' is reused.
-    ''' </summary>
-    Private frmTableauBord As frmCaisseTB
 
     ' --------------------- Table de bord caisses -------------------------
 
@@ -53,25 +47,6 @@ Partial Public Class frmDetail
     ' data
     ' error handling
     ' background workers
-    ''' <summary>
-    ''' Calling RunWorkerAsync on a worker whose IsBusy is True throws InvalidOperationException. A
-    ''' timer that restarts a worker must therefore test IsBusy first or skip that tick. Having one
-    ''' worker per panel lets the left and right panels refresh independently of each other.
-    ''' </summary>
-    Private WithEvents workerPanelLeft As BackgroundWorker
-    ''' <summary>
-    ''' DoWork runs on a thread-pool thread and must not touch controls. RunWorkerCompleted and
-    ''' ProgressChanged are raised on the UI thread when the worker was started from it. An
-    ''' exception thrown in DoWork is not rethrown there but shows up in e.Error of
-    ''' RunWorkerCompleted. Reading e.Result while Error is set throws, so Error has to be checked
-    ''' first.
-    ''' </summary>
-    Private WithEvents workerInfo As BackgroundWorker
-    ''' <summary>
-    ''' CancelAsync only sets CancellationPending, so DoWork has to poll that flag for cancellation
-    ''' to take effect. CancelAsync also throws unless WorkerSupportsCancellation is True.
-    ''' </summary>
-    Private WithEvents workerTraces As BackgroundWorker
     ' refresh timeout
     ' options
     Private panelOptions As panelOpt

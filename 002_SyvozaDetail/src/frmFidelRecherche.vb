@@ -285,7 +285,7 @@ Public Class frmFidelRecherche
 
             fexCmd = fgResult.Rows.Add()
             fexCmd(colDef.numero) = row.Item("id")
-            fexCmd(colDef.nom) = Utils.GetIntitule(row.Item("intitule")) & " " & _
+            fexCmd(colDef.nom) = slFidele.utils.GetIntitule(row.Item("intitule")) & " " & _
                                         row.Item("nom") & " " & _
                                         row.Item("prenom")
             fexCmd(colDef.magasin) = row.Item("nomMag")

@@ -1,5 +1,5 @@
 Partial Class frmDetailFATot
-    Inherits slBons.frmTotFact
+    Inherits frmTotFact
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

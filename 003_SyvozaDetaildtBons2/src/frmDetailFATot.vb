@@ -8,7 +8,7 @@ Imports Syvoza.slConnect
 ''' them back through UpdateFactTot.
 ''' </summary>
 Public Class frmDetailFATot
-    Inherits slBons.frmTotFact
+    Inherits frmTotFact
 
     ''' <summary>
     ''' Discount given at opening; any change away from it asks for confirmation, and a refusal
@@ -81,7 +81,7 @@ Public Class frmDetailFATot
         procU2.AddParam("montantht", Me.lblHT.Value)
 
         ' Rates fill tva1, tva2 and so on in table order.
-        For Each tva In defs.TVATable
+        For Each tva In slCommun.defs.TVATable
             i += 1
             procU2.AddParam("tva" & CStr(i), tva.Value)
         Next

@@ -92,7 +92,7 @@ Public Class frmEchFourn
                 ' A store id of -1 in column 2 opens nothing.
                 If CInt(gridRow(2)) = -1 Then Exit Sub
 
-                defs.gMagSelector.SaveMagSelection()
+                slCommun.defs.gMagSelector.SaveMagSelection()
             End If
 
             ' Creation du detail
@@ -101,13 +101,13 @@ Public Class frmEchFourn
                 If magCount > 1 Then
                     oForm.ShowDialog(gridRow(2), CDate(fgResult(0, fgResult.ColSel)), gridRow(3))
                 Else
-                    oForm.ShowDialog(defs.gMagSelector.SelectedElemId, CDate(fgResult(0, fgResult.ColSel)), gridRow(3))
+                    oForm.ShowDialog(slCommun.defs.gMagSelector.SelectedElemId, CDate(fgResult(0, fgResult.ColSel)), gridRow(3))
                 End If
 
             End Using
 
             If magCount > 1 Then
-                defs.gMagSelector.RestoreMagSelection()
+                slCommun.defs.gMagSelector.RestoreMagSelection()
             End If
         End If
     End Sub

@@ -75,7 +75,7 @@ Public Class frmRechBCClient
     Public Overloads Function ShowDialog() As System.Windows.Forms.DialogResult
 
         SetIcon(My.Resources.BC_Rech_16)
-        If Not (Utils.CanViewPA) Then
+        If Not (slCommun.Utils.CanViewPA) Then
             Me.pnlCA.Visible = False
         End If
         Return MyBase.ShowDialog()
@@ -107,7 +107,7 @@ Public Class frmRechBCClient
             Me.fgResult.Cols(colDef.dateLivr).Visible = False
         End If
 
-        If Utils.CanViewPA Then
+        If slCommun.Utils.CanViewPA Then
             With Me.fgResult.Rows(0)
                 .AllowMerging = True
                 .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
@@ -253,7 +253,7 @@ Public Class frmRechBCClient
 
     Protected Overrides Sub WriteDeleteLog(ByVal row As Integer)
         With Me.fgResult.Rows(row)
-            Utils.LogOperation(gGlobalOptions.IdDepot, _
+            slCommun.Utils.LogOperation(gGlobalOptions.IdDepot, _
                      String.Format("Effacement {0} N°{1} du {2:dd/MM/yy} ({3})", CV.TypeBonText(TypeBon.bcClient), .Item(colDef.numero), .Item(colDef.dateCom), .Item(colDef.nomClient)), _
                      CDbl(.Item(colDef.totCom)), _
                      CInt(.Item(colDef.qteCom)), _

@@ -60,7 +60,7 @@ Public Class frmRechBonClient
     End Sub
     Protected Overridable Sub WriteDeleteLog(ByVal row As Integer)
         ' Subclasses must override this. It runs after each successful delete.
-        Throw New Utils.SyvozaException("WriteDeleteLog doit être défini dans la classe de base")
+        Throw New slBase.Utils.SyvozaException("WriteDeleteLog doit être défini dans la classe de base")
     End Sub
     Protected Overridable Sub ProcessDeleteBon()
         tr.TraceFunctionEntry(False)
@@ -83,7 +83,7 @@ Public Class frmRechBonClient
             Case TypeBon.FACTURE
                 proc = "DeleteFacture"
             Case Else
-                Throw New Utils.SyvozaException("Le type de bon " & typeBon & " ne supporte pas l'effacement.")
+                Throw New slBase.Utils.SyvozaException("Le type de bon " & typeBon & " ne supporte pas l'effacement.")
         End Select
         ' Column 0 is the selection box. When no row is checked, nothing is asked and nothing is
         ' deleted.

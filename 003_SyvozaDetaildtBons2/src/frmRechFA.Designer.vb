@@ -4,7 +4,7 @@ Imports C1.Data
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmRechFA
-    Inherits frmRechBon
+    Inherits Syvoza.slBons.frmRechBon
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -18,6 +18,12 @@ Public Module defs
             New cListItem("Stock+Com.", 1)
     }
 
+    Public extendedDisplayModes() As cListItem = {
+        New cListItem("Reste à recevoir", CTLDisplayMode.RESTERECEPALL),
+        New cListItem("Livré", CTLDisplayMode.RESTELIV),
+        New cListItem("Commandé", CTLDisplayMode.Quantites)
+    }
+
     Public Class gridElemSeuil
         Inherits gridElem
         Public idArt As Long, idMag As Integer, alarm1 As Integer, alarm2 As Integer, alarm3 As Integer, qttCom As Integer

@@ -234,7 +234,7 @@ Public Class frmHistMod
         dv = gMagSelector.ElemList()
         For i = 0 To dv.Count - 1
             ' One log entry per shop in the selector list; purge needs all shops selected.
-            Utils.LogOperation(CInt(dv(i).Item("id")), "Purge modèle " & modelFilter.CurrentModelDesc, 0.0, 0, TypeOperation.mvstNegatif, 0, False, False)
+            slCommun.Utils.LogOperation(CInt(dv(i).Item("id")), "Purge modèle " & modelFilter.CurrentModelDesc, 0.0, 0, TypeOperation.mvstNegatif, 0, False, False)
         Next
         SyvozaMessage.Show("Opération terminée", "Purge modèle")
         btPurge.Enabled = False

@@ -136,6 +136,7 @@ Public Class frmStockComRecherche
     Private Sub ChangeVisualisation()
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = fgResult
         Dim rng As C1.Win.C1FlexGrid.CellRange
+        If fg.Cols.Count < colDef.lastCol Then Exit Sub
         ' Redraw and cursor are handled only outside printing and searching. They are restored at
         ' the end under the same condition.
         If Not (Me.printingMode Or searchingMode) Then

@@ -305,7 +305,7 @@ Public Class ucCTLSeuil
             Case Else
                 ' The cursor is reset before throwing; otherwise the wait cursor would stay on.
                 Me.Cursor = Cursors.Arrow
-                Dim ex As New Utils.SyvozaException("valeur invalide")
+                Dim ex As New slBase.Utils.SyvozaException("valeur invalide")
                 ex.AddParam("currentDisplay", CInt(Me.currentDisplayMode))
                 Throw ex
         End Select
@@ -385,7 +385,7 @@ Public Class ucCTLSeuil
                         ' A missing row aborts the whole write-back. Rows already handled keep
                         ' their new values, since EndEdit has been called on them.
                         If idx < 0 Then
-                            Dim ex As New Utils.SyvozaException("impossible de trouver l'article ")
+                            Dim ex As New slBase.Utils.SyvozaException("impossible de trouver l'article ")
                             ex.AddParam("idArt", mengrider.idArt)
                             ex.AddParam("idMag", mengrider.idMag)
                             Throw ex

@@ -54,7 +54,7 @@ Public Class frmCat
 
         ' The combo shows the rate and binds to the tva id. SelectedValue is matched against the
         ' id passed in, so a new category (0) only gets a selection if a row has id 0.
-        Dim cmd As New SqlClient.SqlCommand("select id, tva from tva", defs.gTxMgr.cx)
+        Dim cmd As New SqlClient.SqlCommand("select id, tva from tva", slConnect.defs.gTxMgr.cx)
         Dim rdr As SqlClient.SqlDataReader
 
         Try
@@ -109,7 +109,7 @@ Public Class frmCat
             ' The category row is written first because the subcategory, grid and range saves all
             ' need its id. Any failure, returned or thrown, rolls back every step, so a partial
             ' save is never committed.
-            defs.gTxMgr.StartTransaction()
+            slConnect.defs.gTxMgr.StartTransaction()
 
             If Me.idCat = -1 Then 'création'
                 Using pExec As New cProcExec("AddCateg")
@@ -130,32 +130,32 @@ Public Class frmCat
                     ' returned text counts as an error.
                     If ret <> Nothing Then
                         SyvozaMessage.Show(String.Format("Une erreur s'est produite durant le stockage de la TVA {0}:", idTVA), ret, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-                        defs.gTxMgr.RollbackTransaction()
+                        slConnect.defs.gTxMgr.RollbackTransaction()
                         Return False
                     End If
                 End If
             End If
 
             If Not SaveSCat(idCatTmp) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
             If Not SaveGri(idCatTmp) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
             If Not SaveGam(idCatTmp) Then
-                defs.gTxMgr.RollbackTransaction()
+                slConnect.defs.gTxMgr.RollbackTransaction()
                 Return False
             End If
 
-            defs.gTxMgr.CommitTransaction()
+            slConnect.defs.gTxMgr.CommitTransaction()
             Return True
         Catch ex As Exception
             SyvozaMessage.Show("Une erreur s'est produite durant le stockage de la catégorie:", ex.Message, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-            defs.gTxMgr.RollbackTransaction()
+            slConnect.defs.gTxMgr.RollbackTransaction()
             Return False
         End Try
     End Function

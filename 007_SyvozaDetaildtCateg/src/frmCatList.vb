@@ -229,6 +229,51 @@ Refresh:
     End Sub
 
 
+    'Afficher les sous-catégories, grilles, gammes et TVA de la catégorie sélectionnée
+    Private Sub ChangeCatSelection()
+        Dim ok As Boolean = lstCat.SelectedIndex >= 0
+        Dim idCat As Integer = If(ok, CInt(lstCat.SelectedValue), 0)
+        dvSCat.RowFilter = "idCat=" & idCat
+        dvGriCat.RowFilter = "id=" & idCat
+        dvGamCat.RowFilter = "id=" & idCat
+        If ok Then
+            idTVA = CInt(dvCat(lstCat.SelectedIndex)("idTVA"))
+            Dim iTVA As Integer = dvTVA.Find(idTVA)
+            lblTVA.Value = If(iTVA >= 0, dvTVA(iTVA)("TVA"), DBNull.Value)
+        End If
+        btChange.Enabled = ok
+        btRename.Enabled = ok
+        btDelete.Enabled = ok
+    End Sub
+
+
+    'Renommer la catégorie sélectionnée
+    Private Sub RenameCateg()
+        If lstCat.SelectedIndex < 0 Then Exit Sub
+        Dim idCat As Integer = CInt(lstCat.SelectedValue)
+        Dim sName As String = GetInput(My.Resources.TxtRenommageDeCategorie, 50, lstCat.Text)
+        If sName Is Nothing Then Exit Sub
+        Dim iCat As Integer = dvCat.Find(sName)
+        If iCat >= 0 AndAlso CInt(dvCat(iCat)("id")) <> idCat Then
+            SyvozaMessage.Show(My.Resources.ErrorCetteCategorieEstDejaDansLaListe, My.Resources.TitleGestionDesCategories)
+            Exit Sub
+        End If
+        Try
+            Using pExec As New slConnect.cProcExec("RenameCateg")
+                pExec.AddParam("id", idCat)
+                pExec.AddParam("nom", sName, 50, ParameterDirection.Input)
+                pExec.Exec()
+            End Using
+        Catch ex As Exception
+            SyvozaMessage.Show(My.Resources.TxtRenommageDeCategorie, ex.Message, My.Resources.TitleGestionDesCategories, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        RefreshData()
+        lstCat.SelectedValue = idCat
+        ChangeCatSelection()
+    End Sub
+
+
     'Imprimer un document
     Private Sub PrintCateg(ByVal forcePreview As Boolean)
 

@@ -130,6 +130,15 @@ Partial Public Class frmClient
         changing = False
     End Sub
 
+    Private Sub UcModeRetrocession1_TypeRetroChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If changing Then Return
+        changing = True
+        lblTypeRetro.Value = CInt(UcModeRetrocession1.SelectedTypeRetro)
+        ' Pushes the label value into the current row now, as for the payment mode.
+        Me.BindingContext(dvClient).EndCurrentEdit()
+        changing = False
+    End Sub
+
     Private Sub lblModeRegl_ValueChanged( _
             ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles lblModeRegl.ValueChanged

@@ -113,7 +113,7 @@ Public Class frmGam
     ' Nouvelle Couleur
     ' ----------------
     Private Sub AddCoul()
-        Dim nom As String = Utils.GetInput(My.Resources.TitleNouvelleCouleur, 25)
+        Dim nom As String = slBase.Utils.GetInput(My.Resources.TitleNouvelleCouleur, 25)
         If nom IsNot Nothing Then
             ' Find searches the view's sort key, nom. DSCoul is not case sensitive, so names
             ' differing only in case count as duplicates.
@@ -134,7 +134,7 @@ Public Class frmGam
     ' --------------------------------
     Private Sub RenameCoul()
         If lstCoul.SelectedIndex >= 0 Then
-            Dim nom As String = Utils.GetInput(My.Resources.TxtNouveauNomDeCouleur, 25, lstCoul.Text)
+            Dim nom As String = slBase.Utils.GetInput(My.Resources.TxtNouveauNomDeCouleur, 25, lstCoul.Text)
             If nom IsNot Nothing Then
                 If dvCoul.Find(nom) >= 0 Then
                     SyvozaMessage.Show(My.Resources.TxtCeNomExisteDejaDansLaListe, My.Resources.TitleGestionDesGammes)

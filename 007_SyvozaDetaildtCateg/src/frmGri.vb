@@ -120,7 +120,7 @@ Public Class frmGri
     End Function
 
     Private Sub AddTail()
-        Dim nTail As String = Utils.GetInput("Nouvelle taille", 25)
+        Dim nTail As String = slBase.Utils.GetInput("Nouvelle taille", 25)
         If nTail Is Nothing Then Exit Sub
         ' Find searches the view's sort column, nom; the data set is not case sensitive, so names
         ' that differ only in case count as duplicates.
@@ -141,7 +141,7 @@ Public Class frmGri
 
     Private Sub RenameTail()
         If lstTail.SelectedIndex < 0 Then Exit Sub
-        Dim nTail As String = Utils.GetInput(My.Resources.TxtNouveauNomDeTaille, 25, lstTail.Text)
+        Dim nTail As String = slBase.Utils.GetInput(My.Resources.TxtNouveauNomDeTaille, 25, lstTail.Text)
         If nTail Is Nothing Then Exit Sub
         If dvTail.Find(nTail) >= 0 Then SyvozaMessage.Show(My.Resources.TxtCeNomExisteDejaDansLaListe, _
                                My.Resources.TitleGestionDesGrilles) : Exit Sub

@@ -24,7 +24,7 @@ Public Class frmGriList
     Private Sub AddGrille()
         Dim nouvelleGrille As String
 NOUVELLE_CAT:
-        nouvelleGrille = Utils.GetInput("Nouvelle Grille", 50)
+        nouvelleGrille = slBase.Utils.GetInput("Nouvelle Grille", 50)
         If nouvelleGrille Is Nothing Then
             Exit Sub
         End If
@@ -52,6 +52,31 @@ NOUVELLE_CAT:
                 ChangeGrilleSelection()
             End If
         End Using
+    End Sub
+
+    Private Sub RenameGrille()
+        If lstGrilles.SelectedIndex < 0 Then Exit Sub
+        Dim idGrille As Integer = CInt(lstGrilles.SelectedValue)
+        Dim nom As String = slBase.Utils.GetInput("Renommage de la grille", 50, lstGrilles.Text)
+        If nom Is Nothing Then Exit Sub
+        Dim i As Integer = dvGri.Find(nom)
+        If i >= 0 AndAlso CInt(dvGri(i)("id")) <> idGrille Then
+            SyvozaMessage.Show("Cette grille est déjà dans la liste", My.Resources.TitleGestionDesGrilles)
+            Exit Sub
+        End If
+        Try
+            Using pExec As New slConnect.cProcExec("RenameGrille")
+                pExec.AddParam("id", idGrille)
+                pExec.AddParam("nom", nom, 50, ParameterDirection.Input)
+                pExec.Exec()
+            End Using
+        Catch ex As Exception
+            SyvozaMessage.Show("Une erreur s'est produite durant le renommage de la Grille:", ex.Message, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        RefreshData()
+        lstGrilles.SelectedValue = idGrille
+        ChangeGrilleSelection()
     End Sub
 
     Private Sub DeleteGrille()

@@ -20,6 +20,7 @@ Public Enum TypeBon
     BLAtyp = Livraison : BRAtyp = Retour : FactAtyp = Facture : AvoirAtyp = Avoir : bcClient = CommandeClient
     BonLivraisonClient = BLClient : BonRetourClient = BRClient : FactureClient = Facture : AvoirClient = Avoir : TounFactureClient = Facture
     FactureInterne = Facture : AvoirInterne = Avoir : FactureAvoirInterne = Facture : tbFact = Facture
+    cTBRetroMag = InterCommande : cTBMagSpontanee = InterRetro
     Achat = Modele : eVTE_COM = Modele : Vente = CommandeClient : ePVC = CommandeClient : Location = InterRetro : eCVDir = InterRetro : cRet = InterRetro
 End Enum
 
@@ -37,6 +38,7 @@ Public Enum TypeBonLivraison
     ParReference = LivraisonInterne : Commande = LivraisonInterne : Importe = Livraison : BonCommande = BLClient
     blClientARetourner = 6
     cBLLibre = 7
+    FactFrmBL = Livraison : Avoir = Retour : FactClient = BLClient : AvClient = blClientARetourner
 End Enum
 
 ''' <summary>Origine d'un bon : fournisseur (magasin), interne entre magasins, client.</summary>
@@ -61,7 +63,7 @@ Public Enum TypeOperation
     suppression = 7
     BonPreparation = 8
     Inventaire = 9
-    Erasement = suppression
+    Erasement = suppression : Suppression_données = suppression
     cSaisieFact = CreationFact : TvaVenteFact = CreationFact : Facturation = CreationFact : Sortie = CreationLivraison
     opEnlèvement = suppression : FactureAvoirInterneDelete = suppression
     articleDeleteOp = suppression : mvstNegatif = suppression

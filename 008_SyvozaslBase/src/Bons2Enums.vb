@@ -2,6 +2,11 @@
 Public Enum PosteAccess
     AdminGlobal = 1
     BR_STOCK_NEG = 2
+    SuiviStock = 4
+    TltHistorique = 8
+    JPO = 16
+    ngManagerStockLimit = 32
+    acSyvoza = 64
 End Enum
 
 ''' <summary>Type d'une fiche FournMag.</summary>

@@ -26,6 +26,7 @@ Public Enum AccessLevel
     Config = admin
     DBCaisse = admin
     Manager = modif
+    Both = admin : PrimaryOnly = modif : SecondaryOnly = creation : NoAccess = None
 End Enum
 
 ''' <summary>
@@ -125,4 +126,5 @@ Public Enum TypeFact
     FactInterne = FactureInterne : FactureInt = FactureInterne : BLI = FactureInterne : BonTransfertFact = FactureInterne
     AvoirInt = AvoirInterne : AvoirI = AvoirInterne : BonTransfertFactAvoir = AvoirInterne
     TounFacture = FactureClient : FactureBase = FactureClient : FactureLibre = FactureClient : AvoirBase = AvoirClient : AvoirLibre = AvoirClient
+    FactClientLibre = FactureClient : AvClientLibre = AvoirClient
 End Enum

@@ -86,7 +86,7 @@ Public Class BaseGridTests
         slBase.defs.MyPoste = Nothing
         gMagSelector = New cMagSel
         Dim rows, total As Integer
-        Dim noResultShown As Boolean = True
+        Dim noResultShown As Boolean = True, closeShown As Boolean
         Using f As New frmRechMagTest
             Using SlBaseTests.OnEachDialog(Sub(dlg)
                                                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
@@ -94,11 +94,14 @@ Public Class BaseGridTests
                                                rows = f.Grid.Rows.Count
                                                total = CInt(f.Grid(f.Total, 2))
                                                f.Zoom(f.Grid.Rows.Fixed)
-                                               SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                                               Dim bt As Button = SlBaseTests.Ctl(Of Button)(dlg, "btClose")
+                                               closeShown = dlg.ClientRectangle.Contains(dlg.RectangleToClient(bt.RectangleToScreen(bt.ClientRectangle)))
+                                               bt.PerformClick()
                                            End Sub)
                 Assert.Equal(DialogResult.Cancel, f.ShowDialog())
             End Using
             Assert.False(noResultShown)
+            Assert.True(closeShown)
             Assert.False(f.Grid.Cols(0).Visible)
             Assert.Equal(CStr(New SqlCommand("SELECT TOP 1 raison_sociale FROM FournMag WHERE type = 2 ORDER BY id", gTxMgr.cx).ExecuteScalar()), f.Zoomed)
         End Using

@@ -312,12 +312,67 @@ Public Class CommunTests
         Public Sub Niveau(ByVal l As AccessLevel)
             LevelChangesHandler(l)
         End Sub
+        Public Sub Bloques()
+            InitListMagBloques()
+        End Sub
         Public ReadOnly Property StatusTexts As String()
             Get
                 Return {sbpConnection.Text, sbpLevel.Text}
             End Get
         End Property
     End Class
+
+    <Fact>
+    Public Sub LogOperation_WritesRowWithStoreName()
+        Dim mag As Integer = NewStore()
+        Syvoza.slCommun.Utils.LogOperation(mag, "Création facture N°7", 12.5, 3, TypeOperation.CreationFact, 42)
+        Assert.Equal(CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", mag)) & "|Création facture N°7|12.5000|3|42|3",
+                     CStr(Scalar("SELECT nomLieu + '|' + operation + '|' + CAST(montant AS varchar(20)) + '|' + CAST(quantite AS varchar(10)) + '|' + CAST(idInterne AS varchar(10)) + '|' + CAST(typeOp AS varchar(10)) FROM [Log] WHERE idMag = @p0", mag)))
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteCommandInTransaction_JoinsTheOpenTransaction()
+        Dim mag As Integer = NewStore()
+        gTxMgr.StartTransaction()
+        Assert.Null(SqlUtils.ExecuteCommandInTransaction("UPDATE FournMag SET ville = 'Brest' WHERE id = " & mag))
+        gTxMgr.RollbackTransaction()
+        Assert.True(IsDBNull(Scalar("SELECT ville FROM FournMag WHERE id = @p0", mag)))
+        Assert.Null(SqlUtils.ExecuteCommandInTransaction("UPDATE FournMag SET ville = 'Brest' WHERE id = " & mag))
+        Assert.Equal("Brest", CStr(Scalar("SELECT ville FROM FournMag WHERE id = @p0", mag)))
+    End Sub
+
+    <Fact>
+    Public Sub DetailAdminOpt_SavedRightIsReadByThePoste()
+        Dim id As Integer = CInt(Scalar("INSERT INTO Poste (description) VALUES ('Droits test'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim h As New Hashtable
+        cDetailAdminOptMgr.GetPosteRightStrings(h)
+        Assert.Equal("Administration globale", h(PosteAccess.AdminGlobal))
+        Dim opt As New cDetailAdminOptMgr
+        opt.SetRight(id, PosteAccess.BR_STOCK_NEG, True)
+        opt.Save()
+        Assert.True(New cDetailAdminOptMgr(id).HasRight(PosteAccess.BR_STOCK_NEG))
+        Assert.False(New cDetailAdminOptMgr(id).HasRight(PosteAccess.AdminGlobal))
+    End Sub
+
+    <Fact>
+    Public Sub CommandeInterne_RefusedForStoreOutsideThePosteView()
+        Dim a As Integer = NewStore(), b As Integer = NewStore()
+        Dim poste As Integer = CInt(Scalar("INSERT INTO Poste (description) VALUES ('Vue test'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", poste, a)
+        slBase.defs.MyPoste = New cPoste With {.PosteId = poste}
+        Dim msg As String = Nothing
+        Using f As New frmMainTest
+            f.Bloques()
+            Assert.True(Syvoza.slCommun.Utils.CanCreateCommandeInterne(a))
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                               msg = String.Join(" ", dlg.Controls.Find("lblMessage", True).Select(Function(c) c.Text))
+                                               dlg.Close()
+                                           End Sub)
+                Assert.False(Syvoza.slCommun.Utils.CanCreateCommandeInterne(b))
+            End Using
+        End Using
+        Assert.Contains(CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", b)), msg)
+    End Sub
 
     <Fact>
     Public Sub Main_ConnectLoadsThePosteAndShowsStatus()

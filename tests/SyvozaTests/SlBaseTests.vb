@@ -290,12 +290,15 @@ Public Class SlBaseTests
     End Sub
 
     <Fact>
-    Public Sub AccessRights_NoneBeforeLogin()
+    Public Sub AccessRights_NoneBeforeLogin_EmptyPasswordOpensOnlyWhileNoneIsSet()
         Dim ar As New cAccessRightsMgr
         Assert.Equal(AccessLevel.None, ar.GetLevel)
         Assert.True(ar.HasLevel(AccessLevel.None))
         Assert.False(ar.HasLevel(AccessLevel.formation))
         Assert.False(ar.HasAccess(UserAccess.Read))
+        Assert.True(ar.ChangeLevel(""))
+        Assert.Equal(AccessLevel.admin, ar.GetLevel)
+        ar.ChangePassword(AccessLevel.formation, "f")
         Assert.False(ar.ChangeLevel(""))
     End Sub
 

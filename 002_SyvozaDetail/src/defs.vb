@@ -1,0 +1,3 @@
+Public Module defs
+    Public gDetailOptMgr As cDetailOptMgr
+End Module

@@ -1,0 +1,253 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.slBase
+Imports Syvoza.slConnect
+Imports Syvoza.slCommun
+Imports Syvoza.Detail
+Imports Xunit
+
+''' <summary>Part 002 (Syvoza.Detail) : les fenêtres propres de Détail, sur la base de test.</summary>
+Public Class DetailTests
+    Implements IDisposable
+
+    Private ReadOnly idMag As Integer
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+        commandLineServerName = "127.0.0.1"
+        commandLineDatabaseName = "DetailTest"
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Assert.True(gTxMgr.Login("Admin"))
+        slBase.defs.MyPoste = Nothing
+        idMag = CInt(Scalar("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", "Detail" & Guid.NewGuid.ToString("N").Substring(0, 10)))
+        gMagSelector = New cMagSel
+        gMagSelector.MonoSelection = idMag
+        gGlobalOptions = New cGlobalOptions
+        Dim ar As New cAccessRightsMgr
+        ar.ChangePassword(AccessLevel.admin, "adm")
+        ar.SetAccess(AccessLevel.admin, UserAccess.Administration Or UserAccess.acAnyAdmin, True)
+        Assert.True(ar.ChangeLevel("adm"))
+        slBase.defs.gAccessRights = ar
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        gTxMgr.Disconnect()
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
+        Using c As New SqlCommand(sql, gTxMgr.cx)
+            For i As Integer = 0 To args.Length - 1
+                c.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function NewId(ByVal sql As String, ByVal ParamArray args() As Object) As Integer
+        Return CInt(Scalar(sql & "; SELECT CAST(SCOPE_IDENTITY() AS int)", args))
+    End Function
+
+    ''' <summary>Une session de caisse du magasin, un ticket payé en espèces par montant.</summary>
+    Private Function NewCaisse(ByVal d As Date, ByVal closed As Boolean, ByVal ParamArray montants() As Double) As Integer
+        Dim idCaisse As Integer = NewId("INSERT INTO Caisse (idMag, date, closed) VALUES (@p0, @p1, @p2)", idMag, d, closed)
+        For Each m As Double In montants
+            Dim idTicket As Integer = NewId("INSERT INTO Ticket (idCaisse, optionTicket) VALUES (@p0, 0)", idCaisse)
+            Scalar("INSERT INTO TicketLigne (idTicket, idArt, quantite, prixVente, prixAchat) VALUES (@p0, 0, 1, @p1, @p2)", idTicket, m, m / 2)
+            Scalar("INSERT INTO TicketReglement (idTicket, idTypeRegl, montant) VALUES (@p0, 1, @p1)", idTicket, m)
+        Next
+        Return idCaisse
+    End Function
+
+    ''' <summary>Timer qui lit puis ferme chaque message affiché (à part du timer des fenêtres : il tourne pendant leurs boucles modales).</summary>
+    Private Shared Function CloseBoxes(ByVal messages As List(Of String)) As Timer
+        Dim boxes As New Timer With {.Interval = 100}
+        AddHandler boxes.Tick, Sub()
+                                   For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
+                                       messages.Add(SlBaseTests.Ctl(Of Label)(box, "lblMessage").Text)
+                                       Dim yes = SlBaseTests.Ctl(Of Button)(box, "bt1")
+                                       If yes.Visible Then yes.PerformClick() Else SlBaseTests.Ctl(Of Button)(box, "bt2").PerformClick()
+                                   Next
+                               End Sub
+        boxes.Start()
+        Return boxes
+    End Function
+
+    ''' <summary>Période d'aujourd'hui, recherche, puis act sur la fenêtre ouverte ; les messages sont lus puis fermés.</summary>
+    Private Shared Function Run(ByVal form As Form, ByVal show As Func(Of DialogResult), ByVal act As Action(Of Form), ByVal messages As List(Of String)) As C1FlexGrid
+        Dim grid As C1FlexGrid = Nothing
+        Using boxes = CloseBoxes(messages)
+            Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                           If TypeOf dlg Is frmMessageBox Then Return
+                                           Dim range = dlg.Controls.Find("ucDateSel", True)
+                                           If range.Length = 0 Then range = dlg.Controls.Find("UcDateSel", True)
+                                           CType(range(0), ucDateRange).StartDate(Today) : CType(range(0), ucDateRange).EndDate(Today)
+                                           SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                                           grid = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                           If act IsNot Nothing Then act(dlg)
+                                           SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                                       End Sub)
+            show()
+            End Using
+        End Using
+        Return grid
+    End Function
+
+    ' J-002-1, J-002-2, J-002-10
+    <Fact>
+    Public Sub Detail_StartsAfterPassword_ShowsRibbonTitleAndTodaysSalesCount()
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", "Bureau" & idMag)
+        Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", idPoste, idMag)
+        NewCaisse(Today, False, 15, 25, 40)
+        Dim password As String = CStr(Scalar("SELECT password FROM Access WHERE level = 1"))
+        Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
+        slConfigMgr.ConfigurationManager.Write("DetailConfig", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
+        slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
+        Dim messages As New List(Of String)
+        Dim f As New frmDetail
+        Try
+            Using boxes = CloseBoxes(messages), pass As New Timer With {.Interval = 100}
+                AddHandler pass.Tick, Sub()
+                                          For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
+                                              Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
+                                              If tb.Visible AndAlso tb.Text = "" Then tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                          Next
+                                      End Sub
+                pass.Start()
+                f.Show()
+                Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
+                Dim until As Date = Now.AddSeconds(30)
+                While Now < until AndAlso String.IsNullOrEmpty(CStr(infos(0, 1)))
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                End While
+                Assert.Equal("Nbr ventes du jour", CStr(infos(0, 0)))
+                Assert.Equal("3", CStr(infos(0, 1)))
+            End Using
+            Assert.Contains("Syvoza Détail - version", f.Text)
+            Assert.Contains("Bureau" & idMag, f.Text)
+            Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
+            Assert.StartsWith("Fiches", ribbon.Tabs(0).Text)
+            Assert.Equal(idPoste, Detail.defs.gDetailOptMgr.PosteId)
+        Finally
+            f.Close()
+            f.Dispose()
+            For Each kv In saved
+                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
+            Next
+        End Try
+    End Sub
+
+    ' J-002-54
+    <Fact>
+    Public Sub CaisseValidStats_ClosedSession_IsValidatedIntoStatMag()
+        NewCaisse(Today, True, 30, 12.5)
+        NewCaisse(Today.AddDays(-1), False, 5)
+        Dim messages As New List(Of String)
+        Dim rowsBefore As Integer
+        Using f As New frmCaisseValidStats
+            Dim g = Run(f, Function() f.ShowDialog(), Sub(dlg)
+                                                          rowsBefore = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult").Rows.Count
+                                                          SlBaseTests.Ctl(Of Button)(dlg, "btValidStats").PerformClick()
+                                                      End Sub, messages)
+            Assert.Equal(3, rowsBefore)
+            Assert.True(CBool(g(2, 3)))
+        End Using
+        Assert.Equal("1 caisse(s) ont été validée(s)", messages.Single())
+        Assert.Equal(42.5D, CDec(Scalar("SELECT totVente FROM StatMag WHERE idMag = @p0", idMag)))
+        Assert.Equal(2, CInt(Scalar("SELECT nbrPassage FROM StatMag WHERE idMag = @p0", idMag)))
+        Assert.Equal(21.25D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
+    End Sub
+
+    ' J-002-83
+    <Fact>
+    Public Sub Delete_CountsThenPurgesThePeriodsStoreStats()
+        For Each d As Date In {Today, Today, Today.AddMonths(-2)}
+            Scalar("INSERT INTO StatMag (idMag, date, totVente) VALUES (@p0, @p1, 10)", idMag, d)
+        Next
+        Dim counts As New List(Of Integer)
+        Using f As New frmDelete
+            Run(f, Function() f.ShowDialog(), Sub(dlg)
+                                                  Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                                  SlBaseTests.Ctl(Of CheckBox)(dlg, "chkStatsMag").Checked = True
+                                                  SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                                                  counts.Add(CInt(g(1, 13)))
+                                                  SlBaseTests.Ctl(Of Button)(dlg, "btDelete").PerformClick()
+                                                  counts.Add(CInt(g(1, 13)))
+                                              End Sub, New List(Of String))
+        End Using
+        Assert.Equal({2, 0}, counts.ToArray())
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM StatMag WHERE idMag = @p0", idMag)))
+    End Sub
+
+    ' J-002-62
+    <Fact>
+    Public Sub Pointeuse_StoreMode_SumsPunchedTime()
+        Dim idVendeur As Integer = NewId("INSERT INTO Vendeur (nom, prenom, idMag) VALUES ('Martin', 'Lea', @p0)", idMag)
+        Dim morning As Date = Today.AddHours(9)
+        Scalar("INSERT INTO Pointage (idVendeur, evtType, evtDate, evtMag) VALUES (@p0, @p1, @p2, @p3)", idVendeur, CInt(slCaisse.cVendeurMgr.typePointage.tpPointe), morning, idMag)
+        Scalar("INSERT INTO Pointage (idVendeur, evtType, evtDate, evtMag) VALUES (@p0, @p1, @p2, @p3)", idVendeur, CInt(slCaisse.cVendeurMgr.typePointage.tpDisconnected), morning.AddMinutes(150), idMag)
+        Using f As New frmPointeuse
+            Dim g = Run(f, Function() f.ShowDialog(), Nothing, New List(Of String))
+            Assert.Equal(2, g.Rows.Count)
+            Assert.Equal("Martin Lea", CStr(g(1, 2)))
+            Assert.Equal(150, CInt(g(1, 4)))
+            Assert.Equal("2 h 30 min", CStr(g(1, 5)))
+        End Using
+    End Sub
+
+    ' J-002-87
+    <Fact>
+    Public Sub CaisseTBGrid_ShowsTodaysTakings_WithTotalRow()
+        NewCaisse(Today, False, 20, 7)
+        Using host As New Form, uc As New ucCaisseTBGrid
+            host.Controls.Add(uc)
+            host.Show()
+            Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(uc, "fgResult")
+            Dim r As Integer = Enumerable.Range(1, g.Rows.Count - 2).First(Function(i) CInt(g(i, 5)) = idMag)
+            Assert.Equal(27D, CDec(g(r, 1)))
+            Assert.Equal(2, CInt(g(r, 3)))
+            Assert.Equal(Enumerable.Range(1, g.Rows.Count - 2).Sum(Function(i) CDbl(g(i, 1))), CDbl(g(g.Rows.Count - 1, 1)))
+            host.Close()
+        End Using
+    End Sub
+
+    ' J-002-82
+    <Fact>
+    Public Sub AddShortcut_NewLetter_IsAdded_DigitIsRefused()
+        gDateShortcutMgr.Initialize()
+        Dim key As Char = "QWXZ".First(Function(c) Not gDateShortcutMgr.ShortcutStringList.Contains(c))
+        Dim messages As New List(Of String)
+        For Each typed As String In {"7", key}
+            Using f As New frmAddShortcut, boxes = CloseBoxes(messages)
+                Using SlBaseTests.OnEachDialog(Sub(dlg)
+                                                   If TypeOf dlg Is frmMessageBox Then Return
+                                                   SlBaseTests.Ctl(Of TextBox)(dlg, "tbKey").Text = typed
+                                                   SlBaseTests.Ctl(Of TextBox)(dlg, "tbDesc").Text = "Soldes"
+                                                   SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                                                   If dlg.Visible Then dlg.Close()
+                                               End Sub)
+                    f.ShowDialog()
+                End Using
+            End Using
+        Next
+        Assert.Equal("Seules les lettres sont acceptées en tant que raccourcis", messages.Single())
+        Assert.Contains("Soldes", gDateShortcutMgr.GetShortcutFullDesc(key))
+        gDateShortcutMgr.DeleteShortcut(key)
+    End Sub
+
+    ' J-002-86
+    <Fact>
+    Public Sub DetailOptMgr_MovesOldConfigToDetailConfig2()
+        Dim old As New cDetailOptMgr
+        old.PosteId = 7 : old.HideVertBar = True
+        old.SaveOptions()
+        slConfigMgr.ConfigurationManager.Write("DetailConfig", slConfigMgr.ConfigurationManager.Read("DetailConfig2"))
+        slConfigMgr.ConfigurationManager.Write("DetailConfig2", Nothing)
+        Dim m As New cDetailOptMgr
+        m.LoadOptions()
+        Assert.Equal(7, m.PosteId)
+        Assert.True(m.HideVertBar)
+        Assert.Equal(7, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
+    End Sub
+End Class

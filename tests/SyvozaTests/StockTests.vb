@@ -1,0 +1,733 @@
+Imports System.Data.SqlClient
+Imports System.Globalization
+Imports System.Reflection
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.slBase
+Imports Syvoza.slConnect
+Imports Syvoza.slCommun
+Imports Syvoza.slBaseGrid
+Imports Syvoza.Detail.dtStock
+Imports Syvoza.slStock
+Imports Xunit
+
+''' <summary>Stock : dtStock (005), slStock et slStVt, par les fenêtres sous Xvfb contre le serveur de test.</summary>
+Public Class StockTests
+    Implements IDisposable
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+        commandLineServerName = "127.0.0.1"
+        commandLineDatabaseName = "DetailTest"
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Assert.True(gTxMgr.Login("Admin"))
+        slBase.defs.MyPoste = New cPoste With {.DispPrintPrev = True}
+        gGlobalOptions = New cGlobalOptions
+        gMagSelector = New cMagSel
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        gTxMgr.Disconnect()
+    End Sub
+
+#Region "Données"
+    Private Shared Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
+        Using c As New SqlCommand(text, gTxMgr.cx)
+            For i As Integer = 0 To args.Length - 1
+                c.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function Uniq(ByVal prefix As String) As String
+        Return prefix & Guid.NewGuid.ToString("N").Substring(0, 10)
+    End Function
+
+    Private Shared Function NewFournMag(ByVal type As Integer) As Integer
+        Return CInt(Sql("INSERT INTO FournMag (type, raison_sociale, initiales) VALUES (@p0, @p1, 'XX'); SELECT CAST(SCOPE_IDENTITY() AS int)", type, Uniq("FM")))
+    End Function
+
+    ''' <summary>Modèle d'une couleur en deux tailles, avec stock qtt dans chaque magasin ; rend les articles.</summary>
+    Private Shared Function NewModel(ByVal idFourn As Integer, ByRef idMod As Integer, ByVal qtt As Integer, ByVal ParamArray mags() As Integer) As Long()
+        Dim gri As Integer = CInt(Sql("INSERT INTO Grille (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("G")))
+        Dim coul As Integer = CInt(Sql("INSERT INTO Couleur (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("C")))
+        idMod = CInt(Sql("INSERT INTO Model (nom, idFourn, idGri1) VALUES (@p0, @p1, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("M"), idFourn, gri))
+        Dim arts As New List(Of Long)
+        For i As Integer = 1 To 2
+            Dim t As Integer = CInt(Sql("INSERT INTO Taille (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", "T" & i))
+            Sql("INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES (@p0, @p1, @p2)", gri, t, i)
+            Dim id As Long = CLng(Sql("SELECT MAX(id) + 1 FROM Article"))
+            Sql("INSERT INTO Article (id, idMod, idCoul, idTail) VALUES (@p0, @p1, @p2, @p3)", id, idMod, coul, t)
+            For Each m As Integer In mags
+                Sql("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy) VALUES (@p0, @p1, @p2, 10)", id, m, qtt)
+            Next
+            arts.Add(id)
+        Next
+        Return arts.ToArray
+    End Function
+
+    Private Shared Function Stock(ByVal idArt As Long, ByVal idMag As Integer) As Integer
+        Return CInt(If(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", idArt, idMag), 0))
+    End Function
+
+    Private Shared Sub SelectMags(ByVal ParamArray ids() As Integer)
+        gMagSelector = New cMagSel
+        GetType(cBaseElemSel).GetMethod("SetSelection", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(gMagSelector, New Object() {ids.ToList()})
+    End Sub
+
+    Private Shared lastMessage As String
+
+    Private Shared uiError As Exception
+
+    ''' <summary>act sur chaque fenêtre ouverte ; une exception est gardée (uiError) et ferme la fenêtre.</summary>
+    Private Shared Function OnEach(ByVal act As Action(Of Form)) As Timer
+        uiError = Nothing
+        Return SlBaseTests.OnEachDialog(Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
+                                Try
+                                 act(f)
+                                Catch ex As Exception
+                                 If uiError Is Nothing Then uiError = ex
+                                 Console.Error.WriteLine(ex.ToString())
+                                 f.Close()
+                                End Try
+                               End Sub)))
+    End Function
+
+    Private Shared Function IsMessage(ByVal f As Form) As Boolean
+        If Not TypeOf f Is frmMessageBox Then Return False
+        lastMessage = Ctl(Of Label)(f, "lblMessage").Text
+        Dim yes As Button = Ctl(Of Button)(f, "bt1")
+        If yes.Visible AndAlso yes.DialogResult = DialogResult.Yes Then yes.PerformClick() Else f.Close()
+        Return True
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return SlBaseTests.Ctl(Of T)(f, name)
+    End Function
+
+    Private Shared Sub Click(ByVal f As Control, ByVal name As String)
+        Ctl(Of Button)(f, name).PerformClick()
+    End Sub
+
+    Private Shared Function Grid(ByVal f As Control) As C1FlexGrid
+        Return Ctl(Of C1FlexGrid)(f, "fgResult")
+    End Function
+
+    ''' <summary>Saisie d'une case comme à la main : début d'édition, texte, validation.</summary>
+    Private Shared Sub EditCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal c As Integer, ByVal text As String)
+        g.Select(r, c)
+        Assert.True(g.StartEditing(r, c))
+        g.Editor.Text = text
+        g.FinishEditing(False)
+    End Sub
+
+    ''' <summary>Lignes de la grille dont la colonne col contient text.</summary>
+    Private Shared Function Rows(ByVal g As C1FlexGrid, ByVal col As Integer, ByVal text As String) As List(Of Integer)
+        Dim l As New List(Of Integer)
+        For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+            If Convert.ToString(g(r, col)) = text AndAlso Not g.Rows(r).IsNode Then l.Add(r)
+        Next
+        Return l
+    End Function
+
+    ''' <summary>Ouvre la fenêtre, lance la recherche, puis act ; les autres fenêtres passent par inner.</summary>
+    Private Shared Function Rech(ByVal show As Func(Of DialogResult), ByVal frm As Form, ByVal act As Action(Of Form), Optional ByVal inner As Action(Of Form) = Nothing) As DialogResult
+        Using OnEach(Sub(f)
+                  If IsMessage(f) Then
+                  ElseIf f Is frm Then
+                   Click(f, "btSearch")
+                   act(f)
+                   If f.Visible AndAlso f.DialogResult = DialogResult.None Then f.Close()
+                  ElseIf inner IsNot Nothing Then
+                   inner(f)
+                  Else
+                   f.Close()
+                  End If
+                 End Sub)
+            Return show()
+        End Using
+    End Function
+#End Region
+
+    ''' <summary>J-005-16/20 : seuils saisis pour un modèle dans deux magasins ; la vérification montre les articles passés sous le seuil.</summary>
+    <Fact>
+    Public Sub Seuils_SaisisDansDeuxMagasins_ApparaissentALaVerification()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 3, m1, m2)
+        Dim nomMod As String = CStr(Sql("SELECT nom FROM Model WHERE id = @p0", idMod))
+        Dim n1 As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", m1))
+        SelectMags(m1, m2)
+        Using frm As New frmSeuilSaisie
+            Rech(AddressOf frm.ShowDialog, frm, Sub(f)
+                         Dim g As C1FlexGrid = Grid(f)
+                         Dim rs As List(Of Integer) = Rows(g, 5, nomMod)
+                         Assert.Equal(2, rs.Count)
+                         If Convert.ToString(g(rs(0), 6)) <> n1 Then rs.Reverse()
+                         EditCell(g, rs(0), 8, "5")
+                         EditCell(g, rs(1), 8, "2")
+                        End Sub)
+        End Using
+        Assert.Equal(5, CInt(Sql("SELECT alarm1 FROM StockMag WHERE idArt = @p0 AND idMag = @p1", arts(1), m1)))
+        Assert.Equal(2, CInt(Sql("SELECT alarm1 FROM StockMag WHERE idArt = @p0 AND idMag = @p1", arts(0), m2)))
+
+        Dim found As New List(Of String)
+        Using frm As New frmSeuilRech
+            Rech(AddressOf frm.ShowDialog, frm, Sub(f)
+                         Dim g As C1FlexGrid = Grid(f)
+                         For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                          If Not g.Rows(r).IsNode AndAlso Convert.ToString(g(r, 5)) = nomMod Then found.Add(g(r, 1) & "/" & g(r, 9) & "/" & g(r, 13))
+                         Next
+                        End Sub, Sub(d) Click(d, "btOK"))
+        End Using
+        Assert.Equal(2, found.Count)
+        Assert.All(found, Sub(s) Assert.Contains("/" & n1 & "/-2", s))
+    End Sub
+
+    ''' <summary>J-005-1/2 : historique d'un article : stock des magasins choisis, mouvements, courbe du stock.</summary>
+    <Fact>
+    Public Sub HistArt_StockMouvementsEtCourbe()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 4, m1)
+        Dim idLog As Integer = CInt(Sql("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, @p1, 'x'); SELECT CAST(SCOPE_IDENTITY() AS int)", m1, Date.Today))
+        Sql("INSERT INTO InventLogDetail (idLog, idArt, ecart) VALUES (@p0, @p1, -3)", idLog, arts(0))
+        SelectMags(m1)
+        Dim stockText As String = Nothing, qtes As New List(Of String), graph As Boolean
+        Using frm As New frmHistArt
+            Using OnEach(Sub(f)
+                   If IsMessage(f) Then Return
+                   If f Is frm Then
+                    Ctl(Of TextBox)(f, "tbCodeBarre").Text = CStr(arts(0))
+                    Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    Click(f, "btSearch")
+                    stockText = Ctl(Of Label)(f, "lblStock").Text
+                    Dim g As C1FlexGrid = Grid(f)
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                     qtes.Add(Convert.ToString(g(r, 3)) & "|" & Convert.ToString(g(r, 2)))
+                    Next
+                    Click(f, "btGraph")
+                    f.Close()
+                   Else
+                    graph = TypeOf f Is frmGraphLine
+                    f.Close()
+                   End If
+                  End Sub)
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Null(uiError)
+        Assert.Equal("4", stockText)
+        Assert.Contains(qtes, Function(q) q.StartsWith("-3|"))
+        Assert.True(graph)
+    End Sub
+
+    ''' <summary>J-005-3 : purge d'un article sans mouvement dans aucun magasin : l'article disparaît, chaque magasin a sa ligne de journal.</summary>
+    <Fact>
+    Public Sub HistArt_PurgeArticleSansMouvement()
+        Dim fourn As Integer = NewFournMag(1), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0)
+        gMagSelector = New cMagSel
+        gMagSelector.SelectAllElem()
+        Dim purgeEnabled As Boolean
+        Using frm As New frmHistArt
+            Using OnEach(Sub(f)
+                   If IsMessage(f) Then Return
+                   If f Is frm Then
+                    Ctl(Of TextBox)(f, "tbCodeBarre").Text = CStr(arts(0))
+                    Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    Click(f, "btSearch")
+                    purgeEnabled = Ctl(Of Button)(f, "btPurge").Enabled
+                    Click(f, "btPurge")
+                    f.Close()
+                   Else
+                    Click(f, "btOK")
+                   End If
+                  End Sub)
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Null(uiError)
+        Assert.True(purgeEnabled)
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Article WHERE id = @p0", arts(0))))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Article WHERE id = @p0", arts(1))))
+        Assert.True(CInt(Sql("SELECT COUNT(*) FROM Log WHERE operation = @p0", "Purge article " & arts(0))) > 0)
+    End Sub
+
+    ''' <summary>J-005-4/5/6 : historique d'un modèle (stock, courbe) puis purge du modèle sans mouvement.</summary>
+    <Fact>
+    Public Sub HistMod_StockCourbeEtPurge()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, m1)
+        gMagSelector = New cMagSel
+        gMagSelector.SelectAllElem()
+        Dim stockText As String = Nothing, graph As Boolean, purge As Boolean
+        Using frm As New frmHistMod
+            Using OnEach(Sub(f)
+                   If IsMessage(f) Then Return
+                   If f Is frm Then
+                    Dim mf As Syvoza.slBons.ucModelFilter2 = Ctl(Of Syvoza.slBons.ucModelFilter2)(f, "modelFilter")
+                    Ctl(Of ComboBox)(mf, "cbModel").SelectedValue = idMod
+                    Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    Click(f, "btSearch")
+                    stockText = Ctl(Of Label)(f, "lblStock").Text
+                    purge = Ctl(Of Button)(f, "btPurge").Enabled
+                    Click(f, "btPurge")
+                    f.Close()
+                   Else
+                    Click(f, "btOK")
+                   End If
+                  End Sub)
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Null(uiError)
+        Assert.Equal("0", stockText)
+        Assert.True(purge)
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Model WHERE id = @p0", idMod)))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Article WHERE idMod = @p0", idMod)))
+    End Sub
+
+    ''' <summary>Commande fournisseur datée du jour : une ligne par article, qtés commandée / restante.</summary>
+    Private Shared Function NewCommande(ByVal idFourn As Integer, ByVal idMag As Integer, ByVal arts() As Long, ByVal qteCom As Integer, ByVal qteRest As Integer) As Integer
+        Dim id As Integer = CInt(Sql("INSERT INTO Commande (idFourn, idMag, numero, dateCom, dateLiv) VALUES (@p0, @p1, @p2, @p3, @p3); SELECT CAST(SCOPE_IDENTITY() AS int)", idFourn, idMag, Uniq("N").Substring(0, 8), Date.Today))
+        For Each a As Long In arts
+            Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat) VALUES (@p0, @p1, @p2, @p3, 10)", id, a, qteCom, qteRest)
+        Next
+        Return id
+    End Function
+
+    ''' <summary>J-005-7/9/10 : stock en commande fournisseur : lignes restantes, regroupement par couleur, détail couleur × taille du modèle.</summary>
+    <Fact>
+    Public Sub StockCom_Fournisseur_RechercheEtDetail()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, m1)
+        NewCommande(fourn, m1, arts, 5, 3)
+        SelectMags(m1)
+        Dim rows As Integer, rest As Double, detail As New List(Of String)
+        Using frm As New frmStockComRecherche
+            Using OnEach(Sub(f)
+                   If IsMessage(f) Then Return
+                   If f Is frm Then
+                    Click(f, "btSearch")
+                    Dim g As C1FlexGrid = Grid(f)
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                     If g(r, 0) IsNot Nothing AndAlso Convert.ToString(g(r, 0)).Length > 0 AndAlso Not g.Rows(r).IsNode Then rows += 1
+                    Next
+                    Ctl(Of CheckBox)(f, "chkDispCoul").Checked = True
+                    g.Row = g.Rows.Fixed
+                    f.GetType().GetMethod("ZoomGrid", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {g.Rows(g.Rows.Fixed)})
+                    f.Close()
+                   ElseIf TypeOf f Is frmLigneStockCom Then
+                    Dim uc As ucCTLStockCom = Ctl(Of ucCTLStockCom)(f, "ucCTLStockCom1")
+                    Dim cg As C1FlexGrid = Ctl(Of C1FlexGrid)(uc, "fgDetail")
+                    detail.Add(Convert.ToString(cg(2, 2)) & "/" & Convert.ToString(cg(2, 3)))
+                    f.Close()
+                   Else
+                    f.Close()
+                   End If
+                  End Sub)
+                frm.ShowDialog(False)
+            End Using
+        End Using
+        Assert.Null(uiError)
+        Assert.True(rows >= 1)
+        Assert.Equal(New String() {"3/3"}, detail.ToArray())
+    End Sub
+
+    ''' <summary>J-002-51 : une saisie d'inventaire change le stock et est journalisée.</summary>
+    <Fact>
+    Public Sub Inventaire_Saisie_ChangeLeStockEtJournalise()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 4, m1)
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {arts(0) & ";6", arts(1) & ";1", arts(1) & ";1"})
+        Using frm As New frmInvent
+            frm.idMag = m1
+            Using OnEach(Sub(f)
+                   If IsMessage(f) Then Return
+                   frm.LoadFile(file)
+                   Click(f, "btValid")
+                   f.Close()
+                  End Sub)
+                frm.ShowDialog(True)
+            End Using
+        End Using
+        Assert.Equal(6, Stock(arts(0), m1))
+        Assert.Equal(2, Stock(arts(1), m1))
+        Dim idLog As Integer = CInt(Sql("SELECT MAX(id) FROM InventLog WHERE idMag = @p0", m1))
+        Assert.Equal(2, CInt(Sql("SELECT ecart FROM InventLogDetail WHERE idLog = @p0 AND idArt = @p1", idLog, arts(0))))
+        Assert.Equal(-2, CInt(Sql("SELECT ecart FROM InventLogDetail WHERE idLog = @p0 AND idArt = @p1", idLog, arts(1))))
+        Assert.Equal(0, CInt(Sql("SELECT quantite FROM Log WHERE idMag = @p0 AND typeOp = 9", m1)))
+    End Sub
+
+    ''' <summary>Ouvre show() ; la fenêtre principale passe par main, les autres par inner (fermées sinon).</summary>
+    Private Shared Sub Run(ByVal show As Func(Of DialogResult), ByVal main As Form, ByVal act As Action(Of Form), Optional ByVal inner As Func(Of Form, Boolean) = Nothing)
+        Using OnEach(Sub(f)
+                  If IsMessage(f) Then Return
+                  If f Is main Then
+                   act(f)
+                   If f.Visible Then f.Close()
+                  ElseIf inner Is Nothing OrElse Not inner(f) Then
+                   f.Close()
+                  End If
+                 End Sub)
+            show()
+        End Using
+        Assert.Null(uiError)
+    End Sub
+
+    Private Shared Sub Zoom(ByVal f As Form, ByVal r As Integer)
+        Dim g As C1FlexGrid = Grid(f)
+        g.Row = r
+        f.GetType().GetMethod("ZoomGrid", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {g.Rows(r)})
+    End Sub
+
+    Private Shared Function Alarm(ByVal n As Integer, ByVal idArt As Long, ByVal idMag As Integer) As Integer
+        Return CInt(Sql("SELECT alarm" & n & " FROM StockMag WHERE idArt = @p0 AND idMag = @p1", idArt, idMag))
+    End Function
+
+    ''' <summary>J-005-17 : saisie groupée des seuils 1 et 3 pour tous les modèles trouvés, dans une fenêtre d'avancement.</summary>
+    <Fact>
+    Public Sub Seuils_SaisieGroupee()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 3, m1)
+        SelectMags(m1)
+        Using frm As New frmSeuilSaisie
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        Click(f, "btSaisieGroupee")
+                       End Sub, Function(d)
+                           If Not TypeOf d Is frmModifSeuils Then Return True
+                           Ctl(Of CheckBox)(d, "chkSeuil1").Checked = True
+                           Ctl(Of CheckBox)(d, "chkSeuil3").Checked = True
+                           Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbSeuil").Value = 7
+                           Click(d, "btOK")
+                           Return True
+                          End Function)
+        End Using
+        Assert.Equal(7, Alarm(1, arts(0), m1))
+        Assert.Equal(0, Alarm(2, arts(0), m1))
+        Assert.Equal(7, Alarm(3, arts(1), m1))
+    End Sub
+
+    ''' <summary>J-005-18 : détail couleur × taille des seuils d'un modèle : saisie d'une case, OK enregistre par UpdateSeuilArt.</summary>
+    <Fact>
+    Public Sub Seuils_ConsultationDuModele_SaisieParTaille()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 3, m1)
+        SelectMags(m1)
+        Dim cells As String = Nothing
+        Using frm As New frmSeuilSaisie
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        Zoom(f, Grid(f).Rows.Fixed)
+                       End Sub, Function(d)
+                           If Not TypeOf d Is frmSeuilConsult Then Return False
+                           Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(Ctl(Of ucCTLSeuil)(d, "UcCTLSeuil1"), "fgDetail")
+                           EditCell(g, 2, 3, "4")
+                           cells = Convert.ToString(g(1, 2)) & "/" & Convert.ToString(g(1, 3)) & "=" & Convert.ToString(g(2, 2)) & "/" & Convert.ToString(g(2, 3))
+                           Click(d, "btOK")
+                           Return True
+                          End Function)
+        End Using
+        Assert.Equal("T1/T2=0/4", cells)
+        Assert.Equal(0, Alarm(1, arts(0), m1))
+        Assert.Equal(4, Alarm(1, arts(1), m1))
+    End Sub
+
+    ''' <summary>J-005-21/22 : un article sous son seuil : zoom en lecture seule, puis commande fournisseur préparée en fichier d'inventaire.</summary>
+    <Fact>
+    Public Sub Seuils_Verification_ZoomEtCommandeFournisseur()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 1, m1)
+        Sql("UPDATE StockMag SET alarm2 = 5 WHERE idArt = @p0 AND idMag = @p1", arts(0), m1)
+        Dim poste As Integer = CInt(Sql("INSERT INTO Poste (description) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("P")))
+        Sql("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", poste, m1)
+        slBase.defs.MyPoste = New cPoste With {.PosteId = poste, .DispPrintPrev = True}
+        SelectMags(m1)
+        Dim okVisible As Boolean = True, fileLines() As String = Nothing, bonType As String = Nothing
+        Using frm As New frmSeuilRech
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Dim pf As Control = f.Controls.Find("UcProdFilter1", True)(0)
+                        Dim cb As ComboBox = CType(pf.Controls(1), ComboBox)
+                        For i As Integer = 0 To cb.Items.Count - 1
+                         If CType(cb.Items(i), cListItem).ID = fourn Then cb.SelectedIndex = i
+                        Next
+                        Click(f, "btSearch")
+                        Assert.Equal(1, Rows(Grid(f), 1, CStr(arts(0))).Count)
+                        Zoom(f, Rows(Grid(f), 1, CStr(arts(0)))(0))
+                        Click(f, "btCommandeFournisseur")
+                       End Sub, Function(d)
+                           If TypeOf d Is frmSeuilSelectLevel Then
+                            Ctl(Of RadioButton)(d, "rbNiveau2").Checked = True
+                            Click(d, "btOK")
+                           ElseIf TypeOf d Is frmSeuilConsult Then
+                            okVisible = Ctl(Of Button)(d, "btOK").Visible
+                            d.Close()
+                           ElseIf TypeOf d Is Syvoza.slBons.frmSaisieCB Then
+                            Dim cb As Syvoza.slBons.frmSaisieCB = CType(d, Syvoza.slBons.frmSaisieCB)
+                            fileLines = IO.File.ReadAllLines(cb.CodeFileName)
+                            bonType = cb.Text
+                            d.Close()
+                           Else
+                            Return False
+                           End If
+                           Return True
+                          End Function)
+        End Using
+        Assert.False(okVisible)
+        Assert.Equal(New String() {arts(0) & ";4"}, fileLines)
+    End Sub
+
+    ''' <summary>J-005-11 : le bon de commande de la ligne s'ouvre depuis la recherche du stock en commande.</summary>
+    <Fact>
+    Public Sub StockCom_OuvreLeBonDeCommande()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, m1)
+        NewCommande(fourn, m1, arts, 2, 2)
+        SelectMags(m1)
+        Dim opened As Boolean
+        Using frm As New frmStockComRecherche
+            Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                          Ctl(Of CheckBox)(f, "chkDispBC").Checked = True
+                          Click(f, "btSearch")
+                          Grid(f).Row = Grid(f).Rows.Fixed
+                          Click(f, "btEditBC")
+                         End Sub, Function(d)
+                             opened = TypeOf d Is Syvoza.slBons.frmDetailBon
+                             Return False
+                            End Function)
+        End Using
+        Assert.True(opened)
+    End Sub
+
+    ''' <summary>J-005-13 : répartition du stock en commande : une ligne par fournisseur, une colonne par magasin.</summary>
+    <Fact>
+    Public Sub StockCom_RepartitionParMagasin()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, m1, m2)
+        NewCommande(fourn, m1, arts, 5, 3)
+        NewCommande(fourn, m2, {arts(0)}, 5, 4)
+        SelectMags(m1, m2)
+        Dim nomF As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", fourn)), line As String = Nothing
+        Using frm As New frmRepartStockComMag
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        Dim g As C1FlexGrid = Grid(f)
+                        For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                         If Convert.ToString(g(r, 1)) = nomF OrElse Convert.ToString(g(r, 0)) = nomF Then
+                          line = String.Join("|", Enumerable.Range(0, g.Cols.Count).Where(Function(c) g.Cols(c).Visible).Select(Function(c) Convert.ToString(g(r, c))))
+                         End If
+                        Next
+                       End Sub)
+        End Using
+        Assert.NotNull(line)
+        Assert.Equal(New String() {"4", "6"}, line.Split("|"c).Skip(1).Where(Function(x) x <> "").OrderBy(Function(x) x).ToArray())
+    End Sub
+
+    ''' <summary>J-002-44/45 : recherche détaillée du stock, et consultation par code article.</summary>
+    <Fact>
+    Public Sub ArticleRecherche_EtStockParCode()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 2, m1, m2)
+        SelectMags(m1)
+        Dim n As Integer, total As Object = Nothing
+        Using frm As New frmArticleRecherche
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        n = Rows(Grid(f), 0, CStr(arts(0))).Count + Rows(Grid(f), 0, CStr(arts(1))).Count
+                       End Sub)
+        End Using
+        Assert.Equal(2, n)
+        Dim rowsFound As New List(Of String)
+        Using OnEach(Sub(f)
+                  If TypeOf f Is frmArticleRecherche Then
+                   Dim g As C1FlexGrid = Grid(f)
+                   For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    If IsNumeric(g(r, 0)) Then rowsFound.Add(g(r, 0) & "/" & g(r, 6))
+                   Next
+                  End If
+                  f.Close()
+                 End Sub)
+            slStock.Utils.DisplayStockArt(CStr(arts(1)), -1)
+        End Using
+        Assert.Equal(New String() {arts(1) & "/2", arts(1) & "/2"}, rowsFound.ToArray())
+    End Sub
+
+    ''' <summary>J-002-46/47 : stock par modèle ; répartition du stock et du stock en commande par magasin.</summary>
+    <Fact>
+    Public Sub StockParModele_EtRepartition()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 2, m1, m2)
+        Sql("UPDATE StockMag SET quantite = 5 WHERE idArt = @p0 AND idMag = @p1", arts(0), m2)
+        NewCommande(fourn, m2, arts, 3, 3)
+        SelectMags(m1, m2)
+        Dim nomMod As String = CStr(Sql("SELECT nom FROM Model WHERE id = @p0", idMod)), nomF As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", fourn))
+        Dim parMod As New List(Of String), repart As String = Nothing, repartCom As String = Nothing
+        Using frm As New frmModeleRech
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        For Each r As Integer In Rows(Grid(f), 2, nomMod)
+                         parMod.Add(Convert.ToString(Grid(f)(r, 4)))
+                        Next
+                       End Sub)
+        End Using
+        parMod.Sort()
+        Assert.Equal(New String() {"4", "7"}, parMod.ToArray())
+        For Each com As Boolean In {False, True}
+            Using frm As New frmRepartStock
+                Run(Function() frm.ShowDialog(com), frm, Sub(f)
+                           Click(f, "btSearch")
+                           Dim g As C1FlexGrid = Grid(f), r As Integer = Rows(g, 0, nomF)(0)
+                           Dim s As String = String.Join("|", Enumerable.Range(1, g.Cols.Count - 1).Select(Function(c) Convert.ToString(g(r, c))))
+                           If com Then repartCom = s Else repart = s
+                          End Sub)
+            End Using
+        Next
+        Assert.Equal(11, repart.Split("|"c).Select(Function(x) CInt(x)).Last())
+        Assert.Equal(6, repartCom.Split("|"c).Select(Function(x) CInt(x)).Last())
+    End Sub
+
+    ''' <summary>J-002-51 : préparation (feuille de comptage), édition (valeur du stock) et comparaison d'inventaire.</summary>
+    <Fact>
+    Public Sub Inventaire_PreparationEditionComparaison()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 3, m1)
+        SelectMags(m1)
+        Dim sheet As Integer, valeur As String = Nothing, ecarts As New List(Of String)
+        Using frm As New frmPrepareInvent
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        sheet = Rows(Grid(f), 1, CStr(arts(0))).Count + Rows(Grid(f), 1, CStr(arts(1))).Count
+                       End Sub)
+        End Using
+        Using frm As New frmInventStock
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        Dim g As C1FlexGrid = Grid(f)
+                        valeur = Convert.ToString(g(g.Rows.Fixed, 3)) & "/" & Convert.ToString(g(g.Rows.Fixed, 4))
+                       End Sub)
+        End Using
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {arts(0) & ";3"})
+        Using frm As New frmInvent
+            frm.idMag = m1
+            Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                          Assert.False(Ctl(Of Button)(f, "btValid").Visible)
+                          frm.LoadFile(file)
+                          Click(f, "btCompare")
+                          Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgInvent")
+                          For r As Integer = 1 To g.Rows.Count - 1
+                           If g(r, 0) IsNot Nothing Then ecarts.Add(g(r, 0) & ":" & g(r, 4))
+                          Next
+                         End Sub)
+        End Using
+        Assert.Equal(2, sheet)
+        Assert.Equal("6/60", valeur)
+        Assert.Equal(New String() {arts(0) & ":0", arts(1) & ":-3"}, ecarts.ToArray())
+        Assert.Equal(3, Stock(arts(1), m1))
+    End Sub
+
+    ''' <summary>Options : la police des grilles enregistrée par frmStyles est relue par les grilles de modèle.</summary>
+    <Fact>
+    Public Sub Styles_PoliceDesGrilles()
+        Using frm As New frmStyles
+            Run(Function() frm.ShowDialog(0), frm, Sub(f)
+                         Ctl(Of Label)(f, "lblSample").Font = New Font("DejaVu Sans", 11)
+                         Click(f, "btOK")
+                        End Sub)
+        End Using
+        Assert.Null(slStVt.Utils.DisplayStyle)
+        Assert.Equal(11, CInt(slStVt.Utils.LoadStyleFont(0).SizeInPoints))
+        IO.File.Delete(slStVt.Utils.StyleFile(0))
+    End Sub
+
+    ''' <summary>J-005-8/14 : commandes clients du dépôt : recherche, répartition par client.</summary>
+    <Fact>
+    Public Sub StockCom_CommandesClientsDuDepot()
+        Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), cli As Integer = NewFournMag(3), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, dep)
+        NewCommande(cli, dep, arts, 4, 3)
+        Dim nomCli As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", cli))
+        Dim oldDepot As Integer = gGlobalOptions.IdDepot
+        gGlobalOptions.IdDepot = dep
+        gCliMagSelector = New cCliMagSel
+        Dim found As Integer, repart As String = Nothing
+        Try
+            SelectMags(dep)
+            Using frm As New frmStockComRecherche
+                Run(Function() frm.ShowDialog(True), frm, Sub(f)
+                           Click(f, "btSearch")
+                           found = Rows(Grid(f), RealCol(f, nomCli), nomCli).Count
+                          End Sub)
+            End Using
+            Using frm As New frmRepartStockComGC
+                Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                           Click(f, "btSearch")
+                           Dim g As C1FlexGrid = Grid(f)
+                           For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                            If Enumerable.Range(0, g.Cols.Count).Any(Function(c) Convert.ToString(g(r, c)) = nomCli) Then
+                             repart = String.Join("|", Enumerable.Range(0, g.Cols.Count).Select(Function(c) Convert.ToString(g(r, c))))
+                            End If
+                           Next
+                          End Sub)
+            End Using
+        Finally
+            gGlobalOptions.IdDepot = oldDepot
+        End Try
+        Assert.Equal(2, found)
+        Assert.NotNull(repart)
+        Assert.Contains("|8|6|", repart)
+    End Sub
+
+    ''' <summary>J-005-23 : rétrocession vers deux magasins sous leur seuil depuis un troisième : un bon de rétrocession par destinataire.</summary>
+    <Fact>
+    Public Sub Seuils_Verification_Retrocession()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), m3 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 1, m1, m2, m3)
+        Sql("UPDATE StockMag SET alarm1 = 4 WHERE idArt = @p0 AND idMag IN (@p1, @p2)", arts(0), m1, m2)
+        SelectMags(m1, m2)
+        Dim bons As New List(Of String)
+        Using frm As New frmSeuilRech
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                Click(f, "btSearch")
+                Click(f, "btRetrocession")
+            End Sub, Function(d)
+                If TypeOf d Is frmSeuilSelectLevel Then
+                    Click(d, "btOK")
+                ElseIf TypeOf d Is frmList Then
+                    Dim lb As ListBox = d.Controls.OfType(Of ListBox)().First()
+                    For k As Integer = 0 To lb.Items.Count - 1
+                        If CType(lb.Items(k), cListItem).ID = m3 Then lb.SelectedIndex = k
+                    Next
+                    d.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                ElseIf TypeOf d Is Syvoza.slBons.frmReassortRetro Then
+                    Click(d, "btOK")
+                ElseIf TypeOf d Is Syvoza.slBons.frmSaisieCB Then
+                    Dim cb As Syvoza.slBons.frmSaisieCB = CType(d, Syvoza.slBons.frmSaisieCB)
+                    bons.Add(cb.IdMag & ">" & cb.IdDest & ":" & String.Join(",", IO.File.ReadAllLines(cb.CodeFileName)))
+                    d.Close()
+                Else
+                    Return False
+                End If
+                Return True
+            End Function)
+        End Using
+        bons.Sort()
+        Dim expected As New List(Of String) From {m3 & ">" & m1 & ":" & arts(0) & ";3", m3 & ">" & m2 & ":" & arts(0) & ";3"}
+        expected.Sort()
+        Assert.Equal(expected, bons)
+        Assert.Equal(2, gMagSelector.SelectedElemCount)
+    End Sub
+
+    ''' <summary>Colonne de la grille qui contient text sur une ligne de données (0 sinon).</summary>
+    Private Shared Function RealCol(ByVal f As Form, ByVal text As String) As Integer
+        Dim g As C1FlexGrid = Grid(f)
+        For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+            For c As Integer = 0 To g.Cols.Count - 1
+                If Convert.ToString(g(r, c)) = text Then Return c
+            Next
+        Next
+        Return 0
+    End Function
+End Class
