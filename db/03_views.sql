@@ -112,12 +112,12 @@ GROUP BY l.id, l.remise, l.obs, l.totAtypique, a.txTVA
 GO
 CREATE VIEW ListBL AS
 SELECT idLivr, txTVA, totPA AS montantHT, totPA * (1 - remise / 100) AS montantHTAvecRemise,
-    totPA * (1 - remise / 100) * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
+    totPA * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
 FROM LivrTVA
 GO
 CREATE VIEW ListBLClient AS
 SELECT idLivr, txTVA, totPV AS montantHT, totPV * (1 - remise / 100) AS montantHTAvecRemise,
-    totPV * (1 - remise / 100) * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
+    totPV * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
 FROM LivrTVA
 GO
 CREATE VIEW ListeBLInterne AS

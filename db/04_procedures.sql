@@ -1215,3 +1215,23 @@ AS
 IF NOT EXISTS (SELECT 1 FROM FidelPrintQueue WHERE idFidel = @idFidel AND opt = @opt)
     INSERT INTO FidelPrintQueue (idFidel, opt) VALUES (@idFidel, @opt)
 GO
+-- Admin (001) frmPostes/frmCaisseFilter: drops pairs of vanished postes/shops, each till sees its own shop.
+CREATE PROCEDURE InitMagView
+AS
+DELETE FROM magView WHERE idPoste NOT IN (SELECT id FROM Poste) OR idMag NOT IN (SELECT id FROM FournMag WHERE type = 2)
+INSERT INTO magView (idPoste, idMag) SELECT p.id, p.idMag FROM Poste p
+WHERE p.idMag IS NOT NULL AND NOT EXISTS (SELECT 1 FROM magView v WHERE v.idPoste = p.id AND v.idMag = p.idMag)
+GO
+-- Admin (001) frmPostes: stock rows of a new shop, prices and thresholds taken from the reference shop.
+CREATE PROCEDURE CreateMagStocks @idMag int, @idMagRef int
+AS
+INSERT INTO StockMag (idArt, idMag, prixVente, prixVenteSolde, alarm1, alarm2, alarm3)
+SELECT a.id, @idMag, ISNULL(r.prixVente, 0), ISNULL(r.prixVenteSolde, 0), ISNULL(r.alarm1, 0), ISNULL(r.alarm2, 0), ISNULL(r.alarm3, 0)
+FROM Article a LEFT JOIN StockMag r ON r.idArt = a.id AND r.idMag = @idMagRef
+WHERE NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = a.id AND s.idMag = @idMag)
+GO
+-- Admin (001) frmVersion: version a poste must run.
+CREATE PROCEDURE SetPosteReqVersion @idPoste int, @version nvarchar(10)
+AS
+UPDATE Poste SET reqVersion = @version WHERE id = @idPoste
+GO

@@ -172,7 +172,7 @@ Public Class frmRechBLFact
 
         For i = Me.firstDataRow To Me.lastDataRow
             If fgResult(i, 0) Then
-                ls.AddElementFormat("idLivr={0}", fgResult(i, 2))
+                ls.AddElementFormat("idLivr={0}", fgResult(i, 1))
             End If
         Next
         e.Filter.Add(New C1.Data.FilterCondition(Me.DSFactBL, dvListBL.TableViewName, ls.Build()))

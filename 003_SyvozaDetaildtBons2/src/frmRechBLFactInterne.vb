@@ -83,7 +83,7 @@ Public Class frmRechBLFactInterne
         ' Collects the ids in column 2 of the rows ticked in column 0.
         For i = Me.firstDataRow To Me.lastDataRow
             If fgResult(i, 0) Then
-                idLivrList.Add(fgResult(i, 2))
+                idLivrList.Add(fgResult(i, 1))
             End If
         Next
         Dim pc As New cCreateFactInterne(Me.idMag, Me.idDest, idLivrList)

@@ -1,7 +1,6 @@
 Imports C1.Data
 
 ' Membres des bons que les factures et documents clients (dtBons2) utilisent.
-' Les fenêtres de dtBons2 attendent lblTSource, lblSource, lblTDest, lblDest, lblTDate, lblDate dans szDialog et Label1 de frmRechBon dans pnlSolde.
 Partial Public Class frmDetailBon
     Protected Friend WithEvents DSBon As New C1DataSet With {.DataLibrary = "slDataLibrary", .DataSetDef = "DSBon", .SchemaClassName = "Syvoza.slDataLibrary.DataClass"}
     Protected Friend WithEvents dvBon As New C1DataView With {.DataSet = DSBon}

@@ -30,8 +30,8 @@ Public Class frmDetailBon
 
     Public Sub New()
         Name = "frmDetailBon"
-        gbInfo.Controls.AddRange(New Control() {lblTSource, lblSource, lblTDest, lblDest, lblTDate, lblDate, lblNum, tbNum})
-        szDialog.Controls.AddRange(New Control() {gbInfo, btOK})
+        gbInfo.Controls.AddRange(New Control() {lblNum, tbNum})
+        szDialog.Controls.AddRange(New Control() {lblTSource, lblSource, lblTDest, lblDest, lblTDate, lblDate, gbInfo, btOK})
         gbResult.Top = 72
         gbResult.Height = 304
     End Sub

@@ -31,8 +31,8 @@ Public Class frmRechBon
 
     Public Sub New()
         Name = "frmRechBon"
-        gbFilter.Controls.AddRange(New Control() {ucDateSel, Label1, rbAllFournMag, rbFournMag, cbFournMag})
-        pnlSolde.Controls.Add(lblSolde)
+        gbFilter.Controls.AddRange(New Control() {ucDateSel, rbAllFournMag, rbFournMag, cbFournMag})
+        pnlSolde.Controls.AddRange(New Control() {Label1, lblSolde})
         szDialog.Controls.AddRange(New Control() {gbFilter, pnlSolde, btDelete})
         gbResult.Location = New Point(8, 132)
         gbResult.Size = New Size(624, 244)
@@ -48,6 +48,11 @@ Public Class frmRechBon
         cbFournMag.ValueMember = "id"
         cbFournMag.DataSource = LoadTable("SELECT id, raison_sociale AS nom FROM FournMag WHERE type = @p0 AND id <> 0 ORDER BY raison_sociale", fournMagType)
     End Sub
+
+    Protected Overrides Function PreProcessSearch() As Boolean
+        ucDateSel.Store()
+        Return MyBase.PreProcessSearch()
+    End Function
 
     Private Sub cbFournMag_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbFournMag.SelectedIndexChanged
         If Not initializingForm Then rbFournMag.Checked = True

@@ -152,7 +152,8 @@ Namespace C1.Win.C1Chart
         ' The point of this group's series nearest to (x, y) along X; False when none is there.
         Public Function CoordToDataIndex(x As Integer, y As Integer, focus As CoordinateFocusEnum, ByRef group As Integer, ByRef series As Integer, ByRef point As Integer) As Boolean
             Dim n As Integer = ChartData.SeriesList(0).Y.Values.Length
-            Dim i As Integer = CInt(Math.Round(m_chart.XValueAt(x, y))) - 1
+            Dim xv As Double = m_chart.XValueAt(x, y)
+            Dim i As Integer = If(Double.IsNaN(xv) OrElse xv < 0 OrElse xv > n + 1, -1, CInt(Math.Round(xv)) - 1)
             If i < 0 OrElse i >= n Then
                 group = -1 : series = -1 : point = -1
                 Return False

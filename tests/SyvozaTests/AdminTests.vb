@@ -223,7 +223,11 @@ Public Class AdminTests
                     CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
                     Return True
                 End Function
-        Menu("mnuDBBackupOptions_Click")
+        Try
+            Menu("mnuDBBackupOptions_Click")
+        Finally
+            Sa("master", "ALTER DATABASE " & Db & " SET RECOVERY FULL") ' sans sauvegarde du journal, la base passe en mode simple
+        End Try
         Assert.Equal("7", GetSetting("Syvoza", "DB" & Db, "NbrSauvegarde", ""))
         Assert.Equal("False", GetSetting("Syvoza", "DB" & Db, "BackupLog", ""))
         Assert.Equal(1, CInt(Sa(Db, "SELECT COUNT(*) FROM Poste WHERE id = @p0", CInt(GetSetting("Syvoza", "DB" & Db, "BackupPoste1", "0")))))

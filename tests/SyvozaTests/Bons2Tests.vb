@@ -27,9 +27,14 @@ Public Class Bons2Tests
         ar.ChangePassword(AccessLevel.admin, "adm")
         Assert.True(ar.ChangeLevel("ADM"))
         slBase.defs.gAccessRights = ar
+        savedPoste = MyPoste
+        MyPoste = New cPoste With {.DispPrintPrev = True}
     End Sub
 
+    Private ReadOnly savedPoste As cPoste
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        MyPoste = savedPoste
         gTxMgr.Disconnect()
     End Sub
 
@@ -106,8 +111,8 @@ Public Class Bons2Tests
         Return -1
     End Function
 
-    ''' <summary>J-003-6, 8, 10 : deux livraisons facturées ensemble (F8) donnent une facture aux totaux des bons, remise du fournisseur comprise.</summary>
-    <Fact(Skip:="frmDetailFA : slBons.frmDetailBon doit placer lblTSource…lblDate dans szDialog")>
+    ''' <summary>J-003-6, 8, 10 : deux livraisons facturées ensemble (F8) donnent une facture aux totaux des bons, remise du fournisseur comprise (TVA enregistrée avant remise).</summary>
+    <Fact>
     Public Sub FactureDeDeuxLivraisons()
         Dim idMag As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1, 10)
         Dim art As Long = NewArticle(idFourn)
@@ -128,7 +133,11 @@ Public Class Bons2Tests
                                  sawTot = True
                                  Click(f, "btOK")
                              ElseIf TypeOf f Is frmDetailFA Then
+                                 Ctl(Of CheckBox)(f, "chkPrint").Checked = False
                                  f.DialogResult = DialogResult.OK
+                             Else
+                                 lastMessage = f.Name
+                                 f.Close()
                              End If
                          End Sub)
                 frm.ShowDialog(TypeBonLivraison.Livraison)
@@ -139,7 +148,8 @@ Public Class Bons2Tests
         Assert.Equal(idFact, CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl2)))
         Assert.Equal(80D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
         Assert.Equal(10.0, CDbl(Sql("SELECT remise FROM FactureAvoir WHERE id = @p0", idFact)), 3)
-        Assert.Equal(14.4D, CDec(Sql("SELECT montanttva1 FROM FactureAvoir WHERE id = @p0", idFact)))
+        Dim col As Integer = slCommun.defs.TVATable.Keys.IndexOf(0.2) + 1
+        Assert.Equal(16D, CDec(Sql("SELECT montanttva" & col & " FROM FactureAvoir WHERE id = @p0", idFact)))
         Assert.Equal(86.4D, CDec(Sql("SELECT montant FROM FactureAvoir WHERE id = @p0", idFact)))
     End Sub
 
@@ -203,7 +213,7 @@ Public Class Bons2Tests
     End Sub
 
     ''' <summary>J-003-22 : livraison d'une commande client (zoom en saisie) : CopyBCToBL crée le bon avec les quantités commandées, ouvert dans frmDetailBLClient.</summary>
-    <Fact(Skip:="frmDetailBLClient : la grille de slBons.frmDetailBaseBL n'a pas les colonnes des bons clients")>
+    <Fact(Skip:="frmDetailBLClient : la grille de slBons.frmDetailBaseBL n'a que 7 colonnes, les bons clients en lisent 17")>
     Public Sub LivraisonCommandeClient_CopyBCToBL()
         Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3)
         Dim art As Long = NewArticle(0)
@@ -270,5 +280,38 @@ Public Class Bons2Tests
         Assert.Equal(20.0, CDbl(v("PTVATransport")), 6)
         Assert.Equal(5.0, CDbl(v("PRemise")), 6)
         Assert.Equal(2.0, CDbl(v("PEscompte")), 6)
+    End Sub
+
+    ''' <summary>J-003-16 : la recherche des factures fournisseur mémorise la période choisie (vue RechFacture) et trouve la facture du jour de ses bons.</summary>
+    <Fact>
+    Public Sub RechercheFactures_PeriodeMemorisee()
+        Dim idMag As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1)
+        Dim bl As Integer = NewBL(1, idMag, idFourn, 0, NewArticle(idFourn), 1, 50)
+        Dim idFact As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht) VALUES (0, 'R1', @p0, 60, 50); SELECT CAST(SCOPE_IDENTITY() AS int)", Date.Today))
+        Sql("UPDATE Livraison SET idFact = @p0 WHERE id = @p1", idFact, bl)
+        Dim s0 As Date = gLastStartDate, e0 As Date = gLastEndDate, row As Integer = -1
+        Try
+            gLastStartDate = #1/1/2000# : gLastEndDate = #1/31/2000#
+            Using dr As New ucDateRange
+                dr.InitStore()
+            End Using
+            Using frm As New frmRechFA
+                Using OnEach(Sub(f)
+                                 If IsMessage(f) Then Return
+                                 Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                                 Click(f, "btSearch")
+                                 row = FindRow(f, 2, idFact)
+                                 f.Close()
+                             End Sub)
+                    frm.ShowDialog()
+                End Using
+            End Using
+        Finally
+            gLastStartDate = s0 : gLastEndDate = e0
+            Using dr As New ucDateRange
+                dr.InitStore()
+            End Using
+        End Try
+        Assert.True(row > 0, lastMessage)
     End Sub
 End Class

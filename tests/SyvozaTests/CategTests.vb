@@ -18,6 +18,7 @@ Public Class CategTests
         gDBConfigMgr.saveOptionsToFile = False
         gDBConfigMgr.LoadOptions()
         Assert.True(gTxMgr.Login("Admin"))
+        savedPoste = MyPoste
         MyPoste = New cPoste With {.DispPrintPrev = True}
         Dim ar As New cAccessRightsMgr
         ar.ChangePassword(AccessLevel.admin, "adm")
@@ -26,7 +27,10 @@ Public Class CategTests
         gAccessRights = ar
     End Sub
 
+    Private ReadOnly savedPoste As cPoste
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        MyPoste = savedPoste
         gTxMgr.Disconnect()
     End Sub
 

@@ -18,7 +18,11 @@ Public Class CommunTests
         Assert.True(gTxMgr.Login("Admin"))
     End Sub
 
+    Private ReadOnly savedPoste As slBase.cPoste = slBase.defs.MyPoste, savedSel As cMagSel = gMagSelector
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        slBase.defs.MyPoste = savedPoste
+        gMagSelector = savedSel
         gTxMgr.Disconnect()
     End Sub
 

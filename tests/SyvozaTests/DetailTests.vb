@@ -216,7 +216,7 @@ Public Class DetailTests
     <Fact>
     Public Sub AddShortcut_NewLetter_IsAdded_DigitIsRefused()
         gDateShortcutMgr.Initialize()
-        Dim key As Char = "QWXZ".First(Function(c) Not gDateShortcutMgr.ShortcutStringList.Contains(c))
+        Dim key As Char = "qwxzkv".First(Function(c) Not gDateShortcutMgr.ShortcutStringList.ToLower.Contains(c))
         Dim messages As New List(Of String)
         For Each typed As String In {"7", key}
             Using f As New frmAddShortcut, boxes = CloseBoxes(messages)
@@ -239,6 +239,7 @@ Public Class DetailTests
     ' J-002-86
     <Fact>
     Public Sub DetailOptMgr_MovesOldConfigToDetailConfig2()
+        Dim saved = {"DetailConfig", "DetailConfig2"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
         Dim old As New cDetailOptMgr
         old.PosteId = 7 : old.HideVertBar = True
         old.SaveOptions()
@@ -249,5 +250,89 @@ Public Class DetailTests
         Assert.Equal(7, m.PosteId)
         Assert.True(m.HideVertBar)
         Assert.Equal(7, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
+        For Each kv In saved
+            slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
+        Next
+    End Sub
+    ''' <summary>Boutons du ruban, en descendant dans les groupes, menus et boutons à liste.</summary>
+    Private Shared Sub RibbonButtons(ByVal items As IEnumerable, ByVal found As List(Of C1.Win.C1Ribbon.RibbonButton))
+        For Each i As Object In items
+            Dim b = TryCast(i, C1.Win.C1Ribbon.RibbonButton)
+            If b IsNot Nothing AndAlso Not found.Contains(b) Then found.Add(b)
+            Dim sub_ = i.GetType.GetProperty("Items")
+            If sub_ IsNot Nothing Then RibbonButtons(CType(sub_.GetValue(i), IEnumerable), found)
+        Next
+    End Sub
+
+    ' J-002-13 to J-002-79 : chaque commande du ruban ouvre sa fenêtre (fermée aussitôt) ou fait son appel, sans erreur
+    <Fact>
+    Public Sub Ribbon_EveryCommand_OpensItsFormOrMakesItsCall()
+        Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
+        Dim password As String = CStr(Scalar("SELECT password FROM Access WHERE level = 1"))
+        Dim external = {"cmd_HelpContents", "cmd_HelpWebSyvoza", "cmd_HelpMailSupport", "cmd_HelpTrace", "mnuOptTeamViewer"}
+        Dim errors As New List(Of String), silent As New List(Of String)
+        Dim opened As New List(Of String)
+        Dim f As New frmDetail
+        Try
+            Using pass As New Timer With {.Interval = 100}
+                AddHandler pass.Tick, Sub()
+                                          For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
+                                              Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
+                                              If tb.Visible AndAlso tb.Text = "" Then tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                          Next
+                                          For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
+                                              SlBaseTests.Ctl(Of Button)(box, "bt1").PerformClick()
+                                          Next
+                                      End Sub
+                pass.Start()
+                f.Show()
+                Application.DoEvents()
+            End Using
+            Dim base As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+            Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
+            Dim buttons As New List(Of C1.Win.C1Ribbon.RibbonButton)
+            RibbonButtons(ribbon.Tabs.SelectMany(Function(t) t.Groups).ToList(), buttons)
+            Dim clickField = GetType(C1.Win.C1Ribbon.RibbonButton).GetField("ClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            For Each b In buttons
+                Dim click = CType(clickField.GetValue(b), EventHandler)
+                If click Is Nothing OrElse external.Contains(b.Name) Then Continue For
+                opened.Clear()
+                Dim closeNew As Action = Sub()
+                                             For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not base.Contains(x)).ToList()
+                                                 If TypeOf o Is frmMessageBox Then
+                                                     opened.Add("message: " & SlBaseTests.Ctl(Of Label)(o, "lblMessage").Text)
+                                                     Dim no = SlBaseTests.Ctl(Of Button)(o, "bt2")
+                                                     If no.Visible Then no.PerformClick() Else SlBaseTests.Ctl(Of Button)(o, "bt1").PerformClick()
+                                                 Else
+                                                     opened.Add(o.GetType.Name)
+                                                     o.Close()
+                                                 End If
+                                             Next
+                                         End Sub
+                Using closer As New Timer With {.Interval = 150}
+                    AddHandler closer.Tick, Sub() closeNew()
+                    closer.Start()
+                    Try
+                        click(b, EventArgs.Empty)
+                        Application.DoEvents()
+                        closeNew()
+                    Catch ex As Exception
+                        errors.Add(b.Name & ": " & ex.ToString)
+                    End Try
+                End Using
+                For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not base.Contains(x)).ToList()
+                    o.Dispose()
+                Next
+                If opened.Count = 0 Then silent.Add(b.Name) Else silent.Add(b.Name & " -> " & String.Join(", ", opened))
+            Next
+            Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+            Assert.True(False, String.Join(vbLf, silent))
+        Finally
+            f.Close()
+            f.Dispose()
+            For Each kv In saved
+                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
+            Next
+        End Try
     End Sub
 End Class

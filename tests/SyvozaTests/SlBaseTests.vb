@@ -5,9 +5,9 @@ Imports Xunit
 ''' <summary>Part 008 (Syvoza.slBase) : ses boites de dialogue sous Xvfb et ses règles.</summary>
 Public Class SlBaseTests
 
-    ''' <summary>Timer qui, pendant la boucle modale, passe une fois chaque fenêtre affichée à act.</summary>
+    ''' <summary>Timer qui, pendant la boucle modale, passe une fois chaque fenêtre affichée ensuite à act.</summary>
     Friend Shared Function OnEachDialog(ByVal act As Action(Of Form)) As Timer
-        Dim seen As New HashSet(Of Form)
+        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()

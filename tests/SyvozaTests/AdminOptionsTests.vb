@@ -1,0 +1,185 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports Syvoza.Admin
+Imports Syvoza.slConnect
+Imports Xunit
+
+''' <summary>Part 001 : le menu Options de frmAdmin, par les gestionnaires des fenêtres contre le serveur de remplacement.</summary>
+Public Class AdminOptionsTests
+    Implements IDisposable
+
+    Private Const Srv As String = "127.0.0.1", Db As String = "DetailTest", Pwd As String = "admtest"
+    Private f As frmAdmin
+    Private ReadOnly messages As New List(Of String)
+    Private other As Func(Of Form, Boolean)
+    Private ReadOnly timer As New Timer With {.Interval = 100}
+    Private ReadOnly served As New HashSet(Of Form)
+    Private ReadOnly cleanup As New List(Of String)
+
+    Public Sub New()
+        commandLineServerName = Srv : commandLineDatabaseName = Db
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Sa("EXEC StoreAccess 1, @p0, 0", Pwd)
+        Sa("UPDATE Version SET valeur = '98' WHERE nom = 'Database'")
+        AddHandler timer.Tick, AddressOf Serve
+        timer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Stop()
+        If f IsNot Nothing Then f.Dispose()
+        gTxMgr.Disconnect()
+        For Each s As String In cleanup
+            Sa(s)
+        Next
+    End Sub
+
+    Private Shared Function Sa(ByVal sql As String, ParamArray v() As Object) As Object
+        Using cx As New SqlConnection("Data Source=" & Srv & ";Initial Catalog=" & Db & ";User ID=sa;Password=x"), c As New SqlCommand(sql, cx)
+            cx.Open()
+            For i As Integer = 0 To v.Length - 1
+                c.Parameters.AddWithValue("@p" & i, v(i))
+            Next
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function Fld(ByVal o As Object, ByVal name As String) As Object
+        Dim t As Type = o.GetType()
+        While t IsNot Nothing
+            Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If fi IsNot Nothing Then Return fi.GetValue(o)
+            t = t.BaseType
+        End While
+        Throw New MissingMemberException(name)
+    End Function
+
+    Private Shared Sub Run(ByVal o As Object, ByVal name As String, ParamArray args() As Object)
+        o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, args)
+    End Sub
+
+    Private Sub Serve(ByVal sender As Object, ByVal e As EventArgs)
+        For Each w As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not w.Visible Then Continue For
+            If TypeOf w Is frmPassword Then
+                If CType(Fld(w, "pnlPassword"), Panel).Visible AndAlso CType(Fld(w, "tbPassword"), TextBox).Text = "" Then
+                    CType(Fld(w, "tbPassword"), TextBox).Text = Pwd : Run(w, "ValidatePass")
+                End If
+            ElseIf w.GetType().Name = "frmMessageBox" Then
+                messages.Add(w.Controls.Find("lblMessage", True)(0).Text) : w.DialogResult = DialogResult.OK
+            ElseIf other IsNot Nothing AndAlso served.Add(w) AndAlso other(w) Then
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Ouvre la fenêtre par le menu de frmAdmin ; act la remplit puis on clique OK.</summary>
+    Private Sub Menu(Of T As Form)(ByVal handler As String, ByVal act As Action(Of T))
+        Dim seen As Boolean, err As Exception = Nothing
+        other = Function(w)
+                    If TypeOf w IsNot T Then Return False
+                    seen = True
+                    Try
+                        act(CType(w, T))
+                        If w.Visible Then CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
+                    Catch ex As Exception
+                        err = ex : w.Close()
+                    End Try
+                    Return True
+                End Function
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        Run(f, handler, Nothing, Nothing)
+        If err IsNot Nothing Then Throw err
+        Assert.True(seen)
+    End Sub
+
+    Private Function AddPoste(ByVal idMag As Object, ByVal version As String) As Integer
+        Dim id As Integer = CInt(Sa("INSERT INTO Poste (description, idMag, version) VALUES (@p0, @p1, @p2); SELECT SCOPE_IDENTITY()", "T" & Guid.NewGuid.ToString("N").Substring(0, 8), idMag, version))
+        cleanup.Add("DELETE FROM magView WHERE idPoste = " & id & "; DELETE FROM Poste WHERE id = " & id)
+        Return id
+    End Function
+
+    Private Function AddMag() As Integer
+        Dim id As Integer = CInt(Sa("SELECT ISNULL(MAX(id), 0) + 1 FROM FournMag"))
+        Sa("INSERT INTO FournMag (id, type, raison_sociale, initiales) VALUES (@p0, 2, @p1, 'TO')", id, "MagOpt" & id)
+        cleanup.Add("DELETE FROM magView WHERE idMag = " & id & "; DELETE FROM FournMag WHERE id = " & id)
+        Return id
+    End Function
+
+    <Fact>
+    Public Sub J001_27_VersionMarksTheOlderPostesWithTheRunningVersion()
+        Dim old As Integer = AddPoste(DBNull.Value, "1.0.0"), cur As Integer = AddPoste(DBNull.Value, "8.5.0")
+        Menu(Of frmVersion)("mnuPrepareUpdate_Click", Sub(w) Return)
+        Assert.Equal("8.5.0", Sa("SELECT reqVersion FROM Poste WHERE id = @p0", old))
+        Assert.Equal(DBNull.Value, Sa("SELECT reqVersion FROM Poste WHERE id = @p0", cur))
+    End Sub
+
+    <Fact>
+    Public Sub J001_25_AccessStoresFourPasswordsThatLogInAtTheirLevels()
+        cleanup.Add("DELETE FROM Access WHERE level > 1")
+        Menu(Of frmAccess)("mnuAccess_Click", Sub(w)
+                                                  w.Controls.Find("tbPass2", True)(0).Text = "mod2"
+                                                  w.Controls.Find("tbPass3", True)(0).Text = "cre3"
+                                                  w.Controls.Find("tbPass4", True)(0).Text = "for4"
+                                              End Sub)
+        Assert.Equal("cre3", Sa("SELECT password FROM Access WHERE level = 3"))
+        Dim ar As New slBase.cAccessRightsMgr
+        Dim saved As slBase.cAccessRightsMgr = slBase.defs.gAccessRights
+        slBase.defs.gAccessRights = ar
+        Try
+            slCommun.Utils.LoadAccessRights()
+        Finally
+            slBase.defs.gAccessRights = saved
+        End Try
+        Assert.True(ar.ChangeLevel("for4"))
+        Assert.Equal(slBase.AccessLevel.formation, ar.GetLevel)
+        Assert.True(ar.ChangeLevel("mod2"))
+        Assert.Equal(slBase.AccessLevel.modif, ar.GetLevel)
+        Assert.True(ar.ChangeLevel(Pwd))
+        Assert.Equal(slBase.AccessLevel.admin, ar.GetLevel)
+    End Sub
+
+    <Fact>
+    Public Sub J001_25_SamePasswordOnTwoLevelsIsRefused()
+        Menu(Of frmAccess)("mnuAccess_Click", Sub(w)
+                                                  For Each n As String In {"tbPass2", "tbPass3", "tbPass4"}
+                                                      w.Controls.Find(n, True)(0).Text = "meme"
+                                                  Next
+                                                  CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                                  w.Close()
+                                              End Sub)
+        Assert.Contains(messages, Function(m) m.Contains("différents"))
+        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM Access WHERE password = 'meme'")))
+    End Sub
+
+    <Fact>
+    Public Sub J001_21_CaisseFilterSavesTheTicksAndEachTillSeesItsShop()
+        Dim m1 As Integer = AddMag(), m2 As Integer = AddMag()
+        Dim till As Integer = AddPoste(m1, Nothing), det As Integer = AddPoste(DBNull.Value, Nothing)
+        Menu(Of frmCaisseFilter)("mnuMagFilter_Click", Sub(w) Tick(w, till, m2))
+        Assert.Equal(1, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag = @p1", till, m2)))
+        Assert.Equal(1, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag = @p1", till, m1)))
+        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0", det)))
+    End Sub
+
+    <Fact>
+    Public Sub J001_22_DetailFilterSavesTheTicksOfDetailPostes()
+        Dim m1 As Integer = AddMag(), det As Integer = AddPoste(DBNull.Value, Nothing)
+        Menu(Of frmDetailFilter)("mnuPosteFilter_Click", Sub(w) Tick(w, det, m1))
+        Assert.Equal(1, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag = @p1", det, m1)))
+    End Sub
+
+    Private Shared Sub Tick(ByVal w As Form, ByVal idPoste As Integer, ByVal idMag As Integer)
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(w.Controls.Find("fgResult", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim r As Integer = -1, c As Integer = -1
+        For i As Integer = 2 To g.Rows.Count - 1
+            If CInt(g(i, 1)) = idPoste Then r = i
+        Next
+        For j As Integer = 2 To g.Cols.Count - 1
+            If CInt(g(1, j)) = idMag Then c = j
+        Next
+        Assert.True(r > 0 AndAlso c > 0, "poste ou magasin absent de la grille")
+        g(r, c) = True
+    End Sub
+End Class
