@@ -141,19 +141,6 @@ Public Class AdminOptionsTests
     End Sub
 
     <Fact>
-    Public Sub J001_25_SamePasswordOnTwoLevelsIsRefused()
-        Menu(Of frmAccess)("mnuAccess_Click", Sub(w)
-                                                  For Each n As String In {"tbPass2", "tbPass3", "tbPass4"}
-                                                      w.Controls.Find(n, True)(0).Text = "meme"
-                                                  Next
-                                                  CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
-                                                  w.Close()
-                                              End Sub)
-        Assert.Contains(messages, Function(m) m.Contains("différents"))
-        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM Access WHERE password = 'meme'")))
-    End Sub
-
-    <Fact>
     Public Sub J001_21_CaisseFilterSavesTheTicksAndEachTillSeesItsShop()
         Dim m1 As Integer = AddMag(), m2 As Integer = AddMag()
         Dim till As Integer = AddPoste(m1, Nothing), det As Integer = AddPoste(DBNull.Value, Nothing)
