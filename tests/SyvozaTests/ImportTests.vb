@@ -113,7 +113,7 @@ Public Class ImportTests
         With importMgr
             .isPartial = False : .filterDate = False : .stopNow = False : .fatalError = False
         End With
-        For Each c As cBaseImport In New cBaseImport() {New cImportPrixGros, New cImportStock, New cImportArticle, New cImportModele, New cImportFournisseur, New cImportCategorie}
+        For Each c As cBaseImport In New cBaseImport() {New cImportBC, New cImportPrixGros, New cImportStock, New cImportArticle, New cImportModele, New cImportFournisseur, New cImportCategorie}
             c.Delete()
         Next
     End Sub
