@@ -38,15 +38,6 @@ Public Class Bons2Tests
         gTxMgr.Disconnect()
     End Sub
 
-    Private Shared Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqlCommand(text, gTxMgr.cx)
-            For i As Integer = 0 To args.Length - 1
-                c.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function NewFournMag(ByVal type As Integer, Optional ByVal remise As Double = 0) As Integer
         Return CInt(Sql("INSERT INTO FournMag (type, raison_sociale, remise) VALUES (@p0, @p1, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", type, "FM" & Guid.NewGuid.ToString("N").Substring(0, 10), remise))
     End Function

@@ -28,19 +28,6 @@ Public Class BonsTests
     End Sub
 
 #Region "Données"
-    Private Shared Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqlCommand(text, gTxMgr.cx)
-            For i As Integer = 0 To args.Length - 1
-                c.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Function Uniq(ByVal prefix As String) As String
-        Return prefix & Guid.NewGuid.ToString("N").Substring(0, 10)
-    End Function
-
     ''' <summary>Fournisseur (1) ou magasin (2).</summary>
     Private Shared Function NewFournMag(ByVal type As Integer) As Integer
         Return CInt(Sql("INSERT INTO FournMag (type, raison_sociale) VALUES (@p0, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", type, Uniq("FM")))

@@ -44,15 +44,6 @@ Public Class StatTests
         gTxMgr.Disconnect()
     End Sub
 
-    Private Shared Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqlCommand(text, gTxMgr.cx)
-            For i As Integer = 0 To args.Length - 1
-                c.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function NewId(ByVal text As String, ByVal ParamArray args() As Object) As Integer
         Return CInt(Sql(text & "; SELECT CAST(SCOPE_IDENTITY() AS int)", args))
     End Function

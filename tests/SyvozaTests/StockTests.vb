@@ -31,19 +31,6 @@ Public Class StockTests
     End Sub
 
 #Region "Données"
-    Private Shared Function Sql(ByVal text As String, ByVal ParamArray args() As Object) As Object
-        Using c As New SqlCommand(text, gTxMgr.cx)
-            For i As Integer = 0 To args.Length - 1
-                c.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Function Uniq(ByVal prefix As String) As String
-        Return prefix & Guid.NewGuid.ToString("N").Substring(0, 10)
-    End Function
-
     Private Shared Function NewFournMag(ByVal type As Integer) As Integer
         Return CInt(Sql("INSERT INTO FournMag (type, raison_sociale, initiales) VALUES (@p0, @p1, 'XX'); SELECT CAST(SCOPE_IDENTITY() AS int)", type, Uniq("FM")))
     End Function
