@@ -100,7 +100,8 @@ Public Class DetailTests
         Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", "Bureau" & idMag)
         Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", idPoste, idMag)
         NewCaisse(Today, False, 15, 25, 40)
-        Dim password As String = CStr(Scalar("SELECT password FROM Access WHERE level = 1"))
+        Const password As String = "dettest"
+        Scalar("EXEC StoreAccess 1, @p0, 0", password)
         Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
         slConfigMgr.ConfigurationManager.Write("DetailConfig", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
         slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
@@ -111,7 +112,12 @@ Public Class DetailTests
                 AddHandler pass.Tick, Sub()
                                           For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
                                               Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
-                                              If tb.Visible AndAlso tb.Text = "" Then tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                              If Not tb.Visible Then Continue For
+                                              If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
+                                                  SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
+                                              ElseIf tb.Text = "" Then
+                                                  tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                              End If
                                           Next
                                       End Sub
                 pass.Start()
@@ -268,7 +274,8 @@ Public Class DetailTests
     <Fact(Skip:="inachevé : reste ouvert après cmd_HelpAbout (frmAbout)")>
     Public Sub Ribbon_EveryCommand_OpensItsFormOrMakesItsCall()
         Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
-        Dim password As String = CStr(Scalar("SELECT password FROM Access WHERE level = 1"))
+        Const password As String = "dettest"
+        Scalar("EXEC StoreAccess 1, @p0, 0", password)
         Dim external = {"cmd_HelpContents", "cmd_HelpWebSyvoza", "cmd_HelpMailSupport", "cmd_HelpTrace", "mnuOptTeamViewer"}
         Dim errors As New List(Of String), silent As New List(Of String)
         Dim opened As New List(Of String)
@@ -278,7 +285,12 @@ Public Class DetailTests
                 AddHandler pass.Tick, Sub()
                                           For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
                                               Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
-                                              If tb.Visible AndAlso tb.Text = "" Then tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                              If Not tb.Visible Then Continue For
+                                              If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
+                                                  SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
+                                              ElseIf tb.Text = "" Then
+                                                  tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                              End If
                                           Next
                                           For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
                                               SlBaseTests.Ctl(Of Button)(box, "bt1").PerformClick()
