@@ -94,6 +94,16 @@ Public Class DetailTests
         Return grid
     End Function
 
+    ''' <summary>Attend la fin des travaux de fond de f (sauvegarde, panneaux) : leur fin peut ouvrir un message, et leurs requêtes passent par la connexion commune.</summary>
+    Private Shared Sub WaitWorkers(ByVal f As Form)
+        Dim workers = f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(ComponentModel.BackgroundWorker)).Select(Function(fi) CType(fi.GetValue(f), ComponentModel.BackgroundWorker)).ToList()
+        Dim until As Date = Now.AddSeconds(30)
+        While Now < until AndAlso workers.Any(Function(w) w IsNot Nothing AndAlso w.IsBusy)
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        End While
+        Application.DoEvents()
+    End Sub
+
     ' J-002-1, J-002-2, J-002-10
     <Fact>
     Public Sub Detail_StartsAfterPassword_ShowsRibbonTitleAndTodaysSalesCount()
@@ -127,6 +137,7 @@ Public Class DetailTests
                 While Now < until AndAlso String.IsNullOrEmpty(CStr(infos(0, 1)))
                     Application.DoEvents() : Threading.Thread.Sleep(50)
                 End While
+                WaitWorkers(f)
                 Assert.Equal("Nbr ventes du jour", CStr(infos(0, 0)))
                 Assert.Equal("3", CStr(infos(0, 1)))
             End Using
