@@ -62,6 +62,7 @@ Public Class frmReassort
         Me.fixedRows = 2
         Me.fgAllowEdit = True
         Me.fgAllowGrouping = True
+        Me.hasTotalRow = True
         RequiredAccess = UserAccess.cUaRetrocession
     End Sub
 

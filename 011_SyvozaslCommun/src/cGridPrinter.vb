@@ -24,6 +24,7 @@ Public Class cGridPrinter
     Public Shared DefaultFontName As String = "Arial"
     Public Shared DefaultFontSize As Single = 9
     Public Property DefaultLineSpacing As String = "1mm"
+    Public Landscape As Boolean
 
     ' Un bloc dessine ce qui tient entre y et le bas de la page ; False tant qu'il lui reste à imprimer.
     Private Delegate Function Block(ByVal g As Graphics, ByVal r As Rectangle, ByRef y As Integer, ByRef state As Integer) As Boolean
@@ -177,6 +178,7 @@ Public Class cGridPrinter
     Public Sub LaunchPrintDoc(ByVal title As String, ByVal preview As Boolean, ByVal copies As Integer)
         Using doc As New PrintDocument
             doc.DocumentName = title
+            doc.DefaultPageSettings.Landscape = Landscape
             doc.PrinterSettings.Copies = CShort(Math.Max(1, copies))
             AddHandler doc.BeginPrint, Sub()
                                            current = 0 : state = 0 : pageNum = 0

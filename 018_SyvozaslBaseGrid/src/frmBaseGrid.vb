@@ -184,7 +184,13 @@ Public Class frmBaseGrid
     Protected Overridable Sub PrepareGridForPrint()
     End Sub
 
+    ''' <summary>Après la grille, l'impression des détails (PrintDetails) sur un fil de travail, sous une fenêtre de progression.</summary>
     Protected Overridable Sub PostPrintGrid()
+        If Not printingDetail Then Return
+        Using pw As New ProgressWindow
+            Threading.ThreadPool.QueueUserWorkItem(AddressOf PrintDetails, pw)
+            pw.ShowDialog()
+        End Using
     End Sub
 
     Protected Overridable Sub EndProcessPrintGrid()

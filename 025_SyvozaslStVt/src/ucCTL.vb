@@ -373,7 +373,7 @@ Public Class ucCTL
 
     Public Sub StartPrintDoc(ByVal o As CPrintOpt)
         SetPrintMode(o)
-        cp = New cGridPrinter
+        cp = New cGridPrinter With {.Landscape = o.orientation = EPrintMode.ModeLandscape}
     End Sub
 
     Public Sub PrintControl(ByVal forcePreview As Boolean)

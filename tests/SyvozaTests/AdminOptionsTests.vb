@@ -14,9 +14,14 @@ Public Class AdminOptionsTests
     Private other As Func(Of Form, Boolean)
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private ReadOnly served As New HashSet(Of Form)
-    Private ReadOnly cleanup As New List(Of String)
+    Private ReadOnly cleanup As New List(Of Action)
+    Private ReadOnly names As New Queue(Of String)
+    Private ReadOnly savedSel As slCommun.cMagSel = slCommun.defs.gMagSelector, savedOpt As slCommun.cGlobalOptions = slCommun.defs.gGlobalOptions
+    Private ReadOnly savedPr As slCommun.cPrixReventeMgr = slCommun.defs.gPrixReventeMgr, savedPoste As slBase.cPoste = slBase.defs.MyPoste
 
     Public Sub New()
+        ' frmAdmin refait la liste des magasins du test (sinon celle d'un test précédent, sans ses magasins)
+        slCommun.defs.gMagSelector = Nothing : slBase.defs.MyPoste = Nothing
         commandLineServerName = Srv : commandLineDatabaseName = Db
         gDBConfigMgr.saveOptionsToFile = False
         gDBConfigMgr.LoadOptions()
@@ -30,9 +35,11 @@ Public Class AdminOptionsTests
         timer.Stop()
         If f IsNot Nothing Then f.Dispose()
         gTxMgr.Disconnect()
-        For Each s As String In cleanup
-            Sa(s)
+        For Each a As Action In cleanup
+            a()
         Next
+        slCommun.defs.gMagSelector = savedSel : slCommun.defs.gGlobalOptions = savedOpt
+        slCommun.defs.gPrixReventeMgr = savedPr : slBase.defs.MyPoste = savedPoste
     End Sub
 
     Private Shared Function Sa(ByVal sql As String, ParamArray v() As Object) As Object
@@ -50,6 +57,8 @@ Public Class AdminOptionsTests
         While t IsNot Nothing
             Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
             If fi IsNot Nothing Then Return fi.GetValue(o)
+            Dim pi As PropertyInfo = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If pi IsNot Nothing Then Return pi.GetValue(o)
             t = t.BaseType
         End While
         Throw New MissingMemberException(name)
@@ -68,6 +77,9 @@ Public Class AdminOptionsTests
                 End If
             ElseIf w.GetType().Name = "frmMessageBox" Then
                 messages.Add(w.Controls.Find("lblMessage", True)(0).Text) : w.DialogResult = DialogResult.OK
+            ElseIf TypeOf w Is slBase.frmEnterName AndAlso names.Count > 0 Then
+                w.Controls.Find("tbName", True)(0).Text = names.Dequeue()
+                CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
             ElseIf other IsNot Nothing AndAlso served.Add(w) AndAlso other(w) Then
                 Exit For
             End If
@@ -80,12 +92,15 @@ Public Class AdminOptionsTests
         other = Function(w)
                     If TypeOf w IsNot T Then Return False
                     seen = True
-                    Try
-                        act(CType(w, T))
-                        If w.Visible Then CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
-                    Catch ex As Exception
-                        err = ex : w.Close()
-                    End Try
+                    ' hors du tick du timer, pour que les boites ouvertes par act soient servies
+                    w.BeginInvoke(Sub()
+                                      Try
+                                          act(CType(w, T))
+                                          If w.Visible Then CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                      Catch ex As Exception
+                                          err = ex : w.Close()
+                                      End Try
+                                  End Sub)
                     Return True
                 End Function
         If f Is Nothing Then f = New frmAdmin : f.Show()
@@ -96,15 +111,89 @@ Public Class AdminOptionsTests
 
     Private Function AddPoste(ByVal idMag As Object, ByVal version As String) As Integer
         Dim id As Integer = CInt(Sa("INSERT INTO Poste (description, idMag, version) VALUES (@p0, @p1, @p2); SELECT SCOPE_IDENTITY()", "T" & Guid.NewGuid.ToString("N").Substring(0, 8), idMag, version))
-        cleanup.Add("DELETE FROM magView WHERE idPoste = " & id & "; DELETE FROM Poste WHERE id = " & id)
+        cleanup.Add(Sub() Sa("DELETE FROM magView WHERE idPoste = @p0; DELETE FROM Poste WHERE id = @p0", id))
         Return id
     End Function
 
     Private Function AddMag() As Integer
         Dim id As Integer = CInt(Sa("SELECT ISNULL(MAX(id), 0) + 1 FROM FournMag"))
         Sa("INSERT INTO FournMag (id, type, raison_sociale, initiales) VALUES (@p0, 2, @p1, 'TO')", id, "MagOpt" & id)
-        cleanup.Add("DELETE FROM magView WHERE idMag = " & id & "; DELETE FROM FournMag WHERE id = " & id)
+        cleanup.Add(Sub() Sa("DELETE FROM magView WHERE idMag = @p0; DELETE FROM OptCompta WHERE idMag = @p0; DELETE FROM filterMag WHERE id = @p0; DELETE FROM FournMag WHERE id = @p0", id))
         Return id
+    End Function
+
+    <Fact>
+    Public Sub J001_19_PostesAddsAShopWithItsTillStocksAndLoginWithinTheDemoLicence()
+        Dim nom As String = TestDb.Uniq("Mag"), caisse As String = nom & "_1"
+        cleanup.Add(Sub()
+                        Sa("DELETE FROM StockMag WHERE idMag IN (SELECT id FROM FournMag WHERE raison_sociale = @p0); DELETE FROM magView WHERE idPoste IN (SELECT id FROM Poste WHERE description = @p1); DELETE FROM Poste WHERE description = @p1; DELETE FROM filterMag WHERE id IN (SELECT id FROM FournMag WHERE raison_sociale = @p0); DELETE FROM FournMag WHERE raison_sociale = @p0", nom, caisse)
+                        serverMgr.DeleteDBUser(Db, caisse)
+                    End Sub)
+        Assert.True(0 = CInt(Sa("SELECT COUNT(*) FROM FournMag WHERE type = 2")), "la licence DEMO (1 caisse) n'ouvre frmPostes que sur une base sans magasin, comme une base neuve")
+        f = New frmAdmin : f.Show()
+        Dim savedLic As String = adminOpt.licenseString
+        adminOpt.licenseString = "DEMO" : licenseMgr = New cLicMgr
+        Try
+            names.Enqueue(nom)
+            Menu(Of frmPostes)("mnuOptPostes_Click", Sub(w)
+                                                         Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgResult"), C1.Win.C1FlexGrid.C1FlexGrid)
+                                                         ' sans magasin, la licence DEMO propose DEMO_CAISSE et DEMO_DETAIL : on les retire
+                                                         For r As Integer = g.Rows.Count - 1 To 1 Step -1
+                                                             If CStr(g(r, frmPostes.coldef.nomMag)) = "DEMO_CAISSE" Then Run(w, "DeleteMag", r)
+                                                         Next
+                                                         For r As Integer = g.Rows.Count - 1 To 1 Step -1
+                                                             If CStr(g(r, frmPostes.coldef.nom)) = "DEMO_DETAIL" Then Run(w, "DeleteDetail", CInt(g(r, frmPostes.coldef.id)), "DEMO_DETAIL")
+                                                         Next
+                                                         CType(Fld(w, "btAddMag"), Button).PerformClick()
+                                                         CType(Fld(w, "btAddMag"), Button).PerformClick()
+                                                     End Sub)
+        Finally
+            adminOpt.licenseString = savedLic
+        End Try
+        Assert.Contains(messages, Function(m) m.Contains("au maximum 1 poste(s) de caisse"))
+        Dim idMag As Integer = CInt(Sa("SELECT id FROM FournMag WHERE raison_sociale = @p0 AND type = 2", nom))
+        Assert.Equal(idMag, CInt(Sa("SELECT idMag FROM Poste WHERE description = @p0", caisse)))
+        Assert.Equal(CInt(Sa("SELECT COUNT(*) FROM Article")), CInt(Sa("SELECT COUNT(*) FROM StockMag WHERE idMag = @p0", idMag)))
+        Assert.Equal(1, CInt(Sa("SELECT COUNT(*) FROM magView v JOIN Poste p ON p.id = v.idPoste WHERE p.description = @p0 AND v.idMag = @p1", caisse, idMag)))
+        Assert.True(serverMgr.UserExists(Db, caisse))
+    End Sub
+
+    <Fact>
+    Public Sub J001_23_ExportComptableSavesTheAccountOfAShopAndReadsItBack()
+        Dim m As Integer = AddMag()
+        Menu(Of frmExportComptable)("mnuOptExportComptable_Click", Sub(w) Cash(w, m, 531000))
+        Assert.Equal(531000, CInt(Sa("SELECT numCompte FROM OptCompta WHERE idMag = @p0 AND cle = 'esp'", m)))
+        Dim shown As Object = Nothing
+        Menu(Of frmExportComptable)("mnuOptExportComptable_Click", Sub(w) shown = Cash(w, m, Nothing))
+        Assert.Equal(531000, CInt(shown))
+    End Sub
+
+    ''' <summary>Compte « Espèces » (ligne 3) du magasin idMag dans la grille de frmExportComptable, remplacé par v s'il est donné.</summary>
+    Private Shared Function Cash(ByVal w As Form, ByVal idMag As Integer, ByVal v As Object) As Object
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgExport"), C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim c As Integer = Enumerable.Range(2, g.Cols.Count - 2).First(Function(j) CInt(g(1, j)) = idMag)
+        If v IsNot Nothing Then g(3, c) = v
+        Return g(3, c)
+    End Function
+
+    <Fact>
+    Public Sub J001_26_OptionsSavesAVatRateAndShowsItAgain()
+        Dim id As Integer = CInt(Sa("SELECT MIN(id) FROM TVA")), old As Decimal = CDec(Sa("SELECT TVA FROM TVA WHERE id = @p0", id))
+        Dim taux As Decimal = If(old = 19.6D, 19.7D, 19.6D)
+        cleanup.Add(Sub() Sa("UPDATE TVA SET TVA = @p1 WHERE id = @p0", id, old))
+        Dim shown As Object = Nothing
+        Menu(Of frmOptions)("mnuPrefs_Click", Sub(w) Vat(w, id, taux))
+        Assert.Equal(taux, CDec(Sa("SELECT TVA FROM TVA WHERE id = @p0", id)))
+        Menu(Of frmOptions)("mnuPrefs_Click", Sub(w) shown = Vat(w, id, Nothing))
+        Assert.Equal(taux, CDec(shown))
+    End Sub
+
+    ''' <summary>Taux de la ligne id de la grille TVA de frmOptions, remplacé par v s'il est donné.</summary>
+    Private Shared Function Vat(ByVal w As Form, ByVal id As Integer, ByVal v As Object) As Object
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgTVA"), C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim r As Integer = Enumerable.Range(1, g.Rows.Count - 1).First(Function(i) g(i, "id") IsNot Nothing AndAlso CInt(g(i, "id")) = id)
+        If v IsNot Nothing Then g(r, "TVA") = v
+        Return g(r, "TVA")
     End Function
 
     <Fact>
@@ -117,7 +206,7 @@ Public Class AdminOptionsTests
 
     <Fact>
     Public Sub J001_25_AccessStoresFourPasswordsThatLogInAtTheirLevels()
-        cleanup.Add("DELETE FROM Access WHERE level > 1")
+        cleanup.Add(Sub() Sa("DELETE FROM Access WHERE level > 1"))
         Menu(Of frmAccess)("mnuAccess_Click", Sub(w)
                                                   w.Controls.Find("tbPass2", True)(0).Text = "mod2"
                                                   w.Controls.Find("tbPass3", True)(0).Text = "cre3"
@@ -140,7 +229,7 @@ Public Class AdminOptionsTests
         Assert.Equal(slBase.AccessLevel.admin, ar.GetLevel)
     End Sub
 
-    <Fact(Skip:="Passe seul ; dans la suite complète le poste ou le magasin ajouté manque à la grille (état laissé par une autre classe, non trouvé)")>
+    <Fact>
     Public Sub J001_21_CaisseFilterSavesTheTicksAndEachTillSeesItsShop()
         Dim m1 As Integer = AddMag(), m2 As Integer = AddMag()
         Dim till As Integer = AddPoste(m1, Nothing), det As Integer = AddPoste(DBNull.Value, Nothing)
@@ -150,11 +239,23 @@ Public Class AdminOptionsTests
         Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0", det)))
     End Sub
 
-    <Fact(Skip:="Passe seul ; dans la suite complète le poste ou le magasin ajouté manque à la grille (état laissé par une autre classe, non trouvé)")>
+    <Fact>
     Public Sub J001_22_DetailFilterSavesTheTicksOfDetailPostes()
         Dim m1 As Integer = AddMag(), det As Integer = AddPoste(DBNull.Value, Nothing)
         Menu(Of frmDetailFilter)("mnuPosteFilter_Click", Sub(w) Tick(w, det, m1))
         Assert.Equal(1, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag = @p1", det, m1)))
+    End Sub
+
+    <Fact>
+    Public Sub J001_22_DoubleClickOnAPosteTicksEveryShopOfItsRow()
+        Dim m1 As Integer = AddMag(), m2 As Integer = AddMag(), det As Integer = AddPoste(DBNull.Value, Nothing)
+        Menu(Of frmDetailFilter)("mnuPosteFilter_Click", Sub(w)
+                                                             Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgResult"), C1.Win.C1FlexGrid.C1FlexGrid)
+                                                             g.Row = Enumerable.Range(2, g.Rows.Count - 2).First(Function(i) CInt(g(i, 1)) = det) : g.Col = 0
+                                                             GetType(frmPosteFilter).GetMethod("fgResult_DoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(w, {g, EventArgs.Empty})
+                                                         End Sub)
+        Assert.Equal(2, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag IN (@p1, @p2)", det, m1, m2)))
+        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag NOT IN (SELECT id FROM FournMag WHERE type = 2)", det)))
     End Sub
 
     Private Shared Sub Tick(ByVal w As Form, ByVal idPoste As Integer, ByVal idMag As Integer)

@@ -20,8 +20,12 @@ Public Class AdminTests
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private ReadOnly served As New HashSet(Of Form)
     Private Shared ReadOnly Bin As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly savedSel As slCommun.cMagSel = slCommun.defs.gMagSelector, savedOpt As slCommun.cGlobalOptions = slCommun.defs.gGlobalOptions
+    Private ReadOnly savedPr As slCommun.cPrixReventeMgr = slCommun.defs.gPrixReventeMgr, savedPoste As slBase.cPoste = slBase.defs.MyPoste
 
     Public Sub New()
+        ' frmAdmin refait la liste des magasins du test (sinon celle d'un test précédent, sans ses magasins)
+        slCommun.defs.gMagSelector = Nothing : slBase.defs.MyPoste = Nothing
         Dim osqlDir As String = Path.GetFullPath(Path.Combine(Bin, "..", "stubs", "osql"))
         Dim p As String = Environment.GetEnvironmentVariable("PATH")
         If Not p.Contains(osqlDir) Then Environment.SetEnvironmentVariable("PATH", p & Path.PathSeparator & osqlDir)
@@ -38,6 +42,8 @@ Public Class AdminTests
         timer.Stop()
         If f IsNot Nothing Then f.Dispose()
         gTxMgr.Disconnect()
+        slCommun.defs.gMagSelector = savedSel : slCommun.defs.gGlobalOptions = savedOpt
+        slCommun.defs.gPrixReventeMgr = savedPr : slBase.defs.MyPoste = savedPoste
     End Sub
 
     Private Shared Function Sa(ByVal base As String, ByVal sql As String, ParamArray v() As Object) As Object
@@ -211,9 +217,11 @@ Public Class AdminTests
         gDBConfigMgr.database = Db
     End Sub
 
-    <Fact(Skip:="Passe seul ; dans la suite complète BackupPoste1 n'est pas un poste existant (état laissé par une autre classe, non trouvé)")>
+    <Fact>
     Public Sub J001_11_BackupOptionsAreSavedPerDatabase()
-        If CInt(Sa(Db, "SELECT COUNT(*) FROM Poste")) = 0 Then Sa(Db, "INSERT INTO Poste (description) VALUES ('Sauvegarde')")
+        ' le poste de transfert n'est proposé (et enregistré) que s'il existe un magasin
+        Dim mag As Integer = CInt(Sa(Db, "INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT SCOPE_IDENTITY()", TestDb.Uniq("Svg")))
+        Dim poste As Integer = CInt(Sa(Db, "INSERT INTO Poste (description) VALUES (@p0); SELECT SCOPE_IDENTITY()", TestDb.Uniq("Svg")))
         SaveSetting("Syvoza", "DB" & Db, "BackupPoste1", "99999")
         OpenAdmin()
         other = Function(w)
@@ -223,14 +231,17 @@ Public Class AdminTests
                     CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
                     Return True
                 End Function
+        Dim first As Object = Nothing
         Try
             Menu("mnuDBBackupOptions_Click")
+            first = Sa(Db, "SELECT TOP 1 id FROM Poste ORDER BY description")
         Finally
             Sa("master", "ALTER DATABASE " & Db & " SET RECOVERY FULL") ' sans sauvegarde du journal, la base passe en mode simple
+            Sa(Db, "DELETE FROM filterMag WHERE id = @p0; DELETE FROM FournMag WHERE id = @p0; DELETE FROM Poste WHERE id = @p1", mag, poste)
         End Try
         Assert.Equal("7", GetSetting("Syvoza", "DB" & Db, "NbrSauvegarde", ""))
         Assert.Equal("False", GetSetting("Syvoza", "DB" & Db, "BackupLog", ""))
-        Assert.Equal(1, CInt(Sa(Db, "SELECT COUNT(*) FROM Poste WHERE id = @p0", CInt(GetSetting("Syvoza", "DB" & Db, "BackupPoste1", "0")))))
+        Assert.Equal(CStr(first), GetSetting("Syvoza", "DB" & Db, "BackupPoste1", "")) ' 99999 n'existe pas : le premier poste
     End Sub
 
     <Fact>

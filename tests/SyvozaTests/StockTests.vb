@@ -707,6 +707,158 @@ Public Class StockTests
         Assert.Equal(2, gMagSelector.SelectedElemCount)
     End Sub
 
+    ''' <summary>Aperçu avant impression : ses pages sont rendues (nombre dans pages, titre dans titles) puis il est fermé, avec la boite « No printers are installed. » de Mono.</summary>
+    Private Shared Function Preview(ByVal pages As List(Of Integer), Optional ByVal titles As List(Of String) = Nothing) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If TypeOf f Is ProgressWindow Then Return True
+                   Dim p As PrintPreviewDialog = Application.OpenForms.OfType(Of PrintPreviewDialog)().LastOrDefault()
+                   If p Is Nothing Then Return False
+                   For Each b As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList()
+                       b.Close()
+                   Next
+                   If f IsNot p Then Return True
+                   ' Après la fermeture de la boite de Mono, dans la boucle de l'aperçu.
+                   p.BeginInvoke(New MethodInvoker(Sub()
+                        Try
+                            Dim doc As Drawing.Printing.PrintDocument = p.Document, fl As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                            doc.GetType.GetMethod("OnBeginPrint", fl).Invoke(doc, New Object() {New Drawing.Printing.PrintEventArgs})
+                            Dim n As Integer, e As Drawing.Printing.PrintPageEventArgs
+                            Using bmp As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(bmp)
+                                Do
+                                    e = New Drawing.Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), Nothing)
+                                    doc.GetType.GetMethod("OnPrintPage", fl).Invoke(doc, New Object() {e})
+                                    n += 1
+                                Loop While e.HasMorePages AndAlso n < 100
+                            End Using
+                            pages.Add(n)
+                            If titles IsNot Nothing Then titles.Add(p.Text & If(CBool(GetType(Drawing.Printing.PageSettings).GetField("landscape", fl).GetValue(doc.DefaultPageSettings)), " (paysage)", ""))
+                        Catch ex As Exception
+                            If uiError Is Nothing Then uiError = ex
+                        End Try
+                        p.Close()
+                    End Sub))
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>J-005-12 : l'impression détaillée du stock en commande passe par l'aperçu avec la grille trouvée.</summary>
+    <Fact>
+    Public Sub StockCom_ImpressionDetaillee()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, m1)
+        NewCommande(fourn, m1, arts, 5, 3)
+        SelectMags(m1)
+        Dim pages As New List(Of Integer)
+        Using frm As New frmStockComRecherche
+            Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                          Click(f, "btSearch")
+                          Click(f, "btPrintDetail")
+                          Assert.True(CBool(Grid(f)(Grid(f).Rows.Fixed, 18)), "ligne non marquée imprimée par le détail")
+                         End Sub, Preview(pages))
+        End Using
+        Assert.Equal(1, pages.Count)
+        Assert.True(pages(0) >= 1)
+    End Sub
+
+    ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, la plus grosse commande d'abord.</summary>
+    <Fact>
+    Public Sub StockCom_RepartitionClients_Graphique()
+        Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), c1 As Integer = NewFournMag(3), c2 As Integer = NewFournMag(3), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, dep)
+        NewCommande(c1, dep, {arts(0)}, 1, 1)
+        NewCommande(c2, dep, arts, 3, 2)
+        Dim n1 As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", c1)), n2 As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", c2))
+        Dim oldDepot As Integer = gGlobalOptions.IdDepot
+        gGlobalOptions.IdDepot = dep
+        gCliMagSelector = New cCliMagSel
+        Dim points As New List(Of String)
+        Try
+            SelectMags(dep)
+            Using frm As New frmRepartStockComGC
+                Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                           Click(f, "btSearch")
+                           Click(f, "btGraph")
+                          End Sub, Function(d)
+                              If Not TypeOf d Is frmGraph Then Return False
+                              Dim ug As ucGraph = Ctl(Of ucGraph)(d, "ucGraph1")
+                              For i As Integer = 0 To ug.PointCount(0) - 1
+                               points.Add(ug.GetPoint(0, i))
+                              Next
+                              d.Close()
+                              Return True
+                             End Function)
+            End Using
+        Finally
+            gGlobalOptions.IdDepot = oldDepot
+        End Try
+        Assert.Equal(2, points.Count)
+        Assert.StartsWith(n2 & " : 0,86", points(0))
+        Assert.StartsWith(n1 & " : 0,14", points(1))
+    End Sub
+
+    ''' <summary>J-005-19 : impression des seuils d'un modèle depuis leur détail couleur × taille.</summary>
+    <Fact>
+    Public Sub Seuils_ConsultationDuModele_Impression()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 3, m1)
+        SelectMags(m1)
+        Dim pages As New List(Of Integer), titles As New List(Of String), pv As Func(Of Form, Boolean) = Preview(pages, titles)
+        Using frm As New frmSeuilSaisie
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Click(f, "btSearch")
+                        Zoom(f, Grid(f).Rows.Fixed)
+                       End Sub, Function(d)
+                           If pv(d) Then Return True
+                           If Not TypeOf d Is frmSeuilConsult Then Return False
+                           Click(d, "btPrint")
+                           d.Close()
+                           Return True
+                          End Function)
+        End Using
+        Assert.Equal(1, pages.Count)
+        Assert.True(pages(0) >= 1)
+        Assert.Equal("Impression des seuils (paysage)", titles(0))
+    End Sub
+
+    ''' <summary>J-002-50 : remise à zéro des seuils de niveau 2 depuis Détail, pour le magasin choisi seulement.</summary>
+    <Fact>
+    Public Sub Seuils_RemiseAZero_DepuisDetail()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 1, m1, m2)
+        Sql("UPDATE StockMag SET alarm1 = 1, alarm2 = 2, alarm3 = 3 WHERE idArt IN (@p0, @p1)", arts(0), arts(1))
+        gMagSelector = New cMagSel
+        ' Le gestionnaire du ruban ne se sert pas de la fenêtre : il est appelé sans la construire.
+        Dim det As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Syvoza.Detail.frmDetail))
+        GC.SuppressFinalize(det)
+        lastMessage = Nothing
+        Using OnEach(Sub(f)
+                  If IsMessage(f) Then Return
+                  If f.GetType.Name = "frmChkList" Then
+                   Dim lb As CheckedListBox = Ctl(Of CheckedListBox)(f, "lstItems")
+                   For k As Integer = 0 To lb.Items.Count - 1
+                    lb.SetItemChecked(k, CType(lb.Items(k), cListItem).ID = m1)
+                   Next
+                   Click(f, "btOK")
+                  ElseIf TypeOf f Is frmList Then
+                   Dim lb As ListBox = f.Controls.OfType(Of ListBox)().First()
+                   For k As Integer = 0 To lb.Items.Count - 1
+                    If CInt(CType(lb.Items(k), cListItem).ID) = 2 Then lb.SelectedIndex = k
+                   Next
+                   f.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                  Else
+                   f.Close()
+                  End If
+                 End Sub)
+            det.GetType.GetMethod("cmd_StockSeuilRAZ_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(det, New Object() {Nothing, EventArgs.Empty})
+        End Using
+        Assert.Null(uiError)
+        Assert.Contains("2", lastMessage)
+        For Each a As Long In arts
+            Assert.Equal("1/0/3", Alarm(1, a, m1) & "/" & Alarm(2, a, m1) & "/" & Alarm(3, a, m1))
+            Assert.Equal("1/2/3", Alarm(1, a, m2) & "/" & Alarm(2, a, m2) & "/" & Alarm(3, a, m2))
+        Next
+    End Sub
+
     ''' <summary>Colonne de la grille qui contient text sur une ligne de données (0 sinon).</summary>
     Private Shared Function RealCol(ByVal f As Form, ByVal text As String) As Integer
         Dim g As C1FlexGrid = Grid(f)

@@ -1,0 +1,393 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports C1.Win.C1FlexGrid
+Imports Syvoza.slBase
+Imports Syvoza.slConnect
+Imports Syvoza.slCommun
+Imports Syvoza.Detail
+Imports Xunit
+
+''' <summary>Part 002 (Syvoza.Detail) : tableau de bord, réassort, fidélité, inventaire, messages et options, sur la base de test.</summary>
+Public Class Detail2Tests
+    Implements IDisposable
+
+    Private ReadOnly idMag As Integer
+    Private ReadOnly savedPoste As cPoste = slBase.defs.MyPoste
+    Private ReadOnly savedMagSel As cMagSel = gMagSelector
+    Private ReadOnly savedRights As cAccessRightsMgr = slBase.defs.gAccessRights
+    Private ReadOnly savedGlobal As cGlobalOptions = gGlobalOptions
+    Private ReadOnly savedAdminOpt As cBaseAdminOptMgr = gAdminOptMgr
+    Private ReadOnly savedOptMgr As cDetailOptMgr = Detail.defs.gDetailOptMgr
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+        commandLineServerName = "127.0.0.1"
+        commandLineDatabaseName = "DetailTest"
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Assert.True(gTxMgr.Login("Admin"))
+        idMag = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", Uniq("Det2"))
+        gMagSelector = New cMagSel
+        gMagSelector.MonoSelection = idMag
+        gGlobalOptions = New cGlobalOptions
+        Dim ar As New cAccessRightsMgr
+        ar.ChangePassword(AccessLevel.admin, "adm")
+        Assert.True(ar.ChangeLevel("adm"))
+        slBase.defs.gAccessRights = ar
+        gAdminOptMgr = New cDetailAdminOptMgr(0)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        slBase.defs.MyPoste = savedPoste
+        gMagSelector = savedMagSel
+        slBase.defs.gAccessRights = savedRights
+        gGlobalOptions = savedGlobal
+        gAdminOptMgr = savedAdminOpt
+        Detail.defs.gDetailOptMgr = savedOptMgr
+        gTxMgr.Disconnect()
+    End Sub
+
+    Private Shared Function NewId(ByVal text As String, ByVal ParamArray args() As Object) As Integer
+        Return CInt(Sql(text & "; SELECT CAST(SCOPE_IDENTITY() AS int)", args))
+    End Function
+
+    ''' <summary>Session de caisse du jour du magasin, un ticket payé en espèces par montant.</summary>
+    Private Function NewCaisse(ByVal ParamArray montants() As Double) As Integer
+        Dim idCaisse As Integer = NewId("INSERT INTO Caisse (idMag, date, closed) VALUES (@p0, @p1, 0)", idMag, Today)
+        AddTickets(idCaisse, montants)
+        Return idCaisse
+    End Function
+
+    Private Shared Sub AddTickets(ByVal idCaisse As Integer, ByVal ParamArray montants() As Double)
+        For Each m As Double In montants
+            Dim idTicket As Integer = NewId("INSERT INTO Ticket (idCaisse, optionTicket) VALUES (@p0, 0)", idCaisse)
+            Sql("INSERT INTO TicketReglement (idTicket, idTypeRegl, montant) VALUES (@p0, 1, @p1)", idTicket, m)
+        Next
+    End Sub
+
+    ''' <summary>Article d'un nouveau modèle (code unique) ; rend son code.</summary>
+    Private Shared Function NewArticle(ByVal nomMod As String) As Long
+        Dim idMod As Integer = NewId("INSERT INTO Model (nom) VALUES (@p0)", nomMod)
+        Dim id As Long = 900000000000L + CLng(New Random().Next(1, Integer.MaxValue))
+        Sql("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", id, idMod)
+        Return id
+    End Function
+
+    Private Shared Sub Press(ByVal o As Object, ByVal handler As String)
+        o.GetType.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Timer qui lit puis ferme chaque message affiché (Oui, sinon OK).</summary>
+    Private Shared Function CloseBoxes(ByVal messages As List(Of String)) As Timer
+        Dim boxes As New Timer With {.Interval = 100}
+        AddHandler boxes.Tick, Sub()
+            For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
+                messages.Add(SlBaseTests.Ctl(Of Label)(box, "lblMessage").Text)
+                Dim yes = SlBaseTests.Ctl(Of Button)(box, "bt1")
+                If yes.Visible Then yes.PerformClick() Else SlBaseTests.Ctl(Of Button)(box, "bt2").PerformClick()
+            Next
+        End Sub
+        boxes.Start()
+        Return boxes
+    End Function
+
+    ''' <summary>Agit sur chaque fenêtre de type T qui s'ouvre, puis la ferme si elle est encore ouverte (un timer par type : il tourne pendant la boucle modale d'un autre).</summary>
+    Private Shared Function OnEach(Of T As Form)(ByVal act As Action(Of T)) As Timer
+        Return SlBaseTests.OnEachDialog(Sub(d)
+            If Not TypeOf d Is T Then Return
+            Try
+                act(CType(d, T))
+            Finally
+                If d.Visible Then d.Close()
+            End Try
+        End Sub)
+    End Function
+
+    ''' <summary>Lignes de données dont la colonne col vaut v.</summary>
+    Private Shared Function RowsWhere(ByVal g As C1FlexGrid, ByVal col As Integer, ByVal v As Object) As List(Of Integer)
+        Return Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(r) Equals(CStr(g(r, col)), CStr(v))).ToList()
+    End Function
+
+    ' J-002-55
+    <Fact>
+    Public Sub CaisseTB_ShowsTodaysTakings_F5Refreshes_GridModeIsKept()
+        Dim idCaisse As Integer = NewCaisse(20, 7)
+        Dim f As New frmCaisseTB
+        Dim saved As String = gDialogOptMgr.GetOption(f, "GridView", "False")
+        gDialogOptMgr.SetOption(f, "GridView", "False")
+        Try
+            f.Show()
+            Application.DoEvents()
+            Assert.True(SlBaseTests.Ctl(Of Control)(f, "ucCaisseTBGraph1").Visible)
+            Assert.False(SlBaseTests.Ctl(Of Control)(f, "pnlGrid").Visible)
+            Assert.Contains(Today.ToShortDateString, f.Text)
+            Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
+            Dim r As Integer = RowsWhere(g, 5, idMag).Single()
+            Assert.Equal(27D, CDec(g(r, 1)))
+            AddTickets(idCaisse, 10)
+            GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {New KeyEventArgs(Keys.F5)})
+            r = RowsWhere(g, 5, idMag).Single()
+            Assert.Equal(37D, CDec(g(r, 1)))
+            Assert.Equal(3, CInt(g(r, 3)))
+            SlBaseTests.Ctl(Of Button)(f, "btSwitchToGrid").PerformClick()
+            Assert.True(SlBaseTests.Ctl(Of Control)(f, "pnlGrid").Visible)
+            f.Close()
+            Assert.Equal("True", gDialogOptMgr.GetOption(f, "GridView", ""))
+            Using again As New frmCaisseTB
+                again.Show()
+                Assert.True(SlBaseTests.Ctl(Of Control)(again, "pnlGrid").Visible)
+                Assert.False(SlBaseTests.Ctl(Of Control)(again, "ucCaisseTBGraph1").Visible)
+                again.Close()
+            End Using
+        Finally
+            f.Dispose()
+            gDialogOptMgr.SetOption(f, "GridView", saved)
+        End Try
+    End Sub
+
+    ' J-002-56
+    <Fact>
+    Public Sub Reassort_ListsTodaysSoldArticles_WithDepotStock()
+        Dim idDepot As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", Uniq("Depot"))
+        Dim arts As Long() = {NewArticle(Uniq("Pull")), NewArticle(Uniq("Jupe"))}
+        For Each a In arts
+            Dim idMod As Integer = CInt(Sql("SELECT idMod FROM Article WHERE id = @p0", a))
+            Sql("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite) VALUES (@p0, @p1, @p2, 0, 0, @p3, 10, 25, 2)", idMag, a, idMod, Today)
+        Next
+        Sql("INSERT INTO StockMag (idArt, idMag, quantite) VALUES (@p0, @p1, 4), (@p0, @p2, 9)", arts(0), idMag, idDepot)
+        gGlobalOptions.IdDepot = idDepot
+        Dim codes As New List(Of Long), sold As New List(Of Integer), stock As New List(Of Object), depot As New List(Of Object), depotShown As Boolean
+        Using f As New frmReassort, opener = OnEach(Of frmReassort)(Sub(dlg)
+                Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
+                range.StartDate(Today) : range.EndDate(Today)
+                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                SlBaseTests.Ctl(Of CheckBox)(dlg, "chkShowDepot").Checked = True
+                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    If g(r, frmReassort.colDef.idArt) Is Nothing OrElse Not IsNumeric(g(r, frmReassort.colDef.idArt)) Then Continue For
+                    codes.Add(CLng(g(r, frmReassort.colDef.idArt))) : sold.Add(CInt(g(r, frmReassort.colDef.qte)))
+                    stock.Add(g(r, frmReassort.colDef.qteStock)) : depot.Add(g(r, frmReassort.colDef.stockDepot))
+                Next
+                depotShown = g.Cols(frmReassort.colDef.stockDepot).Visible
+                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+            End Sub)
+            f.ShowDialog()
+        End Using
+        Assert.True(depotShown)
+        Assert.Equal(arts.OrderBy(Function(a) a), codes)
+        Assert.Equal({2, 2}, sold.ToArray())
+        Dim i0 As Integer = codes.IndexOf(arts(0))
+        Assert.Equal(4, CInt(stock(i0)))
+        Assert.Equal(9, CInt(depot(i0)))
+        Assert.Equal(0, CInt(depot(1 - i0)))
+    End Sub
+
+    ' J-002-76
+    <Fact>
+    Public Sub FidelRecherche_ByCreationDate_AddsFoundCardsToPrintList()
+        Dim created As Date = New Date(1900, 1, 1).AddDays(New Random().Next(0, 18000))
+        Dim nom As String = Uniq("F").Substring(0, 11)
+        Dim ids As New List(Of Integer)
+        For Each p In {"Anne", "Paul"}
+            Dim id As Integer = CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel"))
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, ville, dateCreation) VALUES (@p0, @p1, 2, @p2, @p3, 'Lyon', @p4)", id, idMag, nom, p, created)
+            ids.Add(id)
+        Next
+        Dim messages As New List(Of String), found As New List(Of Integer), names As New List(Of String)
+        Dim counts As New List(Of Integer)
+        Try
+            Using f As New frmFidelRecherche, boxes = CloseBoxes(messages),
+                dates = OnEach(Of frmEnterDates)(Sub(d)
+                    d.StartDate = created : d.EndDate = created
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
+                    Dim count = SlBaseTests.Ctl(Of C1.Win.C1Input.C1Label)(dlg, "lblPrintCount")
+                    counts.Add(CInt(count.Value))
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                        found.Add(CInt(g(r, 0))) : names.Add(CStr(g(r, 2)))
+                    Next
+                    SlBaseTests.Ctl(Of Button)(dlg, "btPrintEtiq").PerformClick()
+                    counts.Add(CInt(count.Value))
+                    SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                End Sub)
+                f.ShowDialog()
+            End Using
+            Assert.Equal(ids, found.OrderBy(Function(i) i))
+            Assert.Contains("Mme " & nom & " Anne", names)
+            Assert.Equal(counts(0) + 2, counts(1))
+            Assert.Equal("2 cartes de fidélité ont été ajoutées à la liste d'impression", messages.Single())
+            Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM FidelPrintQueue WHERE opt = @p0 AND idFidel IN (@p1, @p2)", CInt(EtiqPrintOpt.EtiqFidel), ids(0), ids(1))))
+        Finally
+            Sql("DELETE FROM FidelPrintQueue WHERE idFidel IN (@p0, @p1); DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
+        End Try
+    End Sub
+
+    ' J-002-88
+    <Fact>
+    Public Sub InventDetail_ShowsTheLogWithItsVariances()
+        Dim art As Long = NewArticle(Uniq("Veste"))
+        Dim desc As String = Uniq("Inventaire ")
+        Dim idLog As Integer = NewId("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, @p1, @p2)", idMag, Today, desc)
+        Sql("INSERT INTO InventLogDetail (idLog, idArt, ecart) VALUES (@p0, @p1, -3), (@p0, 0, 5)", idLog, art)
+        Dim labels As New List(Of String), lines As New List(Of String)
+        Using f As New frmInventDetail, opener = OnEach(Of frmInventDetail)(Sub(dlg)
+                Dim until As Date = Now.AddSeconds(10)
+                While Now < until AndAlso SlBaseTests.Ctl(Of Label)(dlg, "lblDesc").Text <> desc
+                    Application.DoEvents() : Threading.Thread.Sleep(20)
+                End While
+                For Each n In {"lblMag", "lblDesc"}
+                    labels.Add(SlBaseTests.Ctl(Of Label)(dlg, n).Text)
+                Next
+                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    lines.Add(String.Join("|", g(r, 0), g(r, 1), g(r, 2)))
+                Next
+                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+            End Sub)
+            f.ShowDialog(idLog)
+        End Using
+        Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag)), labels(0))
+        Assert.Equal(desc, labels(1))
+        Assert.Equal(3, lines.Count)
+        Assert.Contains(lines, Function(l) l.StartsWith(art & "|") AndAlso l.EndsWith("|-3"))
+        Assert.EndsWith("|2", lines.Last())
+    End Sub
+
+    ' J-002-84
+    <Fact>
+    Public Sub Messages_ReadMarksTheMessageRead_AndReplyGoesToTheSender()
+        Dim idMe As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", Uniq("Bureau"))
+        Dim idFrom As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", Uniq("Caisse"))
+        Dim title As String = Uniq("Stock ")
+        Dim idMsg As Integer = NewId("INSERT INTO Message (idPosteDest, idPosteSend, title, message) VALUES (@p0, @p1, @p2, 'Recompter les pulls')", idMe, idFrom, title)
+        slBase.defs.MyPoste = New cPoste With {.PosteId = idMe}
+        Dim text As String = Nothing
+        Dim main As New frmDetail
+        Try
+            main.GetType.GetProperty("myTransferMgr", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, New cTransferMgr("127.0.0.1", ""))
+            Using reply = OnEach(Of frmMessageCreate)(Sub(d)
+                    SlBaseTests.Ctl(Of TextBox)(d, "tbMessage").Text = "C'est fait"
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                opener = OnEach(Of frmMessage)(Sub(dlg)
+                    Dim lv = SlBaseTests.Ctl(Of ListView)(dlg, "lvMessages")
+                    lv.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(2).Text = title).Selected = True
+                    text = SlBaseTests.Ctl(Of TextBox)(dlg, "tbMessage").Text
+                    SlBaseTests.Ctl(Of Button)(dlg, "btReply").PerformClick()
+                    SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                End Sub)
+                Press(main, "cmd_ToolsMail_Click")
+            End Using
+        Finally
+            main.Dispose()
+        End Try
+        Assert.Equal("Recompter les pulls", text)
+        Assert.True(CBool(Sql("SELECT lu FROM Message WHERE id = @p0", idMsg)))
+        Assert.Equal("RE: " & title, CStr(Sql("SELECT title FROM Message WHERE idPrevMessage = @p0 AND idPosteDest = @p1 AND idPosteSend = @p2", idMsg, idFrom, idMe)))
+    End Sub
+
+    ''' <summary>Options de Détail : réglages Syvoza\Detail2 de la machine, configuration du poste et style d'affichage des filtres remis comme avant.</summary>
+    Private Shared Sub WithSavedOptions(ByVal body As Action)
+        Dim reg = GetAllSettings("Syvoza", "Detail2")
+        Dim saved = {"DetailConfig", "DetailConfig2"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
+        Dim style As Font = slStVt.Utils.DisplayStyle
+        Try
+            body()
+        Finally
+            slStVt.Utils.DisplayStyle = style
+            For Each kv In saved
+                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
+            Next
+            If GetAllSettings("Syvoza", "Detail2") IsNot Nothing Then DeleteSetting("Syvoza", "Detail2")
+            If reg IsNot Nothing Then
+                For i As Integer = 0 To reg.GetLength(0) - 1
+                    SaveSetting("Syvoza", "Detail2", reg(i, 0), reg(i, 1))
+                Next
+            End If
+        End Try
+    End Sub
+
+    ' J-002-80, J-002-81
+    <Fact>
+    Public Sub Options_ImageDirectoryMustExist_ThenOptionsAreSaved()
+        Dim name As String = Uniq("Poste")
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", name)
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Uniq("img"))
+        IO.Directory.CreateDirectory(dir)
+        Dim messages As New List(Of String), stillOpen As Boolean
+        WithSavedOptions(Sub()
+            slBase.defs.MyPoste = New cPoste With {.PosteId = idPoste, .PosteName = name}
+            Detail.defs.gDetailOptMgr = New cDetailOptMgr With {.PosteId = idPoste}
+            gDateShortcutMgr.Initialize()
+            Dim main As New frmDetail
+            Try
+                Using boxes = CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
+                        Dim tb = SlBaseTests.Ctl(Of TextBox)(dlg, "tbImageDir")
+                        tb.Text = dir & "-absent"
+                        SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                        stillOpen = dlg.Visible
+                        tb.Text = dir
+                        SlBaseTests.Ctl(Of CheckBox)(dlg, "chkHidePrintFourn").Checked = True
+                        SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                    End Sub)
+                    Press(main, "cmd_ToolsConfig_Click")
+                End Using
+                Assert.Contains(name, main.Text)
+            Finally
+                main.Dispose()
+            End Try
+            Assert.True(stillOpen)
+            Assert.Equal("Le répertoire de stockage des images « " & dir & "-absent » est introuvable, veuillez le corriger", messages.Single())
+            Assert.Equal(dir, slBase.defs.MyPoste.ImageDirectory)
+            Assert.True(slBase.defs.MyPoste.HideFournOnPrint)
+            Assert.Equal(idPoste, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
+        End Sub)
+        IO.Directory.Delete(dir)
+    End Sub
+
+    ''' <summary>Première fenêtre de la liste des fenêtres ouvertes qui refuse Application.Exit : la fermeture de l'application s'arrête là.</summary>
+    Private Class frmExitGuard
+        Inherits Form
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            e.Cancel = e.CloseReason = CloseReason.ApplicationExitCall
+        End Sub
+    End Class
+
+    ' J-002-81
+    <Fact>
+    Public Sub Options_FirstAssignment_MarksThePosteAssigned_AndKeepsItsId()
+        Dim name As String = Uniq("Poste")
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 0)", name)
+        Dim messages As New List(Of String)
+        Dim openForms = CType(GetType(ReadOnlyCollectionBase).GetProperty("InnerList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Application.OpenForms), ArrayList)
+        WithSavedOptions(Sub()
+            slBase.defs.MyPoste = New cPoste With {.PosteId = 0}
+            Detail.defs.gDetailOptMgr = New cDetailOptMgr
+            Dim main As New frmDetail
+            Using guard As New frmExitGuard
+                openForms.Insert(0, guard)
+                Try
+                    Using boxes = CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
+                            SlBaseTests.Ctl(Of ComboBox)(dlg, "cbPoste").SelectedValue = idPoste
+                            SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                        End Sub)
+                        Press(main, "cmd_ToolsConfig_Click")
+                    End Using
+                Finally
+                    openForms.Remove(guard)
+                    main.Dispose()
+                End Try
+            End Using
+            Assert.False(gTxMgr.isConnected)
+            Assert.True(gTxMgr.Login("Admin"))
+            Assert.Equal("Redémarrez l'application pour que les modifications soient prises en compte", messages.Single())
+            Assert.Equal(idPoste, Detail.defs.gDetailOptMgr.PosteId)
+            Assert.True(CBool(Sql("SELECT assigned FROM Poste WHERE id = @p0", idPoste)))
+            Assert.Equal(idPoste, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
+        End Sub)
+    End Sub
+End Class
