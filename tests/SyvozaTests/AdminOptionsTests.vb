@@ -178,9 +178,9 @@ Public Class AdminOptionsTests
 
     <Fact>
     Public Sub J001_26_OptionsSavesAVatRateAndShowsItAgain()
-        Dim id As Integer = CInt(Sa("SELECT MIN(id) FROM TVA")), old As Decimal = CDec(Sa("SELECT TVA FROM TVA WHERE id = @p0", id))
-        Dim taux As Decimal = If(old = 19.6D, 19.7D, 19.6D)
-        cleanup.Add(Sub() Sa("UPDATE TVA SET TVA = @p1 WHERE id = @p0", id, old))
+        ' Un taux à lui : modifier une ligne existante changerait l'ordre des lignes lues sans ORDER BY par les autres classes.
+        Dim id As Integer = CInt(Sa("INSERT INTO TVA (TVA) VALUES (1.5); SELECT CAST(SCOPE_IDENTITY() AS int)")), taux As Decimal = 19.6D
+        cleanup.Add(Sub() Sa("DELETE FROM TVA WHERE id = @p0", id))
         Dim shown As Object = Nothing
         Menu(Of frmOptions)("mnuPrefs_Click", Sub(w) Vat(w, id, taux))
         Assert.Equal(taux, CDec(Sa("SELECT TVA FROM TVA WHERE id = @p0", id)))
