@@ -54,7 +54,16 @@ Namespace C1.Win.C1Ribbon
         Friend Ribbon As C1Ribbon
         Friend ReadOnly Views As New List(Of Component)
         Private _text As String, _tip As String, _en As Boolean = True, _vis As Boolean = True, _small As Image, _large As Image
+        Private _id As String
+        ''' <summary>Identifiant de l'élément ; son nom tant qu'aucun n'est donné.</summary>
         Public Property ID As String
+            Get
+                Return If(_id, Name)
+            End Get
+            Set(ByVal value As String)
+                _id = value
+            End Set
+        End Property
         Public Property Name As String
         Public Property TextImageRelation As TextImageRelation
         Public Property Text As String

@@ -86,7 +86,7 @@ Public Class AdminOptionsTests
         Next
     End Sub
 
-    ''' <summary>Ouvre la fenêtre par le menu de frmAdmin ; act la remplit puis on clique OK.</summary>
+    ''' <summary>Ouvre la fenêtre par le menu de frmAdmin ; act la remplit puis on clique OK (ou on la ferme, sans OK).</summary>
     Private Sub Menu(Of T As Form)(ByVal handler As String, ByVal act As Action(Of T))
         Dim seen As Boolean, err As Exception = Nothing
         other = Function(w)
@@ -96,7 +96,8 @@ Public Class AdminOptionsTests
                     w.BeginInvoke(Sub()
                                       Try
                                           act(CType(w, T))
-                                          If w.Visible Then CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
+                                          Dim ok As Control() = w.Controls.Find("btOK", True)
+                                          If w.Visible AndAlso ok.Length > 0 Then CType(ok(0), Button).PerformClick() Else w.Close()
                                       Catch ex As Exception
                                           err = ex : w.Close()
                                       End Try
@@ -256,6 +257,93 @@ Public Class AdminOptionsTests
                                                          End Sub)
         Assert.Equal(2, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag IN (@p1, @p2)", det, m1, m2)))
         Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag NOT IN (SELECT id FROM FournMag WHERE type = 2)", det)))
+    End Sub
+
+    <Fact>
+    Public Sub J001_20_OrderMagListsTheShopOrdersToTheDepotOnly()
+        Dim depot As Integer = AddMag(), m As Integer = AddMag(), num As String = TestDb.Uniq("C"), other As String = TestDb.Uniq("A")
+        cleanup.Add(Sub() Sa("DELETE FROM Commande WHERE numero IN (@p0, @p1)", num, other))
+        Sa("INSERT INTO Commande (idFourn, idMag, numero, dateCom) VALUES (@p0, @p1, @p2, GETDATE()), (@p1, @p0, @p3, GETDATE())", depot, m, num, other)
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        slCommun.defs.gGlobalOptions.IdDepot = depot
+        Dim shown As New List(Of String)
+        Menu(Of frmOrderMag)("mnuOrderMag_Click", Sub(w)
+                                                      Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgOrders"), C1.Win.C1FlexGrid.C1FlexGrid)
+                                                      For r As Integer = 1 To g.Rows.Count - 1
+                                                          shown.Add(g(r, "Magasin") & "|" & g(r, "Numéro"))
+                                                      Next
+                                                  End Sub)
+        Assert.Equal({"MagOpt" & m & "|" & num}, shown.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub J001_28_MessageWrittenToAPosteIsReadThereAndMarkedRead()
+        Dim dest As Integer = AddPoste(DBNull.Value, Nothing), title As String = TestDb.Uniq("Objet")
+        cleanup.Add(Sub() Sa("DELETE FROM Message WHERE idPosteDest = @p0", dest))
+        Menu(Of slCommun.frmMessageCreate)("mnuMessage_Click", Sub(w)
+                                                                   Dim cb As ComboBox = CType(w.Controls.Find("cbDest", True)(0), ComboBox)
+                                                                   cb.SelectedItem = cb.Items.Cast(Of slBase.cListItem)().First(Function(i) i.ID = dest)
+                                                                   w.Controls.Find("tbTitle", True)(0).Text = title
+                                                                   w.Controls.Find("tbMessage", True)(0).Text = "Inventaire lundi"
+                                                               End Sub)
+        Assert.False(CBool(Sa("SELECT lu FROM Message WHERE idPosteDest = @p0 AND title = @p1", dest, title)))
+        slBase.defs.MyPoste = New slBase.cPoste With {.PosteId = dest}
+        Using r As New slCommun.frmMessage
+            r.Show()
+            CType(r.Controls.Find("lvMessages", True)(0), ListView).Items(0).Selected = True
+            Assert.Equal("Inventaire lundi", r.Controls.Find("tbMessage", True)(0).Text)
+        End Using
+        Assert.True(CBool(Sa("SELECT lu FROM Message WHERE idPosteDest = @p0 AND title = @p1", dest, title)))
+    End Sub
+
+    <Fact>
+    Public Sub J001_24_TransferQueuesACheckedImageForARemotePosteThenDeletesIt()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), TestDb.Uniq("img")), img As String = TestDb.Uniq("photo") & ".jpg", desc As String = TestDb.Uniq("Dist")
+        IO.Directory.CreateDirectory(dir)
+        Using b As New Bitmap(4, 4)
+            b.Save(IO.Path.Combine(dir, img), Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim id As Integer = CInt(Sa("INSERT INTO Poste (description, distant) VALUES (@p0, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", desc))
+        cleanup.Add(Sub() Sa("DELETE FROM FileTransfer WHERE idPoste = @p0; DELETE FROM Poste WHERE id = @p0", id))
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        Dim saved As String = adminOpt.imageDirectory
+        adminOpt.imageDirectory = dir
+        cleanup.Add(Sub()
+                        adminOpt.imageDirectory = saved : IO.Directory.Delete(dir, True)
+                    End Sub)
+        Dim queued As Integer = -1
+        Menu(Of frmTransfer)("mnuTransfer_Click", Sub(w)
+                                                      Dim imgs As CheckedListBox = CType(Fld(w, "lstImages"), CheckedListBox), lp As ListBox = CType(Fld(w, "lstPostes"), ListBox)
+                                                      imgs.SetItemChecked(imgs.Items.IndexOf(img), True)
+                                                      lp.SetSelected(Enumerable.Range(0, lp.Items.Count).First(Function(i) lp.GetItemText(lp.Items(i)) = desc), True)
+                                                      CType(Fld(w, "btTransferPoste"), Button).PerformClick()
+                                                      queued = CInt(Sa("SELECT COUNT(*) FROM FileTransfer WHERE idPoste = @p0 AND fichier = @p1 AND type = 0", id, img))
+                                                      CType(Fld(w, "btDeletePoste"), Button).PerformClick()
+                                                  End Sub)
+        Assert.Equal(1, queued)
+        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM FileTransfer WHERE idPoste = @p0", id)))
+    End Sub
+
+    <Fact>
+    Public Sub J001_31_TraceConfigTellsThatTheProgramIsMissing()
+        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "traceconfig.exe")))
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        Run(f, "mnuHelpTrace_Click", Nothing, Nothing)
+        Assert.Contains(messages, Function(m) m.Contains("traceconfig.exe n'a pu être trouvé"))
+    End Sub
+
+    <Fact>
+    Public Sub J001_32_SqlTraceSendWithoutATraceFileSaysSo()
+        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "traces", "ActivityTrace.trc")))
+        Menu(Of frmSQLTrace)("mnuHelpSQLTrace_Click", Sub(w) CType(Fld(w, "btSend"), Button).PerformClick())
+        Assert.Contains(messages, Function(m) m.Contains("Impossible de trouver le fichier de trace"))
+    End Sub
+
+    <Fact>
+    Public Sub J001_34_AboutShowsTheProgramVersion()
+        Dim v As String = Nothing
+        Menu(Of slCommun.frmAbout)("mnuAbout_Click", Sub(w) v = w.Controls.Find("lblVersion", True)(0).Text)
+        Assert.Matches("^Version \d+\.\d+\.\d+$", v)
     End Sub
 
     Private Shared Sub Tick(ByVal w As Form, ByVal idPoste As Integer, ByVal idMag As Integer)

@@ -390,4 +390,168 @@ Public Class Detail2Tests
             Assert.Equal(idPoste, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
         End Sub)
     End Sub
+
+    ''' <summary>Attend la fin des travaux de fond de f (sauvegarde, panneaux).</summary>
+    Private Shared Sub WaitWorkers(ByVal f As Form)
+        Dim workers = f.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(ComponentModel.BackgroundWorker)).Select(Function(fi) CType(fi.GetValue(f), ComponentModel.BackgroundWorker)).ToList()
+        Dim until As Date = Now.AddSeconds(30)
+        While Now < until AndAlso workers.Any(Function(w) w IsNot Nothing AndAlso w.IsBusy)
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        End While
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Contrôle ou champ name de f (propriété WithEvents, sinon champ de sa classe ou de frmMain).</summary>
+    Private Shared Function Field(Of T)(ByVal f As Object, ByVal name As String) As T
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim p = f.GetType.GetProperty(name, flags)
+        If p IsNot Nothing Then Return CType(p.GetValue(f), T)
+        Return CType(If(f.GetType.GetField(name, flags), GetType(frmMain).GetField(name, flags)).GetValue(f), T)
+    End Function
+
+    ' J-002-3 à J-002-6, J-002-8, J-002-11, J-002-12
+    <Fact>
+    Public Sub Detail_Start_MenusKeysQatStyleBackupTracesAndPanelConfig()
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", Uniq("Bureau"))
+        Sql("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", idPoste, idMag)
+        NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (1, @p0)", Uniq("Fourn"))
+        NewId("INSERT INTO Categorie (nom) VALUES (@p0)", Uniq("Cat").Substring(0, 12))
+        Dim op As String = Uniq("Livraison "), hidden As String = Uniq("Purge ")
+        Sql("INSERT INTO [Log] (idMag, date, nomLieu, operation, montant, typeOp) VALUES (@p0, @p1, 'Lyon', @p2, 12.5, 1), (@p0, @p1, 'Lyon', @p3, 0, 6)", idMag, Now, op, hidden)
+        Const password As String = "det2test"
+        Sql("EXEC StoreAccess 1, @p0, 0", password)
+        Dim cfg = slConfigMgr.ConfigurationManager.Read("PanelConfig"), qat = slConfigMgr.ConfigurationManager.Read("QATConfig")
+        Dim style As C1.Win.C1Ribbon.VisualStyle = slBase.defs.gVisualStyle, main As Form = slBase.defs.mainForm
+        WithSavedOptions(Sub()
+            slConfigMgr.ConfigurationManager.Write("DetailConfig", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
+            slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
+            slConfigMgr.ConfigurationManager.Write("QATConfig", "1;0;7")
+            slBase.defs.MyPoste = Nothing
+            Dim messages As New List(Of String)
+            Dim f As New frmDetail
+            Try
+                Using boxes = CloseBoxes(messages), pass As New Timer With {.Interval = 100}
+                    AddHandler pass.Tick, Sub()
+                        For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
+                            Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
+                            If Not tb.Visible Then Continue For
+                            If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
+                                SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
+                            ElseIf tb.Text = "" Then
+                                tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                            End If
+                        Next
+                    End Sub
+                    pass.Start()
+                    f.Show()
+                    WaitWorkers(f)
+                    ' J-002-8 : base jamais sauvegardée (ou sauvegardée sur le disque de l'application)
+                    Assert.Contains(messages, Function(m) m.StartsWith("Attention, il n'y a pas eu de sauvegarde de la base depuis le") OrElse m.StartsWith("Attention, la sauvegarde de la base s'effectue sur le disque local"))
+                    ' J-002-3 : une catégorie et un fournisseur existent, le poste ne voit qu'un magasin
+                    Assert.True(Field(Of C1.Win.C1Ribbon.RibbonTab)(f, "rbTabStocks").Enabled)
+                    Assert.True(Field(Of C1.Win.C1Ribbon.RibbonTab)(f, "rbTabFiches").Enabled)
+                    Assert.False(Field(Of C1.Win.C1Ribbon.RibbonGroup)(f, "rbGrpInterneCommande").Enabled)
+                    ' J-002-4
+                    Dim key As Action(Of Keys) = Sub(k) GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {New KeyEventArgs(k)})
+                    key(Keys.F12)
+                    Assert.True(Field(Of C1.Win.C1Ribbon.RibbonTab)(f, "rbTabTools").Selected)
+                    key(Keys.F2 Or Keys.Control)
+                    Assert.True(Field(Of C1.Win.C1Ribbon.RibbonTab)(f, "rbTabTools").Selected)
+                    key(Keys.F2)
+                    Assert.True(Field(Of C1.Win.C1Ribbon.RibbonTab)(f, "rbTabFiches").Selected)
+                    Dim bar = Field(Of C1.Win.C1Ribbon.RibbonItem)(f, "RibbonConfigToolBar1")
+                    f.Width = 900
+                    Assert.False(bar.Visible)
+                    f.Width = 1100
+                    Assert.True(bar.Visible)
+                    ' J-002-5
+                    Dim q = Field(Of C1.Win.C1Ribbon.RibbonQat)(f, "RibbonQat1")
+                    Assert.Equal(New Object() {Field(Of Object)(f, "cmd_ConsOperations"), Field(Of Object)(f, "RibbonSeparator1"), Field(Of Object)(f, "cmd_CaisseTB")}, q.Items.Cast(Of Object)().ToArray())
+                    q.Items.Add(Field(Of C1.Win.C1Ribbon.RibbonItem)(f, "cmd_ToolsMail"))
+                    ' J-002-6
+                    Dim black = Field(Of C1.Win.C1Ribbon.RibbonToggleButton)(f, "Office2007BlackStyleButton")
+                    f.GetType.GetMethod("StyleButton_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {black, EventArgs.Empty})
+                    Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, f.VisualStyle)
+                    Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, slBase.defs.MyPoste.GlobalVisualStyle)
+                    Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, slBase.defs.gVisualStyle)
+                    ' J-002-11 : opérations du magasin du poste, sauf celles de type 6
+                    Dim ev = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstEvents")
+                    Dim r As Integer = RowsWhere(ev, 3, op).Single() ' colonne 0 fixe : les colonnes du SELECT commencent en 1
+                    Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag)), CStr(ev(r, 5)))
+                    Assert.Equal(12.5D, CDec(ev(r, 4)))
+                    Assert.Empty(RowsWhere(ev, 3, hidden))
+                    ' J-002-12 : onglet des infos, CA du jour ajouté, panneau des traces masqué
+                    Dim tab As Integer = -1
+                    Using opener = OnEach(Of frmPanelConfig)(Sub(dlg)
+                            tab = SlBaseTests.Ctl(Of C1.Win.C1Command.C1DockingTab)(dlg, "C1DockingTab1").SelectedIndex
+                            Dim lst = SlBaseTests.Ctl(Of CheckedListBox)(dlg, "chkLstInfos")
+                            lst.SetItemChecked(Enumerable.Range(0, lst.Items.Count).Single(Function(i) CType(lst.Items(i), cListItem).ID = 1), True)
+                            SlBaseTests.Ctl(Of CheckBox)(dlg, "chkHideTrace").Checked = True
+                            SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                        End Sub)
+                        Press(f, "cMnuConfigInfos_Click")
+                    End Using
+                    WaitWorkers(f)
+                    Assert.Equal(2, tab)
+                    Dim opt = CType(slConfigMgr.ConfigurationManager.Read("PanelConfig"), frmDetail.panelOpt)
+                    Assert.Equal("0|1", opt.m_InfoList)
+                    Assert.True(opt.m_hideTrace)
+                    Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
+                    Assert.Equal("CA de la journée", CStr(infos(1, 0)))
+                End Using
+                f.Close()
+                Assert.Equal("1;0;7;8", CStr(slConfigMgr.ConfigurationManager.Read("QATConfig")))
+            Finally
+                f.Dispose()
+                slBase.defs.gVisualStyle = style : slBase.defs.mainForm = main
+                slConfigMgr.ConfigurationManager.Write("PanelConfig", cfg)
+                slConfigMgr.ConfigurationManager.Write("QATConfig", qat)
+            End Try
+        End Sub)
+    End Sub
+
+    ' J-002-7
+    <Fact>
+    Public Sub FirstDayLaunch_DistantPoste_SyncsWhenLastRunIsADayOld()
+        Dim lastRun As String = IO.Path.Combine(Application.StartupPath, "lastRun.tmp")
+        Dim files = {lastRun, IO.Path.Combine(Application.StartupPath, "Data", "ProdFilter.xml"), IO.Path.Combine(Application.StartupPath, "Data", "ucModelFilter2.xml")}
+        Dim had = files.Select(Function(p) IO.File.Exists(p)).ToArray()
+        Dim written As Date = If(had(0), IO.File.GetLastWriteTime(lastRun), Date.MinValue)
+        Dim messages As New List(Of String)
+        Dim f As New frmDetail
+        Try
+            Dim check As Action = Sub()
+                f.GetType.GetMethod("CheckFirstDayLaunch", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+                Dim sync = Field(Of Threading.Thread)(f, "syncThread")
+                Dim until As Date = Now.AddSeconds(20)
+                While Now < until AndAlso sync IsNot Nothing AndAlso sync.IsAlive
+                    Application.DoEvents() : Threading.Thread.Sleep(20)
+                End While
+            End Sub
+            If Not had(0) Then IO.File.WriteAllText(lastRun, "")
+            Using boxes = CloseBoxes(messages)
+                IO.File.SetLastWriteTime(lastRun, Now.AddHours(-23))
+                slBase.defs.MyPoste = New cPoste With {.IsDistant = True}
+                check()
+                Assert.True(IO.File.GetLastWriteTime(lastRun) < Now.AddHours(-22))
+                IO.File.SetLastWriteTime(lastRun, Now.AddHours(-25))
+                slBase.defs.MyPoste = New cPoste With {.IsDistant = False}
+                check()
+                Assert.True(IO.File.GetLastWriteTime(lastRun) < Now.AddHours(-24))
+                slBase.defs.MyPoste = New cPoste With {.IsDistant = True}
+                check()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(messages)
+            Assert.True(IO.File.GetLastWriteTime(lastRun) > Now.AddMinutes(-1))
+            Assert.True(IO.File.GetLastWriteTime(files(1)) > Now.AddMinutes(-1))
+            Assert.True(IO.File.GetLastWriteTime(files(2)) > Now.AddMinutes(-1))
+        Finally
+            f.Dispose()
+            For i As Integer = 0 To files.Length - 1
+                If Not had(i) AndAlso IO.File.Exists(files(i)) Then IO.File.Delete(files(i))
+            Next
+            If had(0) Then IO.File.SetLastWriteTime(lastRun, written)
+        End Try
+    End Sub
 End Class
