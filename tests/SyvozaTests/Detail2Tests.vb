@@ -77,20 +77,6 @@ Public Class Detail2Tests
         o.GetType.GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, New Object() {Nothing, EventArgs.Empty})
     End Sub
 
-    ''' <summary>Timer qui lit puis ferme chaque message affiché (Oui, sinon OK).</summary>
-    Private Shared Function CloseBoxes(ByVal messages As List(Of String)) As Timer
-        Dim boxes As New Timer With {.Interval = 100}
-        AddHandler boxes.Tick, Sub()
-            For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
-                messages.Add(SlBaseTests.Ctl(Of Label)(box, "lblMessage").Text)
-                Dim yes = SlBaseTests.Ctl(Of Button)(box, "bt1")
-                If yes.Visible Then yes.PerformClick() Else SlBaseTests.Ctl(Of Button)(box, "bt2").PerformClick()
-            Next
-        End Sub
-        boxes.Start()
-        Return boxes
-    End Function
-
     ''' <summary>Agit sur chaque fenêtre de type T qui s'ouvre, puis la ferme si elle est encore ouverte (un timer par type : il tourne pendant la boucle modale d'un autre).</summary>
     Private Shared Function OnEach(Of T As Form)(ByVal act As Action(Of T)) As Timer
         Return SlBaseTests.OnEachDialog(Sub(d)
@@ -196,7 +182,7 @@ Public Class Detail2Tests
         Dim messages As New List(Of String), found As New List(Of Integer), names As New List(Of String)
         Dim counts As New List(Of Integer)
         Try
-            Using f As New frmFidelRecherche, boxes = CloseBoxes(messages),
+            Using f As New frmFidelRecherche, boxes = DetailTests.CloseBoxes(messages),
                 dates = OnEach(Of frmEnterDates)(Sub(d)
                     d.StartDate = created : d.EndDate = created
                     SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
@@ -325,7 +311,7 @@ Public Class Detail2Tests
             gDateShortcutMgr.Initialize()
             Dim main As New frmDetail
             Try
-                Using boxes = CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
+                Using boxes = DetailTests.CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
                         Dim tb = SlBaseTests.Ctl(Of TextBox)(dlg, "tbImageDir")
                         tb.Text = dir & "-absent"
                         SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
@@ -371,7 +357,7 @@ Public Class Detail2Tests
             Using guard As New frmExitGuard
                 openForms.Insert(0, guard)
                 Try
-                    Using boxes = CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
+                    Using boxes = DetailTests.CloseBoxes(messages), opener = OnEach(Of frmOptions)(Sub(dlg)
                             SlBaseTests.Ctl(Of ComboBox)(dlg, "cbPoste").SelectedValue = idPoste
                             SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
                         End Sub)
@@ -389,16 +375,6 @@ Public Class Detail2Tests
             Assert.True(CBool(Sql("SELECT assigned FROM Poste WHERE id = @p0", idPoste)))
             Assert.Equal(idPoste, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
         End Sub)
-    End Sub
-
-    ''' <summary>Attend la fin des travaux de fond de f (sauvegarde, panneaux).</summary>
-    Private Shared Sub WaitWorkers(ByVal f As Form)
-        Dim workers = f.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(ComponentModel.BackgroundWorker)).Select(Function(fi) CType(fi.GetValue(f), ComponentModel.BackgroundWorker)).ToList()
-        Dim until As Date = Now.AddSeconds(30)
-        While Now < until AndAlso workers.Any(Function(w) w IsNot Nothing AndAlso w.IsBusy)
-            Application.DoEvents() : Threading.Thread.Sleep(20)
-        End While
-        Application.DoEvents()
     End Sub
 
     ''' <summary>Contrôle ou champ name de f (propriété WithEvents, sinon champ de sa classe ou de frmMain).</summary>
@@ -430,21 +406,9 @@ Public Class Detail2Tests
             Dim messages As New List(Of String)
             Dim f As New frmDetail
             Try
-                Using boxes = CloseBoxes(messages), pass As New Timer With {.Interval = 100}
-                    AddHandler pass.Tick, Sub()
-                        For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
-                            Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
-                            If Not tb.Visible Then Continue For
-                            If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
-                                SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
-                            ElseIf tb.Text = "" Then
-                                tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
-                            End If
-                        Next
-                    End Sub
-                    pass.Start()
+                Using boxes = DetailTests.CloseBoxes(messages), pass = DetailTests.TypePassword(password)
                     f.Show()
-                    WaitWorkers(f)
+                    DetailTests.WaitWorkers(f)
                     ' J-002-8 : base jamais sauvegardée (ou sauvegardée sur le disque de l'application)
                     Assert.Contains(messages, Function(m) m.StartsWith("Attention, il n'y a pas eu de sauvegarde de la base depuis le") OrElse m.StartsWith("Attention, la sauvegarde de la base s'effectue sur le disque local"))
                     ' J-002-3 : une catégorie et un fournisseur existent, le poste ne voit qu'un magasin
@@ -491,7 +455,7 @@ Public Class Detail2Tests
                         End Sub)
                         Press(f, "cMnuConfigInfos_Click")
                     End Using
-                    WaitWorkers(f)
+                    DetailTests.WaitWorkers(f)
                     Assert.Equal(2, tab)
                     Dim opt = CType(slConfigMgr.ConfigurationManager.Read("PanelConfig"), frmDetail.panelOpt)
                     Assert.Equal("0|1", opt.m_InfoList)
@@ -529,7 +493,7 @@ Public Class Detail2Tests
                 End While
             End Sub
             If Not had(0) Then IO.File.WriteAllText(lastRun, "")
-            Using boxes = CloseBoxes(messages)
+            Using boxes = DetailTests.CloseBoxes(messages)
                 IO.File.SetLastWriteTime(lastRun, Now.AddHours(-23))
                 slBase.defs.MyPoste = New cPoste With {.IsDistant = True}
                 check()

@@ -61,7 +61,7 @@ Public Class DetailTests
     End Function
 
     ''' <summary>Timer qui lit puis ferme chaque message affiché (à part du timer des fenêtres : il tourne pendant leurs boucles modales).</summary>
-    Private Shared Function CloseBoxes(ByVal messages As List(Of String)) As Timer
+    Friend Shared Function CloseBoxes(ByVal messages As List(Of String)) As Timer
         Dim boxes As New Timer With {.Interval = 100}
         AddHandler boxes.Tick, Sub()
                                    For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
@@ -94,8 +94,26 @@ Public Class DetailTests
         Return grid
     End Function
 
+    ''' <summary>Timer qui tape password dans la fenêtre de mot de passe de Détail, une fois : après un refus, il l'annule.</summary>
+    Friend Shared Function TypePassword(ByVal password As String) As Timer
+        Dim pass As New Timer With {.Interval = 100}
+        AddHandler pass.Tick, Sub()
+                                  For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
+                                      Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
+                                      If Not tb.Visible Then Continue For
+                                      If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
+                                          SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
+                                      ElseIf tb.Text = "" Then
+                                          tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
+                                      End If
+                                  Next
+                              End Sub
+        pass.Start()
+        Return pass
+    End Function
+
     ''' <summary>Attend la fin des travaux de fond de f (sauvegarde, panneaux) : leur fin peut ouvrir un message, et leurs requêtes passent par la connexion commune.</summary>
-    Private Shared Sub WaitWorkers(ByVal f As Form)
+    Friend Shared Sub WaitWorkers(ByVal f As Form)
         Dim workers = f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(ComponentModel.BackgroundWorker)).Select(Function(fi) CType(fi.GetValue(f), ComponentModel.BackgroundWorker)).ToList()
         Dim until As Date = Now.AddSeconds(30)
         While Now < until AndAlso workers.Any(Function(w) w IsNot Nothing AndAlso w.IsBusy)
@@ -118,19 +136,7 @@ Public Class DetailTests
         Dim messages As New List(Of String)
         Dim f As New frmDetail
         Try
-            Using boxes = CloseBoxes(messages), pass As New Timer With {.Interval = 100}
-                AddHandler pass.Tick, Sub()
-                                          For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
-                                              Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
-                                              If Not tb.Visible Then Continue For
-                                              If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
-                                                  SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
-                                              ElseIf tb.Text = "" Then
-                                                  tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
-                                              End If
-                                          Next
-                                      End Sub
-                pass.Start()
+            Using boxes = CloseBoxes(messages), pass = TypePassword(password)
                 f.Show()
                 Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
                 Dim until As Date = Now.AddSeconds(30)
@@ -292,22 +298,13 @@ Public Class DetailTests
         Dim opened As New List(Of String)
         Dim f As New frmDetail
         Try
-            Using pass As New Timer With {.Interval = 100}
-                AddHandler pass.Tick, Sub()
-                                          For Each p In Application.OpenForms.OfType(Of frmPassword)().ToList()
-                                              Dim tb = SlBaseTests.Ctl(Of TextBox)(p, "tbPassword")
-                                              If Not tb.Visible Then Continue For
-                                              If SlBaseTests.Ctl(Of Label)(p, "lblError").Visible Then
-                                                  SlBaseTests.Ctl(Of Button)(p, "btCancelPass").PerformClick()
-                                              ElseIf tb.Text = "" Then
-                                                  tb.Text = password : SlBaseTests.Ctl(Of Button)(p, "btOKPass").PerformClick()
-                                              End If
-                                          Next
+            Using pass = TypePassword(password), boxes As New Timer With {.Interval = 100}
+                AddHandler boxes.Tick, Sub()
                                           For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
                                               SlBaseTests.Ctl(Of Button)(box, "bt1").PerformClick()
                                           Next
                                       End Sub
-                pass.Start()
+                boxes.Start()
                 f.Show()
                 Application.DoEvents()
             End Using
