@@ -135,11 +135,12 @@ LEFT JOIN FournMag m ON m.id = l.idMag
 LEFT JOIN (SELECT idLivr, SUM(quantite) AS quantite, SUM(quantite * PA) AS totalPA, SUM(quantite * PV) AS totalPV,
            SUM(quantite * PAExp) AS totalPAExp FROM LigneLivr GROUP BY idLivr) t ON t.idLivr = l.id
 GO
--- Customer notes, internal notes: period.
+-- Customer notes (totalPA: what the customer pays, sale prices less the discount), internal notes: period.
 CREATE VIEW RechLivClient AS
 SELECT i.id, i.type, i.idFact, i.idFourn AS idClient, i.numero, i.dateLivr, i.nomFourn AS nomClient, COALESCE(i.quantite, 0) AS qte,
-    COALESCE(i.totalPA, 0) AS totalPA, COALESCE(i.totalPAExp, 0) AS totalPAExpediteur
+    COALESCE(i.totalPV * (1 - i.remise / 100), 0) AS totalPA, COALESCE(i.totalPAExp, 0) AS totalPAExpediteur
 FROM LivrInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateLivr >= df.fromD AND i.dateLivr < df.toD
+WHERE i.type IN (5, 6)
 GO
 CREATE VIEW RechLivInterne AS
 SELECT i.id, i.idMag, i.idFourn AS idDest, i.idFact, i.pointe, i.type, i.numero, i.dateLivr, i.nomMag, i.nomFourn AS nomDest
@@ -166,19 +167,21 @@ CREATE VIEW RechFactureEch AS
 SELECT i.id, i.numero, i.dateFact AS dateFacture, i.nomDest AS nomFourn, i.idDest AS idFourn, i.type, i.montant, i.totAtypique, i.echeance
 FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID()
 WHERE EXISTS (SELECT 1 FROM EchFact e WHERE e.idFact = i.id AND e.dateEch >= df.fromD AND e.dateEch < df.toD)
+    AND i.idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
 -- Customer invoices (lines) and free invoices (free lines): period.
 CREATE VIEW RechFactureClient AS
 SELECT i.id, i.numero, i.dateFact, i.idDest, i.nomDest, i.type, i.montant, i.montantht AS montantHT,
     COALESCE(i.totalPAExp, 0) AS totalPAExpediteur, COALESCE(i.quantite, 0) AS quantite, i.qtt, i.ech, i.etat
 FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateFact >= df.fromD AND i.dateFact < df.toD
-WHERE NOT EXISTS (SELECT 1 FROM Livraison l JOIN LigneLivrLibre ll ON ll.idLivr = l.id WHERE l.idFact = i.id)
+WHERE i.type IN (4, 5) AND NOT EXISTS (SELECT 1 FROM Livraison l JOIN LigneLivrLibre ll ON ll.idLivr = l.id WHERE l.idFact = i.id)
 GO
 CREATE VIEW RechFactureClientLibre AS
 SELECT i.id, i.numero, i.dateFact, i.idDest, i.nomDest, i.type, i.montant, i.montantht AS montantHT,
     CAST(0 AS money) AS totalPAExpediteur, q.quantite, i.qtt, i.ech, i.etat
 FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateFact >= df.fromD AND i.dateFact < df.toD
 JOIN (SELECT l.idFact, SUM(ll.qte) AS quantite FROM Livraison l JOIN LigneLivrLibre ll ON ll.idLivr = l.id GROUP BY l.idFact) q ON q.idFact = i.id
+WHERE i.type IN (4, 5)
 GO
 -- Internal invoices: period.
 CREATE VIEW RechFactureInterne AS
@@ -189,6 +192,7 @@ GO
 CREATE VIEW ConsultEcheance AS
 SELECT e.id, e.idFact, e.dateEch, e.montant, i.type, i.idMag, i.numero, i.nomDest AS nomFourn
 FROM EchFact e JOIN FactInfo i ON i.id = e.idFact
+WHERE i.idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
 -- One invoice's notes, models, articles and free lines.
 CREATE VIEW DetailFactureBL AS
@@ -228,6 +232,7 @@ GO
 CREATE VIEW RechComClient AS
 SELECT i.id, i.numero, i.idFourn AS idClient, i.nomFourn AS nomClient, i.dateCom, i.dateLiv, i.qteCom, i.qteRest, i.Tot_com, i.Tot_rest, i.tot_PAExp
 FROM ComInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateCom >= df.fromD AND i.dateCom < df.toD
+WHERE i.typeFourn = 3
 GO
 CREATE VIEW RechComLivrableClient AS
 SELECT * FROM RechComClient WHERE qteRest > 0
@@ -235,6 +240,7 @@ GO
 CREATE VIEW RechComLClient AS
 SELECT i.id, i.numero, i.idFourn AS idClient, i.nomFourn AS nomClient, i.dateCom, i.dateLiv, i.qteCom, i.qteRest, i.Tot_com, i.Tot_rest, i.tot_PAExp
 FROM ComInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateLiv >= df.fromD AND i.dateLiv < df.toD
+WHERE i.typeFourn = 3
 GO
 CREATE VIEW RechComLLivrableClient AS
 SELECT * FROM RechComLClient WHERE qteRest > 0

@@ -205,7 +205,7 @@ DECLARE @typeFourn int, @idMag int, @idFourn int, @type int
 SELECT @typeFourn = f.type, @idMag = c.idMag, @idFourn = c.idFourn FROM Commande c JOIN FournMag f ON f.id = c.idFourn WHERE c.id = @idBC
 SET @type = 1
 IF @typeFourn = 2 SET @type = 3
-IF @typeFourn = 3 SET @type = 5
+IF @typeFourn = 3 SET @type = 8
 IF @typeFourn = 2
     INSERT INTO Livraison (type, idMag, idFourn, dateLivr, remise, obs, idCom) SELECT @type, idFourn, idMag, GETDATE(), remise, obs, id FROM Commande WHERE id = @idBC
 ELSE

@@ -13,7 +13,7 @@ Public Class frmSQLTrace
 
     Private Sub frmSQLTrace_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Path without extension; ".ini" and ".trc" are appended where needed.
-        traceFileName = Application.StartupPath & "\traces\ActivityTrace"
+        traceFileName = Application.StartupPath & "\Traces\ActivityTrace"
         tbEmail.Text = GetSetting("Syvoza", "Default", "SenderMail", "")
         tbSMTP.Text = GetSetting("Syvoza", "Default", "SMTPServer", "")
     End Sub
@@ -22,7 +22,8 @@ Public Class frmSQLTrace
         Dim iniFileName As String
         Dim sb As New StringBuilder
 
-        iniFileName = Application.StartupPath & "\traces\ActivityTrace" & ".ini"
+        iniFileName = Application.StartupPath & "\Traces\ActivityTrace" & ".ini"
+        IO.Directory.CreateDirectory(Application.StartupPath & "\Traces")
         sb.AppendLine("@tracefile         = " & traceFileName)
         sb.AppendLine("@maxfilesize       = 50")
         ' The stop time is one hour from now, formatted with the current culture.

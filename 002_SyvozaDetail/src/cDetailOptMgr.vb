@@ -11,9 +11,9 @@ Public Class cDetailOptMgr
         tr.TraceFunctionEntry(False)
 
         Dim detOptDef As detOpt
-        ' Without DetailDBConfig.xml the options come from DetailConfig. They are then written to
-        ' DetailConfig2, and DetailConfig is reset to defaults.
-        If My.Computer.FileSystem.FileExists(System.Windows.Forms.Application.StartupPath & "\DetailDBConfig.xml") Then
+        ' Without DetailDBConfig.xml, and before DetailConfig2 was ever written, the options come from
+        ' DetailConfig. They are then written to DetailConfig2, and DetailConfig is reset to defaults.
+        If My.Computer.FileSystem.FileExists(System.Windows.Forms.Application.StartupPath & "\DetailDBConfig.xml") OrElse ConfigurationManager.Read("DetailConfig2") IsNot Nothing Then
             Dim cfg2 As Object = ConfigurationManager.Read("DetailConfig2")
             ' A missing entry gives defaults: PosteId 0, HideVertBar False.
             Me.detailOptions = If(cfg2 Is Nothing, detOptDef, CType(cfg2, detOpt))

@@ -151,13 +151,13 @@ Partial Public Class frmDetail
 
     Private Sub cmd_ClientRetModele_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_ClientRetModele.Click
         Using vFrm As New dtBons2.frmSaisieBonClient
-            vFrm.ShowDialog(TypeBon.Retour)
+            vFrm.ShowDialog(TypeBon.BRClient)
         End Using
     End Sub
 
     Private Sub cmd_ClientRetCB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_ClientRetCB.Click
         Using vFrm As New dtBons2.frmSaisieBonClientCB
-            vFrm.ShowDialog(TypeBon.Retour)
+            vFrm.ShowDialog(TypeBon.BRClient)
         End Using
     End Sub
 
@@ -651,9 +651,8 @@ Partial Public Class frmDetail
 #If REMOTING = False Then
         Try
             ' With Wait set to False, Shell starts etiq.exe and returns at once, so the main
-            ' window stays usable while the editor runs. The name has no path and is resolved
-            ' by Windows.
-            Shell("etiq.exe", AppWinStyle.NormalFocus, False)
+            ' window stays usable while the editor runs.
+            Shell(IO.Path.Combine(Application.StartupPath, "etiq.exe"), AppWinStyle.NormalFocus, False)
         Catch ex As System.IO.FileNotFoundException
             SyvozaMessage.Show(My.Resources.ErrorLeProgrammeEtiqExeNAPuEtreTrouveVerifiezVotreInstallation, My.Resources.TitleEditeurDEtiquettes, slBase.SyvozaMessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try

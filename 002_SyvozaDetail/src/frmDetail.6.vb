@@ -362,7 +362,7 @@ Partial Public Class frmDetail
         If Not GetPanel(SupportedQueries.CaisseTBGrid) Is Nothing Then Return
         Dim ph As cPanelHandler = panelList(pos)
         ph.Clear()
-        ph.StartWorker(SupportedQueries.CaisseTBGrid)
+        ph.CurrentQuery = SupportedQueries.CaisseTBGrid
 
         Dim cc As New ucCaisseTBGrid
         cc.ContextMenuStrip = Me.contextMenuTopPanels
@@ -372,7 +372,7 @@ Partial Public Class frmDetail
         cc.SetBackColor(Color.Snow)
 
         ph.SetTimer(timerTBCaissesGrid, refreshTimout)
-
+        DisplayBackgroundLogo()
     End Sub
 
     Private Sub timerTBCaissesGrid_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timerTBCaissesGrid.Tick

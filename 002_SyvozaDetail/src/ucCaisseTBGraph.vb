@@ -161,8 +161,8 @@ Public Class ucCaisseTBGraph
         Dim serIndex As Integer = 0
         Dim ptIndex As Integer = -1
         grp.CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, grpIndex, serIndex, ptIndex)
-        If grpIndex >= 0 And serIndex >= 0 Then
-            Dim lab As C1.Win.C1Chart.Label = myChart.ChartLabels.LabelsCollection(serIndex)
+        If grpIndex >= 0 And ptIndex >= 0 Then
+            Dim lab As C1.Win.C1Chart.Label = myChart.ChartLabels.LabelsCollection(ptIndex)
 
             'Configuration du label tooltip
             labelTooltip.Text = lab.TooltipText

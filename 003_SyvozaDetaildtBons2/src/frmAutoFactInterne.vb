@@ -118,7 +118,7 @@ Public Class frmAutoFactInterne
         End If
         e.Filter.Add(New C1.Data.FilterCondition(DSRechBLInterne, dvLivrInterne.TableViewName, "idFact IS NULL"))
         e.Filter.Add(New C1.Data.FilterCondition(DSRechBLInterne, dvLivrInterne.TableViewName, "pointe = 1"))
-        e.Filter.Add(New C1.Data.FilterCondition(DSRechBLInterne, dvLivrInterne.TableViewName, "type=" & CStr(TypeFact.BLI)))
+        e.Filter.Add(New C1.Data.FilterCondition(DSRechBLInterne, dvLivrInterne.TableViewName, "type=" & CStr(CInt(TypeBonLivraison.LivraisonInterne))))
     End Sub
 
     Private Sub btStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btStart.Click

@@ -115,6 +115,7 @@ Public Class frmDetailBCClient
             Try
                 slConnect.defs.gTxMgr.StartTransaction()
                 SqlUtils.ExecSimpleProc("UpdateBCComRetro", "idBC", idBon, "comRetro", dblMarge)
+                slConnect.defs.gTxMgr.CommitTransaction()
             Catch ex As Exception
                 ' Any failure of the update rolls back the transaction and is rethrown wrapped in
                 ' a SyvozaException.

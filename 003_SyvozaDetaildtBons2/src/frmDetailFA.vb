@@ -841,6 +841,11 @@ Public Class frmDetailFA
         Return SubstringBeforeFirst(typeBonText, " ")
     End Function
 
+    Protected Overrides Sub PrepareHeaders()
+        PrintHeader()
+        MyBase.PrepareHeaders()
+    End Sub
+
     Protected Overrides Sub PrintHeader()
         Dim tbl As C1.C1Preview.RenderTable
         Select Case modeDeBon

@@ -25,6 +25,7 @@ Public Class frmEchFourn
 
         'Add any initialization after the InitializeComponent() call
         szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.Grid
+        periodLines = True
     End Sub
 
 #End Region

@@ -77,9 +77,9 @@ Public Class frmRechBLClient
         End If
         ' With Tout, both amount columns stay visible.
         Select Case typeBL
-            Case TypeBonLivraison.Livraison
+            Case TypeBonLivraison.Livraison, TypeBonLivraison.BLClient
                 fgResult.Cols(colDef.MntRetour).Visible = False
-            Case TypeBonLivraison.Retour
+            Case TypeBonLivraison.Retour, TypeBonLivraison.blClientARetourner
                 fgResult.Cols(colDef.MntLivr).Visible = False
         End Select
     End Sub
@@ -115,14 +115,14 @@ Public Class frmRechBLClient
             gridRow(colDef.marge) = CV.CMoney(IIf(totPa = 0, 0, CV.CMoney(CDbl(dvRow("totalPA")) / totPa)))
             Dim typeLivr As TypeBonLivraison = CType(dvRow("type"), TypeBonLivraison)
             Select Case typeLivr
-                Case TypeBonLivraison.Retour
+                Case TypeBonLivraison.Retour, TypeBonLivraison.blClientARetourner
                     gridRow(colDef.MntRetour) = dvRow("totalPA")
                     ' Return quantities are negated so the quantity column sums to a net figure.
                     gridRow(colDef.qte) = -CInt(dvRow("qte"))
                     ' Returns subtract their expediter cost, so totalPAExp is net and lines up
                     ' with the delivered-minus-returned balance.
                     totalPAExp -= totPa
-                Case TypeBonLivraison.Livraison
+                Case TypeBonLivraison.Livraison, TypeBonLivraison.BLClient
                     gridRow(colDef.MntLivr) = dvRow("totalPA")
                     gridRow(colDef.qte) = dvRow("qte")
                     totalPAExp += totPa

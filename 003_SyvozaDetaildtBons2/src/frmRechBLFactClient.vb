@@ -107,7 +107,7 @@ Public Class frmRechBLFactClient
             'Ajout de la facture
             Dim numFact As Integer = -1
             Using p As New cProcExec("AddFact")
-                p.AddParam("type", IIf(typeBL = TypeBonLivraison.blClient, TypeFact.facture, TypeFact.avoir))
+                p.AddParam("type", IIf(typeBL = TypeBonLivraison.blClient, TypeFact.FactureClient, TypeFact.AvoirClient))
                 p.AddParam("numero", CStr(numFact))
                 p.AddParam("date", Now.AddDays(-1).ToShortDateString)
                 p.AddParam("montant", 0.0D)

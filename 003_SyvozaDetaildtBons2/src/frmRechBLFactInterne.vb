@@ -50,6 +50,7 @@ Public Class frmRechBLFactInterne
     ''' configured, the sender is locked to it.
     ''' </summary>
     Protected Overrides Sub InitializeDialog()
+        MyBase.InitializeDialog()
         Me.chkAvecFact.Visible = False
         Me.chkAvecFact.Checked = False
         Me.lblPointage.Visible = False

@@ -27,6 +27,12 @@ Public Class frmRechBonClient
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         canSaveRequest = False
+        hasTotalRow = True
+        elemSel.Selector = slCommun.defs.gClientSelector
+    End Sub
+    Protected Overrides Sub LoadDialog()
+        elemSel.Title = "Clients"
+        MyBase.LoadDialog()
     End Sub
     Public Overridable Sub SetModeSaisie() '--> Pour indiquer une création directe d'un bon
         modeSaisie = True
@@ -76,9 +82,9 @@ Public Class frmRechBonClient
         Dim proc As String
         Dim promptText As String
         Select Case typeBon
-            Case TypeBon.BL
+            Case TypeBon.BL, TypeBon.BLClient
                 proc = "DeleteBL"
-            Case TypeBon.BC
+            Case TypeBon.BC, TypeBon.bcClient
                 proc = "DeleteBC"
             Case TypeBon.FACTURE
                 proc = "DeleteFacture"

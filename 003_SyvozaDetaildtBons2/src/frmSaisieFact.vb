@@ -17,7 +17,7 @@ Public Class frmSaisieFact
     Protected Overrides Function ProcessSaveFacture() As Boolean
         ProcessTVA()
         Using frm As New frmFinSaisieFact
-            frm.ShowDialog(Me.tbNum.Text, TypeFact.cFacture, CType(lblTotal.Value, Double), CType(tbRemise.Value, Double), CType(dtpDate.Value, Date).ToShortDateString, -1)
+            frm.ShowDialog(Me.tbNum.Text, TypeFact.cFacture, CType(lblTotal.Value, Double), CType(tbRemise.Value, Double) / 100, CType(dtpDate.Value, Date).ToShortDateString, -1)
             idFact = frm.idFact
         End Using
         If idFact < 0 Then Return False

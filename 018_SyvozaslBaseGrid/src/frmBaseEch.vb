@@ -20,6 +20,8 @@ Public Class frmBaseEch
     Protected Const NbMonths As Integer = 12
     ''' <summary>Nombre de magasins affichés (trois lignes chacun).</summary>
     Protected magCount As Integer
+    ''' <summary>Trois lignes par décade du mois (1-10, 11-20, 21-fin ; colonne 3 : 1 à 3) au lieu d'échues / à échoir / total.</summary>
+    Protected periodLines As Boolean
     Private ReadOnly magRows As New Dictionary(Of Integer, Integer)
 
     Public Sub New()
@@ -58,13 +60,13 @@ Public Class frmBaseEch
         magCount = mags.Count
         For i As Integer = 0 To magCount - 1
             magRows(CInt(mags(i)("id"))) = fixedRows + i * 3
-            Dim labels() As String = {"Échues", "À échoir", "Total"}
+            Dim labels() As String = If(periodLines, {"Du 1 au 10", "Du 11 au 20", "Du 21 à la fin"}, {"Échues", "À échoir", "Total"})
             For k As Integer = 0 To 2
                 Dim r As C1.Win.C1FlexGrid.Row = fgResult.Rows.Add()
                 r(0) = mags(i)("raison_sociale")
                 r(1) = labels(k)
                 r(2) = mags(i)("id")
-                r(3) = k
+                r(3) = If(periodLines, k + 1, k)
             Next
         Next
     End Sub
@@ -73,7 +75,7 @@ Public Class frmBaseEch
     Protected Function GetGridLine(ByVal d As Date, ByVal idMag As Object) As Integer
         Dim r As Integer
         If Not magRows.TryGetValue(CInt(idMag), r) Then Return -1
-        Return r + If(d < Today, 0, 1)
+        Return r + If(periodLines, Math.Min((d.Day - 1) \ 10, 2), If(d < Today, 0, 1))
     End Function
 
     ''' <summary>Colonne du mois de d.</summary>
@@ -83,6 +85,7 @@ Public Class frmBaseEch
 
     ''' <summary>La troisième ligne de chaque magasin reçoit la somme des deux autres.</summary>
     Protected Overrides Sub PostFillGrid()
+        If periodLines Then Return
         For Each r As Integer In magRows.Values
             For c As Integer = FirstMonthCol To FirstMonthCol + NbMonths - 1
                 fgResult(r + 2, c) = CDbl(If(fgResult(r, c), 0.0)) + CDbl(If(fgResult(r + 1, c), 0.0))

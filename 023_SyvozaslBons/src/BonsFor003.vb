@@ -1,4 +1,5 @@
 Imports C1.Data
+Imports C1.Win.C1Input
 
 ' Membres des bons que les factures et documents clients (dtBons2) utilisent.
 Partial Public Class frmDetailBon
@@ -24,6 +25,35 @@ Partial Public Class frmDetailBon
             Return "DetailFacture"
         End Get
     End Property
+
+    ''' <summary>Gain (ventes - achats) et marge (ventes / achats) des colonnes de montants colVente et colAchat.</summary>
+    Protected Sub SetGainMarge(ByVal colVente As Integer, ByVal colAchat As Integer, ByVal gain As C1Label, ByVal marge As C1Label)
+        Dim vente As Double, achat As Double
+        For r As Integer = firstDataRow To lastDataRow
+            vente += CV.CMoney(fgResult(r, colVente)) : achat += CV.CMoney(fgResult(r, colAchat))
+        Next
+        gain.Text = (vente - achat).ToString("N2")
+        marge.Value = If(achat = 0, 0, vente / achat)
+        marge.Text = CDbl(marge.Value).ToString("N2")
+    End Sub
+
+    ''' <summary>Prix d'achat expéditeur (colonne col et son montant, col - 1) visibles si show et les prix d'achat permis.</summary>
+    Protected Sub ShowPAExp(ByVal col As Integer, ByVal show As Boolean)
+        If col >= fgResult.Cols.Count Then Return
+        fgResult.Cols(col).Visible = show AndAlso slCommun.Utils.CanViewPA()
+        fgResult.Cols(col - 1).Visible = fgResult.Cols(col).Visible
+    End Sub
+
+    ''' <summary>Fenêtre agrandie (en-tête, cadre du bon, grille, boutons en bas) ; p : contrôle, x, y, largeur, de plus.</summary>
+    Protected Sub LayoutBon(ByVal ParamArray p() As Object)
+        ClientSize = New Size(880, 520)
+        gbInfo.SetBounds(8, 62, 864, 80) : gbResult.SetBounds(8, 146, 864, 292)
+        p = New Object() {lblNum, 8, 22, 60, tbNum, 70, 18, 100, chkShowCoul, 200, 448, 100, btPrintEtiq, 300, 446, 90,
+            btOK, 606, 446, 80, btPrint, 692, 446, 80, btClose, 784, 446, 80}.Concat(p).ToArray()
+        For i As Integer = 0 To p.Length - 1 Step 4
+            CType(p(i), Control).SetBounds(CInt(p(i + 1)), CInt(p(i + 2)), CInt(p(i + 3)), CType(p(i), Control).Height)
+        Next
+    End Sub
 
     Public Sub SetSaisieCBMode()
         modeSaisieCB = True
@@ -54,7 +84,7 @@ Partial Public Class frmDetailBon
             If dvBon.TableViewName = "" Then dvBon.TableViewName = If(BonTableView <> "", BonTableView, If(TypeOf Me Is frmDetailBaseBC, "DetailBC", "DetailBL"))
             DSBon.Fill(New String() {dvBon.TableViewName})
             If dvBon.Count = 0 Then Throw New slBase.Utils.SyvozaException(String.Format("Le document {0} n'existe pas.", idBon))
-            Dim t As DataTable = LoadTable(If(TypeBonFacture, "SELECT TOP 1 idMag, idFourn FROM Livraison WHERE idFact = @p0",
+            Dim t As DataTable = LoadTable(If(TypeBonFacture OrElse dvBon.TableViewName = "DetailFacture", "SELECT TOP 1 idMag, idFourn FROM Livraison WHERE idFact = @p0",
                 If(dvBon.TableViewName = "DetailBC", "SELECT idMag, idFourn FROM Commande WHERE id = @p0", "SELECT idMag, idFourn FROM Livraison WHERE id = @p0")), idBon)
             If t.Rows.Count > 0 Then
                 idSource = CInt(t.Rows(0)(0)) : idDest = CInt(t.Rows(0)(1))
@@ -111,21 +141,14 @@ Partial Public Class frmDetailBaseBC
         End Get
     End Property
 
-    ''' <summary>Gain et marge globale du bon d'après la colonne du montant et celle du prix d'achat.</summary>
+    ''' <summary>Gain et marge globale de la commande : ventes remisées (colonne 13) sur le prix d'achat expéditeur (colonne 6).</summary>
     Protected Sub SetTotalCols()
-        Dim vente As Double, achat As Double
-        For r As Integer = firstDataRow To lastDataRow
-            vente += CV.CMoney(fgResult(r, fgResult.Cols.Count - 1)) * coefRemiseMarge
-            If colPAExp >= 0 AndAlso colPAExp < fgResult.Cols.Count Then achat += CV.CMoney(fgResult(r, colPAExp)) * CV.CMoney(fgResult(r, 3))
-        Next
-        lblGainGlobal.Text = (vente - achat).ToString("N2")
-        lblMargeGlobale.Value = If(achat = 0, 0, vente / achat)
-        lblMargeGlobale.Text = CDbl(lblMargeGlobale.Value).ToString("N2")
+        SetGainMarge(13, 6, lblGainGlobal, lblMargeGlobale)
     End Sub
 
-    ''' <summary>Colonne des prix d'achat expéditeur selon la case et les droits.</summary>
+    ''' <summary>Colonnes des prix d'achat expéditeur selon la case et les droits.</summary>
     Protected Sub ChangeVisualisation()
-        If colPAExp >= 0 AndAlso colPAExp < fgResult.Cols.Count Then fgResult.Cols(colPAExp).Visible = chkAffichageDesPrixDachatExpediteur.Checked AndAlso slCommun.Utils.CanViewPA()
+        If colPAExp >= 0 Then ShowPAExp(colPAExp, chkAffichageDesPrixDachatExpediteur.Checked)
     End Sub
 
     ''' <summary>Nouvelle remise de la commande, enregistrée dans la commande.</summary>
@@ -134,7 +157,7 @@ Partial Public Class frmDetailBaseBC
         If Not slCommun.Utils.EnterDecimalNumber("Entrez la nouvelle remise", r) OrElse r = CDbl(If(tbRemise.Value, 0)) Then Return
         ExecScalar("UPDATE Commande SET remise = @p0 WHERE id = @p1", r, idBon)
         tbRemise.Value = r
-        SetTotalCols()
+        ProcessStartSearch()
     End Sub
 
     Protected Overridable Sub ChangeRemise()
@@ -182,6 +205,19 @@ Partial Public Class frmDetailBaseBL
 
     ''' <summary>Statistiques d'achat et de vente du bon validé (les bons clients ajoutent les leurs).</summary>
     Protected Overridable Sub UpdateStats()
+    End Sub
+
+    ''' <summary>Gain et marge globale du bon : ventes remisées sur le prix d'achat expéditeur.</summary>
+    Protected Sub SetTotalCols()
+        SetGainMarge(colVente, colVente - 4, lblGainGlobal, lblMargeGlobale)
+    End Sub
+
+    Protected Sub ChangeVisualisation()
+        If colPAExp >= 0 Then ShowPAExp(colPAExp, chkAffichageDesPrixDachatExpediteur.Checked)
+    End Sub
+
+    Private Sub chkAffichageDesPrixDachatExpediteur_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAffichageDesPrixDachatExpediteur.CheckedChanged
+        ChangeVisualisation()
     End Sub
 End Class
 

@@ -51,6 +51,7 @@ Public Class frmRechBon
 
     Protected Overrides Function PreProcessSearch() As Boolean
         ucDateSel.Store()
+        idDest = If(rbFournMag.Checked AndAlso cbFournMag.SelectedValue IsNot Nothing, CInt(cbFournMag.SelectedValue), -1)
         Return MyBase.PreProcessSearch()
     End Function
 

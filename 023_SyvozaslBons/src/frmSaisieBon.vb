@@ -38,6 +38,9 @@ Public Class frmSaisieBon
 
     Protected typeDeBon As TypeBon
     Protected numBon As String
+    ''' <summary>Bon d'un client (commande, livraison ou retour client) : partenaire client, prix de vente.</summary>
+    Protected modeClient As Boolean
+    Private blType As TypeBonLivraison, blSortie As Boolean
 
     ''' <summary>Bon enregistré (commande ou bon de livraison).</summary>
     Public Property IdBon As Integer = -1
@@ -80,7 +83,9 @@ Public Class frmSaisieBon
     End Sub
 
     Public Overloads Function ShowDialog(ByVal type As TypeBon) As DialogResult
-        typeDeBon = type
+        ' Un bon client se saisit comme une commande (BC), une livraison (BL) ou un retour (BR) d'un client.
+        modeClient = (type = TypeBon.CommandeClient OrElse type = TypeBon.BLClient OrElse type = TypeBon.BRClient)
+        typeDeBon = If(type = TypeBon.CommandeClient, TypeBon.BC, If(type = TypeBon.BLClient, TypeBon.BL, If(type = TypeBon.BRClient, TypeBon.BR, type)))
         Return MyBase.ShowDialog()
     End Function
 
@@ -99,7 +104,9 @@ Public Class frmSaisieBon
 
     ''' <summary>Intitulé du bon pour le titre et le journal.</summary>
     Protected Function TypeBonText() As String
+        If modeClient Then Return If(IsCommande, "Commande client", If(typeDeBon = TypeBon.Retour, "Retour client", "Livraison client"))
         Select Case typeDeBon
+            Case TypeBon.Facture : Return "Facture fournisseur"
             Case TypeBon.Modele : Return "Commande fournisseur"
             Case TypeBon.Livraison : Return "Livraison fournisseur"
             Case TypeBon.Retour : Return "Retour fournisseur"
@@ -115,8 +122,12 @@ Public Class frmSaisieBon
         If DesignMode Then Return
         Text = TypeBonText()
         dtpDate.Value = Date.Today
+        fgRecap.Rows.Count = fgRecap.Rows.Fixed
         Dim stock As Boolean = (typeDeBon = TypeBon.Entree OrElse typeDeBon = TypeBon.Sortie)
-        FillFournMag(cbFourn, If(IsInterne, 2, 1))
+        FillFournMag(cbFourn, If(IsInterne, 2, If(modeClient, CInt(FournType.Client), 1)))
+        If modeClient Then lblFournT.Text = "Client"
+        If typeDeBon = TypeBon.Facture Then lblNum.Text = "N° facture"
+        fgRecap.Cols(colPV).AllowEditing = modeClient
         FillFournMag(cbMag, 2)
         If IsInterne Then
             lblFournT.Text = If(typeDeBon = TypeBon.InterRetro, "Fourni par", "Expéditeur")
@@ -131,7 +142,7 @@ Public Class frmSaisieBon
         End If
         lblFournT.Visible = Not stock
         cbFourn.Visible = Not stock
-        lblNum.Visible = Not IsCommande AndAlso Not IsInterne AndAlso Not stock
+        lblNum.Visible = Not IsCommande AndAlso Not IsInterne AndAlso Not stock AndAlso Not modeClient
         tbNum.Visible = lblNum.Visible
         If Not String.IsNullOrEmpty(CodeFileName) AndAlso IO.File.Exists(CodeFileName) Then LoadCodeFile(CodeFileName)
     End Sub
@@ -176,7 +187,7 @@ Public Class frmSaisieBon
         row(colTail) = t.Rows(0)("taille")
         row(colQte) = qte
         row(colPV) = pv
-        row(colPAExp) = If(IsInterne, pa, 0.0)
+        row(colPAExp) = If(IsInterne OrElse modeClient, pa, 0.0)
         row(colPA) = If(IsInterne, RetroPrice(idArt, pa), pa)
         ComputeTotals()
         Return True
@@ -199,7 +210,7 @@ Public Class frmSaisieBon
         Dim q As Integer, m As Double
         For r As Integer = 1 To fgRecap.Rows.Count - 1
             q += CInt(fgRecap(r, colQte))
-            m += CInt(fgRecap(r, colQte)) * CDbl(fgRecap(r, colPA))
+            m += CInt(fgRecap(r, colQte)) * CDbl(fgRecap(r, If(modeClient, colPV, colPA)))
         Next
         lblQtt.Value = q
         lblTotal.Value = Math.Round(m * (1 - CDbl(If(IsNumeric(tbRemise.Value), tbRemise.Value, 0)) / 100), 2)
@@ -220,23 +231,34 @@ Public Class frmSaisieBon
             SyvozaMessage.Show("Choisissez l'expéditeur et le destinataire du bon.", Text)
             Return
         End If
-        gTxMgr.StartTransaction()
-        Try
-            SaveBon()
-            WriteLog()
-            gTxMgr.CommitTransaction()
-        Catch ex As Exception
-            gTxMgr.RollbackTransaction()
-            IdBon = -1
-            SyvozaMessage.Show("L'enregistrement du bon a échoué.", ex.Message, Text, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return
-        End Try
+        If Not SaveAndLog() Then Return
         If chkPrintBon.Checked Then PrintBon()
         DialogResult = DialogResult.OK
     End Sub
 
-    ''' <summary>Enregistre la commande (AddBC) ou le bon de livraison (AddBL) et le stock qu'il fait bouger.</summary>
-    Private Sub SaveBon()
+    ''' <summary>Bon, stock et journal en une transaction ; False (message affiché) si l'enregistrement échoue.</summary>
+    Protected Overridable Function SaveAndLog() As Boolean
+        gTxMgr.StartTransaction()
+        Try
+            SaveBon()
+            UpdateStock()
+            WriteLog()
+            gTxMgr.CommitTransaction()
+            Return True
+        Catch ex As Exception
+            gTxMgr.RollbackTransaction()
+            ShowSaveError(ex)
+            Return False
+        End Try
+    End Function
+
+    Protected Sub ShowSaveError(ByVal ex As Exception)
+        IdBon = -1
+        SyvozaMessage.Show("L'enregistrement du bon a échoué.", ex.Message, Text, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    ''' <summary>Enregistre la commande (AddBC) ou le bon de livraison (AddBL) et ses lignes.</summary>
+    Protected Sub SaveBon()
         Dim idMag As Integer = SelectedId(cbMag), idFourn As Integer = SelectedId(cbFourn)
         Dim remise As Double = CDbl(If(IsNumeric(tbRemise.Value), tbRemise.Value, 0))
         Dim dateBon As Date = CDate(If(IsDate(dtpDate.Value), dtpDate.Value, Date.Today))
@@ -260,8 +282,10 @@ Public Class frmSaisieBon
         End If
         Dim type As TypeBonLivraison, numType As TypeNumerotationBon, sortie As Boolean
         Select Case typeDeBon
-            Case TypeBon.Livraison : type = TypeBonLivraison.Livraison : numType = TypeNumerotationBon.BL
-            Case TypeBon.Retour : type = TypeBonLivraison.Retour : numType = TypeNumerotationBon.BR : sortie = True
+            Case TypeBon.Livraison, TypeBon.Facture
+                If modeClient Then type = TypeBonLivraison.BLClient : numType = TypeNumerotationBon.BLClient : sortie = True Else type = TypeBonLivraison.Livraison : numType = TypeNumerotationBon.BL
+            Case TypeBon.Retour
+                If modeClient Then type = TypeBonLivraison.blClientARetourner : numType = TypeNumerotationBon.BLClient Else type = TypeBonLivraison.Retour : numType = TypeNumerotationBon.BR : sortie = True
             Case TypeBon.InterCommande
                 ' Rétrocession : le bon part du magasin expéditeur (idMag du bon) vers le destinataire (idFourn).
                 type = TypeBonLivraison.LivraisonInterne : numType = TypeNumerotationBon.BLInterne : sortie = True
@@ -285,12 +309,28 @@ Public Class frmSaisieBon
                 cp.Exec()
             End Using
         Next
+        blType = type : blSortie = sortie
+    End Sub
+
+    ''' <summary>Stock que le bon de livraison enregistré fait bouger ; statistiques d'achat et de vente d'un bon client.</summary>
+    Protected Sub UpdateStock()
+        If IsCommande Then Return
         Using cp As New cProcExec("AddStockFromBL")
-            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", sortie)
-            cp.AddParam("applyMagDest", type = TypeBonLivraison.LivraisonInterne) : cp.AddParam("updatePA", type = TypeBonLivraison.Livraison)
+            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie)
+            cp.AddParam("applyMagDest", blType = TypeBonLivraison.LivraisonInterne) : cp.AddParam("updatePA", blType = TypeBonLivraison.Livraison)
+            cp.Exec()
+        End Using
+        If Not modeClient Then Return
+        Using cp As New cProcExec("AddStatAFromBL")
+            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie) : cp.AddParam("clientMode", True) : cp.AddParam("applyMagDest", False)
+            cp.Exec()
+        End Using
+        Using cp As New cProcExec("AddStatVFromBL")
+            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie)
             cp.Exec()
         End Using
     End Sub
+
 
     ''' <summary>Journal : création du bon, avec son montant et sa quantité.</summary>
     Protected Overridable Sub WriteLog()

@@ -14,7 +14,17 @@ Public Class frmSaisieCB
         pnlSaisie.Height = 30
         gbRecap.Top = pnlSaisie.Bottom + 4
         gbRecap.Height += 150
+        For Each c As Control In New Control() {dtpDateLivr, tbMotif, lblFourn}
+            c.Visible = False
+        Next
     End Sub
+
+    ''' <summary>Un bon client enregistré est ouvert aussitôt (DisplayBon) pour être vérifié.</summary>
+    Protected Overrides Function SaveAndLog() As Boolean
+        If Not MyBase.SaveAndLog() Then Return False
+        If modeClient Then DisplayBon()
+        Return True
+    End Function
 
     ''' <summary>Ouvre le bon enregistré.</summary>
     Protected Overridable Function DisplayBon() As Boolean

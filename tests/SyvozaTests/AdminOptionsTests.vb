@@ -16,6 +16,7 @@ Public Class AdminOptionsTests
     Private ReadOnly served As New HashSet(Of Form)
     Private ReadOnly cleanup As New List(Of Action)
     Private ReadOnly names As New Queue(Of String)
+    Private answer As DialogResult = DialogResult.OK
     Private ReadOnly savedSel As slCommun.cMagSel = slCommun.defs.gMagSelector, savedOpt As slCommun.cGlobalOptions = slCommun.defs.gGlobalOptions
     Private ReadOnly savedPr As slCommun.cPrixReventeMgr = slCommun.defs.gPrixReventeMgr, savedPoste As slBase.cPoste = slBase.defs.MyPoste
 
@@ -76,7 +77,7 @@ Public Class AdminOptionsTests
                     CType(Fld(w, "tbPassword"), TextBox).Text = Pwd : Run(w, "ValidatePass")
                 End If
             ElseIf w.GetType().Name = "frmMessageBox" Then
-                messages.Add(w.Controls.Find("lblMessage", True)(0).Text) : w.DialogResult = DialogResult.OK
+                messages.Add(w.Controls.Find("lblMessage", True)(0).Text) : w.DialogResult = answer
             ElseIf TypeOf w Is slBase.frmEnterName AndAlso names.Count > 0 Then
                 w.Controls.Find("tbName", True)(0).Text = names.Dequeue()
                 CType(w.Controls.Find("btOK", True)(0), Button).PerformClick()
@@ -326,15 +327,107 @@ Public Class AdminOptionsTests
 
     <Fact>
     Public Sub J001_31_TraceConfigTellsThatTheProgramIsMissing()
-        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "traceconfig.exe")))
+        Dim exe As String = IO.Path.Combine(Application.StartupPath, "traceconfig.exe"), aside As String = exe & "." & TestDb.Uniq("absent")
         If f Is Nothing Then f = New frmAdmin : f.Show()
-        Run(f, "mnuHelpTrace_Click", Nothing, Nothing)
+        ' le programme de remplacement est mis de côté le temps de l'appel
+        If IO.File.Exists(exe) Then IO.File.Move(exe, aside)
+        Try
+            Run(f, "mnuHelpTrace_Click", Nothing, Nothing)
+        Finally
+            If IO.File.Exists(aside) Then IO.File.Move(aside, exe)
+        End Try
         Assert.Contains(messages, Function(m) m.Contains("traceconfig.exe n'a pu être trouvé"))
+    End Sub
+
+    Private Shared Function TraceConfigProcesses() As Integer()
+        Return Process.GetProcesses().Where(Function(p)
+                                                Try
+                                                    Return IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("traceconfig.exe")
+                                                Catch ex As Exception
+                                                    Return False
+                                                End Try
+                                            End Function).Select(Function(p) p.Id).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J001_31_TraceConfigStartsTheProgram()
+        Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "traceconfig.exe")))
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        Dim before As Integer() = TraceConfigProcesses(), started As Integer() = {}
+        Run(f, "mnuHelpTrace_Click", Nothing, Nothing)
+        Dim until As Date = Now.AddSeconds(10)
+        While started.Length = 0 AndAlso Now < until
+            Threading.Thread.Sleep(100)
+            started = TraceConfigProcesses().Except(before).ToArray()
+        End While
+        For Each id As Integer In started
+            Try
+                Process.GetProcessById(id).Kill()
+            Catch ex As ArgumentException
+            End Try
+        Next
+        Assert.Single(started)
+        Assert.Empty(messages)
+    End Sub
+
+    <Fact>
+    Public Sub J001_31_TraceConfigSavesTheLevelThatTheProgramsTraceReads()
+        Dim cfg As String = IO.Path.Combine(Application.StartupPath, "SyvozaAdmin.exe.config"), saved As Byte() = IO.File.ReadAllBytes(cfg)
+        cleanup.Add(Sub() IO.File.WriteAllBytes(cfg, saved))
+        Using w As New traceconfig.frmTraceConfig
+            w.Show()
+            CType(Fld(w, "cbProgram"), ComboBox).SelectedItem = "SyvozaAdmin.exe"
+            CType(Fld(w, "cbLevel"), ComboBox).SelectedItem = "Warning"
+            CType(Fld(w, "btSave"), Button).PerformClick()
+        End Using
+        ' CBaseTrace lit son commutateur dans le fichier de configuration du programme : un domaine qui a ce fichier
+        Dim d As AppDomain = AppDomain.CreateDomain("SyvozaAdmin", Nothing, New AppDomainSetup With {.ApplicationBase = Application.StartupPath, .ConfigurationFile = cfg})
+        Dim log As String
+        slBase.CBaseTrace.Close() ' son fichier est celui de ce domaine-ci
+        Try
+            d.DoCallBack(AddressOf TraceInfoAndWarning)
+            log = CStr(d.GetData("log"))
+        Finally
+            AppDomain.Unload(d)
+        End Try
+        Assert.Contains("warning-line", log)
+        Assert.DoesNotContain("info-line", log)
+    End Sub
+
+    Private Shared Sub TraceInfoAndWarning()
+        Dim tr As slBase.CBaseTrace = slBase.CBaseTrace.GetTracePtr()
+        tr.TraceMsg("info-line", TraceLevel.Info)
+        tr.TraceMsg("warning-line", TraceLevel.Warning)
+        slBase.CBaseTrace.Close()
+        AppDomain.CurrentDomain.SetData("log", IO.File.ReadAllText(tr.FileName))
+    End Sub
+
+    <Fact>
+    Public Sub J001_32_SqlTraceStartGivesATraceIdAndStopClosesIt()
+        Dim ini As String = IO.Path.Combine(Application.StartupPath, "Traces", "ActivityTrace.ini")
+        Dim id As Integer = -1, startStatus As Object = Nothing, afterStop As Integer = 0
+        Menu(Of frmSQLTrace)("mnuHelpSQLTrace_Click", Sub(w)
+                                                          CType(Fld(w, "btStart"), Button).PerformClick()
+                                                          id = CInt(Fld(w, "traceId"))
+                                                          startStatus = Sa("SELECT status FROM SqlTrace WHERE id = @p0", id)
+                                                          CType(Fld(w, "btStop"), Button).PerformClick()
+                                                          afterStop = CInt(Fld(w, "traceId"))
+                                                      End Sub)
+        cleanup.Add(Sub()
+                        Sa("DELETE FROM SqlTrace WHERE id = @p0", id)
+                        IO.File.Delete(ini)
+                    End Sub)
+        Assert.True(id > 0)
+        Assert.Equal(1, CInt(startStatus))
+        Assert.Equal(2, CInt(Sa("SELECT status FROM SqlTrace WHERE id = @p0", id)))
+        Assert.Equal(-1, afterStop)
+        Assert.Equal(ini.Replace("\", "/"), CStr(Sa("SELECT traceini FROM SqlTrace WHERE id = @p0", id)).Replace("\", "/"))
+        Assert.Contains("@events            = 10,11,12,13,16,17,19,33,55", IO.File.ReadAllText(ini))
     End Sub
 
     <Fact>
     Public Sub J001_32_SqlTraceSendWithoutATraceFileSaysSo()
-        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "traces", "ActivityTrace.trc")))
+        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Traces", "ActivityTrace.trc")))
         Menu(Of frmSQLTrace)("mnuHelpSQLTrace_Click", Sub(w) CType(Fld(w, "btSend"), Button).PerformClick())
         Assert.Contains(messages, Function(m) m.Contains("Impossible de trouver le fichier de trace"))
     End Sub
@@ -344,6 +437,17 @@ Public Class AdminOptionsTests
         Dim v As String = Nothing
         Menu(Of slCommun.frmAbout)("mnuAbout_Click", Sub(w) v = w.Controls.Find("lblVersion", True)(0).Text)
         Assert.Matches("^Version \d+\.\d+\.\d+$", v)
+    End Sub
+
+
+    <Fact>
+    Public Sub J001_33_TeamViewerAsksBeforeDownloadingAndNoStopsThere()
+        Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "..", "TeamViewer.exe")))
+        If f Is Nothing Then f = New frmAdmin : f.Show()
+        answer = DialogResult.No
+        Run(f, "mnuHelpTeamViewer_Click", Nothing, Nothing)
+        Assert.Single(messages)
+        Assert.Contains("n'a pas encore été téléchargée", messages(0))
     End Sub
 
     Private Shared Sub Tick(ByVal w As Form, ByVal idPoste As Integer, ByVal idMag As Integer)

@@ -38,12 +38,12 @@ Public Class Bons2Tests
         gTxMgr.Disconnect()
     End Sub
 
-    Private Shared Function NewFournMag(ByVal type As Integer, Optional ByVal remise As Double = 0) As Integer
+    Friend Shared Function NewFournMag(ByVal type As Integer, Optional ByVal remise As Double = 0) As Integer
         Return CInt(Sql("INSERT INTO FournMag (type, raison_sociale, remise) VALUES (@p0, @p1, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", type, "FM" & Guid.NewGuid.ToString("N").Substring(0, 10), remise))
     End Function
 
     ''' <summary>Un article (catégorie DIVERS, TVA 20 %).</summary>
-    Private Shared Function NewArticle(ByVal idFourn As Integer) As Long
+    Friend Shared Function NewArticle(ByVal idFourn As Integer) As Long
         Dim idMod As Integer = CInt(Sql("INSERT INTO Model (nom, idFourn) VALUES (@p0, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", "M" & Guid.NewGuid.ToString("N").Substring(0, 8), idFourn))
         Dim id As Long = CLng(Sql("SELECT COALESCE(MAX(id), 0) + 1 FROM Article"))
         Sql("INSERT INTO Article (id, idMod, idCoul, idTail) VALUES (@p0, @p1, 0, 0)", id, idMod)
@@ -51,16 +51,16 @@ Public Class Bons2Tests
     End Function
 
     ''' <summary>Bon (type de Livraison) numéroté d'une ligne : quantité q, PA pa, PV pv.</summary>
-    Private Shared Function NewBL(ByVal type As Integer, ByVal idMag As Integer, ByVal idFourn As Integer, ByVal remise As Double, ByVal idArt As Long, ByVal q As Integer, ByVal pa As Double, Optional ByVal pv As Double = 0) As Integer
+    Friend Shared Function NewBL(ByVal type As Integer, ByVal idMag As Integer, ByVal idFourn As Integer, ByVal remise As Double, ByVal idArt As Long, ByVal q As Integer, ByVal pa As Double, Optional ByVal pv As Double = 0) As Integer
         Dim id As Integer = CInt(Sql("INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr, remise, obs) VALUES (@p0, @p1, @p2, 'N', @p3, @p4, ''); SELECT CAST(SCOPE_IDENTITY() AS int)", type, idMag, idFourn, Date.Today, remise))
         Sql("UPDATE Livraison SET numero = CAST(id AS nvarchar(10)) WHERE id = @p0", id)
         Sql("INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) VALUES (@p0, @p1, @p2, @p3, @p4, @p3)", id, idArt, q, pa, pv)
         Return id
     End Function
 
-    Private Shared lastMessage As String
+    Friend Shared lastMessage As String
 
-    Private Shared Function OnEach(ByVal act As Action(Of Form)) As Timer
+    Friend Shared Function OnEach(ByVal act As Action(Of Form)) As Timer
         Return SlBaseTests.OnEachDialog(Sub(f)
                                             f.BeginInvoke(New MethodInvoker(Sub()
                                                                                 Try
@@ -73,7 +73,7 @@ Public Class Bons2Tests
                                         End Sub)
     End Function
 
-    Private Shared Function IsMessage(ByVal f As Form) As Boolean
+    Friend Shared Function IsMessage(ByVal f As Form) As Boolean
         If Not TypeOf f Is frmMessageBox Then Return False
         lastMessage = Ctl(Of Label)(f, "lblMessage").Text
         f.Close()
@@ -84,17 +84,17 @@ Public Class Bons2Tests
         Return SlBaseTests.Ctl(Of T)(f, name)
     End Function
 
-    Private Shared Sub Click(ByVal f As Control, ByVal name As String)
+    Friend Shared Sub Click(ByVal f As Control, ByVal name As String)
         Ctl(Of Button)(f, name).PerformClick()
     End Sub
 
-    Private Shared Sub Zoom(ByVal f As Form, ByVal r As Integer)
+    Friend Shared Sub Zoom(ByVal f As Form, ByVal r As Integer)
         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
         g.Row = r
         f.GetType().GetMethod("ZoomGrid", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {g.Rows(r)})
     End Sub
 
-    Private Shared Function FindRow(ByVal f As Form, ByVal col As Integer, ByVal id As Integer) As Integer
+    Friend Shared Function FindRow(ByVal f As Form, ByVal col As Integer, ByVal id As Integer) As Integer
         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
         For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
             If g(r, col) IsNot Nothing AndAlso IsNumeric(g(r, col)) AndAlso CInt(g(r, col)) = id Then Return r
@@ -145,7 +145,7 @@ Public Class Bons2Tests
     End Sub
 
     ''' <summary>TVA de 20 % : montant de TVA avant remise dans la table des taux.</summary>
-    Private Shared Sub Tva20(ByVal montant As Double)
+    Friend Shared Sub Tva20(ByVal montant As Double)
         slCommun.Utils.InitHashTVA()
         slCommun.defs.TVATable(0.2) = montant
     End Sub
@@ -203,35 +203,315 @@ Public Class Bons2Tests
         Assert.Equal(20D, CDec(Sql("SELECT montanttva" & col & " FROM FactureAvoir WHERE id = @p0", idFact)))
     End Sub
 
-    ''' <summary>J-003-22 : livraison d'une commande client (zoom en saisie) : CopyBCToBL crée le bon avec les quantités commandées, ouvert dans frmDetailBLClient.</summary>
-    <Fact(Skip:="frmDetailBLClient : la grille de slBons.frmDetailBaseBL n'a que 7 colonnes, les bons clients en lisent 17")>
-    Public Sub LivraisonCommandeClient_CopyBCToBL()
-        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3)
-        Dim art As Long = NewArticle(0)
-        Dim idBC As Integer = CInt(Sql("INSERT INTO Commande (idFourn, idMag, numero, dateCom) VALUES (@p0, @p1, 'C1', @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", idClient, idDepot, Date.Today))
-        Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat, prixVente) VALUES (@p0, @p1, 4, 4, 10, 25)", idBC, art)
+    ''' <summary>Client sélectionné seul (gClientSelector) le temps de act.</summary>
+    Private Shared Sub WithClient(ByVal idClient As Integer, ByVal act As Action)
+        Dim saved As cClientSel = gClientSelector
+        gClientSelector = New cClientSel
+        Try
+            gClientSelector.MonoSelection = idClient
+            act()
+        Finally
+            gClientSelector.Dispose()
+            gClientSelector = saved
+        End Try
+    End Sub
+
+    ''' <summary>Commande client d'un article (4 commandés à 25, PA exp. 10) depuis le dépôt ; art reçoit l'article.</summary>
+    Private Shared Function NewCommandeClient(ByVal idDepot As Integer, ByVal idClient As Integer, ByRef art As Long) As Integer
+        art = NewArticle(0)
+        Dim idBC As Integer = CInt(Sql("INSERT INTO Commande (idFourn, idMag, numero, dateCom, remise) VALUES (@p0, @p1, @p2, @p3, 0); SELECT CAST(SCOPE_IDENTITY() AS int)", idClient, idDepot, Uniq("C").Substring(0, 8), Date.Today))
+        Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat, prixVente, prixAchatExpediteur) VALUES (@p0, @p1, 4, 4, 10, 25, 10)", idBC, art)
+        Return idBC
+    End Function
+
+    ''' <summary>La recherche de commandes en saisie trouve la commande, le zoom la copie (CopyBCToBL) dans frmDetailBLClient, où act agit.</summary>
+    Private Shared Function LivrerCommande(ByVal idClient As Integer, ByVal idBC As Integer, ByVal act As Action(Of Form)) As Integer
         Dim shownBL As Integer = -1
-        Using frm As New frmRechBCClient
-            frm.SetModeSaisie()
-            Using OnEach(Sub(f)
-                             If IsMessage(f) Then Return
-                             If TypeOf f Is frmRechBCClient Then
-                                 Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
-                                 Dim r As Row = g.Rows.Add()
-                                 r(2) = idBC : r(4) = Date.Today
-                                 Zoom(f, r.Index)
-                                 f.Close()
-                             ElseIf TypeOf f Is frmDetailBLClient Then
-                                 shownBL = CInt(Sql("SELECT MAX(id) FROM Livraison WHERE idCom = @p0", idBC))
-                                 f.Close()
-                             End If
-                         End Sub)
-                frm.ShowDialog()
-            End Using
-        End Using
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechBCClient
+                                     frm.SetModeSaisie()
+                                     Using OnEach(Sub(f)
+                                                      If IsMessage(f) Then Return
+                                                      If TypeOf f Is frmRechBCClient Then
+                                                          Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                                                          Click(f, "btSearch")
+                                                          Dim r As Integer = FindRow(f, frmRechBCClient.colDef.id, idBC)
+                                                          If r > 0 Then Zoom(f, r)
+                                                          If f.Visible Then f.Close()
+                                                      ElseIf TypeOf f Is frmDetailBLClient Then
+                                                          shownBL = CInt(Sql("SELECT MAX(id) FROM Livraison WHERE idCom = @p0", idBC))
+                                                          act(f)
+                                                      End If
+                                                  End Sub)
+                                         frm.ShowDialog()
+                                     End Using
+                                 End Using
+                             End Sub)
+        Return shownBL
+    End Function
+
+    ''' <summary>J-003-22, 25 : livraison d'une commande client : CopyBCToBL crée le bon (type livraison de commande) avec les quantités commandées ; Valider le numérote, sort le stock du dépôt et le passe en livraison client.</summary>
+    <Fact>
+    Public Sub LivraisonCommandeClient_CopyBCToBL()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long
+        Dim idBC As Integer = NewCommandeClient(idDepot, idClient, art)
+        Sql("INSERT INTO StockMag (idArt, idMag, quantite) VALUES (@p0, @p1, 10)", art, idDepot)
+        Dim typeLu As Integer = -1, qteGrille As Object = Nothing
+        Dim shownBL As Integer = LivrerCommande(idClient, idBC, Sub(f)
+                                                                    typeLu = CInt(Sql("SELECT type FROM Livraison WHERE idCom = @p0", idBC))
+                                                                    qteGrille = Ctl(Of C1FlexGrid)(f, "fgResult")(2, 5)
+                                                                    Click(f, "btOK")
+                                                                End Sub)
         Assert.True(shownBL > 0, lastMessage)
+        Assert.Equal(CInt(BonType.BLCdeClient), typeLu)
+        Assert.Equal(4, CInt(qteGrille))
         Assert.Equal(4, CInt(Sql("SELECT SUM(quantite) FROM LigneLivr WHERE idLivr = @p0", shownBL)))
         Assert.Equal(idClient, CInt(Sql("SELECT idFourn FROM Livraison WHERE id = @p0", shownBL)))
+        Assert.Equal(CInt(TypeBonLivraison.BLClient), CInt(Sql("SELECT type FROM Livraison WHERE id = @p0", shownBL)))
+        Assert.False(IsDBNull(Sql("SELECT numero FROM Livraison WHERE id = @p0", shownBL)))
+        Assert.Equal(6, CInt(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+        Assert.Equal(0, CInt(Sql("SELECT quantiteRest FROM LigneCom WHERE idCom = @p0", idBC)))
+        Assert.Equal(4, CInt(Sql("SELECT SUM(quantite) FROM StatVente WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+    End Sub
+
+    ''' <summary>Messages vus par AnswerYes.</summary>
+    Private Shared ReadOnly messages As New List(Of String)
+
+    ''' <summary>Boîte de message : retenue puis acceptée (Oui ou OK).</summary>
+    Private Shared Function AnswerYes(ByVal f As Form) As Boolean
+        If Not TypeOf f Is frmMessageBox Then Return False
+        messages.Add(Ctl(Of Label)(f, "lblMessage").Text)
+        Dim b As Button = f.Controls.Find("bt1", True).OfType(Of Button)().First()
+        If b.Visible Then b.PerformClick() Else f.Close()
+        Return True
+    End Function
+
+    ''' <summary>Saisie d'un nombre (frmEnterNumber).</summary>
+    Private Shared Function EnterNumber(ByVal f As Form, ByVal v As String) As Boolean
+        If Not TypeOf f Is slCommun.frmEnterNumber Then Return False
+        f.Controls.OfType(Of TextBox)().First().Text = v
+        f.AcceptButton.PerformClick()
+        Return True
+    End Function
+
+    ''' <summary>Recherche du jour d'une fenêtre de recherche client : dates, case éventuelle, bouton Rechercher, puis act.</summary>
+    Private Shared Sub RechClient(ByVal frm As Form, ByVal chk As String, ByVal act As Action(Of Form), Optional ByVal inner As Action(Of Form) = Nothing)
+        Using OnEach(Sub(f)
+                         If AnswerYes(f) Then Return
+                         If f Is frm Then
+                             Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                             If chk IsNot Nothing Then Ctl(Of CheckBox)(f, chk).Checked = True
+                             Click(f, "btSearch")
+                             act(f)
+                             If f.Visible Then f.Close()
+                         ElseIf inner IsNot Nothing Then
+                             inner(f)
+                         Else
+                             lastMessage = f.Name
+                             f.Close()
+                         End If
+                     End Sub)
+            frm.GetType().GetMethod("ShowDialog", Type.EmptyTypes).Invoke(frm, Nothing)
+        End Using
+    End Sub
+
+    Private Shared Sub Tick(ByVal f As Form, ByVal r As Integer)
+        Ctl(Of C1FlexGrid)(f, "fgResult")(r, 0) = True
+    End Sub
+
+    ''' <summary>J-003-24 : commande client détaillée (dépôt, client, quantités restantes) ; la marge changée (UpdateBCComRetro) est enregistrée.</summary>
+    <Fact>
+    Public Sub DetailCommandeClient_ChangeMarge()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long
+        Dim idBC As Integer = NewCommandeClient(idDepot, idClient, art)
+        Dim cols As Integer, reste As Object = Nothing, source As String = Nothing, dest As String = Nothing, gain As String = Nothing
+        Using frm As New frmDetailBCClient
+            Using OnEach(Sub(f)
+                             If IsMessage(f) OrElse EnterNumber(f, "1,5") Then Return
+                             Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
+                             cols = g.Cols.Count : reste = g(1, 5)
+                             source = Ctl(Of Control)(f, "lblSource").Text : dest = Ctl(Of Control)(f, "lblDest").Text
+                             gain = Ctl(Of Control)(f, "lblGainGlobal").Text
+                             Click(f, "btChangeMarge")
+                             f.Close()
+                         End Sub)
+                frm.ShowDialog(idBC)
+            End Using
+        End Using
+        Assert.Equal(17, cols)
+        Assert.Equal(4, CInt(reste))
+        Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idDepot)), source)
+        Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idClient)), dest)
+        Assert.Equal(60.0.ToString("N2"), gain)
+        Assert.Equal(1.5, CDbl(Sql("SELECT comretro FROM Commande WHERE id = @p0", idBC)), 6)
+    End Sub
+
+    ''' <summary>J-003-25 : remise d'une livraison client changée : UpdateBLRemise, montants remisés dans la grille, statistiques de vente refaites.</summary>
+    <Fact>
+    Public Sub DetailLivraisonClient_ChangeRemise()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
+        Dim bl As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 2, 10, 30)
+        Dim total As Object = Nothing
+        Using frm As New frmDetailBLClient
+            Using OnEach(Sub(f)
+                             If IsMessage(f) OrElse EnterNumber(f, "10") Then Return
+                             Click(f, "btChangeRemise")
+                             Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
+                             total = g(g.Rows.Count - 1, 14)
+                             f.Close()
+                         End Sub)
+                frm.ShowDialog(bl, AutoPrintMode.None)
+            End Using
+        End Using
+        Assert.Equal(10.0, CDbl(Sql("SELECT remise FROM Livraison WHERE id = @p0", bl)), 6)
+        Assert.Equal(54.0, CDbl(total), 6)
+        Assert.Equal(27D, CDec(Sql("SELECT prixVente FROM StatVente WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+    End Sub
+
+    ''' <summary>J-003-22 : sans stock au dépôt, la livraison de commande est refusée ; le bon fermé est supprimé et la commande reste à livrer.</summary>
+    <Fact>
+    Public Sub LivraisonCommandeClient_StockInsuffisant()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long
+        Dim idBC As Integer = NewCommandeClient(idDepot, idClient, art)
+        Sql("INSERT INTO StockMag (idArt, idMag, quantite) VALUES (@p0, @p1, 1)", art, idDepot)
+        lastMessage = Nothing
+        Dim shownBL As Integer = LivrerCommande(idClient, idBC, Sub(f)
+                                                                    Click(f, "btOK")
+                                                                    f.Close()
+                                                                End Sub)
+        Assert.True(shownBL > 0, lastMessage)
+        Assert.Contains("validation du bon a échoué", lastMessage)
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Livraison WHERE id = @p0", shownBL)))
+        Assert.Equal(4, CInt(Sql("SELECT quantiteRest FROM LigneCom WHERE idCom = @p0", idBC)))
+        Assert.Equal(1, CInt(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+    End Sub
+
+    ''' <summary>J-003-23, 20 : livraisons et retours d'un client, solde ; la suppression refuse le bon facturé et efface l'autre (DeleteBL).</summary>
+    <Fact>
+    Public Sub RechercheLivraisonsClient_SoldeEtSuppression()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
+        Dim bl As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 3, 10, 30)
+        Dim br As Integer = NewBL(CInt(TypeBonLivraison.blClientARetourner), idDepot, idClient, 0, art, 1, 5, 30)
+        Sql("UPDATE Livraison SET idFact = 0 WHERE id = @p0", br)
+        Dim rows(1) As Integer, solde As Object = Nothing
+        messages.Clear()
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechBLClient
+                                     RechClient(frm, "chkAvecFact", Sub(f)
+                                                                        rows(0) = FindRow(f, frmRechBLClient.colDef.id, bl) : rows(1) = FindRow(f, frmRechBLClient.colDef.id, br)
+                                                                        solde = Ctl(Of C1.Win.C1Input.C1Label)(f, "lblSolde").Value
+                                                                        Tick(f, rows(0)) : Tick(f, rows(1))
+                                                                        Click(f, "btDelete")
+                                                                    End Sub)
+                                 End Using
+                             End Sub)
+        Assert.True(rows(0) > 0 AndAlso rows(1) > 0, lastMessage)
+        Assert.Equal(60.0, CDbl(solde), 6)
+        Assert.Contains(messages, Function(m) m.Contains("impossible de supprimer le(s) 1 bon(s) facturé(s)"))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Livraison WHERE id = @p0", bl)))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Livraison WHERE id = @p0", br)))
+    End Sub
+
+    ''' <summary>J-003-21 : commandes d'un client avec les livrées ; F6 (btUpdate) coche la commande livrée, supprimée par DeleteBC ; le zoom ouvre l'autre dans frmDetailBCClient.</summary>
+    <Fact>
+    Public Sub RechercheCommandesClient_LivreesSupprimees()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long
+        Dim bc1 As Integer = NewCommandeClient(idDepot, idClient, art), bc2 As Integer = NewCommandeClient(idDepot, idClient, art)
+        Sql("UPDATE LigneCom SET quantiteRest = 0 WHERE idCom = @p0", bc1)
+        Dim ticked(1) As Object, zoomed As Boolean
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechBCClient
+                                     RechClient(frm, "chkIncludeDelivered", Sub(f)
+                                                                                Dim r1 As Integer = FindRow(f, frmRechBCClient.colDef.id, bc1), r2 As Integer = FindRow(f, frmRechBCClient.colDef.id, bc2)
+                                                                                Click(f, "btUpdate")
+                                                                                Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
+                                                                                ticked(0) = g(r1, 0) : ticked(1) = g(r2, 0)
+                                                                                Zoom(f, r2)
+                                                                                Click(f, "btDelete")
+                                                                            End Sub, Sub(d)
+                                                                                         zoomed = TypeOf d Is frmDetailBCClient
+                                                                                         d.Close()
+                                                                                     End Sub)
+                                 End Using
+                             End Sub)
+        Assert.True(CBool(ticked(0)), lastMessage)
+        Assert.False(CBool(ticked(1)))
+        Assert.True(zoomed)
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Commande WHERE id = @p0", bc1)))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Commande WHERE id = @p0", bc2)))
+    End Sub
+
+    ''' <summary>J-003-19 : factures et avoirs d'un client (état N), solde ; l'avoir coché est supprimé (DeleteFacture) et son bon n'est plus facturé.</summary>
+    <Fact>
+    Public Sub RechercheFacturesClient_SoldeEtSuppression()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
+        Dim ids(1) As Integer, bls(1) As Integer
+        For i As Integer = 0 To 1
+            ids(i) = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht, qtt, etat) VALUES (@p0, @p1, @p2, @p3, @p4, -1, 0); SELECT CAST(SCOPE_IDENTITY() AS int)",
+                              If(i = 0, CInt(TypeFact.FactureClient), CInt(TypeFact.AvoirClient)), "F" & i, Date.Today, If(i = 0, 120, 30), If(i = 0, 100, 25)))
+            bls(i) = NewBL(If(i = 0, CInt(TypeBonLivraison.BLClient), CInt(TypeBonLivraison.blClientARetourner)), idDepot, idClient, 0, art, 1, 10, 30)
+            Sql("UPDATE Livraison SET idFact = @p0 WHERE id = @p1", ids(i), bls(i))
+        Next
+        Dim rows(1) As Integer, solde As Object = Nothing, etat As Object = Nothing
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechFAClient
+                                     RechClient(frm, Nothing, Sub(f)
+                                                                  rows(0) = FindRow(f, frmRechFAClient.colDef.id, ids(0)) : rows(1) = FindRow(f, frmRechFAClient.colDef.id, ids(1))
+                                                                  solde = Ctl(Of C1.Win.C1Input.C1Label)(f, "lblSolde").Value
+                                                                  etat = Ctl(Of C1FlexGrid)(f, "fgResult")(rows(0), frmRechFAClient.colDef.etat)
+                                                                  Tick(f, rows(1))
+                                                                  Click(f, "btDelete")
+                                                              End Sub)
+                                 End Using
+                             End Sub)
+        Assert.True(rows(0) > 0 AndAlso rows(1) > 0, lastMessage)
+        Assert.Equal(90.0, CDbl(solde), 6)
+        Assert.Equal("N", CStr(etat))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM FactureAvoir WHERE id = @p0", ids(1))))
+        Assert.True(IsDBNull(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bls(1))))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM FactureAvoir WHERE id = @p0", ids(0))))
+    End Sub
+
+    ''' <summary>J-003-7 : facture client de deux livraisons (F8) : facture client au total des prix de vente, bons liés, ouverte dans frmDetailFA.</summary>
+    <Fact>
+    Public Sub FactureClientDeDeuxLivraisons()
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
+        Dim bl1 As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 2, 10, 30)
+        Dim bl2 As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 3, 10, 20)
+        Dim sawFA As Boolean
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechBLFactClient
+                                     Using OnEach(Sub(f)
+                                                      If IsMessage(f) Then Return
+                                                      If TypeOf f Is frmRechBLFactClient Then
+                                                          Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                                                          Click(f, "btSearch")
+                                                          For Each id In {bl1, bl2}
+                                                              Tick(f, FindRow(f, frmRechBLClient.colDef.id, id))
+                                                          Next
+                                                          Click(f, "btFactAv")
+                                                          If f.Visible Then f.Close()
+                                                      ElseIf TypeOf f Is frmDetailFATot Then
+                                                          Click(f, "btOK")
+                                                      ElseIf TypeOf f Is frmDetailFA Then
+                                                          sawFA = True
+                                                          Ctl(Of CheckBox)(f, "chkPrint").Checked = False
+                                                          f.DialogResult = DialogResult.OK
+                                                      Else
+                                                          lastMessage = f.Name
+                                                          f.Close()
+                                                      End If
+                                                  End Sub)
+                                         frm.ShowDialog(TypeBonLivraison.FactClient)
+                                     End Using
+                                 End Using
+                             End Sub)
+        Assert.True(sawFA, lastMessage)
+        Dim idFact As Object = Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl1)
+        Assert.False(IsDBNull(idFact), lastMessage)
+        Assert.Equal(CInt(idFact), CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl2)))
+        Assert.Equal(CInt(TypeFact.FactureClient), CInt(Sql("SELECT type FROM FactureAvoir WHERE id = @p0", idFact)))
+        Assert.Equal(120D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
     End Sub
 
     ''' <summary>J-003-12 : TVA saisie à la main (F2) dans les totaux : la facture garde ce montant (tvaFixe).</summary>

@@ -399,7 +399,7 @@ Public Class Detail2Tests
         Dim cfg = slConfigMgr.ConfigurationManager.Read("PanelConfig"), qat = slConfigMgr.ConfigurationManager.Read("QATConfig")
         Dim style As C1.Win.C1Ribbon.VisualStyle = slBase.defs.gVisualStyle, main As Form = slBase.defs.mainForm
         WithSavedOptions(Sub()
-            slConfigMgr.ConfigurationManager.Write("DetailConfig", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
+            slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
             slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
             slConfigMgr.ConfigurationManager.Write("QATConfig", "1;0;7")
             slBase.defs.MyPoste = Nothing

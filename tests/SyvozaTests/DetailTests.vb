@@ -12,6 +12,14 @@ Public Class DetailTests
     Implements IDisposable
 
     Private ReadOnly idMag As Integer
+    Private ReadOnly savedPoste As cPoste = slBase.defs.MyPoste
+    Private ReadOnly savedMagSel As cMagSel = gMagSelector
+    Private ReadOnly savedRights As cAccessRightsMgr = slBase.defs.gAccessRights
+    Private ReadOnly savedGlobal As cGlobalOptions = gGlobalOptions
+    Private ReadOnly savedAdminOpt As cBaseAdminOptMgr = gAdminOptMgr
+    Private ReadOnly savedOptMgr As cDetailOptMgr = Detail.defs.gDetailOptMgr
+    Private ReadOnly savedStyle As C1.Win.C1Ribbon.VisualStyle = slBase.defs.gVisualStyle
+    Private ReadOnly savedMain As Form = slBase.defs.mainForm
 
     Public Sub New()
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
@@ -33,6 +41,13 @@ Public Class DetailTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        slBase.defs.MyPoste = savedPoste
+        gMagSelector = savedMagSel
+        slBase.defs.gAccessRights = savedRights
+        gGlobalOptions = savedGlobal
+        gAdminOptMgr = savedAdminOpt
+        Detail.defs.gDetailOptMgr = savedOptMgr
+        slBase.defs.gVisualStyle = savedStyle : slBase.defs.mainForm = savedMain
         gTxMgr.Disconnect()
     End Sub
 
@@ -131,7 +146,7 @@ Public Class DetailTests
         Const password As String = "dettest"
         Scalar("EXEC StoreAccess 1, @p0, 0", password)
         Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
-        slConfigMgr.ConfigurationManager.Write("DetailConfig", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
+        slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
         slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
         Dim messages As New List(Of String)
         Dim f As New frmDetail
@@ -235,6 +250,35 @@ Public Class DetailTests
         End Using
     End Sub
 
+    ' J-002-87 : l'info-bulle du graphe donne le magasin sous la souris
+    <Fact>
+    Public Sub CaisseTBGraph_TooltipFollowsTheStoreUnderTheMouse()
+        Dim other As String = "Graphe" & idMag
+        Dim idOther As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", other)
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", other)
+        Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1), (@p0, @p2)", idPoste, idMag, idOther)
+        NewCaisse(Today, False, 20, 7)
+        Dim idTicket As Integer = NewId("INSERT INTO Ticket (idCaisse, optionTicket) VALUES (@p0, 0)", NewId("INSERT INTO Caisse (idMag, date, closed) VALUES (@p0, @p1, 0)", idOther, Today))
+        Scalar("INSERT INTO TicketReglement (idTicket, idTypeRegl, montant) VALUES (@p0, 1, 5)", idTicket)
+        slBase.defs.MyPoste = New cPoste With {.PosteId = idPoste}
+        gMagSelector = New cMagSel
+        Dim tips As New List(Of String)
+        Using host As New Form With {.Size = New Size(600, 400)}, uc As New ucCaisseTBGraph With {.Dock = DockStyle.Fill}
+            host.Controls.Add(uc)
+            host.Show()
+            Dim chart = SlBaseTests.Ctl(Of C1.Win.C1Chart.C1Chart)(uc, "myChart")
+            Const flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Dim info = CType(uc.GetType.GetField("labelTooltip", flags).GetValue(uc), C1.Win.C1Chart.Label)
+            For x As Integer = 0 To chart.Width - 1 Step 2
+                uc.GetType.GetMethod("myChart_MouseMove", flags).Invoke(uc, New Object() {chart, New MouseEventArgs(MouseButtons.None, 0, x, chart.Height \ 2, 0)})
+                If info.Visible AndAlso Not tips.Contains(info.Text) Then tips.Add(info.Text)
+            Next
+            host.Close()
+        End Using
+        Dim mine As String = CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag))
+        Assert.Equal({mine & vbCrLf & "CA : 27,00 €", other & vbCrLf & "CA : 5,00 €"}.OrderBy(Function(t) t), tips.OrderBy(Function(t) t))
+    End Sub
+
     ' J-002-82
     <Fact>
     Public Sub AddShortcut_NewLetter_IsAdded_DigitIsRefused()
@@ -261,7 +305,7 @@ Public Class DetailTests
 
     ' J-002-86
     <Fact>
-    Public Sub DetailOptMgr_MovesOldConfigToDetailConfig2()
+    Public Sub DetailOptMgr_MovesOldConfigToDetailConfig2_Once()
         Dim saved = {"DetailConfig", "DetailConfig2"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
         Dim old As New cDetailOptMgr
         old.PosteId = 7 : old.HideVertBar = True
@@ -273,10 +317,184 @@ Public Class DetailTests
         Assert.Equal(7, m.PosteId)
         Assert.True(m.HideVertBar)
         Assert.Equal(7, CType(slConfigMgr.ConfigurationManager.Read("DetailConfig2"), cDetailOptMgr.detOpt).m_posteId)
+        ' Au démarrage suivant, le poste rangé dans DetailConfig2 reste (DetailConfig a été remis à zéro).
+        Dim again As New cDetailOptMgr
+        again.LoadOptions()
+        Assert.Equal(7, again.PosteId)
         For Each kv In saved
             slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
         Next
     End Sub
+
+    Private Shared Sub Press(ByVal o As Object, ByVal handler As String)
+        o.GetType.GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(o, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Processus fils de ce processus de test (lus dans /proc) et leur ligne de commande.</summary>
+    Private Shared Function Children() As Dictionary(Of Integer, String)
+        Dim self As Integer = Diagnostics.Process.GetCurrentProcess.Id, res As New Dictionary(Of Integer, String)
+        For Each d In IO.Directory.GetDirectories("/proc")
+            Dim id As Integer
+            If Not Integer.TryParse(IO.Path.GetFileName(d), id) Then Continue For
+            Try
+                Dim stat As String = IO.File.ReadAllText(d & "/stat")
+                If CInt(stat.Substring(stat.LastIndexOf(")"c) + 2).Split(" "c)(1)) = self Then res(id) = IO.File.ReadAllText(d & "/cmdline").Replace(ChrW(0), " ")
+            Catch ex As Exception
+            End Try
+        Next
+        Return res
+    End Function
+
+    ''' <summary>Lignes de commande des processus lancés par act, arrêtés aussitôt.</summary>
+    Private Shared Function Launched(ByVal act As Action) As List(Of String)
+        Dim before = Children(), self As String = IO.File.ReadAllText("/proc/self/cmdline").Replace(ChrW(0), " ")
+        act()
+        ' Un fils tout juste créé porte encore la ligne de commande de ce processus tant qu'il n'a pas lancé son programme.
+        Dim started = Children().Where(Function(c) Not before.ContainsKey(c.Key)).ToList()
+        Dim until As Date = Now.AddSeconds(5)
+        While Now < until AndAlso started.Any(Function(c) c.Value = self)
+            Threading.Thread.Sleep(50)
+            started = Children().Where(Function(c) Not before.ContainsKey(c.Key)).ToList()
+        End While
+        Dim res As New List(Of String)
+        For Each kv In started
+            res.Add(kv.Value)
+            Try
+                Diagnostics.Process.GetProcessById(kv.Key).Kill()
+            Catch ex As ArgumentException
+            End Try
+        Next
+        Return res
+    End Function
+
+    ''' <summary>Poste (nom prefix &amp; idMag) qui voit le magasin de la classe, Détail démarré pour lui avec son mot de passe, act, puis fermeture et réglages remis.</summary>
+    Private Sub WithDetail(ByVal prefix As String, ByVal act As Action(Of frmDetail))
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", prefix & idMag)
+        Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1); UPDATE FournMag SET initiales = 'DT' WHERE id = @p1", idPoste, idMag)
+        Const password As String = "dettest"
+        Scalar("EXEC StoreAccess 1, @p0, 0", password)
+        Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
+        slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
+        slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
+        Dim f As New frmDetail
+        Try
+            Using boxes = CloseBoxes(New List(Of String)), pass = TypePassword(password)
+                f.Show()
+                WaitWorkers(f)
+            End Using
+            act(f)
+        Finally
+            WaitWorkers(f)
+            f.Close()
+            f.Dispose()
+            For Each kv In saved
+                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>Contrôle de tableau de bord affiché dans le panneau pnl, Nothing s'il est vide.</summary>
+    Private Shared Function PanelControl(ByVal f As frmDetail, ByVal pnl As String) As ucBasePanelControl
+        Return SlBaseTests.Ctl(Of Panel)(f, pnl).Controls.OfType(Of ucBasePanelControl)().SingleOrDefault()
+    End Function
+
+    ' J-002-9
+    <Fact>
+    Public Sub TopPanels_ContextMenuFillsThePanelUnderTheMouse_ConfigIsSaved_DeleteClears()
+        NewCaisse(Today, False, 20, 7)
+        Dim fourn As String = "Fourn" & idMag
+        Dim idFourn As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (1, @p0)", fourn)
+        Dim idMod As Integer = NewId("INSERT INTO Model (nom, idFourn) VALUES (@p0, @p1)", "Mod" & idMag, idFourn)
+        Dim idArt As Long = 910000000000L + idMag
+        Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1); INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy, prixVente) VALUES (@p0, @p2, 3, 10, 25)", idArt, idMod, idMag)
+        WithDetail("Panneaux", Sub(f)
+            Dim over As Action(Of String) = Sub(pnl)
+                                                Dim p = SlBaseTests.Ctl(Of Panel)(f, pnl)
+                                                Cursor.Position = p.PointToScreen(New Point(p.Width \ 2, p.Height \ 2))
+                                            End Sub
+            over("pnlTopLeft")
+            Press(f, "cMnuTBCaissesGrid_Click")
+            WaitWorkers(f)
+            Dim grid = Assert.IsType(Of ucCaisseTBGrid)(PanelControl(f, "pnlTopLeft"))
+            Assert.Empty(SlBaseTests.Ctl(Of Panel)(f, "pnlTopLeft").Controls.OfType(Of Label)())
+            Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(grid, "fgResult")
+            Assert.Equal(27D, CDec(g(Enumerable.Range(1, g.Rows.Count - 2).First(Function(i) CInt(g(i, 5)) = idMag), 1)))
+            Assert.Null(PanelControl(f, "pnlTopRight"))
+            over("pnlTopRight")
+            Press(f, "cMnuRepartStockFourn_Click")
+            WaitWorkers(f)
+            Dim chart = Assert.IsType(Of ucGraph)(PanelControl(f, "pnlTopRight"))
+            Assert.Equal("Répartition des stocks par fournisseurs", chart.GetTitle())
+            Assert.Equal(1, chart.PointCount(0))
+            Assert.StartsWith(fourn & " : ", chart.GetPoint(0, 0))
+            over("pnlTopLeft")
+            Press(f, "cMnuDelete_Click")
+            Assert.Null(PanelControl(f, "pnlTopLeft"))
+            Assert.IsType(Of ucGraph)(PanelControl(f, "pnlTopRight"))
+            Dim tab As Integer = -1
+            Using opener = SlBaseTests.OnEachDialog(Sub(dlg)
+                    If Not TypeOf dlg Is frmPanelConfig Then Return
+                    tab = SlBaseTests.Ctl(Of C1.Win.C1Command.C1DockingTab)(dlg, "C1DockingTab1").SelectedIndex
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkLeftNone").Checked = False
+                    SlBaseTests.Ctl(Of ListBox)(dlg, "lstPanelLeft").SelectedValue = CInt(frmDetail.SupportedQueries.CaisseTBGraph)
+                    SlBaseTests.Ctl(Of Button)(dlg, "btOK").PerformClick()
+                End Sub)
+                Press(f, "cMnuConfigGraphs_Click")
+            End Using
+            WaitWorkers(f)
+            Assert.Equal(0, tab)
+            Dim opt = CType(slConfigMgr.ConfigurationManager.Read("PanelConfig"), frmDetail.panelOpt)
+            Assert.Equal(CInt(frmDetail.SupportedQueries.CaisseTBGraph), opt.m_PanelLeft)
+            Assert.Equal(0, opt.m_PanelRight)
+            Assert.IsType(Of ucCaisseTBGraph)(PanelControl(f, "pnlTopLeft"))
+            Assert.Null(PanelControl(f, "pnlTopRight"))
+        End Sub)
+    End Sub
+
+    ' J-002-85
+    <Fact>
+    Public Sub HelpAbout_ShowsTheVersion_UpdateFindsNone_TeamViewerAndTraceAreHandedOff()
+        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", "Aide" & idMag)
+        slBase.defs.MyPoste = New cPoste With {.PosteId = idPoste}
+        Dim messages As New List(Of String), version As String = Nothing, owner As Form = Nothing
+        Dim f As New frmDetail
+        Try
+            Using boxes = CloseBoxes(messages), about = SlBaseTests.OnEachDialog(Sub(d)
+                    If Not TypeOf d Is frmAbout Then Return
+                    version = SlBaseTests.Ctl(Of Label)(d, "lblVersion").Text : owner = d.Owner
+                    SlBaseTests.Ctl(Of Button)(d, "btUpdate").PerformClick()
+                End Sub)
+                Press(f, "cmd_HelpAbout_Click")
+            End Using
+            Assert.Same(f, owner)
+            Assert.Equal("L'application est à jour.", messages.Single())
+            Assert.Equal(version, "Version " & CStr(Scalar("SELECT version FROM Poste WHERE id = @p0", idPoste)))
+            messages.Clear()
+            Using no = SlBaseTests.OnEachDialog(Sub(d)
+                    messages.Add(SlBaseTests.Ctl(Of Label)(d, "lblMessage").Text)
+                    SlBaseTests.Ctl(Of Button)(d, "bt2").PerformClick()
+                End Sub)
+                Assert.Empty(Launched(Sub() Press(f, "mnuOptTeamViewer_Click")))
+            End Using
+            Assert.StartsWith("L'application de contrôle à distance n'a pas encore été téléchargée", messages.Single())
+            messages.Clear()
+            Dim trace As String = IO.Path.Combine(Application.StartupPath, "traceconfig.exe")
+            Using boxes = CloseBoxes(messages)
+                Dim started = Launched(Sub() Press(f, "cmd_HelpTrace_Click"))
+                Application.DoEvents()
+                If IO.File.Exists(trace) Then
+                    Assert.Contains("traceconfig.exe", started.Single())
+                    Assert.Empty(messages)
+                Else
+                    Assert.Empty(started)
+                    Assert.Equal("Le programme " & Application.StartupPath & "\traceconfig.exe n'a pu être trouvé", messages.Single())
+                End If
+            End Using
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>Boutons du ruban, en descendant dans les groupes, menus et boutons à liste.</summary>
     Private Shared Sub RibbonButtons(ByVal items As IEnumerable, ByVal found As List(Of C1.Win.C1Ribbon.RibbonButton))
         For Each i As Object In items
@@ -287,54 +505,44 @@ Public Class DetailTests
         Next
     End Sub
 
-    ' J-002-13 to J-002-79 : chaque commande du ruban ouvre sa fenêtre (fermée aussitôt) ou fait son appel, sans erreur
-    <Fact(Skip:="inachevé : reste ouvert après cmd_HelpAbout (frmAbout)")>
+    ' J-002-13 to J-002-79 : chaque commande du ruban ouvre sa fenêtre (fermée aussitôt), son message ou son programme, sans erreur
+    <Fact>
     Public Sub Ribbon_EveryCommand_OpensItsFormOrMakesItsCall()
-        Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
-        Const password As String = "dettest"
-        Scalar("EXEC StoreAccess 1, @p0, 0", password)
         Dim external = {"cmd_HelpContents", "cmd_HelpWebSyvoza", "cmd_HelpMailSupport", "cmd_HelpTrace", "mnuOptTeamViewer"}
-        Dim errors As New List(Of String), silent As New List(Of String)
-        Dim opened As New List(Of String)
-        Dim f As New frmDetail
-        Try
-            Using pass = TypePassword(password), boxes As New Timer With {.Interval = 100}
-                AddHandler boxes.Tick, Sub()
-                                          For Each box In Application.OpenForms.OfType(Of frmMessageBox)().Where(Function(b) b.Visible).ToList()
-                                              SlBaseTests.Ctl(Of Button)(box, "bt1").PerformClick()
-                                          Next
-                                      End Sub
-                boxes.Start()
-                f.Show()
-                Application.DoEvents()
-            End Using
+        Dim errors As New List(Of String), report As New List(Of String), opened As New List(Of String), silent As New List(Of String), messages As New List(Of KeyValuePair(Of String, String))
+        ' La liste des catégories demande une grille de tailles et une gamme de couleurs.
+        Scalar("INSERT INTO Grille (nom) VALUES (@p0); INSERT INTO Gamme (nom) VALUES (@p0)", "R" & idMag)
+        WithDetail("Ruban", Sub(f)
             Dim base As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
             Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
             Dim buttons As New List(Of C1.Win.C1Ribbon.RibbonButton)
             RibbonButtons(ribbon.Tabs.SelectMany(Function(t) t.Groups).ToList(), buttons)
             Dim clickField = GetType(C1.Win.C1Ribbon.RibbonButton).GetField("ClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim closeNew As Action = Sub()
+                                         For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not base.Contains(x)).ToList()
+                                             If TypeOf o Is frmMessageBox Then
+                                                 opened.Add("message: " & SlBaseTests.Ctl(Of Label)(o, "lblMessage").Text)
+                                                 Dim no = SlBaseTests.Ctl(Of Button)(o, "bt2")
+                                                 If no.Visible Then no.PerformClick() Else SlBaseTests.Ctl(Of Button)(o, "bt1").PerformClick()
+                                             Else
+                                                 opened.Add(o.GetType.Name)
+                                                 WaitWorkers(o)
+                                                 o.Close()
+                                             End If
+                                         Next
+                                     End Sub
             For Each b In buttons
                 Dim click = CType(clickField.GetValue(b), EventHandler)
                 If click Is Nothing OrElse external.Contains(b.Name) Then Continue For
                 opened.Clear()
-                Dim closeNew As Action = Sub()
-                                             For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not base.Contains(x)).ToList()
-                                                 If TypeOf o Is frmMessageBox Then
-                                                     opened.Add("message: " & SlBaseTests.Ctl(Of Label)(o, "lblMessage").Text)
-                                                     Dim no = SlBaseTests.Ctl(Of Button)(o, "bt2")
-                                                     If no.Visible Then no.PerformClick() Else SlBaseTests.Ctl(Of Button)(o, "bt1").PerformClick()
-                                                 Else
-                                                     opened.Add(o.GetType.Name)
-                                                     o.Close()
-                                                 End If
-                                             Next
-                                         End Sub
                 Using closer As New Timer With {.Interval = 150}
                     AddHandler closer.Tick, Sub() closeNew()
                     closer.Start()
                     Try
-                        click(b, EventArgs.Empty)
-                        Application.DoEvents()
+                        opened.AddRange(Launched(Sub()
+                                                     click(b, EventArgs.Empty)
+                                                     Application.DoEvents()
+                                                 End Sub).Select(Function(c) "programme: " & c))
                         closeNew()
                     Catch ex As Exception
                         errors.Add(b.Name & ": " & ex.ToString)
@@ -343,15 +551,21 @@ Public Class DetailTests
                 For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not base.Contains(x)).ToList()
                     o.Dispose()
                 Next
-                If opened.Count = 0 Then silent.Add(b.Name) Else silent.Add(b.Name & " -> " & String.Join(", ", opened))
+                report.Add(b.Name & " -> " & String.Join(", ", opened))
+                If opened.Count = 0 Then silent.Add(b.Name)
+                messages.AddRange(opened.Where(Function(o) o.StartsWith("message: ")).Select(Function(o) New KeyValuePair(Of String, String)(b.Name, o.Substring(9))))
+                If b.Name.EndsWith("Editor") OrElse b.Name = "cmd_EtiqEdit" Then Assert.Contains("etiq.exe", opened.Single())
             Next
-            Assert.True(errors.Count = 0, String.Join(vbLf, errors))
-        Finally
-            f.Close()
-            f.Dispose()
-            For Each kv In saved
-                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
-            Next
-        End Try
+        End Sub)
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+        ' Le bouton à liste ouvre son menu ; cmd_StockComClientRepartMag n'a rien dans son gestionnaire ; la liste des cartes est vidée sans fenêtre.
+        Assert.Equal({"mnu_SaisieBonAtyp", "cmd_StockComClientRepartMag", "cmd_FidelRechDelete", "Office2007BlueStyleButton", "Office2007SilverStyleButton", "Office2007BlackStyleButton"}, silent)
+        ' Seules les impressions d'étiquettes répondent par un message : liste vide ou pas de modèle par défaut.
+        Dim printCmds = {"cmd_EtiqPrint", "cmd_EtiqPreview", "cmd_FidelRechVisuCartes", "cmd_FidelRechPrint", "cmd_FidelNouvelVisuCartes", "cmd_FidelNouvelPrint"}
+        Dim printMsgs = {"La liste d'impression est vide.", "Aucun modèle d'étiquette par défaut n'est choisi."}
+        ' Sans modèle d'étiquette, le choix du modèle par défaut propose l'éditeur (réponse : non).
+        Dim noModel As String = "Aucun modèle d'étiquette n'existe pour cet usage. Voulez-vous lancer l'éditeur d'étiquettes ?"
+        Assert.True(messages.All(Function(m) (printCmds.Contains(m.Key) AndAlso printMsgs.Contains(m.Value)) OrElse
+                                     ({"cmd_EtiqChoose", "cmd_FidelDefaultModel"}.Contains(m.Key) AndAlso m.Value = noModel)), String.Join(vbLf, report))
     End Sub
 End Class
