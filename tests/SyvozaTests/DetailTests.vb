@@ -349,10 +349,10 @@ Public Class DetailTests
     Private Shared Function Launched(ByVal act As Action) As List(Of String)
         Dim before = Children(), self As String = IO.File.ReadAllText("/proc/self/cmdline").Replace(ChrW(0), " ")
         act()
-        ' Un fils tout juste créé porte encore la ligne de commande de ce processus tant qu'il n'a pas lancé son programme.
+        ' Un fils tout juste créé porte encore la ligne de commande de ce processus (ou aucune, pendant son exec) tant qu'il n'a pas lancé son programme.
         Dim started = Children().Where(Function(c) Not before.ContainsKey(c.Key)).ToList()
         Dim until As Date = Now.AddSeconds(5)
-        While Now < until AndAlso started.Any(Function(c) c.Value = self)
+        While Now < until AndAlso started.Any(Function(c) c.Value = self OrElse c.Value = "")
             Threading.Thread.Sleep(50)
             started = Children().Where(Function(c) Not before.ContainsKey(c.Key)).ToList()
         End While
