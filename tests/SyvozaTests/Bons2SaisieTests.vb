@@ -237,7 +237,7 @@ Public Class Bons2SaisieTests
         Assert.Equal(3, CInt(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", art, idMag)))
     End Sub
 
-    ''' <summary>J-003-29, 11, 9 : facture libre d'un client (deux lignes) : AddFact, bon "F_n" de type cBLLibre et ses lignes, puis le détail les montre.</summary>
+    ''' <summary>J-003-29, 11, 9 : facture libre d'un client (deux lignes) : AddFact, bon "F_n" de type cBLLibre et ses lignes, puis le détail les montre et s'imprime (mode Print de 002).</summary>
     <Fact>
     Public Sub FactureLibre_BonF_Lignes_DetailLesMontre()
         Dim idClient As Integer = Bons2Tests.NewFournMag(3)
@@ -276,21 +276,24 @@ Public Class Bons2SaisieTests
         Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM LigneLivrLibre WHERE idLivr = @p0", idBL)))
         Assert.Equal(15.5D, CDec(Sql("SELECT prix FROM LigneLivrLibre WHERE idLivr = @p0 AND libelle = 'Pose'", idBL)))
 
+        Dim previews As Integer
+        Bons2Tests.lastMessage = Nothing
         Using frm As New frmDetailFALibre
             Using Bons2Tests.OnEach(Sub(f)
-                                        If Bons2Tests.IsMessage(f) Then Return
+                                        If IsPreview(f, previews) OrElse Bons2Tests.IsMessage(f) Then Return
                                         If TypeOf f Is frmDetailFALibre Then
                                             Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
                                             detailRows = 0
                                             For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
                                                 If CStr(g(r, 0)) = "Pose" OrElse CStr(g(r, 0)) = "Conseil" Then detailRows += 1
                                             Next
-                                            f.Close()
+                                            CloseAfterPreview(f, Function() previews)
                                         End If
                                     End Sub)
-                frm.ShowDialog(idFact, AutoPrintMode.None)
+                frm.ShowDialog(idFact, AutoPrintMode.Print)
             End Using
         End Using
         Assert.Equal(2, detailRows)
+        Assert.True(previews >= 1 AndAlso Bons2Tests.lastMessage Is Nothing, Bons2Tests.lastMessage)
     End Sub
 End Class
