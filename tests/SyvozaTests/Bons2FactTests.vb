@@ -13,12 +13,7 @@ Public Class Bons2FactTests
     Implements IDisposable
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         savedMags = gMagSelector
         savedOptions = gGlobalOptions
         gGlobalOptions = New cGlobalOptions

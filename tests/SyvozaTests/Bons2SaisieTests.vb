@@ -15,12 +15,7 @@ Public Class Bons2SaisieTests
     Private ReadOnly savedClients As cClientSel
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         gMagSelector = New cMagSel
         gGlobalOptions = New cGlobalOptions
         gAdminOptMgr = New cDetailAdminOptMgr(0)

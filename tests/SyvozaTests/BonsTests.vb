@@ -14,12 +14,7 @@ Public Class BonsTests
     Implements IDisposable
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         gMagSelector = New cMagSel
     End Sub
 

@@ -14,12 +14,7 @@ Public Class CaisseTests
     Private ReadOnly idMag As Integer
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         slBase.defs.MyPoste = Nothing
         idMag = CInt(Scalar("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", "Caisse" & Guid.NewGuid.ToString("N").Substring(0, 10)))
         gMagSelector = New cMagSel

@@ -12,12 +12,7 @@ Public Class CategTests
     Implements IDisposable
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         savedPoste = MyPoste
         MyPoste = New cPoste With {.DispPrintPrev = True}
         Dim ar As New cAccessRightsMgr

@@ -10,12 +10,7 @@ Public Class CommunTests
     Implements IDisposable
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
     End Sub
 
     Private ReadOnly savedPoste As slBase.cPoste = slBase.defs.MyPoste, savedSel As cMagSel = gMagSelector

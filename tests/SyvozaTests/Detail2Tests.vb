@@ -20,12 +20,7 @@ Public Class Detail2Tests
     Private ReadOnly savedOptMgr As cDetailOptMgr = Detail.defs.gDetailOptMgr
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         idMag = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", Uniq("Det2"))
         gMagSelector = New cMagSel
         gMagSelector.MonoSelection = idMag

@@ -15,12 +15,7 @@ Public Class EtiqTests
     Private ReadOnly addedAccess As Boolean
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         Dim o As Object = Scalar("SELECT password FROM Access WHERE level = 1")
         If o Is Nothing OrElse IsDBNull(o) OrElse CStr(o) = "" Then
             Scalar("DELETE FROM Access WHERE level = 1; INSERT INTO Access (level, password, rights) VALUES (1, 'etq1', 0)")

@@ -16,12 +16,7 @@ Public Class FideleTests
     Private ReadOnly ids As New List(Of Integer)
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         idMag = CInt(Scalar("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT SCOPE_IDENTITY()", nom))
         For Each n As String In {nom & "A", nom & "B", "Z" & nom}
             Dim id As Integer = CInt(Scalar("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel"))

@@ -24,12 +24,7 @@ Public Class StatTests
     End Class
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         slBase.defs.MyPoste = Nothing
         Dim tag As String = Guid.NewGuid.ToString("N").Substring(0, 8)
         idMag = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", "StatA" & tag)

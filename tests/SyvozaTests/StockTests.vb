@@ -15,12 +15,7 @@ Public Class StockTests
     Implements IDisposable
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
-        commandLineServerName = "127.0.0.1"
-        commandLineDatabaseName = "DetailTest"
-        gDBConfigMgr.saveOptionsToFile = False
-        gDBConfigMgr.LoadOptions()
-        Assert.True(gTxMgr.Login("Admin"))
+        Connect()
         slBase.defs.MyPoste = New cPoste With {.DispPrintPrev = True}
         gGlobalOptions = New cGlobalOptions
         gMagSelector = New cMagSel

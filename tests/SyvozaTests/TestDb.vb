@@ -13,6 +13,16 @@ Friend Module TestDb
         End Using
     End Function
 
+    ''' <summary>Culture française, base DetailTest du stand-in local, session Admin ouverte par gTxMgr.</summary>
+    Friend Sub Connect()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        commandLineServerName = "127.0.0.1"
+        commandLineDatabaseName = "DetailTest"
+        gDBConfigMgr.saveOptionsToFile = False
+        gDBConfigMgr.LoadOptions()
+        Xunit.Assert.True(gTxMgr.Login("Admin"))
+    End Sub
+
     Friend Function Uniq(ByVal prefix As String) As String
         Return prefix & Guid.NewGuid.ToString("N").Substring(0, 10)
     End Function
