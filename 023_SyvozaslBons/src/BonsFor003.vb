@@ -247,13 +247,9 @@ Partial Public Class frmCommande
     Private rowsView As C1DataView
     Private ReadOnly placed003 As Boolean = AddTo(Me, C1Sizer1, C1Sizer2, C1Sizer3, C1Sizer4, C1Sizer5, pnBas, pnTotaux, lblTPAExp, lblTotalPAExp, lblTMarge, lblMarge, lblMissingArt, chkEtiq, ucCTLBon1, UcSaisieArt2)
 
-    ''' <summary>Le bon enregistré (ligne de Commande ou de Livraison).</summary>
+    ''' <summary>Le bon enregistré (ligne de Commande ou de Livraison ; vue faite au chargement de frmCommande).</summary>
     Protected ReadOnly Property rowsBon As C1DataView
         Get
-            If rowsView Is Nothing Then
-                Dim ds As New C1DataSet With {.DataLibrary = "slDataLibrary", .DataSetDef = "DSBon", .SchemaClassName = "Syvoza.slDataLibrary.DataClass"}
-                rowsView = New C1DataView With {.DataSet = ds, .TableViewName = If(IsCommande, "DetailBC", "DetailBL")}
-            End If
             rowsView.DataSet.Fill(New FilterCondition(rowsView.DataSet, rowsView.TableViewName, "id = " & IdBon), False)
             Return rowsView
         End Get

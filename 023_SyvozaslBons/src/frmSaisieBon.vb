@@ -331,7 +331,6 @@ Public Class frmSaisieBon
         End Using
     End Sub
 
-
     ''' <summary>Journal : création du bon, avec son montant et sa quantité.</summary>
     Protected Overridable Sub WriteLog()
         Dim idLog As Integer = If(typeDeBon = TypeBon.InterCommande, SelectedId(cbFourn), SelectedId(cbMag))
