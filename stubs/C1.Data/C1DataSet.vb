@@ -118,8 +118,9 @@ Namespace C1.Data
             defs = l
         End Sub
 
+        ''' <summary>A table view comes in key order, as SQL Server reads it along its clustered key: forms that group consecutive rows rely on it.</summary>
         Private Shared Function SelectText(d As TableViewDef, where As String) As String
-            If Not d.Src.TrimStart().StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then Return "SELECT * FROM " & d.Src & " WHERE " & where
+            If Not d.Src.TrimStart().StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then Return "SELECT * FROM " & d.Src & " WHERE " & where & If(d.Keys.Length > 0, " ORDER BY " & String.Join(", ", d.Keys), "")
             Return d.Src & If(d.Src.IndexOf(" WHERE ", StringComparison.OrdinalIgnoreCase) >= 0, " AND ", " WHERE ") & where
         End Function
 
