@@ -135,40 +135,21 @@ Public Class DetailTests
     ' J-002-1, J-002-2, J-002-10
     <Fact>
     Public Sub Detail_StartsAfterPassword_ShowsRibbonTitleAndTodaysSalesCount()
-        Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", "Bureau" & idMag)
-        Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1)", idPoste, idMag)
         NewCaisse(Today, False, 15, 25, 40)
-        Const password As String = "dettest"
-        Scalar("EXEC StoreAccess 1, @p0, 0", password)
-        Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
-        slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
-        slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
-        Dim messages As New List(Of String)
-        Dim f As New frmDetail
-        Try
-            Using boxes = CloseBoxes(messages), pass = TypePassword(password)
-                f.Show()
-                Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
-                Dim until As Date = Now.AddSeconds(30)
-                While Now < until AndAlso String.IsNullOrEmpty(CStr(infos(0, 1)))
-                    Application.DoEvents() : Threading.Thread.Sleep(50)
-                End While
-                WaitWorkers(f)
-                Assert.Equal("Nbr ventes du jour", CStr(infos(0, 0)))
-                Assert.Equal("3", CStr(infos(0, 1)))
-            End Using
-            Assert.Contains("Syvoza Détail - version", f.Text)
-            Assert.Contains("Bureau" & idMag, f.Text)
-            Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
-            Assert.StartsWith("Fiches", ribbon.Tabs(0).Text)
-            Assert.Equal(idPoste, Detail.defs.gDetailOptMgr.PosteId)
-        Finally
-            f.Close()
-            f.Dispose()
-            For Each kv In saved
-                slConfigMgr.ConfigurationManager.Write(kv.Key, kv.Value)
-            Next
-        End Try
+        WithDetail("Bureau", Sub(f)
+                                 Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
+                                 Dim until As Date = Now.AddSeconds(30)
+                                 While Now < until AndAlso String.IsNullOrEmpty(CStr(infos(0, 1)))
+                                     Application.DoEvents() : Threading.Thread.Sleep(50)
+                                 End While
+                                 Assert.Equal("Nbr ventes du jour", CStr(infos(0, 0)))
+                                 Assert.Equal("3", CStr(infos(0, 1)))
+                                 Assert.Contains("Syvoza Détail - version", f.Text)
+                                 Assert.Contains("Bureau" & idMag, f.Text)
+                                 Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
+                                 Assert.StartsWith("Fiches", ribbon.Tabs(0).Text)
+                                 Assert.Equal(CInt(Scalar("SELECT id FROM Poste WHERE description = @p0", "Bureau" & idMag)), Detail.defs.gDetailOptMgr.PosteId)
+                             End Sub)
     End Sub
 
     ' J-002-54
