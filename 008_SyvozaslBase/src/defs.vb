@@ -21,9 +21,23 @@ Partial Public Class cPoste
     Public Property PosteId As Integer
     Public Property PosteName As String
     ''' <summary>Expéditeur proposé pour les rapports d'erreur.</summary>
-    Public Property MailSender As String = ""
+    Public Property MailSender As String
+        Get
+            Return Opt("MailSender", "")
+        End Get
+        Set(ByVal value As String)
+            SetOpt("MailSender", value)
+        End Set
+    End Property
     Public Property IsCaisse As Boolean
     Public Property DispPrintPrev As Boolean
+        Get
+            Return CBool(Opt("DispPrintPrev", False))
+        End Get
+        Set(ByVal value As Boolean)
+            SetOpt("DispPrintPrev", value)
+        End Set
+    End Property
 End Class
 
 ''' <summary>

@@ -7,7 +7,11 @@ Imports Syvoza.slConnect
 ''' Fonctions communes aux programmes : adresses du site, versions, droits, TVA, imprimantes.
 ''' </summary>
 Public Module Utils
-    Private Const SiteURL As String = "http://www.syvoza.example/"
+    ''' <summary>Site de mise à jour : la variable d'environnement DETAIL2DOWNLOADURL, comme pour Syvoza Serveur (006), sinon l'adresse du site.</summary>
+    Private Function SiteURL() As String
+        Dim site As String = Environment.GetEnvironmentVariable("DETAIL2DOWNLOADURL")
+        Return If(String.IsNullOrEmpty(site), "http://www.syvoza.example/detail2/", site.TrimEnd("/"c) & "/")
+    End Function
 
     Public Function SyvozaInfoURL() As String
         Return SiteURL & "info/"
@@ -19,7 +23,7 @@ Public Module Utils
 
     ''' <summary>Dossier du site où se trouvent les fichiers d'installation de la version ver.</summary>
     Public Function Detail2DownloadURL(ByVal ver As String) As String
-        Return String.Format("{0}detail2/{1}/", SiteURL, ver)
+        Return String.Format("{0}{1}/", SiteURL, ver)
     End Function
 
     ''' <summary>Compare deux versions "a.b.c" nombre par nombre : &gt; 0 si v1 est la plus récente.</summary>

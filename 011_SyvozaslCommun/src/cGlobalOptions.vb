@@ -8,7 +8,7 @@ End Enum
 
 ''' <summary>
 ''' Options communes à toute la base (table GlobalOptions, une ligne nom/valeur par option), lues
-''' à la création et écrites par Save.
+''' à la création et écrites dès qu'elles changent (Save les réécrit toutes).
 ''' </summary>
 Public Class cGlobalOptions
     Private ReadOnly values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -25,17 +25,21 @@ Public Class cGlobalOptions
         gTxMgr.StartTransaction()
         Try
             For Each kv In values
-                Using c As New SqlCommand("DELETE FROM GlobalOptions WHERE nom = @n; INSERT INTO GlobalOptions (nom, valeur) VALUES (@n, @v)", gTxMgr.cx, gTxMgr.tx)
-                    c.Parameters.AddWithValue("@n", kv.Key)
-                    c.Parameters.AddWithValue("@v", kv.Value)
-                    c.ExecuteNonQuery()
-                End Using
+                Store(kv.Key, kv.Value)
             Next
             gTxMgr.CommitTransaction()
         Catch
             gTxMgr.RollbackTransaction()
             Throw
         End Try
+    End Sub
+
+    Private Sub Store(ByVal name As String, ByVal v As String)
+        Using c As New SqlCommand("DELETE FROM GlobalOptions WHERE nom = @n; INSERT INTO GlobalOptions (nom, valeur) VALUES (@n, @v)", gTxMgr.cx, gTxMgr.tx)
+            c.Parameters.AddWithValue("@n", name)
+            c.Parameters.AddWithValue("@v", v)
+            c.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Function GetStr(ByVal name As String, ByVal dflt As String) As String
@@ -48,8 +52,10 @@ Public Class cGlobalOptions
     Private Function GetBool(ByVal name As String) As Boolean
         Return GetStr(name, "0") = "1"
     End Function
+    ''' <summary>Garde la valeur et l'écrit aussitôt dans la base.</summary>
     Private Sub SetVal(ByVal name As String, ByVal v As Object)
         values(name) = If(TypeOf v Is Boolean, If(CBool(v), "1", "0"), Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
+        Store(name, values(name))
     End Sub
 
     Public Property ServerName() As String
@@ -103,7 +109,7 @@ Public Class cGlobalOptions
     ''' <summary>Cartes de crédit acceptées, séparées par "|".</summary>
     Public Property CardList() As String
         Get
-            Return GetStr("CardList", "")
+            Return GetStr("CardList", "CB")
         End Get
         Set(ByVal value As String)
             SetVal("CardList", value)

@@ -66,14 +66,19 @@ Public Class frmMain
             DisplayConnectionStatus(False)
             Return False
         End If
-        Using c As New SqlCommand("SELECT description FROM Poste WHERE id = @id", gTxMgr.cx)
+        Using c As New SqlCommand("SELECT description, distant FROM Poste WHERE id = @id", gTxMgr.cx)
             c.Parameters.AddWithValue("@id", posteId)
-            Dim name As Object = c.ExecuteScalar()
-            If MyPoste Is Nothing Then MyPoste = New cPoste
-            MyPoste.PosteId = posteId
-            MyPoste.PosteName = If(name Is Nothing, "", CStr(name))
+            Using r As SqlDataReader = c.ExecuteReader()
+                Dim found As Boolean = r.Read()
+                If MyPoste Is Nothing Then MyPoste = New cPoste
+                MyPoste.PosteId = posteId
+                MyPoste.PosteName = If(found, CStr(r(0)), "")
+                MyPoste.IsDistant = found AndAlso CBool(r(1))
+            End Using
         End Using
         DisplayConnectionStatus(True)
+        ' Poste pas encore choisi sur cette machine : la fenêtre d'options le demande (et l'attribution redémarre le programme).
+        If posteId = 0 Then Return ShowOptions() = DialogResult.OK
         Return True
     End Function
 

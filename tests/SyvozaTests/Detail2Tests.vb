@@ -272,7 +272,7 @@ Public Class Detail2Tests
     End Sub
 
     ''' <summary>Options de Détail : réglages Syvoza\Detail2 de la machine, configuration du poste et style d'affichage des filtres remis comme avant.</summary>
-    Private Shared Sub WithSavedOptions(ByVal body As Action)
+    Friend Shared Sub WithSavedOptions(ByVal body As Action)
         Dim reg = GetAllSettings("Syvoza", "Detail2")
         Dim saved = {"DetailConfig", "DetailConfig2"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
         Dim style As Font = slStVt.Utils.DisplayStyle
@@ -331,7 +331,7 @@ Public Class Detail2Tests
     End Sub
 
     ''' <summary>Première fenêtre de la liste des fenêtres ouvertes qui refuse Application.Exit : la fermeture de l'application s'arrête là.</summary>
-    Private Class frmExitGuard
+    Friend Class frmExitGuard
         Inherits Form
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
             e.Cancel = e.CloseReason = CloseReason.ApplicationExitCall

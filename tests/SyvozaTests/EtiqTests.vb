@@ -481,10 +481,11 @@ Public Class EtiqTests
                 Press(ed, "cmd_TauxMarqueMin_Click")
                 Assert.True(d.Done, String.Join(";", d.Unexpected))
             End Using
-            Assert.Equal(35.5, Syvoza.slCommun.defs.gGlobalOptions.TauxMarqueMin)
         Finally
             CloseEditor(ed)
         End Try
+        ' Relu de la base après la fermeture d'etiq, comme Détail le lit pour ses étiquettes.
+        Assert.Equal(35.5, New Syvoza.slCommun.cGlobalOptions().TauxMarqueMin)
     End Sub
 
     ' J-009-14
