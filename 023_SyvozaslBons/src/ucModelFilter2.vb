@@ -17,8 +17,10 @@ Public Class ucModelFilter2
         End Get
     End Property
 
+    Private Const ModelSql As String = "SELECT m.id, m.nom, m.idFourn, f.raison_sociale AS fourn FROM Model m LEFT JOIN FournMag f ON f.id = m.idFourn WHERE m.visible = 1 AND m.id <> 0 ORDER BY m.nom"
+
     Private Shared Function ModelTable() As DataTable
-        Dim t As DataTable = LoadTable("SELECT m.id, m.nom, m.idFourn, f.raison_sociale AS fourn FROM Model m LEFT JOIN FournMag f ON f.id = m.idFourn WHERE m.visible = 1 AND m.id <> 0 ORDER BY m.nom")
+        Dim t As DataTable = LoadTable(ModelSql)
         t.TableName = "Model"
         Return t
     End Function
@@ -33,6 +35,10 @@ Public Class ucModelFilter2
     ''' <summary>Enregistre la liste des modèles dans XmlFile.</summary>
     Public Sub SaveXML()
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(XmlFile))
-        ModelTable().WriteXml(XmlFile, XmlWriteMode.WriteSchema)
+        ' Appelé sur le fil de la synchronisation : sa propre connexion, la connexion commune reste à l'interface.
+        Using t As New DataTable("Model"), da As New SqlDataAdapter(ModelSql, gDBConfigMgr.cxString)
+            da.Fill(t)
+            t.WriteXml(XmlFile, XmlWriteMode.WriteSchema)
+        End Using
     End Sub
 End Class

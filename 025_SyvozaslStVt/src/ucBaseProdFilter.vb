@@ -151,8 +151,9 @@ Public Class ucBaseProdFilter
     Public Sub SaveXML()
         Using ds As New DataSet("ProdFilter")
             For Each t In {"FournMag", "Categorie", "SousCategorie", "Model"}
-                Using da As New SqlDataAdapter("SELECT * FROM " & t, gTxMgr.cx)
-                    da.SelectCommand.Transaction = gTxMgr.tx : da.Fill(ds, t)
+                ' Appelé sur le fil de la synchronisation : sa propre connexion, la connexion commune reste à l'interface.
+                Using da As New SqlDataAdapter("SELECT * FROM " & t, gDBConfigMgr.cxString)
+                    da.Fill(ds, t)
                 End Using
             Next
             ds.WriteXml(IO.Path.Combine(Application.StartupPath, "Data", "ProdFilter.xml"), XmlWriteMode.WriteSchema)
