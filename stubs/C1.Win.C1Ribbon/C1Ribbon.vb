@@ -144,6 +144,7 @@ Namespace C1.Win.C1Ribbon
                 g.Apply(gb)
             Next
             body.ResumeLayout()
+            For Each gb As Control In body.Controls : gb.Controls(0).PerformLayout() : Next
         End Sub
 
         Friend Sub Rebuild()

@@ -46,7 +46,7 @@ Public Class DetailTests
         gTxMgr.Disconnect()
     End Sub
 
-    Private Shared Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
+    Friend Shared Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
         Using c As New SqlCommand(sql, gTxMgr.cx)
             For i As Integer = 0 To args.Length - 1
                 c.Parameters.AddWithValue("@p" & i, args(i))
@@ -344,7 +344,7 @@ Public Class DetailTests
     End Function
 
     ''' <summary>Poste (nom prefix &amp; idMag) qui voit le magasin de la classe, Détail démarré pour lui avec son mot de passe, act, puis fermeture et réglages remis.</summary>
-    Private Sub WithDetail(ByVal prefix As String, ByVal act As Action(Of frmDetail))
+    Friend Sub WithDetail(ByVal prefix As String, ByVal act As Action(Of frmDetail))
         Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", prefix & idMag)
         Scalar("INSERT INTO magView (idPoste, idMag) VALUES (@p0, @p1); UPDATE FournMag SET initiales = 'DT' WHERE id = @p1", idPoste, idMag)
         Const password As String = "dettest"
