@@ -111,7 +111,7 @@ Namespace C1.Win.C1Ribbon
             If _app IsNot Nothing AndAlso (_app.SmallImage IsNot Nothing OrElse _app.LargeImage IsNot Nothing) Then
                 head.Items.Add(New ToolStripLabel(If(_app.SmallImage, _app.LargeImage)))
             End If
-            If _qat IsNot Nothing AndAlso _qat.Visible AndAlso _qat.Items.Count > 0 Then
+            If _qat IsNot Nothing AndAlso _qat.Visible AndAlso _qat.Items.Count + _qat.HotItemLinks.Count > 0 Then
                 _qat.AddViews(head, False, bind)
                 head.Items.Add(New ToolStripSeparator())
             End If
@@ -121,6 +121,7 @@ Namespace C1.Win.C1Ribbon
                 _cfg.AddViews(head, False, bind)
                 For k = head.Items.Count - 1 To n Step -1 : head.Items(k).Alignment = ToolStripItemAlignment.Right : Next
             End If
+            head.PerformLayout()
         End Sub
 
         Friend Sub RebuildBody()

@@ -335,8 +335,19 @@ Namespace C1.Win.C1Ribbon
         End Property
         Public ReadOnly Property Items As New RibbonItemCollection
         Public ReadOnly Property HotItemLinks As New RibbonItemCollection
+        ' The bar shows its items, then a drop-down of its hot item links: each one, checked while on the bar, is put on it or taken off by a click.
         Friend Overrides Sub AddViews(target As ToolStrip, large As Boolean, bind As Action(Of RibbonItem, Component))
-            If Visible Then AddChildren(Items, target, bind)
+            If Not Visible Then Return
+            AddChildren(Items, target, bind)
+            If HotItemLinks.Count = 0 Then Return
+            Dim menu As New ToolStripDropDownButton With {.ToolTipText = "Personnaliser la barre d'outils Accès rapide"}
+            For Each i As RibbonItem In HotItemLinks
+                If TypeOf i Is RibbonSeparator Then menu.DropDownItems.Add(New ToolStripSeparator()) : Continue For
+                Dim m As New ToolStripMenuItem(i.Text, i.SmallImage) With {.Checked = Items.Contains(i)}
+                AddHandler m.Click, Sub() If Items.Contains(i) Then Items.Remove(i) Else Items.Add(i)
+                menu.DropDownItems.Add(m)
+            Next
+            target.Items.Add(menu)
         End Sub
     End Class
 
