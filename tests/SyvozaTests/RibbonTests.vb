@@ -41,7 +41,7 @@ Public Class RibbonTests
         Assert.True(faults.Count = 0, String.Join(vbLf, faults))
     End Sub
 
-    ' J-002-20 : un clic de la souris au milieu de « Stock modèle », onglet Stocks choisi, ouvre la recherche des modèles
+    ' J-002-46 : un clic de la souris au milieu de « Stock modèle », onglet Stocks choisi, ouvre la recherche des modèles
     <Fact>
     Public Sub StocksTab_MouseClickOnStockModele_OpensTheModelSearch()
         Dim opened As New List(Of String)
