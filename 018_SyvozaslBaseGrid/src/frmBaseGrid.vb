@@ -37,7 +37,7 @@ Public Class frmBaseGrid
     Protected fgAllowSorting As AllowSortingEnum = AllowSortingEnum.SingleColumn
     Protected fgAllowGrouping As Boolean
     Protected fgAllowTreeZoom As Boolean
-    Protected hasTotalRow As Boolean
+    Protected hasTotalRow As Boolean = True
     Protected totalRow As Integer = -1
     Protected dataRows As Integer
     Protected firstDataRow As Integer
@@ -45,7 +45,6 @@ Public Class frmBaseGrid
     Protected isTreeMode As Boolean
     Protected searchingMode As Boolean
     Protected initializingForm As Boolean
-    ''' <summary>False : les changements de ligne n'appellent pas ChangeRowPosition.</summary>
     Protected handleRowColChange As Boolean = True
     ''' <summary>False : le menu de la grille ne propose pas l'export de la grille.</summary>
     Protected allowGridExport As Boolean = True
@@ -125,6 +124,7 @@ Public Class frmBaseGrid
             Dim d As cGridColDesc = colList(c), col As Column = fgResult.Cols(c)
             col.UserData = c
             col.Caption = d.Caption
+            If fixedRows > 1 Then fgResult(fixedRows - 1, c) = d.Caption
             col.DataType = d.DataType
             col.Format = d.Format
             col.Visible = Not d.IsHidden
@@ -299,7 +299,7 @@ Public Class frmBaseGrid
     ''' <summary>Ligne de total sous les données : somme des colonnes COL_TOTAL.</summary>
     Protected Overridable Sub ComputeTotal(ByVal clearGrid As Boolean)
         If Not hasTotalRow OrElse colList Is Nothing Then Return
-        If clearGrid Then ClearTotalRows()
+        If clearGrid Then RemoveTotalRow()
         If totalRow < 0 Then
             totalRow = fgResult.Rows.Add().Index
             fgResult.Rows(totalRow).StyleNew.Font = New Font(fgResult.Font, FontStyle.Bold)
@@ -322,20 +322,37 @@ Public Class frmBaseGrid
         Next
     End Sub
 
+    ''' <summary>Retire la ligne de total et les lignes de regroupement.</summary>
     Protected Sub ClearTotalRows()
+        RemoveTotalRow()
+        fgResult.Subtotal(AggregateEnum.Clear)
+        lastDataRow = fgResult.Rows.Count - 1
+    End Sub
+
+    Private Sub RemoveTotalRow()
         If totalRow >= 0 AndAlso totalRow < fgResult.Rows.Count Then fgResult.Rows.Remove(totalRow)
         totalRow = -1
     End Sub
 
-    ''' <summary>Texte du total dans la colonne col (caption reçoit le nombre de lignes).</summary>
+    ''' <summary>
+    ''' Regroupement (fgAllowGrouping) : une ligne de niveau col au-dessus de chaque groupe de lignes
+    ''' égales dans les colonnes 0 à col, avec les sommes des colonnes COL_TOTAL et caption ({0} : la
+    ''' valeur du groupe) dans la colonne col ; la ligne de total reste en dernier.
+    ''' </summary>
     Protected Sub RefreshTotal(ByVal caption As String, ByVal col As Integer)
-        If totalRow >= 0 Then fgResult(totalRow, col) = String.Format(caption, dataRows)
+        If Not fgAllowGrouping OrElse colList Is Nothing Then Return
+        RemoveTotalRow()
+        For c As Integer = 0 To colList.Length - 1
+            If colList(c).IsTotal Then fgResult.Subtotal(AggregateEnum.Sum, col, col, c, caption)
+        Next
+        lastDataRow = fgResult.Rows.Count - 1
+        ComputeTotal(False)
     End Sub
 
     ''' <summary>Remet la ligne de total en dernier, après un tri.</summary>
     Protected Sub DisplayTotalCorrectly()
         If totalRow < 0 OrElse totalRow = fgResult.Rows.Count - 1 Then Return
-        ClearTotalRows()
+        RemoveTotalRow()
         ComputeTotal(False)
     End Sub
 
@@ -471,7 +488,7 @@ Public Class frmBaseGrid
     End Sub
 
     Private Sub fgResult_RowColChange(ByVal sender As Object, ByVal e As EventArgs) Handles fgResult.RowColChange
-        If handleRowColChange AndAlso Not initializingForm AndAlso Not searchingMode Then ChangeRowPosition()
+        If Not initializingForm AndAlso Not searchingMode AndAlso fgResult.Row >= fixedRows Then ChangeRowPosition()
     End Sub
 
     Private Sub fgResult_ValidateEdit(ByVal sender As Object, ByVal e As ValidateEditEventArgs) Handles fgResult.ValidateEdit

@@ -404,8 +404,9 @@ Namespace C1.Win.C1FlexGrid
             _rows.Renumber(0)
         End Sub
 
-        ''' <summary>Adds (or refreshes) a node row per group of equal values in groupOn (one for all
-        ''' data when groupOn &lt; 0) holding the aggregate of totalOn; caption may hold {0}, the group value.</summary>
+        ''' <summary>Adds (or refreshes) a node row per group of rows equal in groupOn and the scrollable
+        ''' columns on its left (one for all data when groupOn &lt; 0) holding the aggregate of totalOn;
+        ''' caption may hold {0}, the group value.</summary>
         Public Sub Subtotal(func As AggregateEnum, level As Integer, groupOn As Integer, totalOn As Integer, caption As String)
             If func = AggregateEnum.Clear Then Subtotal(func) : Return
             Dim l = _rows._list, below = SubtotalPosition = SubtotalPositionEnum.BelowData
@@ -418,9 +419,9 @@ Namespace C1.Win.C1FlexGrid
                     If rw._level < level Then cur = Nothing
                     Continue For
                 End If
-                Dim key = If(groupOn >= 0, rw.GetValue(_cols(groupOn)), Nothing)
-                If TypeOf key Is DBNull Then key = Nothing
-                If cur Is Nothing OrElse (groupOn >= 0 AndAlso Not Object.Equals(key, keys(keys.Count - 1))) Then
+                Dim key = If(groupOn >= 0, Plain(rw.GetValue(_cols(groupOn))), Nothing), c0 = Math.Min(_cols.Fixed, groupOn)
+                If cur Is Nothing OrElse (groupOn >= 0 AndAlso Enumerable.Range(c0, groupOn - c0 + 1).Any(
+                    Function(c) Not Object.Equals(Plain(rw.GetValue(_cols(c))), Plain(cur(cur.Count - 1).GetValue(_cols(c)))))) Then
                     cur = New List(Of Row) : groups.Add(cur) : keys.Add(key)
                 End If
                 cur.Add(rw)
@@ -457,6 +458,10 @@ Namespace C1.Win.C1FlexGrid
                 SetData(st._idx, totalOn, SumOf(grp.Select(Function(r) r.GetValue(totCol))))
             Next
         End Sub
+
+        Private Shared Function Plain(v As Object) As Object
+            Return If(TypeOf v Is DBNull, Nothing, v)
+        End Function
 
         Private Shared Function SumOf(values As IEnumerable(Of Object)) As Object
             Return values.Where(Function(v) v IsNot Nothing AndAlso Not TypeOf v Is DBNull AndAlso IsNumeric(v)).Sum(Function(v) Convert.ToDouble(v, CultureInfo.CurrentCulture))

@@ -1,10 +1,13 @@
 Imports System.Data.SqlClient
 Imports System.Globalization
+Imports System.Reflection
 Imports C1.Win.C1FlexGrid
+Imports Syvoza.Admin
 Imports Syvoza.slBase
 Imports Syvoza.slConnect
 Imports Syvoza.slCommun
 Imports Syvoza.slBaseGrid
+Imports Syvoza.Detail.dtStock
 Imports Xunit
 
 ''' <summary>Syvoza.slBaseGrid : une fenêtre de recherche sur frmBaseRech, ouverte sous Xvfb.</summary>
@@ -103,5 +106,147 @@ Public Class BaseGridTests
         ' Ligne de titres, une ligne par magasin, ligne de total.
         Assert.Equal(CInt(New SqlCommand("SELECT COUNT(*) FROM FournMag WHERE type = 2", gTxMgr.cx).ExecuteScalar()) + 2, rows)
         Assert.Equal(CInt(New SqlCommand("SELECT SUM(pos) FROM FournMag WHERE type = 2", gTxMgr.cx).ExecuteScalar()), total)
+    End Sub
+
+    Private Shared Function Ins(ByVal text As String, ByVal ParamArray args() As Object) As Integer
+        Return CInt(Sql(text & "; SELECT CAST(SCOPE_IDENTITY() AS int)", args))
+    End Function
+
+    Private Shared Function NewArticle(ByVal idMod As Integer) As Long
+        Dim id As Long = CLng(Sql("SELECT MAX(id) + 1 FROM Article"))
+        Sql("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", id, idMod)
+        Return id
+    End Function
+
+    Private Shared Sub SelectMags(ByVal ParamArray ids() As Integer)
+        slBase.defs.MyPoste = New cPoste With {.DispPrintPrev = True}
+        gGlobalOptions = New cGlobalOptions
+        gMagSelector = New cMagSel
+        GetType(cBaseElemSel).GetMethod("SetSelection", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(gMagSelector, New Object() {ids.ToList()})
+    End Sub
+
+    Private Shared Sub Click(ByVal f As Control, ByVal name As String)
+        SlBaseTests.Ctl(Of Button)(f, name).PerformClick()
+    End Sub
+
+    ''' <summary>Ouvre show() ; act agit sur main puis la ferme, inner sur les autres fenêtres (fermées s'il rend False).</summary>
+    Private Shared Sub Run(ByVal show As Func(Of DialogResult), ByVal main As Form, ByVal act As Action(Of Form), Optional ByVal inner As Func(Of Form, Boolean) = Nothing)
+        Dim err As Exception = Nothing
+        Using SlBaseTests.OnEachDialog(Sub(f) f.BeginInvoke(New MethodInvoker(
+            Sub()
+                Try
+                    If f Is main Then
+                        act(f)
+                        f.Close()
+                    ElseIf inner Is Nothing OrElse Not inner(f) Then
+                        f.Close()
+                    End If
+                Catch ex As Exception
+                    err = If(err, ex)
+                    f.Close()
+                End Try
+            End Sub)))
+            show()
+        End Using
+        If err IsNot Nothing Then Throw err
+    End Sub
+
+    ''' <summary>J-005-7 : stock en commande de deux modèles : une ligne de regroupement au-dessus des lignes de chacun, de P.A.M. total / quantité.</summary>
+    <Fact>
+    Public Sub StockCom_DeuxModeles_UneLigneDeRegroupementChacun()
+        Dim fourn As Integer = Ins("INSERT INTO FournMag (type, raison_sociale) VALUES (1, @p0)", Uniq("F"))
+        Dim mag As Integer = NewStore(1)
+        Dim idCom As Integer = Ins("INSERT INTO Commande (idFourn, idMag, numero, dateCom, dateLiv) VALUES (@p0, @p1, 'N1', @p2, @p2)", fourn, mag, Date.Today)
+        ' 10 à 5 et 30 à 7 : 260 pour 40, soit 6,5 ; 1 à 2 et 3 à 6 : 20 pour 4, soit 5.
+        Dim expected As New Dictionary(Of String, Double)
+        For Each l As Integer() In {New Integer() {10, 5, 30, 7}, New Integer() {1, 2, 3, 6}}
+            Dim nom As String = Uniq("Mod")
+            Dim idMod As Integer = Ins("INSERT INTO Model (nom, idFourn) VALUES (@p0, @p1)", nom, fourn)
+            For i As Integer = 0 To 2 Step 2
+                Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat) VALUES (@p0, @p1, @p2, @p2, @p3)", idCom, NewArticle(idMod), l(i), l(i + 1))
+            Next
+            expected.Add(nom, (l(0) * l(1) + l(2) * l(3)) / (l(0) + l(2)))
+        Next
+        SelectMags(mag)
+        Dim nodes As New Dictionary(Of String, Double)
+        Using frm As New frmStockComRecherche
+            Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                    SlBaseTests.Ctl(Of CheckBox)(f, "chkDispCoul").Checked = False
+                    SlBaseTests.Ctl(Of CheckBox)(f, "chkDispBC").Checked = False
+                    Click(f, "btSearch")
+                    Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                        If g.Rows(r).IsNode Then nodes.Add(CStr(g(r, 3)), CDbl(g(r, 13)))
+                    Next
+                End Sub)
+        End Using
+        Assert.Equal(expected, nodes)
+    End Sub
+
+    ''' <summary>J-005-17 : saisie groupée d'un seuil avec deux magasins : écrite pour le modèle dans les deux.</summary>
+    <Fact>
+    Public Sub Seuils_SaisieGroupee_DeuxMagasins()
+        Dim fourn As Integer = Ins("INSERT INTO FournMag (type, raison_sociale) VALUES (1, @p0)", Uniq("F"))
+        Dim mags() As Integer = {NewStore(1), NewStore(2)}
+        Dim idArt As Long = NewArticle(Ins("INSERT INTO Model (nom, idFourn) VALUES (@p0, @p1)", Uniq("Mod"), fourn))
+        For Each m As Integer In mags
+            Sql("INSERT INTO StockMag (idArt, idMag, quantite, prixAchatMoy) VALUES (@p0, @p1, 3, 10)", idArt, m)
+        Next
+        SelectMags(mags)
+        Using frm As New frmSeuilSaisie
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                    Click(f, "btSearch")
+                    Click(f, "btSaisieGroupee")
+                End Sub, Function(d)
+                    If TypeOf d Is frmModifSeuils Then
+                        SlBaseTests.Ctl(Of CheckBox)(d, "chkSeuil1").Checked = True
+                        SlBaseTests.Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbSeuil").Value = 7
+                        Click(d, "btOK")
+                    End If
+                    Return Not TypeOf d Is frmMessageBox
+                End Function)
+        End Using
+        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM StockMag WHERE idArt = @p0 AND alarm1 = 7", idArt)))
+    End Sub
+
+    ''' <summary>Clic de la souris dans la colonne col de la ligne r, là où la grille la dessine.</summary>
+    Private Shared Sub ClickCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal col As Integer)
+        Dim p As Point = (From y In Enumerable.Range(0, g.Height) From x In Enumerable.Range(0, g.Width)
+                          Let ht = g.HitTest(x, y) Where ht.Row = r AndAlso ht.Column = col Select New Point(x, y)).First()
+        For Each m As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(m, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, New Object() {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)})
+        Next
+    End Sub
+
+    ''' <summary>J-001-19 : Postes et magasins : les boutons suivent la ligne cliquée (poste détail, puis caisse et son magasin).</summary>
+    <Fact>
+    Public Sub Postes_LesBoutonsSuiventLaLigneCliquee()
+        ' Base neuve : la licence DEMO (une caisse) n'ouvre la fenêtre que sans magasin.
+        Using p As Process = Process.Start(New ProcessStartInfo("bash", "../db/create-testdb PostesTest") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+        gTxMgr.Disconnect()
+        commandLineDatabaseName = "PostesTest"
+        gDBConfigMgr.LoadOptions()
+        Assert.True(gTxMgr.Login("Admin"))
+        Dim savedLic As String = adminOpt.licenseString, savedMgr As cLicMgr = licenseMgr
+        adminOpt.licenseString = "DEMO" : licenseMgr = New cLicMgr
+        Dim states As New List(Of String)
+        Try
+            Using frm As New frmPostes
+                Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                        Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
+                        For Each mag As String In {"", "DEMO_CAISSE"}
+                            ClickCell(g, Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(r) CStr(g(r, frmPostes.coldef.nomMag)) = mag), frmPostes.coldef.nom)
+                            states.Add(String.Join(",", {"btEditMag", "btDeleteMag", "btAddCaisse", "btDelCaisse", "btDelDetail"}.Where(Function(b) SlBaseTests.Ctl(Of Button)(f, b).Enabled)))
+                        Next
+                    End Sub)
+            End Using
+        Finally
+            adminOpt.licenseString = savedLic : licenseMgr = savedMgr
+        End Try
+        Assert.Equal(New String() {"btDelDetail", "btEditMag,btDeleteMag,btAddCaisse,btDelCaisse"}, states.ToArray())
     End Sub
 End Class

@@ -188,7 +188,7 @@ Public Class Detail2Tests
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
                     SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
                     Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
-                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
                         found.Add(CInt(g(r, 0))) : names.Add(CStr(g(r, 2)))
                     Next
                     SlBaseTests.Ctl(Of Button)(dlg, "btPrintEtiq").PerformClick()

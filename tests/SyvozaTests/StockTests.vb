@@ -483,7 +483,7 @@ Public Class StockTests
         Assert.True(opened)
     End Sub
 
-    ''' <summary>J-005-13 : répartition du stock en commande : une ligne par fournisseur, une colonne par magasin.</summary>
+    ''' <summary>J-005-13 : répartition du stock en commande : une ligne par fournisseur, une colonne par magasin, leur total.</summary>
     <Fact>
     Public Sub StockCom_RepartitionParMagasin()
         Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
@@ -504,7 +504,7 @@ Public Class StockTests
                        End Sub)
         End Using
         Assert.NotNull(line)
-        Assert.Equal(New String() {"4", "6"}, line.Split("|"c).Skip(1).Where(Function(x) x <> "").OrderBy(Function(x) x).ToArray())
+        Assert.Equal(New String() {"10", "4", "6"}, line.Split("|"c).Skip(1).Where(Function(x) x <> "").OrderBy(Function(x) x).ToArray())
     End Sub
 
     ''' <summary>J-002-44/45 : recherche détaillée du stock, et consultation par code article.</summary>
