@@ -296,12 +296,12 @@ Public Class frmBaseGrid
         ComputeTotal(True)
     End Sub
 
-    ''' <summary>Ligne de total sous les données : somme des colonnes COL_TOTAL.</summary>
+    ''' <summary>Ligne de total sous les données (noeud de niveau -1, qu'aucun groupe replié ne cache) : somme des colonnes COL_TOTAL.</summary>
     Protected Overridable Sub ComputeTotal(ByVal clearGrid As Boolean)
         If Not hasTotalRow OrElse colList Is Nothing Then Return
         If clearGrid Then RemoveTotalRow()
         If totalRow < 0 Then
-            totalRow = fgResult.Rows.Add().Index
+            totalRow = fgResult.Rows.InsertNode(fgResult.Rows.Count, -1).Row.Index
             fgResult.Rows(totalRow).StyleNew.Font = New Font(fgResult.Font, FontStyle.Bold)
             fgResult.Rows(totalRow).AllowEditing = False
         End If

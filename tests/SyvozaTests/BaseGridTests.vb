@@ -175,7 +175,7 @@ Public Class BaseGridTests
                     SlBaseTests.Ctl(Of CheckBox)(f, "chkDispBC").Checked = False
                     Click(f, "btSearch")
                     Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
-                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
                         If g.Rows(r).IsNode Then nodes.Add(CStr(g(r, 3)), CDbl(g(r, 13)))
                     Next
                 End Sub)
