@@ -87,12 +87,12 @@ JOIN Vendeur v ON v.id = p.idVendeur
 LEFT JOIN FournMag m ON m.id = p.evtMag
 GO
 
--- Articles sold at the tills: period, stores.
+-- Articles sold at the tills: period, stores; a sale is at its day and hour (heure hhmm, none: midnight).
 CREATE VIEW CaisseArticlesVendus AS
 SELECT s.idArt, s.idMag, m.raison_sociale AS nomMag, SUM(s.quantite) AS qte, COALESCE(MAX(st.quantite), 0) AS qteStock,
     a.idMod, a.nomMod AS Model, a.fourn, a.cat, a.SCat, a.couleur AS coul, a.taille, a.longueur AS long, SUM(s.quantite * s.prixAchat) AS PAT
-FROM StatVente s
-JOIN DateFilter df ON df.uid = USER_ID() AND s.date >= df.fromD AND s.date < df.toD
+FROM (SELECT *, DATEADD(minute, COALESCE(CAST(NULLIF(heure, '') AS int) / 100 * 60 + CAST(NULLIF(heure, '') AS int) % 100, 0), date) AS moment FROM StatVente) s
+JOIN DateFilter df ON df.uid = USER_ID() AND s.moment >= df.fromD AND s.moment < df.toD
 JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag
 JOIN ArtInfo a ON a.idArt = s.idArt
 LEFT JOIN FournMag m ON m.id = s.idMag
@@ -295,10 +295,12 @@ SELECT idLigne, idCom, idArt, idMod, idCoul, couleur, idTail, taille, idLong, lo
 FROM LigneComInfo WHERE typeFourn NOT IN (1, 2)
 GO
 
--- Stock thresholds (StockMag.alarm1..3) with the quantities still on order; searches: stores.
+-- Stock thresholds (StockMag.alarm1..3) with the quantities still on supplier and internal orders;
+-- searches: stores; pa: the stock value.
 CREATE VIEW RechSeuilCom2 AS
 SELECT lc.idArt, c.idMag, a.idFourn, a.idCat, a.idSCat, a.idMod, SUM(lc.quantiteRest) AS qteRest
 FROM LigneCom lc JOIN Commande c ON c.id = lc.idCom JOIN ArtInfo a ON a.idArt = lc.idArt
+JOIN FournMag f ON f.id = c.idFourn WHERE f.type IN (1, 2)
 GROUP BY lc.idArt, c.idMag, a.idFourn, a.idCat, a.idSCat, a.idMod
 GO
 CREATE VIEW ZoomSeuil AS
@@ -315,27 +317,30 @@ JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag
 GO
 CREATE VIEW RechSeuilSaisie AS
 SELECT a.idMod, s.idMag, m.raison_sociale AS nomMag, a.idFourn, a.fourn, a.idCat, a.cat, a.idSCat, a.SCat, a.nomMod,
-    AVG(s.prixAchatMoy) AS pa, SUM(s.quantite) AS Qtt, MAX(s.alarm1) AS Alarme1, MAX(s.alarm2) AS Alarme2, MAX(s.alarm3) AS Alarme3
+    SUM(s.quantite * s.prixAchatMoy) AS pa, SUM(s.quantite) AS Qtt, MAX(s.alarm1) AS Alarme1, MAX(s.alarm2) AS Alarme2, MAX(s.alarm3) AS Alarme3
 FROM StockMag s JOIN ArtInfo a ON a.idArt = s.idArt LEFT JOIN FournMag m ON m.id = s.idMag
 JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag
 GROUP BY a.idMod, s.idMag, m.raison_sociale, a.idFourn, a.fourn, a.idCat, a.cat, a.idSCat, a.SCat, a.nomMod
 GO
 
 -- An article's history: purchases and customer sales (delivery notes), tills (StatVente), inventory
--- variances, deferred sales. The model views hold the same rows, filtered on idMod.
+-- variances, deferred sales, at the user's stores (filterMag) with the store's name. The model views
+-- hold the same rows, filtered on idMod.
 CREATE VIEW HistAchatArt AS
-SELECT ll.idArt, a.idMod, l.dateLivr AS date, f.raison_sociale, ll.quantite, l.type
+SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, ll.quantite, l.type
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt JOIN FournMag f ON f.id = l.idFourn
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = l.idMag LEFT JOIN FournMag m ON m.id = l.idMag
 WHERE f.type = 1
 GO
 CREATE VIEW HistVenteArt AS
-SELECT ll.idArt, a.idMod, l.dateLivr AS date, f.raison_sociale, ll.quantite, l.type
+SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, ll.quantite, l.type
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt JOIN FournMag f ON f.id = l.idFourn
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = l.idMag LEFT JOIN FournMag m ON m.id = l.idMag
 WHERE f.type NOT IN (1, 2)
 GO
 CREATE VIEW HistTicketArt AS
 SELECT s.idArt, s.idMod, s.date, m.raison_sociale, s.quantite, CAST(NULL AS int) AS type
-FROM StatVente s LEFT JOIN FournMag m ON m.id = s.idMag
+FROM StatVente s JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag LEFT JOIN FournMag m ON m.id = s.idMag
 GO
 CREATE VIEW HistAchatMod AS SELECT * FROM HistAchatArt
 GO
@@ -346,10 +351,12 @@ GO
 CREATE VIEW HistInventArt AS
 SELECT d.idArt, a.idMod, i.dateOp AS date, m.raison_sociale, -d.ecart AS quantite, CAST(NULL AS int) AS type
 FROM InventLogDetail d JOIN InventLog i ON i.id = d.idLog JOIN Article a ON a.id = d.idArt LEFT JOIN FournMag m ON m.id = i.idMag
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = i.idMag
 GO
 CREATE VIEW HistVentesDiffArt AS
 SELECT v.idArt, a.idMod, v.date, m.raison_sociale, v.quantite, CAST(NULL AS int) AS type
 FROM VenteDiffDetail v JOIN Article a ON a.id = v.idArt LEFT JOIN FournMag m ON m.id = v.idMag
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = v.idMag
 GO
 CREATE VIEW HistInventMod AS SELECT * FROM HistInventArt
 GO

@@ -529,6 +529,11 @@ CREATE PROCEDURE Import_DeleteObjectif
 AS
 DELETE FROM Objectif
 GO
+-- Detail (002) RAZ des objectifs: one store's targets from the day of @dateDebut to the day of @dateFin included.
+CREATE PROCEDURE DeleteObjectif @idMag int, @dateDebut datetime, @dateFin datetime
+AS
+DELETE FROM Objectif WHERE idMag = @idMag AND CAST(date AS date) BETWEEN CAST(@dateDebut AS date) AND CAST(@dateFin AS date)
+GO
 CREATE PROCEDURE AddDepense @idMag int, @date datetime, @motif nvarchar(20), @montant money
 AS
 INSERT INTO Depense (idMag, date, motif, montant) VALUES (@idMag, @date, @motif, @montant)

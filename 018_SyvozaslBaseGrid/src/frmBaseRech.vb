@@ -45,7 +45,13 @@ Public Class frmBaseRech
                 elemSel.Title = "Dépôt"
                 elemSel.SingleSelection = True
                 elemSel.Enabled = False
-                If gMagSelector IsNot Nothing Then gMagSelector.MonoSelection = gGlobalOptions.IdDepot
+                ' The depot is selected while the form is open; the user's selection comes back on closing.
+                Dim sel As cMagSel = gMagSelector
+                If sel IsNot Nothing Then
+                    sel.SaveMagSelection()
+                    sel.MonoSelection = gGlobalOptions.IdDepot
+                    AddHandler FormClosed, Sub() sel.RestoreMagSelection()
+                End If
             Case Else
                 elemSel.Title = "Magasins"
         End Select

@@ -30,7 +30,7 @@ Public Class cCaisseInfo
         nbrVentes = CInt(v(0))
         nbrPieces = CInt(v(1))
         remise = v(2)
-        marge = If(v(4) = 0, 0, Math.Round(v(3) / v(4), 4))
+        marge = If(v(4) = 0, 0, v(3) / v(4))
         nbrVentesReel = CInt(v(5))
         nbrPiecesReel = CInt(v(6))
         PVReel = v(7)

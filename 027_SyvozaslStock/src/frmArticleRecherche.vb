@@ -16,14 +16,22 @@ Public Class frmArticleRecherche
             New cGridColDesc("Valeur", cGridColDesc.gridColType.Money, COL_TOTAL)}
     End Sub
 
-    ''' <summary>Stock d'un seul article, dans le magasin idMag ou dans tous (-1), recherché dès l'ouverture.</summary>
+    ''' <summary>Stock d'un seul article, dans le magasin idMag ou dans tous (-1), recherché dès l'ouverture ; la sélection des magasins est rendue à la fermeture.</summary>
     Public Overloads Function ShowDialog(ByVal code As Long, ByVal idMag As Integer) As DialogResult
         tbCode.Text = CStr(code)
         chkNul.Checked = True
         idMagOnly = idMag
-        If idMag < 0 AndAlso gMagSelector IsNot Nothing Then gMagSelector.SelectAllElem()
+        Dim allMags As Boolean = idMag < 0 AndAlso gMagSelector IsNot Nothing
+        If allMags Then
+            gMagSelector.SaveMagSelection()
+            gMagSelector.SelectAllElem()
+        End If
         AutoSearch = True
-        Return ShowDialog()
+        Try
+            Return ShowDialog()
+        Finally
+            If allMags Then gMagSelector.RestoreMagSelection()
+        End Try
     End Function
 
     Protected Overrides Function FillGrid() As Integer

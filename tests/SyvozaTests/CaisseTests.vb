@@ -297,4 +297,84 @@ Public Class CaisseTests
         Assert.Equal("Choisissez deux vendeurs différents.", message)
         Assert.True(CBool(Scalar("SELECT actif FROM Vendeur WHERE id = @p0", v1)))
     End Sub
+
+    ''' <summary>Clic sur le bouton name du ruban de Détail, affiché dans son onglet, avec les droits d'administration et de rétrocession et les options de Détail.</summary>
+    Friend Shared Sub ClickRibbon(ByVal name As String)
+        Dim saved As cAccessRightsMgr = slBase.defs.gAccessRights
+        Dim ar As New cAccessRightsMgr
+        ar.ChangePassword(AccessLevel.admin, "adm")
+        ar.SetAccess(AccessLevel.admin, UserAccess.Administration Or UserAccess.cUaRetrocession, True)
+        Assert.True(ar.ChangeLevel("adm"))
+        slBase.defs.gAccessRights = ar
+        gGlobalOptions = New cGlobalOptions
+        gAdminOptMgr = New cDetailAdminOptMgr(0)
+        Try
+            Using f As New Syvoza.Detail.frmDetail
+                Dim b = CType(f.GetType.GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), C1.Win.C1Ribbon.RibbonButton)
+                Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
+                ribbon.SelectedTab = ribbon.Tabs.First(Function(t) Holds(t.Groups, b))
+                Views(ribbon.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).SelectMany(Function(gb) gb.Controls.OfType(Of ToolStrip)) _
+                    .SelectMany(Function(ts) ts.Items.Cast(Of ToolStripItem))).First(Function(i) i.Text = b.Text).PerformClick()
+            End Using
+        Finally
+            slBase.defs.gAccessRights = saved
+        End Try
+    End Sub
+
+    Private Shared Function Holds(ByVal items As IEnumerable, ByVal b As Object) As Boolean
+        Return items.Cast(Of Object).Any(Function(i) i Is b OrElse (i.GetType.GetProperty("Items") IsNot Nothing AndAlso Holds(CType(i.GetType.GetProperty("Items").GetValue(i), IEnumerable), b)))
+    End Function
+
+    ''' <summary>Les éléments affichés et ceux de leurs menus déroulants.</summary>
+    Private Shared Function Views(ByVal items As IEnumerable(Of ToolStripItem)) As IEnumerable(Of ToolStripItem)
+        Return items.SelectMany(Function(i) {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, Views(CType(i, ToolStripDropDownItem).DropDownItems.Cast(Of ToolStripItem)), {})))
+    End Function
+
+    ' J-002-54 : 100 vendus pour 59 achetés : la marge n'est pas arrondie, le total d'achat validé est 59 exactement.
+    <Fact>
+    Public Sub ValidStats_FromTheRibbon_KeepsTheExactPurchaseTotal()
+        Dim idCaisse As Integer = NewCaisse(Today, True, 100)
+        Scalar("UPDATE TicketLigne SET prixAchat = 59 WHERE idTicket IN (SELECT id FROM Ticket WHERE idCaisse = @p0)", idCaisse)
+        Using boxes = DetailTests.CloseBoxes(New List(Of String)), dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
+                If Not TypeOf dlg Is Syvoza.Detail.frmCaisseValidStats Then Return
+                Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "ucDateSel")
+                range.StartDate(Today) : range.EndDate(Today)
+                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                SlBaseTests.Ctl(Of Button)(dlg, "btValidStats").PerformClick()
+                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+            End Sub)
+            ClickRibbon("cmd_CsValidMultiMag")
+        End Using
+        Assert.Equal(59D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
+    End Sub
+
+    ' J-002-56 : ventes du jour à 9 h 30 et à 15 h : la plage de 9 h à 12 h ne garde que la première.
+    <Fact>
+    Public Sub Reassort_FromTheRibbon_ListsTheSalesOfTheChosenHours()
+        Dim arts As New List(Of Long)
+        For Each h As String In {"0930", "1500"}
+            Dim idMod As Integer = NewId("INSERT INTO Model (nom) VALUES (@p0)", Guid.NewGuid.ToString("N").Substring(0, 12))
+            arts.Add(CLng(Scalar("SELECT MAX(id) + 1 FROM Article")))
+            Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts.Last, idMod)
+            Scalar("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, heure, prixAchat, prixVente, quantite) VALUES (@p0, @p1, @p2, 0, 0, @p3, @p4, 10, 25, 2)", idMag, arts.Last, idMod, Today, h)
+        Next
+        Dim rows As New List(Of String)
+        Using dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
+                If Not TypeOf dlg Is Syvoza.Detail.frmReassort Then Return
+                Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
+                range.StartDate(Today) : range.EndDate(Today)
+                SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = True
+                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtFrom").Value = Today.AddHours(9)
+                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtTo").Value = Today.AddHours(12)
+                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                    If IsNumeric(g(r, 1)) Then rows.Add(g(r, 1) & "|" & g(r, 4))
+                Next
+                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+            End Sub)
+            ClickRibbon("cmd_CaisseReassort")
+        End Using
+        Assert.Equal({arts(0) & "|2"}, rows.ToArray())
+    End Sub
 End Class

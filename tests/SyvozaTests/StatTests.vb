@@ -315,4 +315,29 @@ Public Class StatTests
             Assert.Equal(0.8, CDbl(g(1, 5)), 6)
         End Using
     End Sub
+
+    ' J-002-71 : RAZ des objectifs du magasin choisi du 1er au 31 mars : ceux d'avril et ceux de l'autre magasin restent.
+    <Fact>
+    Public Sub ObjectifsRAZ_FromTheRibbon_DeletesTheChosenShopsPeriod()
+        For Each d As Date In {mar, mar.AddDays(30), mar.AddMonths(1)}
+            Sql("INSERT INTO Objectif (idMag, date, montant) VALUES (@p0, @p1, 100)", idMag, d)
+        Next
+        Sql("INSERT INTO Objectif (idMag, date, montant) VALUES (@p0, @p1, 100)", idMag2, mar.AddDays(14))
+        Using boxes = DetailTests.CloseBoxes(New List(Of String)), dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
+                If dlg.GetType.Name = "frmChkList" Then
+                    Dim lst = Ctl(Of CheckedListBox)(dlg, "lstItems")
+                    For i As Integer = 0 To lst.Items.Count - 1
+                        lst.SetItemChecked(i, CType(lst.Items(i), cListItem).ID = idMag)
+                    Next
+                    Ctl(Of Button)(dlg, "btOK").PerformClick()
+                ElseIf TypeOf dlg Is frmEnterDates Then
+                    CType(dlg, frmEnterDates).StartDate = mar : CType(dlg, frmEnterDates).EndDate = mar.AddDays(30)
+                    Ctl(Of Button)(dlg, "btOK").PerformClick()
+                End If
+            End Sub)
+            CaisseTests.ClickRibbon("cmd_StatCAObjRAZ")
+        End Using
+        Assert.Equal(mar.AddMonths(1), CDate(Sql("SELECT MAX(date) FROM Objectif WHERE idMag = @p0 HAVING COUNT(*) = 1", idMag)))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Objectif WHERE idMag = @p0", idMag2)))
+    End Sub
 End Class
