@@ -191,6 +191,7 @@ Public Module Utils
             ps.AddParam("toD", toD)
             ps.Exec()
         End Using
+        gTimeFilterStored = True
     End Sub
 
     ''' <summary>Numéro suivant du compteur de bons t du magasin idSrc (table NumBons).</summary>

@@ -348,7 +348,7 @@ Public Class CaisseTests
         Assert.Equal(59D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
     End Sub
 
-    ' J-002-56 : ventes du jour à 9 h 30 et à 15 h : la plage de 9 h à 12 h ne garde que la première.
+    ' J-002-56 : ventes du jour à 9 h 30 et à 15 h : la journée les montre toutes deux, la plage de 9 h à 12 h la première seule, puis la journée de nouveau les deux.
     <Fact>
     Public Sub Reassort_FromTheRibbon_ListsTheSalesOfTheChosenHours()
         Dim arts As New List(Of Long)
@@ -358,23 +358,24 @@ Public Class CaisseTests
             Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts.Last, idMod)
             Scalar("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, heure, prixAchat, prixVente, quantite) VALUES (@p0, @p1, @p2, 0, 0, @p3, @p4, 10, 25, 2)", idMag, arts.Last, idMod, Today, h)
         Next
-        Dim rows As New List(Of String)
+        Dim found As New List(Of String)
         Using dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
                 If Not TypeOf dlg Is Syvoza.Detail.frmReassort Then Return
                 Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
                 range.StartDate(Today) : range.EndDate(Today)
-                SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = True
                 SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtFrom").Value = Today.AddHours(9)
                 SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtTo").Value = Today.AddHours(12)
-                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
-                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
-                For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
-                    If IsNumeric(g(r, 1)) Then rows.Add(g(r, 1) & "|" & g(r, 4))
+                For Each hours As Boolean In {False, True, False}
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = hours
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    found.Add(String.Join(",", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(r) IsNumeric(g(r, 1))).Select(Function(r) g(r, 1) & "|" & g(r, 4))))
                 Next
                 SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
             End Sub)
             ClickRibbon("cmd_CaisseReassort")
         End Using
-        Assert.Equal({arts(0) & "|2"}, rows.ToArray())
+        Dim both As String = arts(0) & "|2," & arts(1) & "|2"
+        Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
     End Sub
 End Class
