@@ -195,7 +195,8 @@ Public Module Utils
             ps.AddParam("toD", toD)
             ps.Exec()
         End Using
-        gTimeFilterStored = True
+        ' Stored period no longer that of ucDateRange: its next Store writes it again.
+        gLastStartDate = Date.MinValue
     End Sub
 
     ''' <summary>Numéro suivant du compteur de bons t du magasin idSrc (table NumBons).</summary>

@@ -75,8 +75,6 @@ Public Module defs
     Public gGlobalOptions As cGlobalOptions
     Public gLastStartDate As DateTime = Now
     Public gLastEndDate As DateTime = Now
-    ''' <summary>La période enregistrée est une plage horaire (SaveTimeFilter) : la prochaine période du jour se réenregistre.</summary>
-    Public gTimeFilterStored As Boolean
 
     Public gPrixReventeMgr As cPrixReventeMgr
 
