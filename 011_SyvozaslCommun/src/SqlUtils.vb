@@ -10,7 +10,14 @@ Public Module SqlUtils
         Return New SqlCommand(sql, gTxMgr.cx, gTxMgr.tx)
     End Function
 
+    ''' <summary>Hors transaction, sur une connexion à part : les fils de fond de Détail (panneau d'infos, contrôle de sauvegarde) lisent par ici pendant que l'interface lit sur la connexion commune.</summary>
     Private Function Scalar(ByVal sql As String) As Object
+        If gTxMgr.tx Is Nothing Then
+            Using cx As New SqlConnection(gDBConfigMgr.cxString), c As New SqlCommand(sql, cx)
+                cx.Open()
+                Return c.ExecuteScalar()
+            End Using
+        End If
         Using c As SqlCommand = NewCommand(sql)
             Return c.ExecuteScalar()
         End Using

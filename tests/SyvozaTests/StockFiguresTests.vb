@@ -128,7 +128,7 @@ Public Class StockFiguresTests
                                                    SlBaseTests.Ctl(Of Button)(f, "btSearch").PerformClick()
                                                    Dim g = Grid(f)
                                                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
-                                                       If Convert.ToString(g(r, 5)) = nomMod Then rows.Add(Row(g, r, 7, 11, 6))
+                                                       If Convert.ToString(g(r, 5)) = nomMod AndAlso Not g.Rows(r).IsNode Then rows.Add(Row(g, r, 7, 11, 6))
                                                    Next
                                                End Sub)
         End Using
