@@ -110,6 +110,41 @@ Public Class frmBaseDlg
         End If
 
         Me.SetVisualStyle()
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then HoldButtonResults(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Set when a button's Click handler gives the dialog a result (None refuses the input).
+    ''' </summary>
+    Private resultSet As Boolean
+
+    Public Shadows Property DialogResult() As DialogResult
+        Get
+            Return MyBase.DialogResult
+        End Get
+        Set(ByVal value As DialogResult)
+            resultSet = New StackTrace().GetFrames().Any(Function(f) f.GetMethod().DeclaringType Is GetType(Button))
+            MyBase.DialogResult = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Mono closes a modal dialog on a button's DialogResult before the button's Click handlers
+    ''' run, so a handler's DialogResult = None came too late. The result is given after the
+    ''' handlers instead, unless one of them set it.
+    ''' </summary>
+    Private Sub HoldButtonResults(ByVal parent As Control)
+        For Each bt As Button In parent.Controls.OfType(Of Button)()
+            Dim result As DialogResult = bt.DialogResult
+            bt.DialogResult = Windows.Forms.DialogResult.None
+            AddHandler bt.Click, Sub()
+                                     If result <> Windows.Forms.DialogResult.None AndAlso Not resultSet Then CType(Me, Form).DialogResult = result
+                                     resultSet = False
+                                 End Sub
+        Next
+        For Each c As Control In parent.Controls
+            HoldButtonResults(c)
+        Next
     End Sub
 
     ''' <summary>
