@@ -55,6 +55,8 @@ Public Class frmBaseDlg
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
+        ' Dialogs built in code keep their own name, under which their position is saved.
+        Me.Name = Me.GetType().Name
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Control.CheckForIllegalCrossThreadCalls = False

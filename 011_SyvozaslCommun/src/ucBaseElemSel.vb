@@ -6,14 +6,14 @@ Public Class ucBaseElemSel
     Inherits UserControl
 
     Protected Friend lblTitle As New Label With {.Name = "lblTitle", .Text = "Magasins", .Location = New Point(0, 4), .Size = New Size(70, 16)}
-    Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(72, 4), .Size = New Size(170, 16), .AutoEllipsis = True, .ForeColor = Color.Blue}
-    Protected Friend WithEvents btSelect As New Button With {.Name = "btSelect", .Text = "...", .Location = New Point(246, 0), .Size = New Size(28, 22)}
+    Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(72, 4), .Size = New Size(138, 16), .AutoEllipsis = True, .ForeColor = Color.Blue, .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
+    Protected Friend WithEvents btSelect As New Button With {.Name = "btSelect", .Text = "...", .Location = New Point(212, 0), .Size = New Size(28, 22), .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
     Private m_selector As cBaseElemSel
 
     Public Event ElemChanged As EventHandler
 
     Public Sub New()
-        Size = New Size(276, 24)
+        Size = New Size(240, 24)
         Controls.AddRange(New Control() {lblTitle, lblSel, btSelect})
     End Sub
 

@@ -89,6 +89,24 @@ Namespace C1.Win.C1Sizer
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             _init = False
+            ' Docked, the sizer would take its size only at its parent's next layout, while its children
+            ' were placed for that size: it takes it now, and the anchored children their distances to it.
+            If Dock = DockStyle.Fill AndAlso Parent IsNot Nothing Then
+                SuspendLayout()
+                Dim area = Parent.DisplayRectangle.Size
+                For Each c As Control In Parent.Controls
+                    If c.Dock = DockStyle.Top OrElse c.Dock = DockStyle.Bottom Then area.Height -= c.Height
+                    If c.Dock = DockStyle.Left OrElse c.Dock = DockStyle.Right Then area.Width -= c.Width
+                Next
+                Size = area
+                For Each c As Control In Controls
+                    Dim a = c.Anchor
+                    If c.Dock = DockStyle.None AndAlso a <> (AnchorStyles.Top Or AnchorStyles.Left) Then c.Anchor = AnchorStyles.Top Or AnchorStyles.Left : c.Anchor = a
+                    ' Sized while their layout was held, they lay out their own docked children now.
+                    c.PerformLayout()
+                Next
+                ResumeLayout(False)
+            End If
             Capture()
         End Sub
     End Class

@@ -92,4 +92,56 @@ Public Class DialogLayoutTests
         Assert.Equal({"Une catégorie doit avoir au moins une grille de taille"}, messages.ToArray())
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Cat_Gri WHERE idCat = @p0 AND idGri = @p1", cat, gri)))
     End Sub
+
+    ''' <summary>Contrôles visibles de la fenêtre que show affiche qui sortent de sa zone cliente, à l'ouverture puis agrandie.</summary>
+    Private Shared Function Outside(ByVal show As Func(Of DialogResult)) As String()
+        Dim bad As New List(Of String)
+        Dim check As Action(Of Form, Control) = Nothing
+        check = Sub(f, p)
+                    For Each c As Control In p.Controls
+                        If Not c.Visible Then Continue For
+                        Dim r As Rectangle = f.RectangleToClient(p.RectangleToScreen(c.Bounds))
+                        If Not f.ClientRectangle.Contains(r) Then bad.Add(f.Name & "." & c.Name & " " & r.ToString)
+                        check(f, c)
+                    Next
+                End Sub
+        Using boxes = DetailTests.CloseBoxes(New List(Of String)), dialogs = SlBaseTests.OnEachDialog(Sub(f)
+                                                                                                         If TypeOf f Is frmMessageBox Then Return
+                                                                                                         check(f, f)
+                                                                                                         f.Size += New Size(120, 90)
+                                                                                                         Application.DoEvents()
+                                                                                                         check(f, f)
+                                                                                                         f.Close()
+                                                                                                     End Sub)
+            show()
+        End Using
+        Return bad.ToArray()
+    End Function
+
+    ' Issue 29 : détail d'une ligne de commande, graphique, purge et validation des stats de caisse tiennent dans leur fenêtre.
+    <Fact>
+    Public Sub Dialogs_OpenWithEveryControlInsideTheirWindow()
+        Dim gri As Integer = CInt(Sql("INSERT INTO Grille (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("G")))
+        Dim taille As Integer = CInt(Sql("INSERT INTO Taille (nom) VALUES ('T1'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim coul As Integer = CInt(Sql("INSERT INTO Couleur (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("C")))
+        Dim idMod As Integer = CInt(Sql("INSERT INTO Model (nom, idGri1) VALUES (@p0, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("M"), gri))
+        Sql("INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES (@p0, @p1, 1); INSERT INTO Article (id, idMod, idCoul, idTail) SELECT MAX(id) + 1, @p2, @p3, @p1 FROM Article", gri, taille, idMod, coul)
+        Dim idMag As Integer = CInt(Sql("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("Mag")))
+        Dim idCom As Integer = CInt(Sql("INSERT INTO Commande (idFourn, idMag, numero, dateCom, dateLiv) VALUES (@p0, @p0, @p1, @p2, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", idMag, Uniq("N").Substring(0, 8), Date.Today))
+        Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat) SELECT @p0, MAX(id), 5, 3, 10 FROM Article", idCom)
+        gMagSelector.MonoSelection = idMag
+        Using f As New Detail.dtStock.frmLigneStockCom
+            Assert.Empty(Outside(Function() f.ShowDialog(idMod, False)))
+        End Using
+        Using f As New frmGraph
+            f.SetData({"janv.", "févr."}, {1.5, 2.25}, "0.00")
+            Assert.Empty(Outside(Function() f.ShowDialog()))
+        End Using
+        Using f As New frmDelete
+            Assert.Empty(Outside(Function() f.ShowDialog()))
+        End Using
+        Using f As New frmCaisseValidStats
+            Assert.Empty(Outside(Function() f.ShowDialog()))
+        End Using
+    End Sub
 End Class
