@@ -112,41 +112,54 @@ Public Class frmBaseDlg
         End If
 
         Me.SetVisualStyle()
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then HoldButtonResults(Me)
     End Sub
 
     ''' <summary>
-    ''' Set when a button's Click handler gives the dialog a result (None refuses the input).
+    ''' Mono closes a modal dialog on a button's DialogResult before the button's Click handlers
+    ''' run, so a handler that refuses the input with DialogResult = None came too late. There the
+    ''' close is held until the handlers have run, and given then unless one of them set a result.
     ''' </summary>
-    Private resultSet As Boolean
+    Private heldResult As DialogResult, resultSet As Boolean, noHold As Boolean
+    Private ReadOnly hooked As New HashSet(Of Button)
 
     Public Shadows Property DialogResult() As DialogResult
         Get
             Return MyBase.DialogResult
         End Get
         Set(ByVal value As DialogResult)
-            resultSet = New StackTrace().GetFrames().Any(Function(f) f.GetMethod().DeclaringType Is GetType(Button))
+            resultSet = True : noHold = True
             MyBase.DialogResult = value
+            noHold = False
         End Set
     End Property
 
-    ''' <summary>
-    ''' Mono closes a modal dialog on a button's DialogResult before the button's Click handlers
-    ''' run, so a handler's DialogResult = None came too late. The result is given after the
-    ''' handlers instead, unless one of them set it.
-    ''' </summary>
-    Private Sub HoldButtonResults(ByVal parent As Control)
-        For Each bt As Button In parent.Controls.OfType(Of Button)()
-            Dim result As DialogResult = bt.DialogResult
-            bt.DialogResult = Windows.Forms.DialogResult.None
-            AddHandler bt.Click, Sub()
-                                     If result <> Windows.Forms.DialogResult.None AndAlso Not resultSet Then CType(Me, Form).DialogResult = result
-                                     resultSet = False
-                                 End Sub
-        Next
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        If Not noHold AndAlso heldResult = Windows.Forms.DialogResult.None AndAlso MyBase.DialogResult <> Windows.Forms.DialogResult.None _
+          AndAlso Modal AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ' Only a click on this dialog's button: one nearer on the stack than the last ShowDialog.
+            Dim last = New StackTrace().GetFrames().Select(Function(f) f.GetMethod()).FirstOrDefault(Function(m) _
+                (m.DeclaringType Is GetType(Button) AndAlso m.Name = "OnClick") OrElse (m.DeclaringType Is GetType(Form) AndAlso m.Name = "ShowDialog"))
+            If last IsNot Nothing AndAlso last.Name = "OnClick" Then
+                heldResult = MyBase.DialogResult : resultSet = False : e.Cancel = True
+                HookButtons(Me)
+                Return
+            End If
+        End If
+        MyBase.OnFormClosing(e)
+    End Sub
+
+    Private Sub HookButtons(ByVal parent As Control)
         For Each c As Control In parent.Controls
-            HoldButtonResults(c)
+            If TypeOf c Is Button AndAlso hooked.Add(CType(c, Button)) Then AddHandler c.Click, AddressOf GiveHeldResult
+            HookButtons(c)
         Next
+    End Sub
+
+    ''' <summary>Last Click handler of every button, once a close has been held.</summary>
+    Private Sub GiveHeldResult(ByVal sender As Object, ByVal e As EventArgs)
+        Dim result As DialogResult = heldResult
+        heldResult = Windows.Forms.DialogResult.None
+        If result <> Windows.Forms.DialogResult.None AndAlso Not resultSet Then Me.DialogResult = result
     End Sub
 
     ''' <summary>
