@@ -7,7 +7,7 @@ Imports C1.Win.C1Input
 Public Class frmRechBon
     Inherits frmBaseRech
 
-    Protected Friend WithEvents gbFilter As New GroupBox With {.Name = "gbFilter", .Text = "Critères", .Location = New Point(8, 36), .Size = New Size(704, 92), .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
+    Protected Friend WithEvents gbFilter As New GroupBox With {.Name = "gbFilter", .Text = "Critères", .Location = New Point(8, 36), .Size = New Size(624, 92), .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
     Protected Friend WithEvents ucDateSel As New ucDateRange With {.Name = "ucDateSel", .Location = New Point(8, 16)}
     Protected Friend WithEvents Label1 As New Label With {.Name = "Label1", .Text = "Fournisseur", .Location = New Point(170, 18), .AutoSize = True}
     Protected Friend WithEvents rbAllFournMag As New RadioButton With {.Name = "rbAllFournMag", .Text = "Tous", .Location = New Point(170, 38), .AutoSize = True, .Checked = True}
