@@ -8,7 +8,7 @@ Public Class frmRechBLInterne
     Protected Friend WithEvents chkAvecFact As New CheckBox With {.Name = "chkAvecFact", .Text = "Avec les bons facturés", .Location = New Point(400, 18), .AutoSize = True, .Checked = True}
     Protected Friend WithEvents lblPointage As New Label With {.Name = "lblPointage", .Text = "Réception", .Location = New Point(400, 44), .AutoSize = True}
     Protected Friend WithEvents cbPointe As New ComboBox With {.Name = "cbPointe", .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(470, 40), .Width = 120}
-    Protected Friend WithEvents btCreaStock As New Button With {.Name = "btCreaStock", .Text = "Créer stock", .Location = New Point(220, 384), .Size = New Size(88, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+    Protected Friend WithEvents btCreaStock As New Button With {.Name = "btCreaStock", .Text = "Créer stock", .Location = New Point(304, 464), .Size = New Size(88, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
     Protected typeBL As TypeBonLivraison = TypeBonLivraison.Tout
     Protected filterFact As Boolean
 

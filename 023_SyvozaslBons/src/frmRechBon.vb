@@ -11,8 +11,8 @@ Public Class frmRechBon
     Protected Friend WithEvents ucDateSel As New ucDateRange With {.Name = "ucDateSel", .Location = New Point(8, 16)}
     Protected Friend WithEvents Label1 As New Label With {.Name = "Label1", .Text = "Fournisseur", .Location = New Point(170, 18), .AutoSize = True}
     Protected Friend WithEvents rbAllFournMag As New RadioButton With {.Name = "rbAllFournMag", .Text = "Tous", .Location = New Point(170, 38), .AutoSize = True, .Checked = True}
-    Protected Friend WithEvents rbFournMag As New RadioButton With {.Name = "rbFournMag", .Location = New Point(170, 62), .Size = New Size(16, 20)}
-    Protected Friend WithEvents cbFournMag As New ComboBox With {.Name = "cbFournMag", .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(190, 60), .Width = 190}
+    Protected Friend WithEvents rbFournMag As New RadioButton With {.Name = "rbFournMag", .Location = New Point(170, 66), .Size = New Size(16, 20)}
+    Protected Friend WithEvents cbFournMag As New ComboBox With {.Name = "cbFournMag", .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(190, 64), .Width = 190}
     Protected Friend WithEvents pnlSolde As New Panel With {.Name = "pnlSolde", .Location = New Point(100, 384), .Size = New Size(200, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left}
     Protected Friend WithEvents lblSolde As New C1Label With {.Name = "lblSolde", .Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleLeft}
     Protected Friend WithEvents btDelete As New Button With {.Name = "btDelete", .Text = "Supprimer", .Location = New Point(314, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right, .Enabled = False}
