@@ -170,13 +170,18 @@ AS
 INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) VALUES (@idLivr, @idArt, @quantite, @PA, @PV, @PAExp)
 GO
 -- Stock of the note's store: + (or - when @sortieStock), and the opposite in the destination store
--- (idFourn) when @applyMagDest; @updatePA: weighted purchase price and sale price of the lines.
+-- (idFourn) when @applyMagDest; @updatePA: weighted purchase price of the receiving store (the
+-- destination of an internal note) and, in the note's store, sale price of the lines.
 CREATE PROCEDURE AddStockFromBL @idBL int, @sortieStock bit, @applyMagDest bit, @updatePA bit
 AS
-DECLARE @idMag int, @idDest int, @sens int
+DECLARE @idMag int, @idDest int, @sens int, @idPA int
 SELECT @idMag = idMag, @idDest = idFourn FROM Livraison WHERE id = @idBL
 SET @sens = 1
 IF @sortieStock = 1 SET @sens = -1
+SET @idPA = @idMag
+IF @applyMagDest = 1 AND @idDest <> @idMag SET @idPA = @idDest
+INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idPA FROM LigneLivr ll
+WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idPA)
 INSERT INTO StockMag (idArt, idMag) SELECT DISTINCT ll.idArt, @idMag FROM LigneLivr ll
 WHERE ll.idLivr = @idBL AND NOT EXISTS (SELECT 1 FROM StockMag s WHERE s.idArt = ll.idArt AND s.idMag = @idMag)
 IF @updatePA = 1
@@ -184,8 +189,8 @@ IF @updatePA = 1
             THEN (quantite * prixAchatMoy + (SELECT SUM(ll.quantite * ll.PA) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt))
                 / (quantite + (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt))
             ELSE (SELECT MAX(ll.PA) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt) END,
-        prixVente = (SELECT MAX(ll.PV) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt)
-    WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
+        prixVente = CASE WHEN @idPA = @idMag THEN (SELECT MAX(ll.PV) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt) ELSE prixVente END
+    WHERE idMag = @idPA AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
 UPDATE StockMag SET quantite = quantite + @sens * (SELECT SUM(ll.quantite) FROM LigneLivr ll WHERE ll.idLivr = @idBL AND ll.idArt = StockMag.idArt)
 WHERE idMag = @idMag AND idArt IN (SELECT idArt FROM LigneLivr WHERE idLivr = @idBL)
 IF @applyMagDest = 1 AND @idDest <> @idMag
@@ -1166,13 +1171,14 @@ AS
 DELETE FROM StatVente WHERE EXISTS (SELECT 1 FROM Livraison l JOIN LigneLivr ll ON ll.idLivr = l.id
     WHERE l.id = @idBL AND StatVente.idMag = l.idMag AND StatVente.idArt = ll.idArt AND StatVente.date = l.dateLivr)
 GO
--- Purchase statistics (stock movements) of a note: out of the store when @sortieStock.
+-- Purchase statistics (stock movements) of a note: out of the store when @sortieStock; the opposite
+-- in the destination store of an internal note when @applyMagDest.
 CREATE PROCEDURE AddStatAFromBL @idBL int, @sortieStock bit, @clientMode bit, @applyMagDest bit
 AS
 INSERT INTO StatAchat (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
 SELECT l.idMag, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV, CASE WHEN @sortieStock = 1 THEN -ll.quantite ELSE ll.quantite END
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL
-IF @applyMagDest = 1
+IF @applyMagDest = 1 AND EXISTS (SELECT 1 FROM Livraison WHERE id = @idBL AND idFourn <> idMag)
     INSERT INTO StatAchat (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
     SELECT l.idFourn, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV, CASE WHEN @sortieStock = 1 THEN ll.quantite ELSE -ll.quantite END
     FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL

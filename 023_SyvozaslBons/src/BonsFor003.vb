@@ -205,6 +205,14 @@ Partial Public Class frmDetailBaseBL
 
     ''' <summary>Statistiques d'achat et de vente du bon validé (les bons clients ajoutent les leurs).</summary>
     Protected Overridable Sub UpdateStats()
+        If modeDeBon = ModeBon.Client Then Return
+        Using cp As New cProcExec("AddStatAFromBL")
+            cp.AddParam("idBL", idBon)
+            cp.AddParam("sortieStock", typeBL = TypeBonLivraison.Retour OrElse typeBL = TypeBonLivraison.LivraisonInterne)
+            cp.AddParam("clientMode", False)
+            cp.AddParam("applyMagDest", typeBL = TypeBonLivraison.LivraisonInterne)
+            cp.Exec()
+        End Using
     End Sub
 
     ''' <summary>Gain et marge globale du bon : ventes remisées sur le prix d'achat expéditeur.</summary>

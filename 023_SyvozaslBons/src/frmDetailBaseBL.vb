@@ -83,14 +83,14 @@ Public Class frmDetailBaseBL
         Return CStr(NextNumBon(If(typeBL = TypeBonLivraison.LivraisonInterne, TypeNumerotationBon.BLInterne, TypeNumerotationBon.BL), idSource))
     End Function
 
-    ''' <summary>Stock du magasin (et du destinataire d'un bon interne).</summary>
+    ''' <summary>Stock du magasin (et du destinataire d'un bon interne, à son prix d'achat moyen selon les prix de la commande).</summary>
     Protected Overridable Sub UpdateStocks()
         If modeDeBon = ModeBon.Client Then Return
         Using cp As New cProcExec("AddStockFromBL")
             cp.AddParam("idBL", idBon)
             cp.AddParam("sortieStock", typeBL = TypeBonLivraison.Retour OrElse typeBL = TypeBonLivraison.LivraisonInterne)
             cp.AddParam("applyMagDest", typeBL = TypeBonLivraison.LivraisonInterne)
-            cp.AddParam("updatePA", typeBL = TypeBonLivraison.Livraison)
+            cp.AddParam("updatePA", typeBL = TypeBonLivraison.Livraison OrElse typeBL = TypeBonLivraison.LivraisonInterne)
             cp.Exec()
         End Using
     End Sub

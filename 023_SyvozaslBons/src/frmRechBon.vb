@@ -103,9 +103,10 @@ Public Class frmRechBon
         btDelete.Enabled = enabled AndAlso deleteProc IsNot Nothing AndAlso Not modeSaisie
     End Sub
 
-    ''' <summary>Journal de la suppression du bon de la ligne row.</summary>
+    ''' <summary>Journal de la suppression du bon de la ligne row (avant la suppression : le magasin du bon).</summary>
     Protected Overridable Sub WriteDeleteLog(ByVal row As Integer)
-        AddLog(If(idMag >= 0, idMag, 0), String.Format("Suppression {0} N°{1}", Text, fgResult(row, 2)), 0, 0, TypeOperation.suppression, CInt(fgResult(row, 1)))
+        Dim mag As Object = ExecScalar(If(deleteProc = "DeleteBC", "SELECT idMag FROM Commande WHERE id = @p0", "SELECT idMag FROM Livraison WHERE id = @p0"), CInt(fgResult(row, 1)))
+        AddLog(CInt(If(mag, 0)), String.Format("Suppression {0} N°{1}", Text, fgResult(row, 2)), 0, 0, TypeOperation.suppression, CInt(fgResult(row, 1)))
     End Sub
 
     ''' <summary>Supprime les bons cochés, après confirmation.</summary>
@@ -119,8 +120,8 @@ Public Class frmRechBon
         Try
             For r As Integer = firstDataRow To lastDataRow
                 If CBool(fgResult(r, 0)) Then
-                    DeleteBon(deleteProc, CInt(fgResult(r, 1)))
                     WriteDeleteLog(r)
+                    DeleteBon(deleteProc, CInt(fgResult(r, 1)))
                 End If
             Next
             gTxMgr.CommitTransaction()

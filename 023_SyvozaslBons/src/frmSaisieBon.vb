@@ -312,19 +312,23 @@ Public Class frmSaisieBon
         blType = type : blSortie = sortie
     End Sub
 
-    ''' <summary>Stock que le bon de livraison enregistré fait bouger ; statistiques d'achat et de vente d'un bon client.</summary>
+    ''' <summary>
+    ''' Stock que le bon de livraison enregistré fait bouger, prix d'achat moyen (livraison, création de stock, destinataire
+    ''' d'un bon interne sauf au PAM du destinataire) ; statistiques d'achat (A ou C), et de vente d'un bon client.
+    ''' </summary>
     Protected Sub UpdateStock()
         If IsCommande Then Return
+        Dim retro As TypeRetro = CType(If(cbTypeRetro.SelectedValue, 0), TypeRetro)
         Using cp As New cProcExec("AddStockFromBL")
-            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie)
-            cp.AddParam("applyMagDest", blType = TypeBonLivraison.LivraisonInterne) : cp.AddParam("updatePA", blType = TypeBonLivraison.Livraison)
+            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie) : cp.AddParam("applyMagDest", blType = TypeBonLivraison.LivraisonInterne)
+            cp.AddParam("updatePA", blType = TypeBonLivraison.Livraison OrElse typeDeBon = TypeBon.Entree OrElse (typeDeBon = TypeBon.InterCommande AndAlso retro <> TypeRetro.SansChangerPAMDestinataire))
+            cp.Exec()
+        End Using
+        Using cp As New cProcExec("AddStatAFromBL")
+            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie) : cp.AddParam("clientMode", modeClient) : cp.AddParam("applyMagDest", blType = TypeBonLivraison.LivraisonInterne)
             cp.Exec()
         End Using
         If Not modeClient Then Return
-        Using cp As New cProcExec("AddStatAFromBL")
-            cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie) : cp.AddParam("clientMode", True) : cp.AddParam("applyMagDest", False)
-            cp.Exec()
-        End Using
         Using cp As New cProcExec("AddStatVFromBL")
             cp.AddParam("idBL", IdBon) : cp.AddParam("sortieStock", blSortie)
             cp.Exec()
@@ -335,7 +339,7 @@ Public Class frmSaisieBon
     Protected Overridable Sub WriteLog()
         Dim idLog As Integer = If(typeDeBon = TypeBon.InterCommande, SelectedId(cbFourn), SelectedId(cbMag))
         Dim other As String = If(cbFourn.Visible, " (" & cbFourn.Text & ")", "")
-        AddLog(idLog, String.Format("Création {0} N°{1}{2}", TypeBonText(), numBon, other), CDbl(lblTotal.Value), CInt(lblQtt.Value),
+        AddLog(idLog, String.Format(If(typeDeBon = TypeBon.Entree, "{0} N°{1}{2}", "Création {0} N°{1}{2}"), TypeBonText(), numBon, other), CDbl(lblTotal.Value), CInt(lblQtt.Value),
                If(IsCommande, TypeOperation.CreationCommande, TypeOperation.CreationLivraison), IdBon)
     End Sub
 

@@ -304,6 +304,40 @@ Public Class BonsTests
         Assert.Equal(10D, CDec(Sql("SELECT PAExp FROM LigneLivr WHERE idLivr = @p0", idBL)))
     End Sub
 
+    ''' <summary>J-002-22/23, 64 : une livraison puis un retour fournisseur écrivent leurs lignes de StatAchat (quantités signées, prix d'achat).</summary>
+    <Fact>
+    Public Sub LivraisonEtRetour_StatAchat()
+        Dim fourn As Integer = NewFournMag(1), mag As Integer = NewFournMag(2)
+        Dim m As Integer
+        Dim a() As Long = NewModel(fourn, m)
+        SaisieModele(TypeBon.Livraison, fourn, mag, m, New Integer() {3, 2})
+        Using cb As New frmSaisieCB
+            SaisieCB(cb, TypeBon.Retour, fourn, mag, a(0), 1)
+        End Using
+        Const w As String = " FROM StatAchat WHERE idMag = @p0 AND idMod = @p1"
+        Assert.Equal(3, CInt(Sql("SELECT COUNT(*)" & w, mag, m)))
+        Assert.Equal(4, CInt(Sql("SELECT SUM(quantite)" & w, mag, m)))
+        Assert.Equal(40D, CDec(Sql("SELECT SUM(quantite * prixAchat)" & w, mag, m)))
+    End Sub
+
+    ''' <summary>J-002-33 : la rétrocession au prix de l'expéditeur donne son PAM au destinataire ; au PAM du destinataire, celui-ci ne change pas.</summary>
+    <Theory>
+    <InlineData(TypeRetro.PrixExpediteur, 10)>
+    <InlineData(TypeRetro.SansChangerPAMDestinataire, 7)>
+    Public Sub Retrocession_PAMDuDestinataire(ByVal mode As TypeRetro, ByVal pam As Integer)
+        Dim fourn As Integer = NewFournMag(1), depot As Integer = NewFournMag(2), mag As Integer = NewFournMag(2)
+        Dim m As Integer
+        Dim a() As Long = NewModel(fourn, m)
+        SaisieModele(TypeBon.Livraison, fourn, depot, m, New Integer() {5, 0})
+        Sql("INSERT INTO StockMag (idArt, idMag, prixAchatMoy) VALUES (@p0, @p1, 7)", a(0), mag)
+        Using cb As New frmSaisieCB
+            cb.IdMag = depot : cb.IdDest = mag : cb.InitialTypeRetro = mode
+            SaisieCB(cb, TypeBon.InterCommande, 0, 0, a(0), 2)
+        End Using
+        Assert.Equal(2, Stock(a(0), mag))
+        Assert.Equal(CDec(pam), CDec(Sql("SELECT prixAchatMoy FROM StockMag WHERE idArt = @p0 AND idMag = @p1", a(0), mag)))
+    End Sub
+
     ''' <summary>J-002-35/36 : bon de création de stock (par modèle) puis de sortie (par code barre), listés dans les bons internes.</summary>
     <Fact>
     Public Sub EntreeEtSortieDeStock()
@@ -312,19 +346,23 @@ Public Class BonsTests
         Dim a() As Long = NewModel(fourn, m)
         Dim idE As Integer = SaisieModele(TypeBon.Entree, 0, mag, m, New Integer() {7, 0})
         Assert.Equal(7, Stock(a(0), mag))
+        Assert.Equal(10D, CDec(Sql("SELECT prixAchatMoy FROM StockMag WHERE idArt = @p0 AND idMag = @p1", a(0), mag)))
         Dim idS As Integer
         Using cb As New frmSaisieCB
             idS = SaisieCB(cb, TypeBon.Sortie, 0, mag, a(0), 3)
         End Using
         Assert.Equal(4, Stock(a(0), mag))
-        Dim types(1) As String
+        Dim types(1) As String, montant As Object = Nothing
         Using r As New frmRechBLInterne
             Rech(r, Sub(f)
                         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
                         types(0) = CStr(g(FindRow(f, idE), 3)) : types(1) = CStr(g(FindRow(f, idS), 3))
+                        montant = g(FindRow(f, idE), 8)
                     End Sub)
         End Using
         Assert.Equal({"Création stock", "Sortie stock"}, types)
+        Assert.Equal(70.0, CDbl(montant))
+        Assert.Equal("Création de stock N°", Left(CStr(Sql("SELECT operation FROM [Log] WHERE idInterne = @p0 AND idMag = @p1", idE, mag)), 20))
     End Sub
 
     ''' <summary>J-002-18 : création d'un modèle en deux couleurs sur une grille de deux tailles ; la fiche rend Retry.</summary>
