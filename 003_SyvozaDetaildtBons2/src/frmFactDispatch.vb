@@ -126,8 +126,8 @@ Public Class frmFactDispatch
         Dim deltaLignes As Double = CDbl(tbEch1.Value) + CDbl(tbEch2.Value) + CDbl(tbEch3.Value) + CDbl(tbEch4.Value) + _
                 CDbl(tbEch5.Value)
 
-        ' The sum must equal the total exactly, as Doubles, before anything is saved.
-        If deltaLignes <> total Then
+        ' The sum must equal the total to the cent before anything is saved.
+        If Math.Round(deltaLignes, 2) <> Math.Round(total, 2) Then
             SyvozaMessage.Show(String.Format("Le total des montants entrés ({0:c}) ne correspond pas au total de la facture", deltaLignes) _
                     , "Erreur de saisie")
             ' btOK carries DialogResult OK, so resetting it to None is what keeps the dialog open

@@ -108,10 +108,10 @@ Public Module Utils
         End Using
     End Sub
 
-    ''' <summary>Remplit TVATable avec les taux de la table TVA (en fraction), valeurs à 0.</summary>
+    ''' <summary>Remplit TVATable avec les taux de la table TVA (en fraction), valeurs à 0, dans l'ordre où les Préférences d'Admin les gardent.</summary>
     Public Sub InitHashTVA()
         TVATable.Clear()
-        Using c As New SqlCommand("SELECT TVA FROM TVA ORDER BY TVA", gTxMgr.cx, gTxMgr.tx)
+        Using c As New SqlCommand("SELECT TVA FROM TVA ORDER BY id", gTxMgr.cx, gTxMgr.tx)
             Using r As SqlDataReader = c.ExecuteReader()
                 While r.Read()
                     TVATable(CDbl(r(0)) / 100) = 0.0

@@ -78,6 +78,11 @@ Partial Public Class frmDetailBon
         e.Filter.Add(New FilterCondition(DSBon, dvBon.TableViewName, "id = " & idBon))
     End Sub
 
+    ''' <summary>Le numéro suit la ligne du bon (une facture reçoit le sien à l'enregistrement, avant son journal).</summary>
+    Private Sub dvBon_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles dvBon.ListChanged
+        If e.ListChangedType = System.ComponentModel.ListChangedType.ItemChanged AndAlso dvBon.Count > 0 AndAlso Not IsDBNull(dvBon(0)("numero")) Then tbNum.Text = CStr(dvBon(0)("numero"))
+    End Sub
+
     ''' <summary>Le bon est lu avant InitializeDialog ; expéditeur et destinataire viennent du bon ou de ses bons livrés.</summary>
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         If Not DesignMode AndAlso idBon <> 0 Then

@@ -22,6 +22,7 @@ Public Class frmDetailBaseBL
         LayoutBon(lblTObs, 180, 22, 90, tbObs, 270, 18, 250, chkAffichageDesPrixDachatExpediteur, 700, 18, 160, lblTGainGlobal, 8, 52, 80, lblGainGlobal, 90, 52, 80,
                   lblTMargeGlobale, 180, 52, 90, lblMargeGlobale, 270, 52, 80, chkPrint, 8, 448, 90, chkEtiq, 100, 448, 100, dtpDate, 400, 446, 110)
         hasTotalRow = True
+        btOK.DialogResult = DialogResult.None
         lblTSource.Text = "Magasin"
         lblTDest.Text = "Fournisseur"
     End Sub

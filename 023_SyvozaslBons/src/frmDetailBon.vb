@@ -16,7 +16,7 @@ Public Class frmDetailBon
     Protected Friend WithEvents lblDate As New C1Label With {.Name = "lblDate", .Location = New Point(350, 18), .Width = 100}
     Protected Friend WithEvents lblNum As New Label With {.Name = "lblNum", .Text = "Numéro", .Location = New Point(290, 40), .AutoSize = True}
     Protected Friend WithEvents tbNum As New C1TextBox With {.Name = "tbNum", .Location = New Point(350, 36), .Width = 100, .Enabled = False}
-    Protected Friend WithEvents btOK As New Button With {.Name = "btOK", .Text = "Valider", .Location = New Point(314, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right, .Visible = False}
+    Protected Friend WithEvents btOK As New Button With {.Name = "btOK", .Text = "Valider", .Location = New Point(314, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right, .DialogResult = DialogResult.OK}
 
     Protected idBon As Integer
     Protected idSource As Integer

@@ -8,6 +8,7 @@ Namespace C1.Win.C1Input
         Currency = 2
         Numeric0 = 3
         CustomFormat = 4
+        Percent = 5
     End Enum
     <Flags> Public Enum NumericInputKeyFlags
         None = 0
@@ -68,10 +69,11 @@ Namespace C1.Win.C1Input
                 Case FormatTypeEnum.Currency : Return f.ToString("C", Nothing)
                 Case FormatTypeEnum.Numeric0 : Return f.ToString("N0", Nothing)
                 Case FormatTypeEnum.GeneralNumber : Return f.ToString("G", Nothing)
+                Case FormatTypeEnum.Percent : Return f.ToString("P", Nothing)
             End Select
             Return If(TypeOf v Is Date, CDate(v).ToShortDateString(), f.ToString(Nothing, Nothing))
         End Function
-        ' Converts v to t (current culture, '.' taken as the decimal separator too); Nothing when it cannot.
+        ' Converts v to t (current culture, '.' taken as the decimal separator too; custom "P": text in percent); Nothing when it cannot.
         Friend Function Convert(v As Object, t As Type, Optional custom As String = Nothing) As Object
             If v Is Nothing OrElse IsDBNull(v) Then Return DBNull.Value
             If t Is Nothing OrElse t Is GetType(Object) OrElse t.IsInstanceOfType(v) Then Return v
@@ -88,6 +90,8 @@ Namespace C1.Win.C1Input
                     Dim nf = CultureInfo.CurrentCulture.NumberFormat
                     s = s.Replace(nf.CurrencySymbol, "").Replace(" ", "").Replace(ChrW(160), "").Replace(ChrW(&H202F), "").Replace(".", nf.NumberDecimalSeparator).Trim()
                     v = s
+                    Dim d As Decimal
+                    If custom = "P" AndAlso Decimal.TryParse(s.Replace("%", ""), NumberStyles.Number, CultureInfo.CurrentCulture, d) Then v = d / 100D
                 End If
             End If
             Try
@@ -135,7 +139,7 @@ Namespace C1.Win.C1Input
         End Property
         Private ReadOnly Property ParseFormat As String
             Get
-                Return If(_ft = FormatTypeEnum.CustomFormat, _custom, Nothing)
+                Return If(_ft = FormatTypeEnum.CustomFormat, _custom, If(_ft = FormatTypeEnum.Percent, "P", Nothing))
             End Get
         End Property
 

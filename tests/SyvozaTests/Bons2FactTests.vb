@@ -108,6 +108,8 @@ Public Class Bons2FactTests
         Dim idFact As Integer = CInt(Sql("SELECT idFact FROM Livraison WHERE numero = @p0 AND idMag = @p1 AND type = @p2", n, idMag, CInt(typeBL)))
         Assert.Equal(n, CStr(Sql("SELECT numero FROM FactureAvoir WHERE id = @p0 AND type = @p1", idFact, CInt(typeFact))))
         Assert.Equal(100D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
+        ' TVA au premier taux tel qu'Admin les garde (20 % avant 2,1 %).
+        Assert.Equal(CDec(Sql("SELECT TOP 1 TVA FROM TVA ORDER BY id")), CDec(Sql("SELECT montanttva1 FROM FactureAvoir WHERE id = @p0", idFact)))
     End Sub
 
     ''' <summary>
@@ -196,7 +198,7 @@ Public Class Bons2FactTests
         Dim m As Integer() = NewMags(2)
         Dim bl As Integer = NewBLI(m(0), m(1), 2)
         gGlobalOptions.IdDepot = m(0)
-        Dim sawTot As Boolean, r As DialogResult
+        Dim sawTot, okShown As Boolean, r As DialogResult, shownNum As String = ""
         Using frm As New frmRechBLFactInterne
             Using Bons2Tests.OnEach(Sub(f)
                                         If Bons2Tests.IsMessage(f) Then Return
@@ -210,8 +212,17 @@ Public Class Bons2FactTests
                                             sawTot = True
                                             Bons2Tests.Click(f, "btOK")
                                         ElseIf TypeOf f Is frmDetailFA Then
-                                            Ctl(Of CheckBox)(f, "chkPrint").Checked = False
-                                            f.DialogResult = DialogResult.OK
+                                            ' La fenêtre est servie pendant les totaux forcés de son chargement : OK attend qu'ils soient validés.
+                                            AddHandler f.FormClosed, Sub() shownNum = Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Text
+                                            Dim ok As Button = Ctl(Of Button)(f, "btOK"), tm As New Timer With {.Interval = 100}
+                                            AddHandler tm.Tick, Sub()
+                                                                    If Not ok.Enabled Then Return
+                                                                    tm.Dispose()
+                                                                    Ctl(Of CheckBox)(f, "chkPrint").Checked = False
+                                                                    okShown = ok.Visible
+                                                                    If okShown Then ok.PerformClick() Else f.Close()
+                                                                End Sub
+                                            tm.Start()
                                         Else
                                             Bons2Tests.lastMessage = f.Name
                                             f.Close()
@@ -223,7 +234,11 @@ Public Class Bons2FactTests
         Assert.True(sawTot, Bons2Tests.lastMessage)
         Dim idFact As Integer = CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl))
         Assert.Equal(24D, CDec(Sql("SELECT montant FROM FactureAvoir WHERE id = @p0 AND type = 2", idFact)))
-        Assert.NotEqual("-1", CStr(Sql("SELECT numero FROM FactureAvoir WHERE id = @p0", idFact)))
+        Dim numero As String = CStr(Sql("SELECT numero FROM FactureAvoir WHERE id = @p0", idFact))
+        Assert.True(okShown)
+        Assert.NotEqual("-1", numero)
+        Assert.Equal(numero, shownNum)
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM [Log] WHERE idInterne = @p0 AND operation LIKE @p1", idFact, "Création % N°" & numero & " (%")))
     End Sub
 
     ''' <summary>J-003-4 : facture interne validée (cCreateFactInterne) : remise, escompte et taxe parafiscale sur le HT et la TVA, transport ajouté avec sa TVA, bon lié.</summary>
@@ -423,5 +438,88 @@ Public Class Bons2FactTests
         Assert.Equal(890.82, v("lblTTP"), 6)
         Assert.Equal(178.16, v("lblMTVA"), 6)
         Assert.Equal(890.82 + 178.16 + 60, v("lblTTC"), 6)
+    End Sub
+
+    ''' <summary>J-003-8 : facture fournisseur, « Modifier les totaux » (escompte 2 %) : Fermer disparaît, OK (montré) ferme la fenêtre et l'escompte reste.</summary>
+    <Fact>
+    Public Sub DetailFacture_TotauxModifies_OKFerme()
+        Dim idMag As Integer = NewMags(1)(0), idFourn As Integer = Bons2Tests.NewFournMag(1)
+        Dim bl As Integer = Bons2Tests.NewBL(1, idMag, idFourn, 0, Bons2Tests.NewArticle(idFourn), 10, 10)
+        Bons2Tests.Tva20(0)
+        Dim idFact As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht) VALUES (0, @p0, @p1, 100, 100); SELECT CAST(SCOPE_IDENTITY() AS int)", Num(), Date.Today))
+        Sql("UPDATE Livraison SET idFact = @p0 WHERE id = @p1", idFact, bl)
+        Dim shown(1) As Boolean, r As DialogResult
+        Using frm As New frmDetailFA
+            Using Bons2Tests.OnEach(Sub(f)
+                                        If Bons2Tests.IsMessage(f) Then Return
+                                        If TypeOf f Is frmDetailFATot Then
+                                            Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbPEscompte").Value = 0.02
+                                            Bons2Tests.Click(f, "btOK")
+                                        ElseIf TypeOf f Is frmDetailFA Then
+                                            Bons2Tests.Click(f, "btChange")
+                                            shown = {Ctl(Of Button)(f, "btClose").Visible, Ctl(Of Button)(f, "btOK").Visible}
+                                            Bons2Tests.Click(f, "btOK")
+                                            If f.DialogResult = DialogResult.None Then f.Close()
+                                        End If
+                                    End Sub)
+                r = frm.ShowDialog(idFact, AutoPrintMode.None)
+            End Using
+        End Using
+        Assert.Equal({False, True}, shown)
+        Assert.Equal(DialogResult.OK, r)
+        Assert.Equal(2.0, CDbl(Sql("SELECT escompte FROM FactureAvoir WHERE id = @p0", idFact)), 3)
+    End Sub
+
+    ''' <summary>J-003-11/13 : la répartition (F2) d'une facture de 52,88 en deux échéances (26,88 + 26) est acceptée.</summary>
+    <Fact>
+    Public Sub FinSaisie_RepartitionEnDeuxEcheances_Acceptee()
+        Bons2Tests.Tva20(0)
+        Dim idFact As Integer
+        Using frm As New frmFinSaisieFact
+            Using Bons2Tests.OnEach(Sub(f)
+                                        If Bons2Tests.IsMessage(f) Then Return
+                                        If TypeOf f Is frmFinSaisieFact Then
+                                            Bons2Tests.Click(f, "btDispatch")
+                                            Bons2Tests.Click(f, "btOK")
+                                        ElseIf TypeOf f Is frmFactDispatch Then
+                                            Bons2Tests.Click(f, "btRepart")
+                                            Bons2Tests.Click(f, "btOK")
+                                            If f.DialogResult = DialogResult.None Then f.Close()
+                                        ElseIf TypeOf f Is slCommun.frmEnterNumber Then
+                                            f.Controls.OfType(Of TextBox)().First().Text = "2"
+                                            f.AcceptButton.PerformClick()
+                                        End If
+                                    End Sub)
+                Assert.Equal(DialogResult.OK, frm.ShowDialog(Num(), TypeFact.Facture, 52.88, 0, Date.Today.ToShortDateString))
+            End Using
+            idFact = frm.idFact
+        End Using
+        Assert.True(Bons2Tests.lastMessage Is Nothing, Bons2Tests.lastMessage)
+        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM EchFact WHERE idFact = @p0", idFact)))
+        Assert.Equal(52.88D, CDec(Sql("SELECT SUM(montant) FROM EchFact WHERE idFact = @p0", idFact)))
+    End Sub
+
+    ''' <summary>J-003-10/31 : 10 tapé dans « Remise % » des totaux d'une facture de 70 est 10 % (HT net 63) ; le transport à 0,196 se lit 19,6 %.</summary>
+    <Fact>
+    Public Sub TotFact_RemiseTapeeEnPourcent()
+        Dim idFact As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montantht) VALUES (0, '', @p0, 70); SELECT CAST(SCOPE_IDENTITY() AS int)", Date.Today))
+        Bons2Tests.Tva20(0)
+        Dim transport As String = ""
+        Using frm As New frmDetailFATot
+            Using Bons2Tests.OnEach(Sub(f)
+                                        If Bons2Tests.IsMessage(f) OrElse Not TypeOf f Is frmDetailFATot Then Return
+                                        Dim tb As C1.Win.C1Input.C1TextBox = Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbPRemise")
+                                        tb.Focus()
+                                        tb.Text = "10"
+                                        Ctl(Of Button)(f, "btOK").Focus()
+                                        transport = Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbPTransport").Text
+                                        Bons2Tests.Click(f, "btOK")
+                                    End Sub)
+                Assert.Equal(DialogResult.OK, frm.ShowDialog(idFact, 70, 0, 0, 0, 0, 0.196, False))
+            End Using
+        End Using
+        Assert.StartsWith("19,6", transport)
+        Assert.Equal(10.0, CDbl(Sql("SELECT remise FROM FactureAvoir WHERE id = @p0", idFact)), 3)
+        Assert.Equal(63D, CDec(Sql("SELECT montant FROM FactureAvoir WHERE id = @p0", idFact)))
     End Sub
 End Class
