@@ -22,6 +22,7 @@ Public Class frmDetailBaseBL
         LayoutBon(lblTObs, 180, 22, 90, tbObs, 270, 18, 250, chkAffichageDesPrixDachatExpediteur, 700, 18, 160, lblTGainGlobal, 8, 52, 80, lblGainGlobal, 90, 52, 80,
                   lblTMargeGlobale, 180, 52, 90, lblMargeGlobale, 270, 52, 80, chkPrint, 8, 448, 90, chkEtiq, 100, 448, 100, dtpDate, 400, 446, 110)
         hasTotalRow = True
+        btOK.DialogResult = DialogResult.None
         lblTSource.Text = "Magasin"
         lblTDest.Text = "Fournisseur"
     End Sub
@@ -83,14 +84,14 @@ Public Class frmDetailBaseBL
         Return CStr(NextNumBon(If(typeBL = TypeBonLivraison.LivraisonInterne, TypeNumerotationBon.BLInterne, TypeNumerotationBon.BL), idSource))
     End Function
 
-    ''' <summary>Stock du magasin (et du destinataire d'un bon interne).</summary>
+    ''' <summary>Stock du magasin (et du destinataire d'un bon interne, à son prix d'achat moyen selon les prix de la commande).</summary>
     Protected Overridable Sub UpdateStocks()
         If modeDeBon = ModeBon.Client Then Return
         Using cp As New cProcExec("AddStockFromBL")
             cp.AddParam("idBL", idBon)
             cp.AddParam("sortieStock", typeBL = TypeBonLivraison.Retour OrElse typeBL = TypeBonLivraison.LivraisonInterne)
             cp.AddParam("applyMagDest", typeBL = TypeBonLivraison.LivraisonInterne)
-            cp.AddParam("updatePA", typeBL = TypeBonLivraison.Livraison)
+            cp.AddParam("updatePA", typeBL = TypeBonLivraison.Livraison OrElse typeBL = TypeBonLivraison.LivraisonInterne)
             cp.Exec()
         End Using
     End Sub
