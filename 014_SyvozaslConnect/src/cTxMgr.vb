@@ -62,7 +62,9 @@ Public Class cTxMgr
 
     Public Sub Disconnect()
         _tx = Nothing
-        If _cx IsNot Nothing Then _cx.Dispose()
+        ' La connexion ne retourne pas au pool : le serveur a pu redémarrer avant la connexion suivante
+        ' (création de la base), et le pool de Mono redonnerait une connexion morte.
+        If _cx IsNot Nothing Then SqlConnection.ClearPool(_cx) : _cx.Dispose()
         _cx = Nothing
     End Sub
 

@@ -259,6 +259,27 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub J001_12_RecreationAfterTheServerRestartLogsIntoTheNewDatabase()
+        Sa("master", "IF DB_ID('AdmCreate') IS NOT NULL DROP DATABASE AdmCreate")
+        OpenAdmin()
+        gDBConfigMgr.database = "AdmCreate"
+        adminOpt.scriptDirectory = Path.Combine(Bin, "db") & Path.DirectorySeparatorChar
+        answer = DialogResult.Yes
+        Try
+            Menu("mniDBCreate_Click")
+            Sa("AdmCreate", "INSERT INTO MailDest (nom, email) VALUES ('avant', 'a@x')")
+            ' la base existe : Oui arrête et redémarre le serveur, efface la base et la refait
+            Menu("mniDBCreate_Click")
+            Assert.True(gTxMgr.isConnected)
+        Finally
+            SqlConnection.ClearAllPools()
+            gDBConfigMgr.database = Db
+        End Try
+        Assert.Equal("AdmCreate", gTxMgr.cx.Database, ignoreCase:=True)
+        Assert.Equal(0, CInt(Sa("AdmCreate", "SELECT COUNT(*) FROM MailDest")))
+    End Sub
+
+    <Fact>
     Public Sub J001_13_UpdateIsRefusedWhenNoScriptLeadsToTheVersion()
         OpenAdmin()
         other = Function(w)
