@@ -13,7 +13,7 @@ Namespace C1.Data
 
         Default Public Property Item(column As String) As Object
             Get
-                Return Row(column)
+                Return If(Row.RowState = DataRowState.Deleted, Row(column, DataRowVersion.Original), Row(column))
             End Get
             Set(value As Object)
                 Row(column) = If(value, DBNull.Value)
@@ -21,7 +21,7 @@ Namespace C1.Data
         End Property
         Default Public Property Item(index As Integer) As Object
             Get
-                Return Row(index)
+                Return If(Row.RowState = DataRowState.Deleted, Row(index, DataRowVersion.Original), Row(index))
             End Get
             Set(value As Object)
                 Row(index) = If(value, DBNull.Value)

@@ -161,6 +161,22 @@ Public Class AdminOptionsTests
     End Sub
 
     <Fact>
+    Public Sub J001_19_PostesDeletesAPosteWithItsLogin()
+        Dim id As Integer = AddPoste(DBNull.Value, "8.5.0"), nom As String = CStr(Sa("SELECT description FROM Poste WHERE id = @p0", id))
+        f = New frmAdmin : f.Show()
+        Assert.Equal(slSQL.cSQLServerMgr.SQLRetCodeEnum.OK, serverMgr.AddDBUser(nom, Db, slSQL.cSQLServerMgr.userTypeEnum.Standard))
+        cleanup.Add(Sub() serverMgr.DeleteDBUser(Db, nom))
+        Menu(Of frmPostes)("mnuOptPostes_Click", Sub(w)
+                                                     Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgResult"), C1.Win.C1FlexGrid.C1FlexGrid)
+                                                     g.Row = Enumerable.Range(1, g.Rows.Count - 1).First(Function(r) CInt(g(r, frmPostes.coldef.id)) = id)
+                                                     CType(Fld(w, "btDelDetail"), Button).PerformClick()
+                                                 End Sub)
+        Assert.Empty(messages)
+        Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM Poste WHERE id = @p0", id)))
+        Assert.False(serverMgr.UserExists(Db, nom))
+    End Sub
+
+    <Fact>
     Public Sub J001_23_ExportComptableSavesTheAccountOfAShopAndReadsItBack()
         Dim m As Integer = AddMag()
         Menu(Of frmExportComptable)("mnuOptExportComptable_Click", Sub(w) Cash(w, m, 531000))
