@@ -3,6 +3,8 @@ Module Program
     Private HadError As Boolean
 
     Function Main(args As String()) As Integer
+        ' the output in the OEM code page 850, as osql writes it in a French console
+        Console.SetOut(New IO.StreamWriter(Console.OpenStandardOutput(), Encoding.GetEncoding(850)) With {.AutoFlush = True})
         Dim opt As New Dictionary(Of String, String)(StringComparer.Ordinal)
         Dim i = 0
         While i < args.Length
