@@ -1,6 +1,7 @@
 ' Stand-in for twComps.CommandLineProcess: runs a command line through System.Diagnostics.Process
-' (cmd.exe /c on Windows, /bin/sh -c elsewhere when UseComSpec), reads its output line by line in
-' OutputCodepage and raises the events on the synchronization context of the thread that called Start.
+' (cmd.exe /c on Windows, /bin/sh -c in a process group of its own elsewhere when UseComSpec, so that
+' Abort ends the command and its children), reads its output line by line in OutputCodepage and raises
+' the events on the synchronization context of the thread that called Start.
 Imports System.ComponentModel
 Imports System.Text
 Imports System.Threading
@@ -44,6 +45,11 @@ Namespace twComps
         Private m_exitCode As Integer = UndefinedCodeValue
         Private m_aborted As Boolean
         Private m_ctx As SynchronizationContext
+        Private m_wait As Thread
+
+        <Runtime.InteropServices.DllImport("libc", EntryPoint:="kill")>
+        Private Shared Function KillGroup(pid As Integer, sig As Integer) As Integer
+        End Function
 
         Public ReadOnly Property ExitCode As Integer
             Get
@@ -72,8 +78,8 @@ Namespace twComps
                 psi.FileName = If(Environment.GetEnvironmentVariable("COMSPEC"), "cmd.exe")
                 psi.Arguments = "/c " & Command & Arguments
             Else
-                psi.FileName = "/bin/sh"
-                psi.Arguments = "-c " & QuoteArg(Command & Arguments)
+                psi.FileName = "setsid"
+                psi.Arguments = "/bin/sh -c " & QuoteArg(Command & Arguments)
             End If
             m_ctx = SynchronizationContext.Current
             m_exitCode = UndefinedCodeValue
@@ -88,13 +94,13 @@ Namespace twComps
             Dim tOut As New Thread(Sub() ReadLines(p.StandardOutput, OutputType.StdOutput)) With {.IsBackground = True}
             Dim tErr As New Thread(Sub() ReadLines(p.StandardError, OutputType.StdError)) With {.IsBackground = True}
             tOut.Start() : tErr.Start()
-            Dim tWait As New Thread(Sub()
-                                        tOut.Join() : tErr.Join() : p.WaitForExit()
-                                        Dim code As Integer = If(m_aborted, UndefinedCodeValue, p.ExitCode)
-                                        m_exitCode = code
-                                        Raise(Sub() RaiseEvent Exited(Me, New ExitedEventArgs(code)))
-                                    End Sub) With {.IsBackground = True}
-            tWait.Start()
+            m_wait = New Thread(Sub()
+                                    tOut.Join() : tErr.Join() : p.WaitForExit()
+                                    Dim code As Integer = If(m_aborted, UndefinedCodeValue, p.ExitCode)
+                                    m_exitCode = code
+                                    Raise(Sub() RaiseEvent Exited(Me, New ExitedEventArgs(code)))
+                                End Sub) With {.IsBackground = True}
+            m_wait.Start()
             Return True
         End Function
 
@@ -102,7 +108,8 @@ Namespace twComps
             If Not IsRunning Then Return False
             Try
                 m_aborted = True
-                m_proc.Kill()
+                ' the whole group under setsid (pid = pgid), else the process alone
+                If Environment.OSVersion.Platform = PlatformID.Win32NT OrElse KillGroup(-m_proc.Id, 9) <> 0 Then m_proc.Kill()
             Catch ex As Exception
                 Return False
             End Try
@@ -110,8 +117,9 @@ Namespace twComps
             Return True
         End Function
 
+        ' The wait thread reads the process until its output ends: it is disposed after that thread.
         Public Sub Close()
-            If m_proc IsNot Nothing AndAlso Not IsRunning Then
+            If m_proc IsNot Nothing AndAlso Not IsRunning AndAlso m_wait.Join(5000) Then
                 m_proc.Dispose()
                 m_proc = Nothing
             End If
