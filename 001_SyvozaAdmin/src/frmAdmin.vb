@@ -358,10 +358,11 @@ Public Class frmAdmin
     End Sub
 
     Private Sub mnuImport_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles mnuDbImport.Click
-        ' importDirectory is expected to end with a backslash, as the first-run default does.
+        ' importDirectory is expected to end with a backslash, as the first-run default does. Mono
+        ' takes the program's folder from the path as given, so it gets the full path (/ under IOMAP).
         Dim import As String = adminOpt.importDirectory & "import.exe"
         Try
-            Shell(import, AppWinStyle.NormalFocus)
+            Shell(IO.Path.GetFullPath(import), AppWinStyle.NormalFocus)
         Catch ex As IO.FileNotFoundException
             slBase.SyvozaMessage.Show(String.Format(My.Resources.TxtFormatLeProgramme0NAPuEtreTrouve, import), My.Resources.TitleSyvozaAdministration)
         End Try

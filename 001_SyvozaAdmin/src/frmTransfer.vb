@@ -54,7 +54,8 @@ Public Class frmTransfer
         ' The previous bitmap is disposed first, which releases the file it was loaded from.
         If Not myImage Is Nothing Then myImage.Dispose()
         Try
-            myImage = New Bitmap(fileName)
+            ' GDI+ opens the file itself: the full path has no backslash under IOMAP
+            myImage = New Bitmap(IO.Path.GetFullPath(fileName))
             pbImage.Image = myImage
         Catch ex As Exception
             ClearPict()

@@ -323,12 +323,76 @@ Public Class AdminTests
         Assert.False(File.Exists(Path.GetTempPath() & "\" & nom & ".sqlu"))
     End Sub
 
+    ''' <summary>Processus dont la ligne de commande contient text.</summary>
+    Private Shared Function Running(ByVal text As String) As Integer()
+        Return Process.GetProcesses().Where(Function(p)
+                                                Try
+                                                    Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(text)
+                                                Catch ex As Exception
+                                                    Return False
+                                                End Try
+                                            End Function).Select(Function(p) p.Id).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J001_15_InterruptEndsTheScriptWithItsChildrenThenCloseClosesTheDialog()
+        Dim nom As String = "scr" & New Random().Next(100000)
+        Dim script As String = Path.Combine(Path.GetTempPath(), nom & ".sql")
+        File.WriteAllText(script, "WAITFOR DELAY '00:00:20'" & vbCrLf & "GO" & vbCrLf & "INSERT INTO MailDest (nom, email) VALUES ('" & nom & "', 'x@x')" & vbCrLf & "GO" & vbCrLf)
+        OpenAdmin()
+        other = Function(w) PickFile(w, CType(Fld(f, "OpenFileDialog1"), OpenFileDialog), script)
+        Dim t As New Timer With {.Interval = 200}, lblError As String = ""
+        AddHandler t.Tick, Sub()
+                               Dim w As Form = Application.OpenForms.OfType(Of slDosExec.frmDosExec)().FirstOrDefault()
+                               ' Interrompre une fois osql lancé par le shell de la commande
+                               If w Is Nothing OrElse Not Running("osql.exe").Intersect(Running(nom)).Any() Then Return
+                               t.Stop()
+                               AddHandler w.FormClosing, Sub() lblError = w.Controls.Find("lblError", True)(0).Text
+                               CType(w.Controls.Find("btAbort", True)(0), Button).PerformClick()
+                           End Sub
+        t.Start()
+        Menu("mnuDbExecScript_Click")
+        t.Dispose()
+        Assert.EndsWith("Processus interrompu.", lblError)
+        Dim until As Date = Now.AddSeconds(5)
+        While Running(nom).Any() AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.Empty(Running(nom))
+    End Sub
+
     <Fact>
     Public Sub J001_16_ImportReportsAMissingProgram()
         OpenAdmin()
         adminOpt.importDirectory = Path.GetTempPath() & "sans_import" & Path.DirectorySeparatorChar
         Menu("mnuImport_Click")
         Assert.Contains(messages, Function(m) m.Contains("sans_import") AndAlso m.Contains("n'a pu être trouvé"))
+    End Sub
+
+    <Fact>
+    Public Sub J001_16_ImportStartsTheProgramFromTheFirstRunFolder()
+        Dim saved As Object = slConfigMgr.ConfigurationManager.Read("AdminConfig"), log As String = Path.Combine(Bin, "Traces", "import.log")
+        ' premier lancement : dossier d'import par défaut, celui du programme
+        slConfigMgr.ConfigurationManager.Write("AdminConfig", New adminOptions)
+        File.Delete(log)
+        Try
+            OpenAdmin()
+            Menu("mnuImport_Click")
+            Dim until As Date = Now.AddSeconds(30)
+            While Now < until AndAlso Not (File.Exists(log) AndAlso File.ReadAllText(log).Contains("import.MainDLLEntry"))
+                Threading.Thread.Sleep(200)
+            End While
+        Finally
+            slConfigMgr.ConfigurationManager.Write("AdminConfig", saved)
+            For Each c In DetailTests.Children().Where(Function(kv) kv.Value.Contains("import.exe"))
+                Try
+                    Process.GetProcessById(c.Key).Kill()
+                Catch ex As InvalidOperationException ' sans dbconfig.xml, import.exe s'arrête de lui-même
+                End Try
+            Next
+        End Try
+        Assert.Contains("import.MainDLLEntry", File.ReadAllText(log))
+        Assert.Empty(messages)
     End Sub
 
     <Fact>

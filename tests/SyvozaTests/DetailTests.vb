@@ -307,7 +307,7 @@ Public Class DetailTests
     End Sub
 
     ''' <summary>Processus fils de ce processus de test (lus dans /proc) et leur ligne de commande.</summary>
-    Private Shared Function Children() As Dictionary(Of Integer, String)
+    Friend Shared Function Children() As Dictionary(Of Integer, String)
         Dim self As Integer = Diagnostics.Process.GetCurrentProcess.Id, res As New Dictionary(Of Integer, String)
         For Each d In IO.Directory.GetDirectories("/proc")
             Dim id As Integer
