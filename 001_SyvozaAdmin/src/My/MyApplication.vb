@@ -114,6 +114,9 @@ Partial Class MyApplication
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, _
         ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) _
         Handles Me.UnhandledException
+        ' Sous Windows, le gestionnaire d'Application.ThreadException de la fenêtre principale remplace
+        ' celui de l'application (l'évènement n'en garde qu'un) : une erreur dans une fenêtre va à lui seul.
+        If System.Windows.Forms.Application.MessageLoop Then e.ExitApplication = False : Return
         tr.TraceFunctionEntry(False)
 
         Dim ex2 As New SyvozaException(My.Resources.ErrorExceptionGeneraleAdmin, e.Exception)

@@ -25,6 +25,9 @@ Namespace My
         End Sub
 
         Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            ' Sous Windows, le gestionnaire d'Application.ThreadException de la fenêtre principale remplace
+            ' celui de l'application (l'évènement n'en garde qu'un) : une erreur dans une fenêtre va à lui seul.
+            If System.Windows.Forms.Application.MessageLoop Then e.ExitApplication = False : Return
             exceptionHandler.OnThreadException(New ThreadExceptionEventArgs(New slBase.Utils.SyvozaException(My.Resources.TitleSyvozaDetail, e.Exception)))
         End Sub
     End Class
