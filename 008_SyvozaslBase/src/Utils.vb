@@ -27,7 +27,12 @@ Public Module Utils
     ''' Terminer ferme l'application, Réessayer la laisse continuer.
     ''' </summary>
     Public Class GlobalExceptionHandler
+        Private last As Exception
         Public Sub OnThreadException(ByVal t As ThreadExceptionEventArgs)
+            ' Sous Mono, une erreur dans une fenêtre vient de My.Application (enveloppée) puis de la
+            ' fenêtre principale, qui sous Windows la reçoit seule : une seule boite.
+            If last IsNot Nothing AndAlso (t.Exception Is last OrElse t.Exception Is last.InnerException) Then Return
+            last = t.Exception
             CBaseTrace.GetTracePtr().TraceMsg(GetFullExceptionText(t.Exception), TraceLevel.Error)
             Using dlg As New ExceptionMail
                 If dlg.ShowDialog(t.Exception) = DialogResult.Abort Then Application.Exit()

@@ -85,9 +85,9 @@ Partial Class MyApplication
 
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, _
                                              ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
-        ' Sous Windows, le gestionnaire d'Application.ThreadException de la fenêtre principale remplace
-        ' celui de l'application (l'évènement n'en garde qu'un) : une erreur dans une fenêtre va à lui seul.
-        If System.Windows.Forms.Application.MessageLoop Then e.ExitApplication = False : Return
+        ' Réessayer reprend le programme, Terminer le ferme (GlobalExceptionHandler), comme par le
+        ' gestionnaire de la fenêtre principale, qui sous Windows prend la place de celui-ci.
+        e.ExitApplication = False
         tr.TraceFunctionEntry()
         Dim se As New slBase.Utils.SyvozaException("Exception Générale Etiquettes", e.Exception)
         exceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(se))
