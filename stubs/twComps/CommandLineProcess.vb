@@ -94,13 +94,14 @@ Namespace twComps
             Dim tOut As New Thread(Sub() ReadLines(p.StandardOutput, OutputType.StdOutput)) With {.IsBackground = True}
             Dim tErr As New Thread(Sub() ReadLines(p.StandardError, OutputType.StdError)) With {.IsBackground = True}
             tOut.Start() : tErr.Start()
-            m_wait = New Thread(Sub()
-                                    tOut.Join() : tErr.Join() : p.WaitForExit()
-                                    Dim code As Integer = If(m_aborted, UndefinedCodeValue, p.ExitCode)
-                                    m_exitCode = code
-                                    Raise(Sub() RaiseEvent Exited(Me, New ExitedEventArgs(code)))
-                                End Sub) With {.IsBackground = True}
-            m_wait.Start()
+            Dim tWait As New Thread(Sub()
+                                        tOut.Join() : tErr.Join() : p.WaitForExit()
+                                        Dim code As Integer = If(m_aborted, UndefinedCodeValue, p.ExitCode)
+                                        m_exitCode = code
+                                        Raise(Sub() RaiseEvent Exited(Me, New ExitedEventArgs(code)))
+                                    End Sub) With {.IsBackground = True}
+            tWait.Start()
+            m_wait = tWait
             Return True
         End Function
 
