@@ -80,9 +80,9 @@ Public Class DalroNexTests
     ''' <summary>Site de mise à jour local (DETAIL2DOWNLOADURL) servi par Syvoza.MiniHttpd sur le port 3456.</summary>
     Private Function UpdateSite(ByVal latest As String) As MiniHttpd.HttpWebServer
         Dim site As String = Path.Combine(dir, "site")
-        Directory.CreateDirectory(Path.Combine(site, "0.0.0"))
+        Directory.CreateDirectory(Path.Combine(site, "8.5.0"))
         Directory.CreateDirectory(Path.Combine(site, latest))
-        File.WriteAllText(Path.Combine(site, "0.0.0", "AppVersion.txt"), latest)
+        File.WriteAllText(Path.Combine(site, "8.5.0", "AppVersion.txt"), latest)
         File.WriteAllText(Path.Combine(site, latest, "ReadMe.rtf"), "{\rtf1 Nouveaut\'e9s de la version " & latest & "}")
         ' L'installation est un programme .NET quelconque du dossier d'installation.
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(DalroNexTests).Assembly.Location), "osql.exe"), Path.Combine(site, latest, "InstallDetail.exe"), True)
@@ -223,7 +223,7 @@ Public Class DalroNexTests
     ' J-006-8
     <Fact>
     Public Sub UpdateCheck_SaysWhenTheLatestVersionIsInstalled()
-        Dim web As MiniHttpd.HttpWebServer = UpdateSite("0.0.0")
+        Dim web As MiniHttpd.HttpWebServer = UpdateSite("8.5.0")
         Try
             f = New frmDalroNex()
             Dim shown As String = Nothing
