@@ -114,6 +114,9 @@ Partial Class MyApplication
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, _
         ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) _
         Handles Me.UnhandledException
+        ' Réessayer reprend le programme, Terminer le ferme (GlobalExceptionHandler), comme par le
+        ' gestionnaire de la fenêtre principale, qui sous Windows prend la place de celui-ci.
+        e.ExitApplication = False
         tr.TraceFunctionEntry(False)
 
         Dim ex2 As New SyvozaException(My.Resources.ErrorExceptionGeneraleAdmin, e.Exception)

@@ -25,6 +25,9 @@ Namespace My
         End Sub
 
         Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            ' Réessayer reprend le programme, Terminer le ferme (GlobalExceptionHandler), comme par le
+            ' gestionnaire de la fenêtre principale, qui sous Windows prend la place de celui-ci.
+            e.ExitApplication = False
             exceptionHandler.OnThreadException(New ThreadExceptionEventArgs(New slBase.Utils.SyvozaException(My.Resources.TitleSyvozaDetail, e.Exception)))
         End Sub
     End Class

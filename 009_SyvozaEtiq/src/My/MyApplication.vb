@@ -85,6 +85,9 @@ Partial Class MyApplication
 
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, _
                                              ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+        ' Réessayer reprend le programme, Terminer le ferme (GlobalExceptionHandler), comme par le
+        ' gestionnaire de la fenêtre principale, qui sous Windows prend la place de celui-ci.
+        e.ExitApplication = False
         tr.TraceFunctionEntry()
         Dim se As New slBase.Utils.SyvozaException("Exception Générale Etiquettes", e.Exception)
         exceptionHandler.OnThreadException(New System.Threading.ThreadExceptionEventArgs(se))
