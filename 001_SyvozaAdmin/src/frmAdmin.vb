@@ -459,6 +459,7 @@ Public Class frmAdmin
                 If slConnect.defs.gTxMgr.Login("Admin") = False Then
                     Application.Exit() : Exit Sub
                 End If
+                RefreshMenu()
             End If
         End Using
     End Sub

@@ -271,6 +271,7 @@ Public Class AdminTests
             ' la base existe : Oui arrête et redémarre le serveur, efface la base et la refait
             Menu("mniDBCreate_Click")
             Assert.True(gTxMgr.isConnected)
+            Assert.DoesNotContain("non connecté", f.Text)
         Finally
             SqlConnection.ClearAllPools()
             gDBConfigMgr.database = Db

@@ -523,13 +523,18 @@ Public Class StockTests
         Assert.Equal(2, n)
         Dim rowsFound As New List(Of String)
         Using OnEach(Sub(f)
-                  If TypeOf f Is frmArticleRecherche Then
-                   Dim g As C1FlexGrid = Grid(f)
-                   For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
-                    If IsNumeric(g(r, 0)) Then rowsFound.Add(g(r, 0) & "/" & g(r, 6))
-                   Next
-                  End If
-                  f.Close()
+                  If TypeOf f IsNot frmArticleRecherche Then f.Close() : Return
+                  ' la recherche automatique (à Shown) laisse passer les messages : la grille se lit une fois remplie
+                  Dim g As C1FlexGrid = Grid(f), t As New Timer With {.Interval = 200}
+                  AddHandler t.Tick, Sub()
+                                         If f.Cursor = Cursors.WaitCursor OrElse g.Rows.Count <= g.Rows.Fixed Then Return
+                                         t.Dispose()
+                                         For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                                          If IsNumeric(g(r, 0)) Then rowsFound.Add(g(r, 0) & "/" & g(r, 6))
+                                         Next
+                                         f.Close()
+                                     End Sub
+                  t.Start()
                  End Sub)
             slStock.Utils.DisplayStockArt(CStr(arts(1)), -1)
         End Using
