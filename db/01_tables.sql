@@ -579,3 +579,12 @@ GO
 -- Statistics (dtStat, 026): a till line may sell a special (out-of-stock) article, counted by frmStatArticlesSpeciaux.
 ALTER TABLE TicketLigne ADD idArtSpecial int NULL
 GO
+-- Till states, written by the tills (outside this suite); DalroNex's iPhone publication reads them (GetCaissesStatus).
+CREATE TABLE EtatCaisse (
+    code_caisse nvarchar(20) NOT NULL, date_etat datetime NOT NULL,
+    nombre_de_ticket_poste int NOT NULL DEFAULT 0, nombre_de_maj_restant int NOT NULL DEFAULT 0,
+    nombre_de_tickets_pe_restant int NOT NULL DEFAULT 0, [nombre_de_synchro++] int NOT NULL DEFAULT 0,
+    [nombre_de_synchro--] int NOT NULL DEFAULT 0, nombre_de_caisse_restant int NOT NULL DEFAULT 0,
+    nombre_de_synchro_tablette int NOT NULL DEFAULT 0, [nombre_de_synchro_tablette--] int NOT NULL DEFAULT 0,
+    nombre_de_mvt_n4d_passerelle_restant int NOT NULL DEFAULT 0)
+GO

@@ -128,7 +128,7 @@ Public Module Program
         Return pgName
     End Function
 
-    Private Const SetupVersion As String = "6"
+    Private Const SetupVersion As String = "7"
     Private Const SetupSql As String = "
 CREATE EXTENSION IF NOT EXISTS citext;
 CREATE TABLE IF NOT EXISTS _tsql_setup(v integer);
@@ -200,6 +200,7 @@ CREATE OR REPLACE VIEW sys_schemas AS SELECT nspname::citext AS name, oid::integ
 CREATE OR REPLACE FUNCTION stuff(text, integer, integer, text) RETURNS text AS 'SELECT overlay($1 placing $4 from $2 for $3)' LANGUAGE sql IMMUTABLE;
 CREATE OR REPLACE FUNCTION _ts2f(timestamp) RETURNS double precision AS 'SELECT extract(epoch FROM $1 - timestamp ''1900-01-01'') / 86400' LANGUAGE sql IMMUTABLE;
 CREATE OR REPLACE FUNCTION _f2ts(double precision) RETURNS timestamp AS 'SELECT timestamp ''1900-01-01'' + $1 * interval ''1 day''' LANGUAGE sql IMMUTABLE;
+CREATE OR REPLACE FUNCTION _tstr(anyelement) RETURNS text AS 'SELECT CASE WHEN pg_typeof($1) = ''numeric''::regtype AND scale($1::text::numeric) = 4 THEN round($1::text::numeric, 2)::text ELSE $1::text END' LANGUAGE sql IMMUTABLE;
 CREATE OR REPLACE FUNCTION _i2ts(integer) RETURNS timestamp AS 'SELECT timestamp ''1900-01-01'' + $1 * interval ''1 day''' LANGUAGE sql IMMUTABLE;
 DO $$ BEGIN CREATE CAST (timestamp AS double precision) WITH FUNCTION _ts2f(timestamp); EXCEPTION WHEN duplicate_object THEN NULL; END $$;
 DO $$ BEGIN CREATE CAST (double precision AS timestamp) WITH FUNCTION _f2ts(double precision); EXCEPTION WHEN duplicate_object THEN NULL; END $$;

@@ -658,7 +658,10 @@ Public Module Translator
                             If d = 0 AndAlso t(j).U = "AS" Then asAt = j
                         Next
                         Dim pg As String = Nothing : MapType(t, asAt + 1, pg)
-                        s = $"CAST({Emit(t, k + 2, asAt - 1, ctx)} AS {pg})"
+                        Dim v = Emit(t, k + 2, asAt - 1, ctx)
+                        ' money to text: two decimals, as SQL Server writes it (a bare literal keeps its own cast)
+                        If IsStringType(pg) AndAlso Not (asAt - 1 = k + 2 AndAlso (t(k + 2).Kind = TK.Str OrElse t(k + 2).U = "NULL")) Then v = $"_tstr({v})"
+                        s = $"CAST({v} AS {pg})"
                     Case "IIF"
                         s = $"CASE WHEN {Emit(t, ar(0)(0), ar(0)(1), ctx)} THEN {Emit(t, ar(1)(0), ar(1)(1), ctx)} ELSE {Emit(t, ar(2)(0), ar(2)(1), ctx)} END"
                     Case "DATEPART", "DATEADD", "DATEDIFF", "DATENAME"

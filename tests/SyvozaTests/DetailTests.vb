@@ -132,10 +132,12 @@ Public Class DetailTests
         Application.DoEvents()
     End Sub
 
-    ' J-002-1, J-002-2, J-002-10
+    ' J-002-1, J-002-2, J-002-10 ; le modèle du mois avec son montant écrit par SQL Server (CAST de money)
     <Fact>
     Public Sub Detail_StartsAfterPassword_ShowsRibbonTitleAndTodaysSalesCount()
         NewCaisse(Today, False, 15, 25, 40)
+        Dim idMod As Integer = NewId("INSERT INTO Model (nom, idFourn) VALUES ('ModInfo', @p0)", NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (1, 'FournInfo')"))
+        Scalar("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixVente, quantite) VALUES (@p0, 0, @p1, 0, 0, @p2, 150, 2)", idMag, idMod, Today)
         WithDetail("Bureau", Sub(f)
                                  Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
                                  Dim until As Date = Now.AddSeconds(30)
@@ -144,6 +146,8 @@ Public Class DetailTests
                                  End While
                                  Assert.Equal("Nbr ventes du jour", CStr(infos(0, 0)))
                                  Assert.Equal("3", CStr(infos(0, 1)))
+                                 Assert.Contains("ModInfo", CStr(infos(0, 4)))
+                                 Assert.EndsWith(": 2 ventes (300.00 €)", CStr(infos(0, 4)))
                                  Assert.Contains("Syvoza Détail - version", f.Text)
                                  Assert.Contains("Bureau" & idMag, f.Text)
                                  Dim ribbon = SlBaseTests.Ctl(Of C1.Win.C1Ribbon.C1Ribbon)(f, "C1Ribbon1")
@@ -351,7 +355,7 @@ Public Class DetailTests
         Scalar("EXEC StoreAccess 1, @p0, 0", password)
         Dim saved = {"DetailConfig", "DetailConfig2", "PanelConfig"}.ToDictionary(Function(k) k, Function(k) slConfigMgr.ConfigurationManager.Read(k))
         slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
-        slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
+        slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0|2"})
         Dim f As New frmDetail
         Try
             Using boxes = CloseBoxes(New List(Of String)), pass = TypePassword(password)
