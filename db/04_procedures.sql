@@ -587,10 +587,10 @@ GO
 CREATE PROCEDURE Import_AddVendeur @initiale nvarchar(10), @prenom nvarchar(50), @idMag int, @id int OUTPUT
 AS
 SET @id = NULL
-SELECT @id = id FROM Vendeur WHERE nom = @prenom AND initiale = @initiale AND idMag = @idMag
+SELECT @id = id FROM Vendeur WHERE nom = '' AND prenom = @prenom AND initiale = @initiale AND idMag = @idMag
 IF @id IS NULL
 BEGIN
-    INSERT INTO Vendeur (nom, prenom, initiale, idMag) VALUES (@prenom, @prenom, @initiale, @idMag)
+    INSERT INTO Vendeur (nom, prenom, initiale, idMag) VALUES ('', @prenom, @initiale, @idMag)
     SET @id = SCOPE_IDENTITY()
 END
 GO

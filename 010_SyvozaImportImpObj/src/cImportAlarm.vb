@@ -52,7 +52,7 @@ Public Class cImportAlarm
                         pr.ChangeParamValue("idArt", CLng(currentRecordNumber))
                         pr.ChangeParamValue("qte", CInt(alarm.qte))
                         pr.Exec()
-                        changedRecords += 1
+                        addedRecords += 1
                         currentRecordNumber += 1
                         If defs.importMgr.stopNow Then Exit Do
                     Loop
@@ -61,7 +61,7 @@ Public Class cImportAlarm
                     DoRaiseException(ex)
                 End Try
                 TerminateSingleFile()
-                changedRecords = 0
+                addedRecords = 0
                 If defs.importMgr.stopNow Then Exit For
             Next
         End Using

@@ -361,7 +361,10 @@ Public Class ImportTests
         WriteFile("alarm1.dat", 2, New Rec(), New Rec().I16(4), New Rec().I16(0))
         WriteFile("alarm2.dat", 2, New Rec(), New Rec().I16(6))
         Run(New cImportMagasin)
-        Run(New cImportAlarm)
+        Dim alarm As New cImportAlarm, log As New List(Of String)
+        AddHandler alarm.AddWarningLine, Sub(t, l) log.Add(t)
+        Run(alarm)
+        Assert.Equal({"Nombre d'enregistrements créés: 2", "Nombre d'enregistrements créés: 1"}, log.Where(Function(t) t.Contains("créés")).ToArray())
         Assert.Equal(4, CInt(Scalar("SELECT alarm1 FROM StockMag WHERE idArt = 1 AND idMag = " & commonFunc.MagIdFromPos(1))))
         Assert.Equal(6, CInt(Scalar("SELECT alarm1 FROM StockMag WHERE idArt = 1 AND idMag = " & commonFunc.MagIdFromPos(2))))
     End Sub
@@ -405,7 +408,7 @@ Public Class ImportTests
     Public Sub J25_SalespersonStatsWithTheDayOfTheFileMonth()
         WriteFile("vd03241.sta", 76, New Rec().S("15", 10).R(300).R(10).I16(4).I16(6).S("MARIE D.", 20).R(280).I16(3).I16(5))
         Dim mag As Integer = RunWithStores(New cImportStatVendeur)
-        Assert.Equal(300.0, CDbl(Scalar("SELECT s.totVente FROM StatVendeur s JOIN Vendeur v ON v.id = s.idVendeur WHERE v.prenom = 'MARIE' AND v.initiale = 'D' AND s.date = '15/03/2024' AND s.idMag = " & mag)), 2)
+        Assert.Equal(300.0, CDbl(Scalar("SELECT s.totVente FROM StatVendeur s JOIN Vendeur v ON v.id = s.idVendeur WHERE v.nom = '' AND v.prenom = 'MARIE' AND v.initiale = 'D' AND s.date = '15/03/2024' AND s.idMag = " & mag)), 2)
         Run(New cImportStatVendeur, True)
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM StatVendeur")))
     End Sub
