@@ -588,3 +588,6 @@ CREATE TABLE EtatCaisse (
     nombre_de_synchro_tablette int NOT NULL DEFAULT 0, [nombre_de_synchro_tablette--] int NOT NULL DEFAULT 0,
     nombre_de_mvt_n4d_passerelle_restant int NOT NULL DEFAULT 0)
 GO
+-- Imported tickets (010 cImportCaisse) keep their number at the till.
+ALTER TABLE Ticket ADD numero int NULL
+GO

@@ -803,15 +803,20 @@ GO
 CREATE PROCEDURE Import_AddCaisse @idMag int, @date datetime, @id int OUTPUT
 AS
 DELETE FROM TicketReglement WHERE idTicket IN (SELECT t.id FROM Ticket t JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date = @date)
+DELETE FROM TicketLigne WHERE idTicket IN (SELECT t.id FROM Ticket t JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = @idMag AND c.date = @date)
 DELETE FROM Ticket WHERE idCaisse IN (SELECT id FROM Caisse WHERE idMag = @idMag AND date = @date)
 DELETE FROM Caisse WHERE idMag = @idMag AND date = @date
 INSERT INTO Caisse (idMag, date, closed) VALUES (@idMag, @date, 1)
 SET @id = SCOPE_IDENTITY()
 GO
-CREATE PROCEDURE Import_AddTicket @idCaisse int, @id int OUTPUT
+CREATE PROCEDURE Import_AddTicket @idCaisse int, @numero int, @id int OUTPUT
 AS
-INSERT INTO Ticket (idCaisse) VALUES (@idCaisse)
+INSERT INTO Ticket (idCaisse, numero) VALUES (@idCaisse, @numero)
 SET @id = SCOPE_IDENTITY()
+GO
+CREATE PROCEDURE Import_AddTicketLigne @idTicket int, @idArt bigint, @prixVente money, @prixAchat money, @remise money
+AS
+INSERT INTO TicketLigne (idTicket, idArt, quantite, prixVente, prixAchat, remise) VALUES (@idTicket, @idArt, 1, @prixVente, @prixAchat, @remise)
 GO
 CREATE PROCEDURE Import_AddTicketReglement @idTicket int, @idTypeRegl int, @montant money
 AS
@@ -820,6 +825,7 @@ GO
 CREATE PROCEDURE Import_DeleteCaisse
 AS
 DELETE FROM TicketReglement
+DELETE FROM TicketLigne
 DELETE FROM Ticket
 DELETE FROM Caisse
 GO

@@ -5,7 +5,8 @@ Imports Vb = Microsoft.VisualBasic
 
 ''' <summary>
 ''' Ticket d'un fichier de caisse sc&lt;MMYYS&gt;.&lt;JJ&gt; (728 octets, sans en-tête) : le numéro, jusqu'à 20
-''' lignes CDetailVente et maxReglement règlements CReglVente, chacun précédé de son nombre.
+''' lignes CDetailVente (30 octets : article, prix de vente, remise, sa mesure, taux de TVA, prix d'achat ;
+''' une pièce par ligne) et maxReglement règlements CReglVente, chacun précédé de son nombre.
 ''' </summary>
 <StructLayout(LayoutKind.Sequential)> Structure CTicketCaisse
   Public num As Integer
@@ -43,12 +44,22 @@ Public Class cImportCaisse
         Return r
     End Function
 
+    Private Function Det(ByVal i As Integer) As CDetailVente
+        Dim s As String = ticket.det.Substring(i * 30, 30), d As CDetailVente
+        For b As Integer = 3 To 0 Step -1
+            d.num = (d.num << 8) Or (Asc(s(b)) And 255)
+        Next
+        d.pvente = s.Substring(4, 6) : d.remise = s.Substring(10, 6) : d.pa = s.Substring(24, 6)
+        Return d
+    End Function
+
     Public Overrides Sub Import()
         MyBase.Import()
         If Not InitMultipleFiles(defs.caisseDir) Then Exit Sub
-        Dim prCaisse As New cProcExec("Import_AddCaisse"), prTicket As New cProcExec("Import_AddTicket"), prRegl As New cProcExec("Import_AddTicketReglement")
+        Dim prCaisse As New cProcExec("Import_AddCaisse"), prTicket As New cProcExec("Import_AddTicket"), prRegl As New cProcExec("Import_AddTicketReglement"), prLigne As New cProcExec("Import_AddTicketLigne")
         prCaisse.AddParam("idMag", 0) : prCaisse.AddParam("date", "") : prCaisse.AddParam("id", 0, ParameterDirection.Output)
-        prTicket.AddParam("idCaisse", 0) : prTicket.AddParam("id", 0, ParameterDirection.Output)
+        prTicket.AddParam("idCaisse", 0) : prTicket.AddParam("numero", 0) : prTicket.AddParam("id", 0, ParameterDirection.Output)
+        prLigne.AddParam("idTicket", 0) : prLigne.AddParam("idArt", 0L) : prLigne.AddParam("prixVente", 0D) : prLigne.AddParam("prixAchat", 0D) : prLigne.AddParam("remise", 0D)
         prRegl.AddParam("idTicket", 0) : prRegl.AddParam("idTypeRegl", 0) : prRegl.AddParam("montant", 0D)
         Try
             While OpenNextFile()
@@ -67,7 +78,17 @@ Public Class cImportCaisse
                         FileGet(currentFileNum, value)
                         ticket = value
                         DoStepProgress()
+                        prTicket.ChangeParamValue("numero", ticket.num)
                         prTicket.Exec()
+                        prLigne.ChangeParamValue("idTicket", prTicket.IntParamValue("id"))
+                        For i As Integer = 0 To Math.Min(CInt(ticket.nbDet), 20) - 1
+                            Dim d As CDetailVente = Det(i)
+                            prLigne.ChangeParamValue("idArt", CLng(d.num))
+                            prLigne.ChangeParamValue("prixVente", commonFunc.RealToDouble(d.pvente))
+                            prLigne.ChangeParamValue("prixAchat", commonFunc.RealToDouble(d.pa))
+                            prLigne.ChangeParamValue("remise", commonFunc.RealToDouble(d.remise))
+                            prLigne.Exec()
+                        Next
                         prRegl.ChangeParamValue("idTicket", prTicket.IntParamValue("id"))
                         For i As Integer = 0 To Math.Min(CInt(ticket.nbRegl), defs.maxReglement) - 1
                             prRegl.ChangeParamValue("idTypeRegl", CInt(Regl(i).nature))
@@ -85,7 +106,7 @@ Public Class cImportCaisse
         Catch ex As Exception
             DoRaiseException(ex)
         End Try
-        prCaisse.Dispose() : prTicket.Dispose() : prRegl.Dispose()
+        prCaisse.Dispose() : prTicket.Dispose() : prRegl.Dispose() : prLigne.Dispose()
         TerminateMultipleFile()
     End Sub
 

@@ -679,6 +679,8 @@ Public Class ImportTests
         Dim mag As Integer = RunWithStores(caisseClass)
         Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM Ticket t JOIN Caisse c ON c.id = t.idCaisse WHERE c.date = '15/03/2024' AND c.idMag = " & mag)))
         Assert.Equal(39.8, CDbl(Scalar("SELECT SUM(r.montant) FROM TicketReglement r JOIN Ticket t ON t.id = r.idTicket JOIN Caisse c ON c.id = t.idCaisse WHERE r.idTypeRegl = 3 AND c.idMag = " & mag)), 2)
+        Assert.Equal("1|1|1|49.9|10", CStr(Scalar("SELECT CAST(t.numero AS varchar(5)) + '|' + CAST(l.idArt AS varchar(5)) + '|' + CAST(l.quantite AS varchar(5)) + '|' + CAST(CAST(l.prixVente AS float) AS varchar(10)) + '|' + CAST(CAST(l.prixAchat AS float) AS varchar(10)) FROM TicketLigne l JOIN Ticket t ON t.id = l.idTicket JOIN Caisse c ON c.id = t.idCaisse WHERE c.idMag = " & mag & " ORDER BY l.id")))
+        Assert.Equal(2, New Syvoza.slCaisse.cCaisseInfo(CInt(Scalar("SELECT id FROM Caisse WHERE idMag = " & mag))).nbrVentes)
         Run(caisseClass)
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Caisse WHERE idMag = " & mag)))
         Run(caisseClass, True)
