@@ -1,8 +1,8 @@
 Imports C1.Win.C1Chart
 
 ''' <summary>
-''' Graphique d'une ou deux séries (barres, puis courbe) avec titre, axes, légende, libellés
-''' d'info-bulle et valeurs cachées par point, sur un C1Chart.
+''' Graphique de séries en barres (groupe 0, axe Y) et en courbe (groupe 1, axe Y2) avec titre,
+''' axes, légende, libellés d'info-bulle et valeurs cachées par point, sur un C1Chart.
 ''' </summary>
 Public Class ucGraph
     Inherits ucBasePanelControl
@@ -13,16 +13,20 @@ Public Class ucGraph
     Private ReadOnly hidden As New List(Of KeyValuePair(Of String, String()))
     Private legend As String()
     Private ReadOnly xs(1) As Array, ys(1) As Array
-    Private xTitle As String = "", yTitle As String = "", y2Title As String = "", ypFormat As String = "", legendVisible As Boolean
+    Private ypFormat As String = ""
     Private legendDot As String()
 
     Public Sub New()
         Controls.Add(chart)
     End Sub
 
-    Private Sub SetSerie(ByVal xp As Array, ByVal yp As Array, ByVal serieNumber As Integer)
-        xs(serieNumber) = xp : ys(serieNumber) = yp
-        With chart.ChartGroups(serieNumber).ChartData.SeriesList(0)
+    Private Sub SetSerie(ByVal xp As Array, ByVal yp As Array, ByVal group As Integer, Optional ByVal serieNumber As Integer = 0)
+        If serieNumber = 0 Then xs(group) = xp : ys(group) = yp
+        Dim list As ChartDataSeriesCollection = chart.ChartGroups(group).ChartData.SeriesList
+        While list.Count <= serieNumber
+            list.AddNewSeries()
+        End While
+        With list(serieNumber)
             .X.CopyDataIn(xp)
             .Y.CopyDataIn(yp)
         End With
@@ -44,17 +48,18 @@ Public Class ucGraph
         SetSerie(xp, yp, serieNumber)
     End Sub
 
-    ''' <summary>Valeurs de la colonne col de dv en série serieNumber ; labelCol donne les libellés de l'axe X.</summary>
-    Public Sub BindSeries(ByVal dv As DataView, ByVal col As String, ByVal serieNumber As Integer, Optional ByVal labelCol As String = Nothing)
+    ''' <summary>Valeurs de la colonne col de dv en série serieNumber du groupe group (0 : barres) ; labelCol donne les libellés de l'axe X.</summary>
+    Public Sub BindSeries(ByVal dv As DataView, ByVal col As String, ByVal serieNumber As Integer, Optional ByVal labelCol As String = Nothing, Optional ByVal group As Integer = 0)
         Dim rows = dv.Cast(Of DataRowView)()
         Dim y As Double() = rows.Select(Function(r) If(IsDBNull(r(col)), 0.0, CDbl(r(col)))).ToArray()
         Dim x As Array = If(labelCol IsNot Nothing, rows.Select(Function(r) CStr(r(labelCol))).ToArray(), If(xs(0), Enumerable.Range(1, y.Length).Select(Function(i) CStr(i)).ToArray()))
-        SetSerie(x, y, serieNumber)
+        SetSerie(x, y, group, serieNumber)
     End Sub
 
-    ''' <summary>Série en points sur son propre axe (l'axe Y2 du graphique, sa seconde série).</summary>
+    ''' <summary>Série en points sur son propre axe (l'axe Y2, second groupe du graphique).</summary>
     Public Sub BindSeriesDot(ByVal dv As DataView, ByVal col As String, ByVal serieNumber As Integer)
-        BindSeries(dv, col, 1 + serieNumber)
+        BindSeries(dv, col, serieNumber, Nothing, 1)
+        chart.ChartGroups(1).ChartData.SeriesList(serieNumber).LineStyle.Pattern = LinePatternEnum.None
     End Sub
 
     Public Sub SetAxisYFormat(ByVal format As String)
@@ -62,7 +67,7 @@ Public Class ucGraph
     End Sub
 
     Public Sub SetAxeDotText(ByVal text As String)
-        y2Title = text
+        chart.ChartArea.AxisY2.Text = text
     End Sub
 
     Public Sub SetLegendDotText(ByVal legendText As String())
@@ -127,8 +132,8 @@ Public Class ucGraph
     End Function
 
     Public Sub SetAxesText(ByVal xtext As String, ByVal ytext As String)
-        xTitle = xtext
-        yTitle = ytext
+        chart.ChartArea.AxisX.Text = xtext
+        chart.ChartArea.AxisY.Text = ytext
     End Sub
 
     ''' <summary>Libellés de l'axe X verticaux (le C1Chart de remplacement les laisse horizontaux).</summary>
@@ -138,30 +143,20 @@ Public Class ucGraph
         AxisXRotated = True
     End Sub
 
+    ''' <summary>Les libellés de SetLegendText puis de SetLegendDotText vont aux séries dans l'ordre : barres, puis courbes.</summary>
     Public Sub ShowLegend()
-        legendVisible = True
+        Dim labels As String() = If(legend, {}).Concat(If(legendDot, {})).ToArray()
+        Dim series As ChartDataSeries() = chart.ChartGroups(0).ChartData.SeriesList.Concat(chart.ChartGroups(1).ChartData.SeriesList).ToArray()
+        For i As Integer = 0 To Math.Min(labels.Length, series.Length) - 1
+            series(i).Label = labels(i)
+        Next
+        chart.Legend.Visible = True
     End Sub
     Public Sub HideLegend()
-        legendVisible = False
+        chart.Legend.Visible = False
     End Sub
     Public Sub SetLegendText(ByVal ParamArray legendText As String())
         legend = legendText
-    End Sub
-
-    ' Titres des axes et légende dessinés par-dessus le graphique.
-    Private Sub chart_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles chart.Paint
-        e.Graphics.DrawString(yTitle, Font, Brushes.Black, 2, 2)
-        Dim sz As SizeF = e.Graphics.MeasureString(xTitle, Font)
-        e.Graphics.DrawString(xTitle, Font, Brushes.Black, chart.Width - sz.Width - 2, chart.Height - sz.Height - 2)
-        e.Graphics.DrawString(y2Title, Font, Brushes.Black, chart.Width - e.Graphics.MeasureString(y2Title, Font).Width - 2, 2)
-        If legendVisible AndAlso (legend IsNot Nothing OrElse legendDot IsNot Nothing) Then
-            Dim colors() As Brush = {Brushes.SteelBlue, Brushes.DarkRed}
-            Dim all As String() = If(legend, {}).Take(If(legendDot Is Nothing, 2, 1)).Concat(If(legendDot, {})).ToArray()
-            For i As Integer = 0 To Math.Min(all.Length, 2) - 1
-                e.Graphics.FillRectangle(colors(i), chart.Width - 120, 4 + i * 16, 10, 10)
-                e.Graphics.DrawString(all(i), Font, Brushes.Black, chart.Width - 106, 2 + i * 16)
-            Next
-        End If
     End Sub
 
     Public Function GetChart() As C1Chart

@@ -1,6 +1,6 @@
-' Stand-in for ComponentOne C1.Win.C1Chart: a chart of two groups of one series each sharing the
-' X labels (group 0 as bars on the Y axis, group 1 as a line on the Y2 axis), drawn by ZedGraph,
-' with labels attached to data points or to client coordinates.
+' Stand-in for ComponentOne C1.Win.C1Chart: a chart of two groups of series sharing the X labels
+' (group 0 as bars on the Y axis, group 1 as lines on the Y2 axis), with axis titles and a legend,
+' drawn by ZedGraph, with labels attached to data points or to client coordinates.
 Imports System.ComponentModel
 Imports ZedGraph
 Namespace C1.Win.C1Chart
@@ -26,6 +26,10 @@ Namespace C1.Win.C1Chart
     Public Enum CoordinateFocusEnum
         YCoord
     End Enum
+    Public Enum LinePatternEnum
+        Solid
+        None
+    End Enum
 
     Public Class C1Chart
         Inherits Control
@@ -38,6 +42,7 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property ChartArea As New Area
         Public ReadOnly Property ChartLabels As New ChartLabels
         Public ReadOnly Property Header As New Title
+        Public ReadOnly Property Legend As New Title With {.Visible = False}
 
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw, True)
@@ -45,7 +50,6 @@ Namespace C1.Win.C1Chart
             m_pane.Legend.IsVisible = False
             m_pane.XAxis.Type = AxisType.Text
             m_pane.Y2Axis.IsVisible = True
-            m_pane.XAxis.Title.IsVisible = False : m_pane.YAxis.Title.IsVisible = False : m_pane.Y2Axis.Title.IsVisible = False
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -63,10 +67,17 @@ Namespace C1.Win.C1Chart
             m_pane.Title.Text = Header.Text : m_pane.Title.IsVisible = Header.Visible
             m_pane.CurveList.Clear()
             m_pane.XAxis.Scale.TextLabels = ChartGroups(0).ChartData.SeriesList(0).X.Values.Select(Function(v) Convert.ToString(v)).ToArray()
-            Dim bar As BarItem = m_pane.AddBar("", ChartGroups(0).Points(), Color.SteelBlue)
-            bar.Bar.Fill = New Fill(Color.SteelBlue)
-            Dim line As LineItem = m_pane.AddCurve("", ChartGroups(1).Points(), Color.DarkRed, SymbolType.Circle)
-            line.IsY2Axis = True
+            m_pane.Legend.IsVisible = Legend.Visible
+            m_pane.XAxis.Title.Text = ChartArea.AxisX.Text : m_pane.YAxis.Title.Text = ChartArea.AxisY.Text : m_pane.Y2Axis.Title.Text = ChartArea.AxisY2.Text
+            Dim colors As Color() = {Color.SteelBlue, Color.DarkOrange}
+            For i As Integer = 0 To ChartGroups(0).ChartData.SeriesList.Count - 1
+                m_pane.AddBar(ChartGroups(0).ChartData.SeriesList(i).Label, ChartGroups(0).Points(i), colors(i Mod 2)).Bar.Fill = New Fill(colors(i Mod 2))
+            Next
+            For i As Integer = 0 To ChartGroups(1).ChartData.SeriesList.Count - 1
+                Dim s As ChartDataSeries = ChartGroups(1).ChartData.SeriesList(i)
+                Dim line As LineItem = m_pane.AddCurve(s.Label, ChartGroups(1).Points(i), Color.DarkRed, SymbolType.Circle)
+                line.IsY2Axis = True : line.Line.IsVisible = s.LineStyle.Pattern <> LinePatternEnum.None
+            Next
             m_pane.Y2Axis.Scale.MinAuto = ChartArea.AxisY2.AutoMin
             If Not ChartArea.AxisY2.AutoMin Then m_pane.Y2Axis.Scale.Min = ChartArea.AxisY2.Min
             m_pane.AxisChange(g)
@@ -141,8 +152,8 @@ Namespace C1.Win.C1Chart
             m_chart = chart : m_index = index
         End Sub
 
-        Friend Function Points() As PointPairList
-            Dim s As ChartDataSeries = ChartData.SeriesList(0), l As New PointPairList
+        Friend Function Points(Optional series As Integer = 0) As PointPairList
+            Dim s As ChartDataSeries = ChartData.SeriesList(series), l As New PointPairList
             For i As Integer = 0 To s.Y.Values.Length - 1
                 l.Add(i + 1, Convert.ToDouble(s.Y.Values(i)))
             Next
@@ -168,16 +179,19 @@ Namespace C1.Win.C1Chart
     End Class
 
     Public Class ChartDataSeriesCollection
-        Private ReadOnly m_series As New ChartDataSeries
-        Default Public ReadOnly Property Item(i As Integer) As ChartDataSeries
-            Get
-                If i <> 0 Then Throw New ArgumentOutOfRangeException(NameOf(i))
-                Return m_series
-            End Get
-        End Property
+        Inherits List(Of ChartDataSeries)
+        Friend Sub New()
+            AddNewSeries()
+        End Sub
+        Public Function AddNewSeries() As ChartDataSeries
+            Add(New ChartDataSeries)
+            Return Me(Count - 1)
+        End Function
     End Class
 
     Public Class ChartDataSeries
+        Public Property Label As String = ""
+        Public ReadOnly Property LineStyle As New LineStyle
         Public ReadOnly Property X As New ChartDataArray
         Public ReadOnly Property Y As New ChartDataArray
     End Class
@@ -190,11 +204,18 @@ Namespace C1.Win.C1Chart
         End Sub
     End Class
 
+    Public Class LineStyle
+        Public Property Pattern As LinePatternEnum
+    End Class
+
     Public Class Area
+        Public ReadOnly Property AxisX As New Axis
+        Public ReadOnly Property AxisY As New Axis
         Public ReadOnly Property AxisY2 As New Axis
     End Class
 
     Public Class Axis
+        Public Property Text As String = ""
         Public Property AutoMin As Boolean = True
         Public Property Min As Double
     End Class
