@@ -342,8 +342,14 @@ Namespace C1.Win.C1FlexGrid
         End Sub
         Public Sub Clear(flags As ClearFlags)
             FinishEditing(True)
-            For Each r In _rows._list
+            For Each r In _rows._list.ToList()
                 If (flags And ClearFlags.Content) <> 0 Then r._data = Nothing : r._check = Nothing
+                ' A bound row's cells are emptied in its list item.
+                If (flags And ClearFlags.Content) <> 0 AndAlso r._item IsNot Nothing Then
+                    For Each c In _cols._list.Where(Function(x) x._pd IsNot Nothing AndAlso Not x._pd.IsReadOnly).ToList()
+                        SetData(r._idx, c.Index, Nothing)
+                    Next
+                End If
                 If (flags And ClearFlags.Style) <> 0 Then r._cstyle = Nothing
                 If (flags And ClearFlags.UserData) <> 0 Then r.UserData = Nothing
             Next

@@ -435,10 +435,11 @@ Public Class Detail2Tests
                     Assert.Equal(C1.Win.C1Ribbon.VisualStyle.Office2007Black, slBase.defs.gVisualStyle)
                     ' J-002-11 : opérations du magasin du poste, sauf celles de type 6
                     Dim ev = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstEvents")
-                    Dim r As Integer = RowsWhere(ev, 3, op).Single() ' colonne 0 fixe : les colonnes du SELECT commencent en 1
-                    Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag)), CStr(ev(r, 5)))
-                    Assert.Equal(12.5D, CDec(ev(r, 4)))
-                    Assert.Empty(RowsWhere(ev, 3, hidden))
+                    Dim r As Integer = RowsWhere(ev, 2, op).Single()
+                    Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag)), CStr(ev(r, 4)))
+                    Assert.Equal(12.5D.ToString("c"), ev.GetDataDisplay(r, 3))
+                    Assert.Equal(CDate(ev(r, 0)).ToString("dd/MM/yy HH:mm"), ev.GetDataDisplay(r, 0))
+                    Assert.Empty(RowsWhere(ev, 2, hidden))
                     ' J-002-12 : onglet des infos, CA du jour ajouté, panneau des traces masqué
                     Dim tab As Integer = -1
                     Using opener = OnEach(Of frmPanelConfig)(Sub(dlg)
@@ -455,6 +456,7 @@ Public Class Detail2Tests
                     Dim opt = CType(slConfigMgr.ConfigurationManager.Read("PanelConfig"), frmDetail.panelOpt)
                     Assert.Equal("0|1", opt.m_InfoList)
                     Assert.True(opt.m_hideTrace)
+                    Assert.Equal("", ev.GetDataDisplay(r, 2))
                     Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
                     Assert.Equal("CA de la journée", CStr(infos(1, 0)))
                 End Using
