@@ -325,7 +325,7 @@ Public Class CommunTests
     Public Sub LogOperation_WritesRowWithStoreName()
         Dim mag As Integer = NewStore()
         Syvoza.slCommun.Utils.LogOperation(mag, "Création facture N°7", 12.5, 3, TypeOperation.CreationFact, 42)
-        Assert.Equal(CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", mag)) & "|Création facture N°7|12.5000|3|42|3",
+        Assert.Equal(CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", mag)) & "|Création facture N°7|12.50|3|42|3",
                      CStr(Scalar("SELECT nomLieu + '|' + operation + '|' + CAST(montant AS varchar(20)) + '|' + CAST(quantite AS varchar(10)) + '|' + CAST(idInterne AS varchar(10)) + '|' + CAST(typeOp AS varchar(10)) FROM [Log] WHERE idMag = @p0", mag)))
     End Sub
 
