@@ -191,9 +191,11 @@ CREATE TABLE Gri_Tail (idGri int NOT NULL, idTail int NOT NULL, rang int NULL CO
 GO
 CREATE TABLE gam_coul (idGam int NOT NULL, idCoul int NOT NULL, CONSTRAINT PK_gam_coul PRIMARY KEY (idGam, idCoul))
 GO
-CREATE TABLE Cat_Gri (idCat int NOT NULL, idGri int NOT NULL, CONSTRAINT PK_Cat_Gri PRIMARY KEY (idCat, idGri))
+CREATE TABLE Cat_Gri (idCat int NOT NULL, idGri int NOT NULL, CONSTRAINT PK_Cat_Gri PRIMARY KEY (idCat, idGri),
+    CONSTRAINT FK_Cat_Gri_Categorie FOREIGN KEY (idCat) REFERENCES Categorie (id) ON DELETE CASCADE)
 GO
-CREATE TABLE Cat_Gam (idCat int NOT NULL, idGam int NOT NULL, CONSTRAINT PK_Cat_Gam PRIMARY KEY (idCat, idGam))
+CREATE TABLE Cat_Gam (idCat int NOT NULL, idGam int NOT NULL, CONSTRAINT PK_Cat_Gam PRIMARY KEY (idCat, idGam),
+    CONSTRAINT FK_Cat_Gam_Categorie FOREIGN KEY (idCat) REFERENCES Categorie (id) ON DELETE CASCADE)
 GO
 CREATE TABLE Model (
     id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_Model PRIMARY KEY,

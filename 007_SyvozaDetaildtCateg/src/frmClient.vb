@@ -102,6 +102,8 @@ Partial Public Class frmClient
     End Sub
 
     Private Sub FilterClientList()
+        ' Mono's binding manager keeps its position when the filter leaves fewer rows: back to the first.
+        Me.BindingContext(Me.dvClient).Position = 0
         If tbClientFilter.Text.Length = 0 Then
             dvClient.RowFilter = ""
         Else

@@ -162,6 +162,8 @@ Public Class frmFourn
     End Sub
 
     Private Sub FilterFournList()
+        ' Mono's binding manager keeps its position when the filter leaves fewer rows: back to the first.
+        Me.BindingContext(Me.dvFourn).Position = 0
         If tbFournFilter.Text.Length = 0 Then
             dvFourn.RowFilter = ""
         Else

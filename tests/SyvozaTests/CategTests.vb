@@ -337,6 +337,31 @@ Public Class CategTests
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM SousCategorie WHERE idCat = @p0", libre)))
     End Sub
 
+    ' J-007-5, J-007-8 : une catégorie effacée ne laisse pas de liens, sa grille s'efface ensuite.
+    <Fact>
+    Public Sub CatList_Delete_LeavesNoLinks_ThenItsGridDeletes()
+        Dim gri As Integer = NewGrille(Uniq("T")), gam As Integer = NewGamme(Uniq("C"))
+        Dim cat As Integer = NewCateg(Uniq("Cat"), gri, gam, "A")
+        Using frm As New frmCatList
+            Run(Function() frm.ShowDialog(), DialogResult.Cancel,
+                Sub(f)
+                    Ctl(Of ListBox)(f, "lstCat").SelectedValue = cat
+                    Click(f, "btDelete")
+                    f.DialogResult = DialogResult.Cancel
+                End Sub)
+        End Using
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Cat_Gri WHERE idCat = @p0", cat)) + CInt(Sql("SELECT COUNT(*) FROM Cat_Gam WHERE idCat = @p0", cat)))
+        Using frm As New frmGriList
+            Run(Function() frm.ShowDialog(), DialogResult.Cancel,
+                Sub(f)
+                    Ctl(Of ListBox)(f, "lstGrilles").SelectedValue = gri
+                    Click(f, "btDelete")
+                    f.DialogResult = DialogResult.Cancel
+                End Sub)
+        End Using
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Grille WHERE id = @p0", gri)))
+    End Sub
+
     ' J-007-6 : impression de la liste des catégories (aperçu).
     <Fact>
     Public Sub CatList_Print_Previews()
@@ -510,6 +535,36 @@ Public Class CategTests
         End Using
         Assert.Equal({nom}, found)
         Assert.Equal("Lyon", ville)
+    End Sub
+
+    ''' <summary>Clic de souris sur la ligne i de la liste, à sa place dessinée.</summary>
+    Private Shared Sub ClickItem(ByVal lb As ListBox, ByVal i As Integer)
+        Dim r As Rectangle = lb.GetItemRectangle(i), p As IntPtr = New IntPtr((r.Y + 2) << 16 Or (r.X + 2))
+        For Each m As Integer In {&H201, &H202}
+            GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lb, New Object() {Windows.Forms.Message.Create(lb.Handle, m, New IntPtr(If(m = &H201, 1, 0)), p)})
+        Next
+    End Sub
+
+    ' J-007-12 : le filtre, tapé avec un fournisseur choisi plus bas dans la liste, ne garde que les noms qui commencent par lui ; un clic ouvre le nom listé.
+    <Fact>
+    Public Sub Fourn_Filter_AfterSelection_ListsMatchesAndOpensClickedName()
+        Dim u As String = Uniq(""), ti As String = "Ti" & u, zz As String = "Zz" & u
+        Sql("INSERT INTO FournMag (type, raison_sociale, ville) VALUES (1, @p0, 'Tours')", ti)
+        Dim idZz As Integer = Id("INSERT INTO FournMag (type, raison_sociale, ville) VALUES (1, @p0, 'Vannes')", zz)
+        Dim found() As String = Nothing, ville As String = Nothing
+        Using frm As New frmFourn
+            Run(Function() frm.ShowDialog(), DialogResult.Cancel,
+                Sub(f)
+                    Ctl(Of ListBox)(f, "lstFourn").SelectedValue = idZz
+                    Ctl(Of TextBox)(f, "tbFournFilter").Text = ti
+                    found = Items(f, "lstFourn")
+                    ClickItem(Ctl(Of ListBox)(f, "lstFourn"), 0)
+                    ville = Ctl(Of TextBox)(f, "tbVille").Text
+                    Click(f, "btCancel")
+                End Sub)
+        End Using
+        Assert.Equal({ti}, found)
+        Assert.Equal("Tours", ville)
     End Sub
 
     ' J-007-13 : impression de la liste des fournisseurs, triée par code (PrintFournClient).
