@@ -171,7 +171,9 @@ Public Class cImportMgr
             End Select
             defs.gIsFileNameFormatable = currentDisplayClass.isFileNameFormatable
             displayForm.SetImportText(currentDisplayClass.longDesc)
-            currentDisplayClass.Display(displayForm.lvResult, displayForm.fgDisplay)
+            ' The list and the grid are filled on the window's thread: under Mono, X calls from the display
+            ' thread block or end the program.
+            displayForm.Invoke(New MethodInvoker(Sub() currentDisplayClass.Display(displayForm.lvResult, displayForm.fgDisplay)))
             displayForm.SaveWarning(currentDisplayClass.shortDesc)
             currentDisplayClass = Nothing
             displayForm.DisplayFinished()

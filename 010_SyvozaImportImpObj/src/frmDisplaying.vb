@@ -38,7 +38,13 @@ Public Class frmDisplaying
         End If
     End Function
 
+    ' Public methods are called from the display thread: BeginInvoke moves every control access onto the
+    ' window's thread, in call order, as frmImporting does.
     Public Sub DisplayFinished()
+        BeginInvoke(New InvokeDelegate0(AddressOf ThreadDisplayFinished))
+    End Sub
+
+    Private Sub ThreadDisplayFinished()
         dlgFinishButton.Enabled = True
         dlgPreviousButton.Enabled = True
         ' A fatal error outranks a stop request when choosing the status text.
@@ -60,11 +66,19 @@ Public Class frmDisplaying
     End Sub
 
     Public Sub SetImportText(ByVal txt As String)
+        BeginInvoke(New InvokeDelegate1(AddressOf ThreadSetImportText), txt)
+    End Sub
+
+    Private Sub ThreadSetImportText(ByVal txt As String)
         lblCurrentDisplay.Text = txt
         tbWarning.ResetText()
     End Sub
 
     Public Sub SelectFile(ByVal fileName As String)
+        BeginInvoke(New InvokeDelegate1(AddressOf ThreadSelectFile), fileName)
+    End Sub
+
+    Private Sub ThreadSelectFile(ByVal fileName As String)
         ' Nothing hides the overall progress; SetImportFileList shows it again.
         If fileName Is Nothing Then
             pbAllFiles.Visible = False
@@ -95,7 +109,10 @@ Public Class frmDisplaying
             fileList.Remove(str)
             displayableFileList.Remove(str)
         Next
+        BeginInvoke(New InvokeDelegateArray(AddressOf ThreadSetImportFileList), displayableFileList)
+    End Sub
 
+    Private Sub ThreadSetImportFileList(ByVal displayableFileList As ArrayList)
         lstFiles.Items.Clear()
         lstFiles.Items.AddRange(displayableFileList.ToArray)
         pbAllFiles.Visible = True
@@ -107,6 +124,10 @@ Public Class frmDisplaying
     ''' A max of 0 keeps the previous bar range and value, but the label still shows 0.
     ''' </summary>
     Public Sub InitFileProgress(ByVal max As Integer)
+        BeginInvoke(New InvokeDelegateInt(AddressOf ThreadInitFileProgress), max)
+    End Sub
+
+    Private Sub ThreadInitFileProgress(ByVal max As Integer)
         If max <> 0 Then
             pbCurrentFile.Maximum = max
             pbCurrentFile.Value = 0
@@ -115,6 +136,10 @@ Public Class frmDisplaying
     End Sub
 
     Public Sub InitGeneralProgress(ByVal max As Integer)
+        BeginInvoke(New InvokeDelegateInt(AddressOf ThreadInitGeneralProgress), max)
+    End Sub
+
+    Private Sub ThreadInitGeneralProgress(ByVal max As Integer)
         If max <> 0 Then
             pbAllFiles.Maximum = max
             pbAllFiles.Value = 0
@@ -127,6 +152,10 @@ Public Class frmDisplaying
     ''' the all-files bar advances by exactly one per call.
     ''' </summary>
     Public Sub StepProgress(ByVal setValue As Integer)
+        BeginInvoke(New InvokeDelegateInt(AddressOf ThreadStepProgress), setValue)
+    End Sub
+
+    Private Sub ThreadStepProgress(ByVal setValue As Integer)
         If setValue = -1 Then
             pbCurrentFile.Value += 1
         Else
@@ -141,8 +170,13 @@ Public Class frmDisplaying
     ''' for the following lines.
     ''' </summary>
     Public Sub AddWarningLine(ByVal txt As String, Optional ByVal level As defs.warningLevelEnum = warningLevelEnum.Information)
+        ' Setting fatalError here, on the calling thread, makes DisplayFinished report a failure.
+        If level = warningLevelEnum.Exception OrElse level = warningLevelEnum.Fatal Then defs.importMgr.fatalError = True
+        BeginInvoke(New InvokeDelegate2(AddressOf ThreadAddWarningLine), txt, level)
+    End Sub
+
+    Private Sub ThreadAddWarningLine(ByVal txt As String, ByVal level As defs.warningLevelEnum)
         Select Case level
-            ' Setting fatalError here makes DisplayFinished report a failure.
             Case warningLevelEnum.Exception, warningLevelEnum.Fatal
                 tbWarning.SelectionFont = fatalFont
                 tbWarning.SelectionColor = Color.Red
@@ -152,7 +186,6 @@ Public Class frmDisplaying
                 tbWarning.ScrollToCaret()
                 tbWarning.SelectionFont = normalFont
                 tbWarning.SelectionColor = normalColor
-                defs.importMgr.fatalError = True
 
             Case warningLevelEnum.Attention
                 tbWarning.SelectionFont = attentionFont
@@ -188,6 +221,10 @@ Public Class frmDisplaying
     End Sub
 
     Public Sub SaveWarning(ByVal importStr As String)
+        BeginInvoke(New InvokeDelegate1(AddressOf ThreadSaveWarning), importStr)
+    End Sub
+
+    Private Sub ThreadSaveWarning(ByVal importStr As String)
         ' For importStr "abc" this writes Traces\abc_affichage.rtf under the application folder.
         tbWarning.SaveFile(IO.Path.Combine(Application.StartupPath, "Traces", importStr & "_affichage.rtf"))
     End Sub

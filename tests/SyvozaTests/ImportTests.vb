@@ -272,6 +272,45 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub J09_ThreadedDisplayOfOrdersEndsWithItsLog()
+        Dim rtf As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Traces", "Bons de commande_affichage.rtf")
+        File.Delete(rtf)
+        WriteFile("cm03241.dat", 8417, Com("C1", 1, 5, 2, 3))
+        Using c As New SqlCommand("StoreAccess", Syvoza.slConnect.defs.gTxMgr.cx) With {.CommandType = CommandType.StoredProcedure}
+            c.Parameters.AddWithValue("@level", 1) : c.Parameters.AddWithValue("@password", "IMPTEST") : c.Parameters.AddWithValue("@rights", Syvoza.slBase.UserAccess.Write)
+            c.ExecuteNonQuery()
+        End Using
+        importOptMgr.SaveOptions()
+        Dim status As String = Nothing, limit As Date = Now.AddSeconds(60)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If TypeOf f Is Syvoza.slBase.frmEnterName Then
+                                       Ctl(Of TextBox)(f, "tbName").Text = "IMPTEST" : Ctl(Of Button)(f, "btOK").PerformClick()
+                                   ElseIf TypeOf f Is frmMain AndAlso f.Visible AndAlso Ctl(Of Label)(f, "lblDB").Text <> "" Then
+                                       Ctl(Of RadioButton)(f, "rbtDisplay").Checked = True
+                                       Ctl(Of Button)(f, "dlgNextButton").PerformClick()
+                                   ElseIf TypeOf f Is frmDisplay AndAlso f.Visible Then
+                                       Dim lst As ListBox = Ctl(Of ListBox)(f, "lstDisplay")
+                                       lst.SelectedIndex = lst.Items.Cast(Of cImportListItem).ToList.FindIndex(Function(x) x.Classe = "cImportBC")
+                                       Ctl(Of Button)(f, "dlgNextButton").PerformClick()
+                                   ElseIf TypeOf f Is frmDisplaying AndAlso f.Visible AndAlso (Ctl(Of Button)(f, "dlgFinishButton").Enabled OrElse Now > limit) Then
+                                       status = Ctl(Of Label)(f, "lblCurrentDisplay").Text : t.Stop() : Ctl(Of Button)(f, "dlgFinishButton").PerformClick() : Application.Exit()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        withThread = True : wizardMgr = New cWizardMgr
+        Try
+            Syvoza.Import.ImpObj.import.MainDLLEntry(New String() {})
+        Finally
+            withThread = False
+        End Try
+        Assert.Equal("AFFICHAGE TERMINE", status)
+        Assert.True(File.Exists(rtf))
+    End Sub
+
+    <Fact>
     Public Sub J10_DoubleModelAsksAndCreatesANumberedModel()
         ImportBase()
         Run(New cImportModele)
