@@ -194,14 +194,14 @@ SELECT e.id, e.idFact, e.dateEch, e.montant, i.type, i.idMag, i.numero, i.nomDes
 FROM EchFact e JOIN FactInfo i ON i.id = e.idFact
 WHERE i.idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
--- One invoice's notes, models, articles and free lines.
+-- One invoice's notes, models, articles and free lines (customer notes, types 5 to 7, at sale prices).
 CREATE VIEW DetailFactureBL AS
-SELECT l.idFact, l.id AS idBL, l.numero, l.dateLivr, (SELECT SUM(ll.quantite * ll.PA) FROM LigneLivr ll WHERE ll.idLivr = l.id) AS montant, l.totAtypique
+SELECT l.idFact, l.id AS idBL, l.numero, l.dateLivr, (SELECT SUM(ll.quantite * CASE WHEN l.type IN (5, 6, 7) THEN ll.PV ELSE ll.PA END) FROM LigneLivr ll WHERE ll.idLivr = l.id) AS montant, l.totAtypique
 FROM Livraison l WHERE l.idFact IS NOT NULL
 GO
 CREATE VIEW DetailFactureArt AS
 SELECT l.idFact, l.id AS idLivr, l.numero, ll.idArt, a.idMod, a.fourn AS nomFourn, a.cat AS nomCat, a.SCat AS nomScat, a.nomMod,
-    a.couleur, a.taille, a.longueur, ll.quantite AS qte, ll.PA AS prixAchat
+    a.couleur, a.taille, a.longueur, ll.quantite AS qte, CASE WHEN l.type IN (5, 6, 7) THEN ll.PV ELSE ll.PA END AS prixAchat
 FROM Livraison l JOIN LigneLivr ll ON ll.idLivr = l.id JOIN ArtInfo a ON a.idArt = ll.idArt
 WHERE l.idFact IS NOT NULL
 GO
