@@ -744,10 +744,10 @@ AS
 DELETE FROM CarteFidelDetail
 DELETE FROM CarteFidel
 GO
--- Invoices and credit notes (010 import, 003 entry): the invoice, its due date and its removal.
+-- Invoices and credit notes (010 import, 003 entry): the invoice (qtt -1 unless free), its due date and its removal.
 CREATE PROCEDURE AddFact @type int, @numero nvarchar(10), @date datetime, @montant money, @montantht money, @ech int, @tva1 money, @tva2 money,
     @tva3 money, @tva4 money, @tva5 money, @remise float, @escompte float, @taxePara money, @transportHT money, @transportTVA money,
-    @tvaFixe bit, @etat int = 0, @qtt int = 0, @id int OUTPUT
+    @tvaFixe bit, @etat int = 0, @qtt int = -1, @id int OUTPUT
 AS
 INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht, ech, montanttva1, montanttva2, montanttva3, montanttva4, montanttva5,
     remise, escompte, taxePara, transportHT, transportTVA, tvaFixe, etat, qtt)

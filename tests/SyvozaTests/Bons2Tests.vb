@@ -83,10 +83,11 @@ Public Class Bons2Tests
         Ctl(Of Button)(f, name).PerformClick()
     End Sub
 
+    ''' <summary>Double-clic sur la ligne r de fgResult.</summary>
     Friend Shared Sub Zoom(ByVal f As Form, ByVal r As Integer)
         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(f, "fgResult")
         g.Row = r
-        f.GetType().GetMethod("ZoomGrid", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {g.Rows(r)})
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, New Object() {EventArgs.Empty})
     End Sub
 
     Friend Shared Function FindRow(ByVal f As Form, ByVal col As Integer, ByVal id As Integer) As Integer
@@ -467,7 +468,7 @@ Public Class Bons2Tests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM FactureAvoir WHERE id = @p0", ids(0))))
     End Sub
 
-    ''' <summary>J-003-7 : facture client de deux livraisons (F8) : facture client au total des prix de vente, bons liés, ouverte dans frmDetailFA.</summary>
+    ''' <summary>J-003-7, 8, 19 : facture client de deux livraisons (F8) : facture client au total des prix de vente, bons liés, ouverte dans frmDetailFA ; dans la recherche elle n'est pas libre, le double-clic l'ouvre dans frmDetailFA, bons et modèles aux prix de vente.</summary>
     <Fact>
     Public Sub FactureClientDeDeuxLivraisons()
         Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
@@ -507,6 +508,27 @@ Public Class Bons2Tests
         Assert.Equal(CInt(idFact), CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl2)))
         Assert.Equal(CInt(TypeFact.FactureClient), CInt(Sql("SELECT type FROM FactureAvoir WHERE id = @p0", idFact)))
         Assert.Equal(120D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
+        Dim libre As Object = Nothing, bons As Double = -1, detail As Object = Nothing
+        WithClient(idClient, Sub()
+                                 Using frm As New frmRechFAClient
+                                     RechClient(frm, Nothing, Sub(f)
+                                                                  Dim r As Integer = FindRow(f, frmRechFAClient.colDef.id, CInt(idFact))
+                                                                  libre = Ctl(Of C1FlexGrid)(f, "fgResult")(r, frmRechFAClient.colDef.libre)
+                                                                  Zoom(f, r)
+                                                              End Sub, Sub(d)
+                                                                           If TypeOf d Is frmDetailFA Then
+                                                                               Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "fgResult")
+                                                                               bons = Enumerable.Range(1, g.Rows.Count - 1).Sum(Function(r) CDbl(g(r, 1)))
+                                                                               g = Ctl(Of C1FlexGrid)(d, "fgCumulModel")
+                                                                               detail = g(g.Rows.Count - 1, 8)
+                                                                           End If
+                                                                           d.Close()
+                                                                       End Sub)
+                                 End Using
+                             End Sub)
+        Assert.False(CBool(libre), lastMessage)
+        Assert.Equal(120.0, bons, 6)
+        Assert.Equal(120.0, CDbl(detail), 6)
     End Sub
 
     ''' <summary>J-003-12 : TVA saisie à la main (F2) dans les totaux : la facture garde ce montant (tvaFixe).</summary>
