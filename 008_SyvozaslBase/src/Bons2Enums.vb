@@ -37,6 +37,6 @@ Public Enum BonType
 End Enum
 
 Public NotInheritable Class cConst
-    ''' <summary>Opération du journal pour la modification d'un bon.</summary>
-    Public Const gtOperationUpdate As TypeOperation = TypeOperation.BonClient
+    ''' <summary>Opération du journal pour la modification d'un bon de livraison client (frmDetailBLClient).</summary>
+    Public Const gtOperationUpdate As TypeOperation = TypeOperation.BonLivraison
 End Class

@@ -131,7 +131,7 @@ Public Class frmDetailBaseBL
         For r As Integer = firstDataRow To lastDataRow
             q += CInt(fgResult(r, colQte)) : m += CDbl(fgResult(r, If(modeDeBon = ModeBon.Client, colVente, colQte + 2)))
         Next
-        AddLog(idSource, String.Format("Création {0} N°{1} ({2})", typeBonText, num, lblDest.Text), m, q, TypeOperation.CreationLivraison, idBon)
+        AddLog(idSource, String.Format("Création {0} N°{1} ({2})", typeBonText, num, lblDest.Text), m, q, If(modeDeBon = ModeBon.Client, TypeOperation.BonLivraison, TypeOperation.CreationLivraison), idBon)
     End Sub
 
     Private Sub frmDetailBaseBL_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed

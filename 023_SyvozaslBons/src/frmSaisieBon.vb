@@ -335,12 +335,12 @@ Public Class frmSaisieBon
         End Using
     End Sub
 
-    ''' <summary>Journal : création du bon, avec son montant et sa quantité.</summary>
+    ''' <summary>Journal : création du bon, avec son montant et sa quantité (un bon client sous BonClient / BonLivraison, que les Opérations ouvrent par ShowBonClient).</summary>
     Protected Overridable Sub WriteLog()
         Dim idLog As Integer = If(typeDeBon = TypeBon.InterCommande, SelectedId(cbFourn), SelectedId(cbMag))
         Dim other As String = If(cbFourn.Visible, " (" & cbFourn.Text & ")", "")
         AddLog(idLog, String.Format(If(typeDeBon = TypeBon.Entree, "{0} N°{1}{2}", "Création {0} N°{1}{2}"), TypeBonText(), numBon, other), CDbl(lblTotal.Value), CInt(lblQtt.Value),
-               If(IsCommande, TypeOperation.CreationCommande, TypeOperation.CreationLivraison), IdBon)
+               If(modeClient, If(IsCommande, TypeOperation.BonClient, TypeOperation.BonLivraison), If(IsCommande, TypeOperation.CreationCommande, TypeOperation.CreationLivraison)), IdBon)
     End Sub
 
     ''' <summary>Imprime le bon enregistré (détail en mode impression seule).</summary>

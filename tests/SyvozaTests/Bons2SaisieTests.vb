@@ -197,7 +197,7 @@ Public Class Bons2SaisieTests
         Assert.True(previews >= 1, Bons2Tests.lastMessage)
     End Sub
 
-    ''' <summary>J-003-27 : livraison client par code barre : bon client numéroté, le stock du magasin baisse, le bon s'ouvre dans frmDetailBLClient (saisie code barre).</summary>
+    ''' <summary>J-003-27 : livraison client par code barre : bon client numéroté, le stock du magasin baisse, le bon s'ouvre dans frmDetailBLClient (saisie code barre) ; son journal est une livraison client (ShowBonClient aux Opérations).</summary>
     <Fact>
     Public Sub LivraisonClientParCodeBarre_StockEtAffichage()
         Dim idMag As Integer = Bons2Tests.NewFournMag(2), idClient As Integer = Bons2Tests.NewFournMag(3)
@@ -230,6 +230,7 @@ Public Class Bons2SaisieTests
         Assert.Equal(CInt(TypeBonLivraison.BLClient), CInt(Sql("SELECT type FROM Livraison WHERE id = @p0 AND idFourn = @p1 AND numero IS NOT NULL", idBL, idClient)))
         Assert.Equal(30D, CDec(Sql("SELECT PV FROM LigneLivr WHERE idLivr = @p0", idBL)))
         Assert.Equal(3, CInt(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", art, idMag)))
+        Assert.Equal(CInt(TypeOperation.BonLivraison), CInt(Sql("SELECT typeOp FROM [Log] WHERE idInterne = @p0 AND idMag = @p1", idBL, idMag)))
     End Sub
 
     ''' <summary>J-003-29, 11, 9 : facture libre d'un client (deux lignes) : AddFact, bon "F_n" de type cBLLibre et ses lignes, puis le détail les montre et s'imprime (mode Print de 002).</summary>
