@@ -201,6 +201,33 @@ Public Class CommunTests
         Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "..", "TeamViewer.exe")))
     End Sub
 
+    ' J-011-7
+    <Fact>
+    Public Sub TeamViewer_AnsweringYes_DownloadsFromTheSiteAndStartsIt_ThenStartsItWithoutDownload()
+        Dim site As String = IO.Path.Combine(IO.Path.GetTempPath(), "tvsite"), exe As String = IO.Path.Combine(Application.StartupPath, "..", "TeamViewer.exe")
+        IO.Directory.CreateDirectory(IO.Path.Combine(site, "tools"))
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "tools", "TeamViewer.exe"), IO.Path.Combine(site, "tools", "TeamViewer.exe"), True)
+        Dim asked As Integer, web As MiniHttpd.HttpWebServer = DalroNexTests.LocalSite(site, 3458)
+        Try
+            Using SlBaseTests.OnEachDialog(Sub(f)
+                                               asked += 1
+                                               SlBaseTests.Ctl(Of Button)(f, "bt1").PerformClick()
+                                           End Sub)
+                Assert.Contains("TeamViewer.exe", DetailTests.Launched(AddressOf cTeamViewer.StartTeamViewer).Single())
+                Assert.Equal(New IO.FileInfo(IO.Path.Combine(site, "tools", "TeamViewer.exe")).Length, New IO.FileInfo(exe).Length)
+                web.Stop()
+                Assert.Contains("TeamViewer.exe", DetailTests.Launched(AddressOf cTeamViewer.StartTeamViewer).Single())
+                Assert.Equal(1, asked)
+                IO.File.Delete(exe)
+                Assert.Throws(Of Net.WebException)(Function() cTeamViewer.DownloadTeamViewer())
+            End Using
+        Finally
+            web.Stop()
+            IO.File.Delete(exe)
+            Environment.SetEnvironmentVariable("DETAIL2DOWNLOADURL", Nothing)
+        End Try
+    End Sub
+
     ' J-011-8
     <Fact>
     Public Sub Defs_KeyedTVATableKeepsInsertionOrder()

@@ -77,7 +77,7 @@ Public Class DalroNexTests
         End Using
     End Function
 
-    ''' <summary>Site de mise à jour local (DETAIL2DOWNLOADURL) servi par Syvoza.MiniHttpd sur le port 3456.</summary>
+    ''' <summary>Site de mise à jour local servi sur le port 3456.</summary>
     Private Function UpdateSite(ByVal latest As String) As MiniHttpd.HttpWebServer
         Dim site As String = Path.Combine(dir, "site")
         Directory.CreateDirectory(Path.Combine(site, "8.5.0"))
@@ -86,11 +86,16 @@ Public Class DalroNexTests
         File.WriteAllText(Path.Combine(site, latest, "ReadMe.rtf"), "{\rtf1 Nouveaut\'e9s de la version " & latest & "}")
         ' L'installation est un programme .NET quelconque du dossier d'installation.
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(DalroNexTests).Assembly.Location), "osql.exe"), Path.Combine(site, latest, "InstallDetail.exe"), True)
+        Return LocalSite(site, 3456)
+    End Function
+
+    ''' <summary>Site local (DETAIL2DOWNLOADURL) servi par Syvoza.MiniHttpd : le dossier site sous /site/.</summary>
+    Friend Shared Function LocalSite(ByVal site As String, ByVal port As Integer) As MiniHttpd.HttpWebServer
         Dim root As New MiniHttpd.VirtualDirectory()
         root.AddDirectory("site", site)
-        Dim web As New MiniHttpd.HttpWebServer(3456) With {.Root = root}
+        Dim web As New MiniHttpd.HttpWebServer(port) With {.Root = root}
         web.Start()
-        Environment.SetEnvironmentVariable("DETAIL2DOWNLOADURL", "http://127.0.0.1:3456/site/")
+        Environment.SetEnvironmentVariable("DETAIL2DOWNLOADURL", "http://127.0.0.1:" & port & "/site/")
         Return web
     End Function
 

@@ -326,7 +326,7 @@ Public Class DetailTests
     End Function
 
     ''' <summary>Lignes de commande des processus lancés par act, arrêtés aussitôt.</summary>
-    Private Shared Function Launched(ByVal act As Action) As List(Of String)
+    Friend Shared Function Launched(ByVal act As Action) As List(Of String)
         Dim before = Children(), self As String = IO.File.ReadAllText("/proc/self/cmdline").Replace(ChrW(0), " ")
         act()
         ' Un fils tout juste créé porte encore la ligne de commande de ce processus (ou aucune, pendant son exec) tant qu'il n'a pas lancé son programme.
