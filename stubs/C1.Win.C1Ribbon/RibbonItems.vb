@@ -131,8 +131,19 @@ Namespace C1.Win.C1Ribbon
             t.Image = If(large AndAlso _large IsNot Nothing, _large, If(_small, If(TypeOf t.Owner Is ToolStripDropDown, Nothing, _large)))
             t.ImageScaling = ToolStripItemImageScaling.None
             t.TextImageRelation = If(large AndAlso _large IsNot Nothing, Windows.Forms.TextImageRelation.ImageAboveText, Windows.Forms.TextImageRelation.ImageBeforeText)
-            If Not large AndAlso Not TypeOf t.Owner Is ToolStripDropDown AndAlso t.Image IsNot Nothing Then t.DisplayStyle = ToolStripItemDisplayStyle.Image
+            ' The quick-access bar shows images only; a blank placeholder image leaves the text shown.
+            If Not large AndAlso Not TypeOf t.Owner Is ToolStripDropDown AndAlso t.Image IsNot Nothing AndAlso Not IsBlank(t.Image) Then t.DisplayStyle = ToolStripItemDisplayStyle.Image
         End Sub
+        Private Shared Function IsBlank(img As Image) As Boolean
+            Dim b = TryCast(img, Bitmap)
+            If b Is Nothing Then Return False
+            For x = 0 To b.Width - 1
+                For y = 0 To b.Height - 1
+                    If b.GetPixel(x, y).A <> 0 Then Return False
+                Next
+            Next
+            Return True
+        End Function
         ' Builds the ToolStrip item(s) showing this item; bind registers each so that later changes reach it.
         Friend Overridable Sub AddViews(target As ToolStrip, large As Boolean, bind As Action(Of RibbonItem, Component))
             Dim v = CreateView(TypeOf target Is ToolStripDropDown)
