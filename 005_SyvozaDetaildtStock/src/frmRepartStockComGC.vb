@@ -102,8 +102,8 @@ Public Class frmRepartStockComGC
             ' Each store's share of all ordered quantity; 30 ordered out of a total of 120 gives
             ' 0.25.
             Me.fgResult(i, colDef.percentqteCom) = CInt(fgResult(i, colDef.qteCom)) / qteTot
-            Me.fgResult(i, colDef.qteRecu) = CInt(fgResult(i, colDef.qteCom)) + CInt(fgResult(i, colDef.qteRest))
-            Me.fgResult(i, colDef.montantRecu) = CDbl(fgResult(i, colDef.montantCom)) + CDbl(fgResult(i, colDef.montantRest))
+            Me.fgResult(i, colDef.qteRecu) = CInt(fgResult(i, colDef.qteCom)) - CInt(fgResult(i, colDef.qteRest))
+            Me.fgResult(i, colDef.montantRecu) = CDbl(fgResult(i, colDef.montantCom)) - CDbl(fgResult(i, colDef.montantRest))
         Next
         ' Largest orders come first, so the graph's first rows are the biggest stores.
         Me.fgResult.Sort(SortFlags.Descending, colDef.qteCom)

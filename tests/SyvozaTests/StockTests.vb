@@ -664,7 +664,9 @@ Public Class StockTests
         End Try
         Assert.Equal(2, found)
         Assert.NotNull(repart)
-        Assert.Contains("|8|6|", repart)
+        ' Reçu = commandé - reste : 8 - 6 = 2 pièces, 80 - 60 = 20 €.
+        Assert.Contains("|8|6|2|", repart)
+        Assert.Contains("|80|60|20|", repart)
     End Sub
 
     ''' <summary>J-005-23 : rétrocession vers deux magasins sous leur seuil depuis un troisième : un bon de rétrocession par destinataire.</summary>
