@@ -26,7 +26,8 @@ Public Class gridElemStockCom
     Inherits gridElem
     Public qttRest As Integer, idLigne As Integer
     Public Sub New(ByVal row As C1DataRow)
-        idLigne = CInt(row("idLigne"))
+        ' The key ucCTLStockCom.CellSelectionInfo finds in its view, which is sorted by idArt.
+        idLigne = CInt(row("idArt"))
         qtt = CInt(row("qteCom"))
         qttRest = CInt(row("qteRest"))
     End Sub
