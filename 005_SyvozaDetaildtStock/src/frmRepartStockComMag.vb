@@ -81,7 +81,7 @@ Public Class frmRepartStockComMag
         dvMagList = gMagSelector.SelectedElemList
 
         For ndx = 0 To dvMagList.Count - 1
-            currentGridCol = New cGridColDesc(CStr(dvMagList(ndx).Item("initiales")), colType, 2)
+            currentGridCol = New cGridColDesc(Convert.ToString(dvMagList(ndx).Item("initiales")), colType, 2)
             myColList.Add(currentGridCol)
             ' Hashtable.Add throws if the same store id appears twice in the selection.
             magCols.Add(CInt(dvMagList(ndx).Item("id")), ndx + 1)
