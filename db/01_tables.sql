@@ -189,6 +189,8 @@ SET IDENTITY_INSERT Critere OFF
 GO
 CREATE TABLE Gri_Tail (idGri int NOT NULL, idTail int NOT NULL, rang int NULL CONSTRAINT DF_Gri_Tail_rang DEFAULT 0, CONSTRAINT PK_Gri_Tail PRIMARY KEY (idGri, idTail))
 GO
+INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES (0, 0, 0)
+GO
 CREATE TABLE gam_coul (idGam int NOT NULL, idCoul int NOT NULL, CONSTRAINT PK_gam_coul PRIMARY KEY (idGam, idCoul))
 GO
 CREATE TABLE Cat_Gri (idCat int NOT NULL, idGri int NOT NULL, CONSTRAINT PK_Cat_Gri PRIMARY KEY (idCat, idGri),

@@ -113,6 +113,8 @@ BEGIN
     INSERT INTO Taille (id, nom) VALUES (0, 'DIVERS')
     SET IDENTITY_INSERT Taille OFF
 END
+IF NOT EXISTS (SELECT 1 FROM Gri_Tail WHERE idGri = 0 AND idTail = 0)
+    INSERT INTO Gri_Tail (idGri, idTail, rang) VALUES (0, 0, 0)
 IF NOT EXISTS (SELECT 1 FROM Critere WHERE id = 0)
 BEGIN
     SET IDENTITY_INSERT Critere ON

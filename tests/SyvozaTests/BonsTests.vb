@@ -365,7 +365,7 @@ Public Class BonsTests
         Assert.Equal("Création de stock N°", Left(CStr(Sql("SELECT operation FROM [Log] WHERE idInterne = @p0 AND idMag = @p1", idE, mag)), 20))
     End Sub
 
-    ''' <summary>J-002-18 : création d'un modèle en deux couleurs sur une grille de deux tailles ; la fiche rend Retry.</summary>
+    ''' <summary>J-002-18 : création d'un modèle en deux couleurs sur une grille de deux tailles, puis d'un autre sur la grille et la couleur DIVERS de la base neuve ; la fiche rend Retry.</summary>
     <Fact>
     Public Sub FicheModele_CreeLesArticles()
         Dim fourn As Integer = NewFournMag(1)
@@ -374,21 +374,23 @@ Public Class BonsTests
         Dim gri As Integer = CInt(Sql("SELECT idGri1 FROM Model WHERE id = @p0", m0))
         Dim c2 As Integer = CInt(Sql("INSERT INTO Couleur (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("C")))
         Dim c1 As Integer = CInt(Sql("SELECT MIN(idCoul) FROM Article WHERE idMod = @p0", m0))
-        Dim nom As String = Uniq("Mod")
+        Dim nom As String = Uniq("Mod"), nomDivers As String = Uniq("Mod")
         Using fm As New frmMod
             Using OnEach(Sub(f)
                                                If IsMessage(f) Then Return
-                                               Click(f, "btNouveau")
-                                               Ctl(Of TextBox)(f, "tbNom").Text = nom
-                                               Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = fourn
-                                               Ctl(Of ComboBox)(f, "cbSCat").SelectedValue = 0
-                                               Ctl(Of ComboBox)(f, "cbGri").SelectedValue = gri
-                                               Dim clb As CheckedListBox = Ctl(Of CheckedListBox)(f, "clbCoul")
-                                               For i As Integer = 0 To clb.Items.Count - 1
-                                                   Dim id As Integer = CType(clb.Items(i), cListItem).ID
-                                                   clb.SetItemChecked(i, id = c1 OrElse id = c2)
+                                               For Each m In {({nom, gri, c1, c2}), ({nomDivers, 0, 0, 0})}
+                                                   Click(f, "btNouveau")
+                                                   Ctl(Of TextBox)(f, "tbNom").Text = CStr(m(0))
+                                                   Ctl(Of ComboBox)(f, "cbFourn").SelectedValue = fourn
+                                                   Ctl(Of ComboBox)(f, "cbSCat").SelectedValue = 0
+                                                   Ctl(Of ComboBox)(f, "cbGri").SelectedValue = m(1)
+                                                   Dim clb As CheckedListBox = Ctl(Of CheckedListBox)(f, "clbCoul")
+                                                   For i As Integer = 0 To clb.Items.Count - 1
+                                                       Dim id As Integer = CType(clb.Items(i), cListItem).ID
+                                                       clb.SetItemChecked(i, id = CInt(m(2)) OrElse id = CInt(m(3)))
+                                                   Next
+                                                   Click(f, "btEnregistrer")
                                                Next
-                                               Click(f, "btEnregistrer")
                                                Click(f, "btClose")
                                            End Sub)
                 Dim res As DialogResult = fm.ShowDialog()
@@ -398,6 +400,7 @@ Public Class BonsTests
         Dim idMod As Integer = CInt(Sql("SELECT id FROM Model WHERE nom = @p0", nom))
         Assert.Equal(4, CInt(Sql("SELECT COUNT(*) FROM Article WHERE idMod = @p0", idMod)))
         Assert.Equal(2, CInt(Sql("SELECT COUNT(DISTINCT idCoul) FROM Article WHERE idMod = @p0", idMod)))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Article a JOIN Model m ON m.id = a.idMod WHERE m.nom = @p0 AND a.idCoul = 0 AND a.idTail = 0", nomDivers)))
     End Sub
 
     ''' <summary>J-002-30 : le zoom d'une opération sur un bon client passe la main au programme par ShowBonClient.</summary>
