@@ -188,11 +188,17 @@ Public Class StockFiguresTests
         gMagSelector = New cTestMagSel(nord)
         Dim stocks As New List(Of String)
         Using SlBaseTests.OnEachDialog(Sub(f)
-                                           Dim g = Grid(f)
-                                           For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
-                                               If Convert.ToString(g(r, 0)) = CStr(art) Then stocks.Add(Convert.ToString(g(r, 6)))
-                                           Next
-                                           f.Close()
+                                           ' la recherche automatique (à Shown) laisse passer les messages : la grille se lit une fois remplie
+                                           Dim g = Grid(f), t As New Timer With {.Interval = 200}
+                                           AddHandler t.Tick, Sub()
+                                                                  If f.Cursor = Cursors.WaitCursor OrElse g.Rows.Count <= g.Rows.Fixed Then Return
+                                                                  t.Dispose()
+                                                                  For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                                                                      If Convert.ToString(g(r, 0)) = CStr(art) Then stocks.Add(Convert.ToString(g(r, 6)))
+                                                                  Next
+                                                                  f.Close()
+                                                              End Sub
+                                           t.Start()
                                        End Sub)
             slStock.Utils.DisplayStockArt(CStr(art), -1)
         End Using
