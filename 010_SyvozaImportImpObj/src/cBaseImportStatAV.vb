@@ -211,6 +211,7 @@ Public Class cBaseImportStatAV
                             procInsert.ChangeParamValue("qtt", stat.qte)
 
                             procInsert.Exec()
+                            addedRecords += 1
                         End If
 
                         currentRecordNumber += 1

@@ -156,6 +156,7 @@ Public Class cImportPrixGros
                     revente.ChangeParamValue("pr4", commonFunc.RealToDouble(pvGros.pv4))
                     revente.ChangeParamValue("pr5", commonFunc.RealToDouble(pvGros.pv5))
                     revente.Exec()
+                    addedRecords += 1
 
                     currentRecordNumber += 1
 

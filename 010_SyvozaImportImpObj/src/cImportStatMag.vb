@@ -369,6 +369,7 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
                                 ' exécuter la procédure stockée
                                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                 procAddStatHebdo.Exec()
+                                addedRecords += 1
                             End If
                             ' Unlike in the targets import, the record number advances for every
                             ' record read, skipped or not.

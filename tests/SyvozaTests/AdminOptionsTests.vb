@@ -269,8 +269,13 @@ Public Class AdminOptionsTests
         Dim m1 As Integer = AddMag(), m2 As Integer = AddMag(), det As Integer = AddPoste(DBNull.Value, Nothing)
         Menu(Of frmDetailFilter)("mnuPosteFilter_Click", Sub(w)
                                                              Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Fld(w, "fgResult"), C1.Win.C1FlexGrid.C1FlexGrid)
-                                                             g.Row = Enumerable.Range(2, g.Rows.Count - 2).First(Function(i) CInt(g(i, 1)) = det) : g.Col = 0
-                                                             GetType(frmPosteFilter).GetMethod("fgResult_DoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(w, {g, EventArgs.Empty})
+                                                             Dim r As Integer = Enumerable.Range(2, g.Rows.Count - 2).First(Function(i) CInt(g(i, 1)) = det)
+                                                             ' double-clic de la souris sur l'en-tête de la ligne, là où la grille le dessine
+                                                             Dim p As Point = (From y In Enumerable.Range(0, g.Height) From x In Enumerable.Range(0, g.Width)
+                                                                               Let ht = g.HitTest(x, y) Where ht.Row = r AndAlso ht.Column = 0 Select New Point(x, y)).First()
+                                                             For Each msg As Integer In {&H201, &H202, &H203, &H202}
+                                                                 GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, {Message.Create(g.Handle, msg, New IntPtr(If(msg = &H202, 0, 1)), New IntPtr(p.Y << 16 Or p.X))})
+                                                             Next
                                                          End Sub)
         Assert.Equal(2, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag IN (@p1, @p2)", det, m1, m2)))
         Assert.Equal(0, CInt(Sa("SELECT COUNT(*) FROM magView WHERE idPoste = @p0 AND idMag NOT IN (SELECT id FROM FournMag WHERE type = 2)", det)))

@@ -132,6 +132,13 @@ Public Class ImportTests
         Assert.True(warnings.Count = 0, String.Join(vbLf, warnings))
     End Sub
 
+    ''' <summary>Lignes « créés » que l'import c écrira dans son journal.</summary>
+    Private Shared Function Created(ByVal c As cBaseImport) As List(Of String)
+        Dim log As New List(Of String)
+        AddHandler c.AddWarningLine, Sub(t, l) If t.Contains("créés") Then log.Add(t)
+        Return log
+    End Function
+
     Private Sub ImportBase()
         Run(New cImportMagasin)
         Run(New cImportFournisseur)
@@ -430,7 +437,9 @@ Public Class ImportTests
     <Fact>
     Public Sub J36_WholesalePricesAndDelete()
         WriteFile("pvgros.dat", 30, New Rec(), New Rec().R(10).R(20).R(30).R(40).R(50), New Rec().R(1.5).R(0).R(0).R(0).R(0))
-        Run(New cImportPrixGros)
+        Dim imp As New cImportPrixGros, log As List(Of String) = Created(imp)
+        Run(imp)
+        Assert.Equal({"Nombre d'enregistrements créés: 2"}, log)
         Assert.Equal(40.0, CDbl(Scalar("SELECT pr4 FROM PrixRevente WHERE idArt = 1")), 2)
         Assert.Equal(1.5, CDbl(Scalar("SELECT pr1 FROM PrixRevente WHERE idArt = 2")), 2)
         Run(New cImportPrixGros, True)
@@ -455,7 +464,9 @@ Public Class ImportTests
     <Fact>
     Public Sub J26_StoreStatsSkipEmptyDays()
         WriteFile("jt03241.sta", 99, New Rec().S("14/03/24", 10).R(119.6).R(50).R(5).R(0).R(60).R(40).R(19.6).R(0).R(3).R(4).R(100).I16(2).I16(3), New Rec().S("15/03/24", 10))
-        Dim mag As Integer = RunWithStores(New cImportStatMag)
+        Dim imp As New cImportStatMag, log As List(Of String) = Created(imp)
+        Dim mag As Integer = RunWithStores(imp)
+        Assert.Equal({"Nombre d'enregistrements créés: 1"}, log)
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM StatMag WHERE idMag = " & mag)))
         Assert.Equal(100.0, CDbl(Scalar("SELECT totVenteHT FROM StatMag WHERE date = '14/03/2024' AND idMag = " & mag)), 2)
         Run(New cImportStatMag, True)
@@ -593,7 +604,9 @@ Public Class ImportTests
     Public Sub J23_PurchaseStatsMarkNewModelsAndMismatchedArticles()
         ImportArticles()
         WriteFile("sa03241.dat", 105, New Rec(), Stat(1, "0A0AAAA", "ESCARPIN", "CUIR|", 4), Stat(2, "0A0AAAA", "ESCARPIN", "CUIR|", 1), Stat(9, "0A0AABB", "BOTTE", "", 2))
-        Run(New cImportStatAchat)
+        Dim imp As New cImportStatAchat, log As List(Of String) = Created(imp)
+        Run(imp)
+        Assert.Equal({"Nombre d'enregistrements créés: 3"}, log)
         Dim mag As Integer = commonFunc.MagIdFromPos(1)
         Assert.Equal(4, CInt(Scalar("SELECT quantite FROM StatAchat WHERE idArt = 1 AND date = '15/03/2024' AND idMag = " & mag)))
         Assert.Equal(1, CInt(Scalar("SELECT quantite FROM StatAchat WHERE idArt = -2 AND idMag = " & mag)))
@@ -606,7 +619,9 @@ Public Class ImportTests
     Public Sub J24_SalesStatsWithSalespersonAndHour()
         ImportArticles()
         WriteFile("sv03241.dat", 105, New Rec(), Stat(1, "0A0AAAA", "ESCARPIN", "CUIR|", 2))
-        Run(New cImportStatVente)
+        Dim imp As New cImportStatVente, log As List(Of String) = Created(imp)
+        Run(imp)
+        Assert.Equal({"Nombre d'enregistrements créés: 1"}, log)
         Assert.Equal("1030", CStr(Scalar("SELECT s.heure FROM StatVente s JOIN Vendeur v ON v.id = s.idVend WHERE v.prenom = 'MARIE' AND s.idArt = 1")))
         Run(New cImportStatVente, True)
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM StatVente")))
