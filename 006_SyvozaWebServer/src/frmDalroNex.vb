@@ -725,6 +725,7 @@ Public Class frmDalroNex
             upd.StartUpdate()
 
             'Quitter l'application
+            Me.forceClose = True
             Application.Exit()
         Catch ex As Exception
             WriteLog(LogTypeEnum.update, My.Resources.ErrorErreurDeMiseAJour & vbCrLf & ex.Message, True)

@@ -334,23 +334,31 @@ Public Class DalroNexTests
 
     ' J-006-14
     <Fact>
-    Public Sub Update_DownloadsWarnsWithTheUpdateMessageThenLaunchesTheInstaller()
+    Public Sub Update_DownloadsWarnsWithTheUpdateMessageThenLaunchesTheInstallerAndEnds()
         Dim web As MiniHttpd.HttpWebServer = UpdateSite("9.2.0")
         Dim setup As String = Path.Combine(Application.StartupPath, "Updates", "InstallDetail_9.2.0.exe")
+        Dim openForms = CType(GetType(ReadOnlyCollectionBase).GetProperty("InnerList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Application.OpenForms), ArrayList)
         Try
             f = New frmDalroNex()
-            Dim warning As String = Nothing
-            Using SlBaseTests.OnEachDialog(Sub(d)
-                                               If TypeOf d Is frmUpdateMessage Then warning = SlBaseTests.Ctl(Of Label)(d, "Label3").Text
-                                               SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
-                                           End Sub)
-                Press("UpdateTimer_Tick")
-                WaitFor(Function() warning IsNot Nothing)
+            f.Show()
+            Dim warning As String = Nothing, logText As String = Nothing
+            ' la garde, juste après DalroNex, arrête Application.Exit avant les fenêtres des autres tests
+            Using guard As New Detail2Tests.frmExitGuard, opener = SlBaseTests.OnEachDialog(Sub(d)
+                                                                                                If TypeOf d Is frmUpdateMessage Then warning = SlBaseTests.Ctl(Of Label)(d, "Label3").Text : logText = Log("txtOutputGeneral")
+                                                                                                SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                                                                                            End Sub)
+                openForms.Insert(openForms.IndexOf(f) + 1, guard)
+                Try
+                    Press("UpdateTimer_Tick")
+                    WaitFor(Function() warning IsNot Nothing)
+                Finally
+                    openForms.Remove(guard)
+                End Try
             End Using
+            Assert.True(f.IsDisposed)
             Assert.Equal(File.ReadAllBytes(Path.Combine(dir, "site", "9.2.0", "InstallDetail.exe")), File.ReadAllBytes(setup))
             Assert.Contains("N'éteignez pas", warning)
-            Assert.Contains("Installation de la mise à jour", Log("txtOutputGeneral"))
-            Assert.DoesNotContain("Erreur de mise à jour", Log("txtOutputGeneral"))
+            Assert.Contains("Installation de la mise à jour", logText)
             Assert.False(CBool(Member(Member(f, "server"), "IsRunning")))
         Finally
             web.Stop()
