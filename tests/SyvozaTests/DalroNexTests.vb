@@ -342,12 +342,12 @@ Public Class DalroNexTests
             f = New frmDalroNex()
             f.Show()
             Dim warning As String = Nothing, logText As String = Nothing
-            ' la garde, juste après DalroNex, arrête Application.Exit avant les fenêtres des autres tests
+            ' DalroNex puis la garde en tête des fenêtres : Application.Exit ferme DalroNex et s'arrête avant celles des autres tests
             Using guard As New Detail2Tests.frmExitGuard, opener = SlBaseTests.OnEachDialog(Sub(d)
                                                                                                 If TypeOf d Is frmUpdateMessage Then warning = SlBaseTests.Ctl(Of Label)(d, "Label3").Text : logText = Log("txtOutputGeneral")
                                                                                                 SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
                                                                                             End Sub)
-                openForms.Insert(openForms.IndexOf(f) + 1, guard)
+                openForms.Remove(f) : openForms.InsertRange(0, {f, guard})
                 Try
                     Press("UpdateTimer_Tick")
                     WaitFor(Function() warning IsNot Nothing)
