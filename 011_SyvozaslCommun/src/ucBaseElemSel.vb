@@ -5,8 +5,8 @@
 Public Class ucBaseElemSel
     Inherits UserControl
 
-    Protected Friend lblTitle As New Label With {.Name = "lblTitle", .Text = "Magasins", .Location = New Point(0, 4), .Size = New Size(70, 16)}
-    Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(72, 4), .Size = New Size(138, 16), .AutoEllipsis = True, .ForeColor = Color.Blue, .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
+    Protected Friend lblTitle As New Label With {.Name = "lblTitle", .Text = "Magasins", .Location = New Point(0, 4), .Size = New Size(84, 16)}
+    Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(86, 4), .Size = New Size(124, 16), .AutoEllipsis = True, .ForeColor = Color.Blue, .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
     Protected Friend WithEvents btSelect As New Button With {.Name = "btSelect", .Text = "...", .Location = New Point(212, 0), .Size = New Size(28, 22), .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
     Private m_selector As cBaseElemSel
 

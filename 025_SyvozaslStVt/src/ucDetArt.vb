@@ -76,7 +76,7 @@ Public Class ucDetArtBon
     Private typeDeBon As TypeBon
 
     Public Sub New()
-        lblQteText.Location = New Point(4, 206) : lblQte.Location = New Point(90, 206)
+        lblQteText.Location = New Point(4, 202) : lblQte.Location = New Point(120, 202)
         C1Sizer1.Controls.Add(lblQteText) : C1Sizer1.Controls.Add(lblQte)
     End Sub
 

@@ -51,7 +51,7 @@ Public Class Bons2FactTests
     End Function
 
     ''' <summary>n nouveaux magasins, que gMagSelector (relu) propose.</summary>
-    Private Shared Function NewMags(ByVal n As Integer) As Integer()
+    Friend Shared Function NewMags(ByVal n As Integer) As Integer()
         Dim ids As Integer() = Enumerable.Range(0, n).Select(Function(i) Bons2Tests.NewFournMag(2)).ToArray()
         gMagSelector = New cMagSel
         Return ids
@@ -146,7 +146,7 @@ Public Class Bons2FactTests
     End Function
 
     ''' <summary>Bon interne pointé de idMag vers idDest : q pièces à 10 (TVA 20 %).</summary>
-    Private Shared Function NewBLI(ByVal idMag As Integer, ByVal idDest As Integer, ByVal q As Integer) As Integer
+    Friend Shared Function NewBLI(ByVal idMag As Integer, ByVal idDest As Integer, ByVal q As Integer) As Integer
         Dim id As Integer = Bons2Tests.NewBL(TypeBonLivraison.LivraisonInterne, idMag, idDest, 0, Bons2Tests.NewArticle(0), q, 10)
         Sql("UPDATE Livraison SET pointe = 1 WHERE id = @p0", id)
         Return id
@@ -360,7 +360,7 @@ Public Class Bons2FactTests
     End Sub
 
     ''' <summary>Facture (FactureInterne) ou avoir interne validé sur le bon interne bl, par cCreateFactInterne.</summary>
-    Private Shared Function NewFactInterne(ByVal type As TypeFact, ByVal idMag As Integer, ByVal idDest As Integer, ByVal bl As Integer) As Integer
+    Friend Shared Function NewFactInterne(ByVal type As TypeFact, ByVal idMag As Integer, ByVal idDest As Integer, ByVal bl As Integer) As Integer
         Dim t As Type = GetType(frmDetailFA).Assembly.GetType("Syvoza.Detail.dtBons2.cCreateFactInterne")
         Dim c As Object = Activator.CreateInstance(t, idMag, idDest, New List(Of Integer) From {bl})
         Assert.True(CBool(t.GetMethod("Create").Invoke(c, New Object() {type, Date.Today, True, 0.0})))

@@ -93,24 +93,46 @@ Public Class DialogLayoutTests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Cat_Gri WHERE idCat = @p0 AND idGri = @p1", cat, gri)))
     End Sub
 
-    ''' <summary>Contrôles visibles de la fenêtre que show affiche qui sortent de sa zone cliente, à l'ouverture puis agrandie.</summary>
+    ''' <summary>Contrôles visibles de la fenêtre que show affiche qui sortent de leur conteneur, à l'ouverture puis agrandie ;
+    ''' à l'ouverture aussi ceux qui en couvrent un autre, les libellés coupés et ceux en « : » sans champ à leur droite.</summary>
     Private Shared Function Outside(ByVal show As Func(Of DialogResult)) As String()
         Dim bad As New List(Of String)
-        Dim check As Action(Of Form, Control) = Nothing
-        check = Sub(f, p)
-                    For Each c As Control In p.Controls
-                        If Not c.Visible Then Continue For
+        Dim check As Action(Of Form, Control, Boolean) = Nothing
+        check = Sub(f, p, opening)
+                    If TypeOf p Is UpDownBase Then Return
+                    Dim shown = p.Controls.Cast(Of Control)().Where(Function(x) x.Visible AndAlso x.Width > 1 AndAlso x.Height > 1).ToList()
+                    For Each c As Control In shown
                         Dim r As Rectangle = f.RectangleToClient(p.RectangleToScreen(c.Bounds))
-                        If Not f.ClientRectangle.Contains(r) Then bad.Add(f.Name & "." & c.Name & " " & r.ToString)
-                        check(f, c)
+                        If Not p.ClientRectangle.Contains(c.Bounds) Then bad.Add(f.Name & "." & c.Name & " " & r.ToString)
+                        If opening AndAlso shown.Any(Function(o) o IsNot c AndAlso o.Bounds.IntersectsWith(c.Bounds)) Then bad.Add(f.Name & "." & c.Name & " couvre " & r.ToString)
+                        If opening AndAlso TypeOf c Is Label AndAlso Not c.AutoSize AndAlso c.PreferredSize.Width > c.Width AndAlso c.PreferredSize.Height * 2 > c.Height Then bad.Add(f.Name & "." & c.Name & " coupé " & c.Text)
+                        If opening AndAlso TypeOf c Is Label AndAlso c.Text.TrimEnd().EndsWith(":") AndAlso
+                           Not shown.Any(Function(o) o IsNot c AndAlso Not o.Text.TrimEnd().EndsWith(":") AndAlso (o.Top < c.Bottom AndAlso c.Top < o.Bottom AndAlso o.Left >= c.Right - 4 AndAlso o.Left < c.Right + 150 OrElse o.Top >= c.Bottom AndAlso o.Top < c.Bottom + 8 AndAlso o.Left < c.Right AndAlso c.Left < o.Right)) Then bad.Add(f.Name & "." & c.Name & " seul " & c.Text)
+                        If opening AndAlso TypeOf c Is TabControl Then
+                            For Each tp As TabPage In CType(c, TabControl).TabPages
+                                CType(c, TabControl).SelectedTab = tp
+                                Application.DoEvents()
+                                check(f, tp, True)
+                            Next
+                        Else
+                            check(f, c, opening)
+                        End If
                     Next
                 End Sub
         Using boxes = DetailTests.CloseBoxes(New List(Of String)), dialogs = SlBaseTests.OnEachDialog(Sub(f)
                                                                                                          If TypeOf f Is frmMessageBox Then Return
-                                                                                                         check(f, f)
+                                                                                                         If {"frmList", "frmChkList", "frmSeuilSelectLevel"}.Contains(f.GetType.Name) Then
+                                                                                                             For Each lb As ListBox In f.Controls.OfType(Of ListBox)()
+                                                                                                                 If TypeOf lb Is CheckedListBox Then CType(lb, CheckedListBox).SetItemChecked(0, True) Else lb.SelectedIndex = 0
+                                                                                                             Next
+                                                                                                             Dim ok As IButtonControl = If(f.AcceptButton, CType(f.Controls.Find("btOK", True)(0), IButtonControl))
+                                                                                                             ok.PerformClick()
+                                                                                                             Return
+                                                                                                         End If
+                                                                                                         check(f, f, True)
                                                                                                          f.Size += New Size(120, 90)
                                                                                                          Application.DoEvents()
-                                                                                                         check(f, f)
+                                                                                                         check(f, f, False)
                                                                                                          f.Close()
                                                                                                      End Sub)
             show()
@@ -118,7 +140,14 @@ Public Class DialogLayoutTests
         Return bad.ToArray()
     End Function
 
-    ' Issue 29 : détail d'une ligne de commande, graphique, purge et validation des stats de caisse tiennent dans leur fenêtre.
+    ''' <summary>Contrôles hors de leur conteneur, l'un sur l'autre, coupés ou loin de leur libellé dans la fenêtre T que show ouvre.</summary>
+    Private Shared Function Opened(Of T As {Form, New})(ByVal show As Func(Of T, DialogResult)) As String()
+        Using f As New T
+            Return Outside(Function() show(f))
+        End Using
+    End Function
+
+    ' Issues 29 et 48 : détail d'une ligne de commande, graphique, purge, stats de caisse et les fenêtres de stock, factures, caisse et fiches tiennent dans leur fenêtre, chaque libellé à côté de son champ.
     <Fact>
     Public Sub Dialogs_OpenWithEveryControlInsideTheirWindow()
         Dim gri As Integer = CInt(Sql("INSERT INTO Grille (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("G")))
@@ -130,18 +159,48 @@ Public Class DialogLayoutTests
         Dim idCom As Integer = CInt(Sql("INSERT INTO Commande (idFourn, idMag, numero, dateCom, dateLiv) VALUES (@p0, @p0, @p1, @p2, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", idMag, Uniq("N").Substring(0, 8), Date.Today))
         Sql("INSERT INTO LigneCom (idCom, idArt, quantiteCom, quantiteRest, prixAchat) SELECT @p0, MAX(id), 5, 3, 10 FROM Article", idCom)
         gMagSelector.MonoSelection = idMag
+        Dim bad As New List(Of String)
         Using f As New Detail.dtStock.frmLigneStockCom
-            Assert.Empty(Outside(Function() f.ShowDialog(idMod, False)))
+            bad.AddRange(Outside(Function() f.ShowDialog(idMod, False)))
         End Using
         Using f As New frmGraph
             f.SetData({"janv.", "févr."}, {1.5, 2.25}, "0.00")
-            Assert.Empty(Outside(Function() f.ShowDialog()))
+            bad.AddRange(Outside(Function() f.ShowDialog()))
         End Using
         Using f As New frmDelete
-            Assert.Empty(Outside(Function() f.ShowDialog()))
+            bad.AddRange(Outside(Function() f.ShowDialog()))
         End Using
         Using f As New frmCaisseValidStats
-            Assert.Empty(Outside(Function() f.ShowDialog()))
+            bad.AddRange(Outside(Function() f.ShowDialog()))
         End Using
+        ' Issue 48 : fenêtres dont la mise en page ajoutée cachait ou dispersait les champs.
+        Dim m As Integer() = Bons2FactTests.NewMags(2)
+        Sql("UPDATE FournMag SET initiales = 'MA' WHERE id = @p0; INSERT INTO Gamme (nom) VALUES (@p1)", m(0), Uniq("R"))
+        gMagSelector = New cMagSel With {.MonoSelection = m(0)}
+        gGlobalOptions.IdDepot = m(0)
+        Dim factInterne As Integer = Bons2FactTests.NewFactInterne(TypeFact.FactureInterne, m(0), m(1), Bons2FactTests.NewBLI(m(0), m(1), 1))
+        Dim factLibre As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht) VALUES (@p0, @p1, @p2, 12, 10); SELECT CAST(SCOPE_IDENTITY() AS int)", CInt(TypeFact.FactClientLibre), Uniq("L").Substring(0, 8), Date.Today))
+        Sql("INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr, idFact) VALUES (@p0, @p1, @p1, 'L', @p2, @p3)", CInt(TypeBonLivraison.cBLLibre), m(0), Date.Today, factLibre)
+        bad.AddRange(Opened(Of dtStock.frmStockComRecherche)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtStock.frmRepartStockComMag)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtStock.frmSeuilRech)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtStock.frmHistArt)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtStock.frmHistMod)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtStock.frmRepartStockComGC)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtBons2.frmAtypique)(Function(f) f.ShowDialog(TypeBon.Facture)))
+        bad.AddRange(Opened(Of dtBons2.frmFactDispatch)(Function(f) f.ShowDialog(-1, "F1", TypeFact.Facture, 100, New C1.Data.C1DataView)))
+        bad.AddRange(Opened(Of dtBons2.frmAutoFactInterne)(Function(f) f.ShowDialog(TypeFact.FactureInterne)))
+        bad.AddRange(Opened(Of dtBons2.frmDetailFALibre)(Function(f) f.ShowDialog(factLibre)))
+        bad.AddRange(Opened(Of dtBons2.frmDetailFA)(Function(f) f.ShowDialog(factInterne, slBaseGrid.AutoPrintMode.None)))
+        bad.AddRange(Opened(Of frmPointeuseDetail)(Function(f) f.ShowDialog(New C1.Data.C1DataView)))
+        bad.AddRange(Opened(Of frmCaisseTB)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtBons2.frmRechBLFactInterne)(Function(f) f.ShowDialog(TypeFact.FactureInterne)))
+        bad.AddRange(Opened(Of dtBons2.frmRechFAInterne)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtBons2.frmEchFourn)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtCateg.frmCatList)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of Admin.frmVersion)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtCateg.frmClient)(Function(f) f.ShowDialog()))
+        bad.AddRange(Opened(Of dtCateg.frmFourn)(Function(f) f.ShowDialog()))
+        Assert.True(bad.Count = 0, String.Join(vbLf, bad))
     End Sub
 End Class
