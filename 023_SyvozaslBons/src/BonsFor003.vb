@@ -97,6 +97,8 @@ Partial Public Class frmDetailBon
                 lblSource.Text = sourceInfo.Nom : lblDest.Text = destInfo.Nom
             End If
             If Not IsDBNull(dvBon(0)("numero")) Then tbNum.Text = CStr(dvBon(0)("numero"))
+            ' Le numéro d'une facture se saisit dans tbNum et va dans la ligne du bon (InitializeDialog le ferme selon le type).
+            If TypeBonFacture Then tbNum.Enabled = True : tbNum.DataBindings.Add("Text", dvBon, "numero", False, DataSourceUpdateMode.OnPropertyChanged)
             If TypeBonFacture Then initialTotal = CDbl(dvBon(0)("montant"))
         End If
         MyBase.OnLoad(e)

@@ -97,14 +97,14 @@ Public Class Bons2Tests
         Return -1
     End Function
 
-    ''' <summary>J-003-6, 8, 10 : deux livraisons facturées ensemble (F8) donnent une facture aux totaux des bons, remise du fournisseur comprise (TVA enregistrée avant remise).</summary>
+    ''' <summary>J-003-6, 8, 10 : deux livraisons facturées ensemble (F8) donnent une facture aux totaux des bons, remise du fournisseur comprise (TVA enregistrée avant remise), au numéro tapé, que le journal nomme avec le fournisseur.</summary>
     <Fact>
     Public Sub FactureDeDeuxLivraisons()
         Dim idMag As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1, 10)
         Dim art As Long = NewArticle(idFourn)
         Dim bl1 As Integer = NewBL(1, idMag, idFourn, 10, art, 2, 10)
         Dim bl2 As Integer = NewBL(1, idMag, idFourn, 10, art, 3, 20)
-        Dim sawTot As Boolean
+        Dim sawTot As Boolean, num As String = "F" & Guid.NewGuid.ToString("N").Substring(0, 8)
         Using frm As New frmRechBLFact
             Using OnEach(Sub(f)
                              If IsMessage(f) Then Return
@@ -119,8 +119,16 @@ Public Class Bons2Tests
                                  sawTot = True
                                  Click(f, "btOK")
                              ElseIf TypeOf f Is frmDetailFA Then
-                                 Ctl(Of CheckBox)(f, "chkPrint").Checked = False
-                                 f.DialogResult = DialogResult.OK
+                                 ' OK s'ouvre une fois les totaux confirmés.
+                                 Dim t As New Timer With {.Interval = 100}
+                                 AddHandler t.Tick, Sub()
+                                                        If Not Ctl(Of Button)(f, "btOK").Enabled Then Return
+                                                        t.Dispose()
+                                                        Ctl(Of CheckBox)(f, "chkPrint").Checked = False
+                                                        Ctl(Of C1.Win.C1Input.C1TextBox)(f, "tbNum").Text = num
+                                                        Click(f, "btOK")
+                                                    End Sub
+                                 t.Start()
                              Else
                                  lastMessage = f.Name
                                  f.Close()
@@ -137,6 +145,9 @@ Public Class Bons2Tests
         Dim col As Integer = slCommun.defs.TVATable.Keys.IndexOf(0.2) + 1
         Assert.Equal(16D, CDec(Sql("SELECT montanttva" & col & " FROM FactureAvoir WHERE id = @p0", idFact)))
         Assert.Equal(86.4D, CDec(Sql("SELECT montant FROM FactureAvoir WHERE id = @p0", idFact)))
+        Assert.Equal(num, CStr(Sql("SELECT numero FROM FactureAvoir WHERE id = @p0", idFact)))
+        Dim nom As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idFourn))
+        Assert.Equal(String.Format("Création Facture N°{0} ({1})", num, nom), CStr(Sql("SELECT operation FROM Log WHERE idInterne = @p0 AND idMag = @p1", idFact, idMag)))
     End Sub
 
     ''' <summary>TVA de 20 % : montant de TVA avant remise dans la table des taux.</summary>
