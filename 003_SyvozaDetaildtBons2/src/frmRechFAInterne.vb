@@ -104,6 +104,7 @@ Public Class frmRechFAInterne
         pnlCA.Visible = False
 
         elemSel.Title = "Emetteur"
+        elemSel.SingleSelection = True
         SetIcon(My.Resources.FactAvoirIntRech_16)
 
         'On applique les modifications graphiques du cadre de base

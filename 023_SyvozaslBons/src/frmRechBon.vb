@@ -23,7 +23,7 @@ Public Class frmRechBon
     Protected idDest As Integer = -1
     ''' <summary>Colonne sommée dans le solde (-1 : pas de solde).</summary>
     Protected soldeColPlus As Integer = -1
-    ''' <summary>Type des fournisseurs proposés (1) ou des magasins (2) dans cbFournMag.</summary>
+    ''' <summary>Type des fournisseurs proposés (1) ou des magasins (2) dans cbFournMag ; les bons internes proposent les magasins.</summary>
     Protected fournMagType As Integer = 1
     ''' <summary>Procédure qui supprime un bon (paramètre @idBon).</summary>
     Protected deleteProc As String
@@ -46,7 +46,7 @@ Public Class frmRechBon
         elemSel.Selector = gMagSelector
         cbFournMag.DisplayMember = "nom"
         cbFournMag.ValueMember = "id"
-        cbFournMag.DataSource = LoadTable("SELECT id, raison_sociale AS nom FROM FournMag WHERE type = @p0 AND id <> 0 ORDER BY raison_sociale", fournMagType)
+        cbFournMag.DataSource = LoadTable("SELECT id, raison_sociale AS nom FROM FournMag WHERE type = @p0 AND id <> 0 ORDER BY raison_sociale", If(modeBon = ModeBon.Interne, 2, fournMagType))
     End Sub
 
     Protected Overrides Function PreProcessSearch() As Boolean

@@ -392,6 +392,33 @@ Public Class Bons2FactTests
         Assert.Equal(24.0 - 12.0, CDbl(solde), 3)
     End Sub
 
+    ''' <summary>J-003-18 : la recherche ouvre sur un émetteur nommé (le premier magasin), dont elle trouve la facture ; « Tous les magasins » cherche par le destinataire pris parmi les magasins.</summary>
+    <Fact>
+    Public Sub RechFactInterne_AOuvertureEtTousLesMagasins()
+        Dim m As Integer() = NewMags(2)
+        Dim first As Integer = CInt(gMagSelector.ElemList()(0)("id")), dest As Integer = m.First(Function(x) x <> first)
+        Dim fact As Integer = NewFactInterne(TypeFact.FactureInterne, first, dest, NewBLI(first, dest, 2))
+        Dim rows(1) As Integer, sel As String = ""
+        Using frm As New frmRechFAInterne
+            Using Bons2Tests.OnEach(Sub(f)
+                                        If Bons2Tests.IsMessage(f) Then Return
+                                        Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                                        sel = Ctl(Of Label)(f, "lblSel").Text
+                                        Bons2Tests.Click(f, "btSearch")
+                                        rows(0) = Bons2Tests.FindRow(f, 2, fact)
+                                        Ctl(Of CheckBox)(f, "chkAllMag").Checked = True
+                                        Ctl(Of ComboBox)(f, "cbFournMag").SelectedValue = dest
+                                        Bons2Tests.Click(f, "btSearch")
+                                        rows(1) = Bons2Tests.FindRow(f, 2, fact)
+                                        f.Close()
+                                    End Sub)
+                frm.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(gMagSelector.ElemName(first), sel)
+        Assert.True(rows.All(Function(r) r > 0), Bons2Tests.lastMessage)
+    End Sub
+
     ''' <summary>J-003-30 : pied de facture de frmDetailFA : HT 100, remise 10 %, escompte 2 %, TVA 20 (réduite comme le HT), transport 5 à 20 %.</summary>
     <Fact>
     Public Sub DetailFacture_PiedDeFacture()
