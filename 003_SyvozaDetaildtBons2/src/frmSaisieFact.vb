@@ -67,7 +67,7 @@ Public Class frmSaisieFact
 
         slCommun.Utils.LogOperation( _
             CType(rowBon("idMag"), Integer), _
-            String.Format("Création facture N°{0} ({1})", tbNum.Text, lblFournT.Text), _
+            String.Format("Création facture N°{0} ({1})", tbNum.Text, cbFourn.Text), _
             CType(lblTotal.Value, Double), CType(lblQtt.Value, Integer), TypeOperation.cSaisieFact, idFact, True, True)
 
 
