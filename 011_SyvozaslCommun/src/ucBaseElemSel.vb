@@ -53,6 +53,8 @@ Public Class ucBaseElemSel
             Return Selector.SelectedElemId
         End Get
         Set(ByVal value As Integer)
+            ' Valeur du concepteur, posée avant que la fenêtre ne donne au contrôle son sélecteur : rien à choisir.
+            If m_selector Is Nothing AndAlso Parent Is Nothing Then Return
             Selector.MonoSelection = value
             RefreshSelection()
         End Set
@@ -64,9 +66,11 @@ Public Class ucBaseElemSel
         End Get
     End Property
 
-    ''' <summary>En sélection simple, garde un seul élément (le premier sélectionné).</summary>
+    ''' <summary>En sélection simple, garde un seul élément (le premier sélectionné) ; la sélection d'avant revient à la fermeture de la fenêtre.</summary>
     Public Sub InitSelectionMode()
         If SingleSelection AndAlso Selector.SelectedElemCount <> 1 AndAlso Selector.ElemCount > 0 Then
+            Dim sel As cBaseElemSel = Selector, f As Form = FindForm()
+            If f IsNot Nothing Then sel.SaveMagSelection() : AddHandler f.FormClosed, Sub() sel.RestoreMagSelection()
             Selector.MonoSelection = If(Selector.SelectedElemCount > 0, Selector.SelectedElemId, CInt(Selector.ElemList()(0)("id")))
         End If
         RefreshSelection()

@@ -419,6 +419,25 @@ Public Class Bons2FactTests
         Assert.True(rows.All(Function(r) r > 0), Bons2Tests.lastMessage)
     End Sub
 
+    ''' <summary>J-003-1, 29 : la facture libre et la pièce atypique ouvertes puis annulées laissent la sélection des magasins telle quelle.</summary>
+    <Fact>
+    Public Sub FactureLibreEtAtypique_Annulees_SelectionGardee()
+        NewMags(2)
+        gClientSelector = If(gClientSelector, New cClientSel)
+        Dim filtre As Func(Of Integer) = Function() CInt(Sql("SELECT COUNT(*) FROM filterMag WHERE uid = @p0", gDBConfigMgr.userId))
+        Dim avant As Integer = filtre()
+        Using Bons2Tests.OnEach(Sub(f) If Not Bons2Tests.IsMessage(f) Then Bons2Tests.Click(f, "btCancel"))
+            Using frm As New frmSaisieFactLibre
+                frm.ShowDialog(TypeFact.FactureLibre)
+            End Using
+            Using frm As New frmAtypique
+                frm.ShowDialog(TypeBon.FactAtyp)
+            End Using
+        End Using
+        Assert.True(gMagSelector.AllElemSelected, Bons2Tests.lastMessage)
+        Assert.Equal(avant, filtre())
+    End Sub
+
     ''' <summary>J-003-30 : pied de facture de frmDetailFA : HT 100, remise 10 %, escompte 2 %, TVA 20 (réduite comme le HT), transport 5 à 20 %.</summary>
     <Fact>
     Public Sub DetailFacture_PiedDeFacture()
