@@ -105,12 +105,13 @@ Namespace C1.Win.C1List
                 If value > 4 Then ColumnHeadersHeight = value
             End Set
         End Property
+        ''' <summary>Row height, no lower than a DataGridView row of the font (Mono draws no text in a lower cell).</summary>
         Public Property ItemHeight As Integer
             Get
                 Return RowTemplate.Height
             End Get
             Set(value As Integer)
-                If value > 0 Then RowTemplate.Height = value
+                If value > 0 Then RowTemplate.Height = Math.Max(value, Font.Height + 9)
             End Set
         End Property
         Public Property DeadAreaBackColor As Color
