@@ -348,11 +348,11 @@ Public Class CaisseTests
         Assert.Equal(59D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
     End Sub
 
-    ' J-002-56 : ventes du jour à 9 h 30 et à 15 h : la journée les montre toutes deux, la plage de 9 h à 12 h la première seule, puis la journée de nouveau les deux.
+    ' J-002-56 : ventes du jour à 10 h 30 et à 15 h : la journée les montre toutes deux, la plage de 10 h à 12 h, tapée dans les heures des sélecteurs, la première seule, puis la journée de nouveau les deux.
     <Fact>
     Public Sub Reassort_FromTheRibbon_ListsTheSalesOfTheChosenHours()
         Dim arts As New List(Of Long)
-        For Each h As String In {"0930", "1500"}
+        For Each h As String In {"1030", "1500"}
             Dim idMod As Integer = NewId("INSERT INTO Model (nom) VALUES (@p0)", Guid.NewGuid.ToString("N").Substring(0, 12))
             arts.Add(CLng(Scalar("SELECT MAX(id) + 1 FROM Article")))
             Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts.Last, idMod)
@@ -363,8 +363,15 @@ Public Class CaisseTests
                 If Not TypeOf dlg Is Syvoza.Detail.frmReassort Then Return
                 Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
                 range.StartDate(Today) : range.EndDate(Today)
-                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtFrom").Value = Today.AddHours(9)
-                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtTo").Value = Today.AddHours(12)
+                For Each t In {"dtFrom|10", "dtTo|12"}
+                    Dim p = SlBaseTests.Ctl(Of DateTimePicker)(dlg, t.Split("|"c)(0))
+                    For Each m As String In {"OnMouseDown", "OnMouseUp"}
+                        GetType(Control).GetMethod(m, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 8, p.Height \ 2, 0)})
+                    Next
+                    For Each ch As Char In t.Split("|"c)(1)
+                        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New KeyPressEventArgs(ch)})
+                    Next
+                Next
                 For Each hours As Boolean In {False, True, False}
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = hours
                     SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
