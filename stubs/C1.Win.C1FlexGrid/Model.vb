@@ -84,9 +84,10 @@ Namespace C1.Win.C1FlexGrid
                 Return _isNode
             End Get
         End Property
+        ''' <summary>The row's node; for a plain row, the node of the group that holds it (Nothing outside any group).</summary>
         Public ReadOnly Property Node As Node
             Get
-                Return New Node(Me)
+                Return If(_isNode, New Node(Me), New Node(Me).GetNode(NodeTypeEnum.Parent))
             End Get
         End Property
         Public Property Visible As Boolean

@@ -385,4 +385,52 @@ Public Class CaisseTests
         Dim both As String = arts(0) & "|2," & arts(1) & "|2"
         Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
     End Sub
+
+    ' J-002-56 : deux magasins, trois ventes d'une catégorie (un article dans les deux) : le graphique la compte entière (2 + 4 + 3), et la rétrocession refuse le second destinataire comme expéditeur.
+    <Fact>
+    Public Sub Reassort_TwoShops_WalksEveryGroup()
+        Dim magB As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", "Zz" & Guid.NewGuid.ToString("N").Substring(0, 10))
+        Dim cat As String = Guid.NewGuid.ToString("N").Substring(0, 12)
+        Dim idSCat As Integer = NewId("INSERT INTO SousCategorie (nom, idCat) VALUES ('S', @p0)", NewId("INSERT INTO Categorie (nom) VALUES (@p0)", cat))
+        Dim idMod As Integer = NewId("INSERT INTO Model (nom, idSCat) VALUES ('M', @p0)", idSCat)
+        Dim arts As New List(Of Long)
+        For i As Integer = 0 To 1
+            arts.Add(CLng(Scalar("SELECT MAX(id) + 1 FROM Article")))
+            Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts(i), idMod)
+        Next
+        For Each sale As Integer() In {New Integer() {idMag, 0, 2}, New Integer() {magB, 0, 4}, New Integer() {idMag, 1, 3}}
+            Scalar("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite) VALUES (@p0, @p1, @p2, 0, 0, @p3, 10, 25, @p4)", sale(0), arts(sale(1)), idMod, Today, sale(2))
+        Next
+        gMagSelector = New cMagSel
+        GetType(cBaseElemSel).GetMethod("SetSelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(gMagSelector, New Object() {New List(Of Integer) From {idMag, magB}})
+        Dim points As New List(Of String), messages As New List(Of String), lists As Integer, retroOpened As Boolean
+        Using boxes = DetailTests.CloseBoxes(messages), dialogs = Bons2Tests.OnEach(Sub(dlg)
+                If TypeOf dlg Is Syvoza.Detail.frmReassort Then
+                    Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
+                    range.StartDate(Today) : range.EndDate(Today)
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    slBase.defs.MyPoste = New cPoste
+                    SlBaseTests.Ctl(Of Button)(dlg, "btRepartCat").PerformClick()
+                    SlBaseTests.Ctl(Of Button)(dlg, "btCreateRetro").PerformClick()
+                    SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                ElseIf TypeOf dlg Is frmGraph Then
+                    Dim ug = SlBaseTests.Ctl(Of ucGraph)(dlg, "ucGraph1")
+                    points.AddRange(Enumerable.Range(0, ug.PointCount(0)).Select(Function(i) ug.GetPoint(0, i)))
+                    dlg.Close()
+                ElseIf TypeOf dlg Is frmList Then
+                    lists += 1
+                    Dim lb = dlg.Controls.OfType(Of ListBox)().First()
+                    lb.SelectedIndex = Enumerable.Range(0, lb.Items.Count).First(Function(k) CType(lb.Items(k), cListItem).ID = magB)
+                    CType(If(lists = 1, dlg.AcceptButton, dlg.CancelButton), Button).PerformClick()
+                ElseIf TypeOf dlg Is Syvoza.slBons.frmReassortRetro Then
+                    retroOpened = True : dlg.Close()
+                End If
+            End Sub)
+            ClickRibbon("cmd_CaisseReassort")
+        End Using
+        Assert.Equal({cat & " : 9"}, points.ToArray())
+        Assert.Equal({"L'expéditeur ne peut être un des magasins destinataires sélectionnés"}, messages.ToArray())
+        Assert.Equal(2, lists)
+        Assert.False(retroOpened)
+    End Sub
 End Class
