@@ -35,7 +35,12 @@ Public Module Utils
             last = t.Exception
             CBaseTrace.GetTracePtr().TraceMsg(GetFullExceptionText(t.Exception), TraceLevel.Error)
             Using dlg As New ExceptionMail
-                If dlg.ShowDialog(t.Exception) = DialogResult.Abort Then Application.Exit()
+                If dlg.ShowDialog(t.Exception) = DialogResult.Abort Then
+                    ' Sous Mono, Application.Exit dans la boucle d'une fenêtre modale laisse tourner la boucle
+                    ' principale : les fenêtres se ferment d'abord, de la dernière ouverte à la principale.
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList() : f.Close() : Next
+                    Application.Exit()
+                End If
             End Using
         End Sub
     End Class
