@@ -348,11 +348,11 @@ Public Class CaisseTests
         Assert.Equal(59D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
     End Sub
 
-    ' J-002-56 : ventes du jour à 9 h 30 et à 15 h : la journée les montre toutes deux, la plage de 9 h à 12 h la première seule, puis la journée de nouveau les deux.
+    ' J-002-56 : ventes du jour à 10 h 30 et à 15 h : la journée les montre toutes deux, la plage de 10 h à 12 h, tapée dans les heures des sélecteurs, la première seule, puis la journée de nouveau les deux.
     <Fact>
     Public Sub Reassort_FromTheRibbon_ListsTheSalesOfTheChosenHours()
         Dim arts As New List(Of Long)
-        For Each h As String In {"0930", "1500"}
+        For Each h As String In {"1030", "1500"}
             Dim idMod As Integer = NewId("INSERT INTO Model (nom) VALUES (@p0)", Guid.NewGuid.ToString("N").Substring(0, 12))
             arts.Add(CLng(Scalar("SELECT MAX(id) + 1 FROM Article")))
             Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts.Last, idMod)
@@ -363,8 +363,15 @@ Public Class CaisseTests
                 If Not TypeOf dlg Is Syvoza.Detail.frmReassort Then Return
                 Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
                 range.StartDate(Today) : range.EndDate(Today)
-                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtFrom").Value = Today.AddHours(9)
-                SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtTo").Value = Today.AddHours(12)
+                For Each t In {"dtFrom|10", "dtTo|12"}
+                    Dim p = SlBaseTests.Ctl(Of DateTimePicker)(dlg, t.Split("|"c)(0))
+                    For Each m As String In {"OnMouseDown", "OnMouseUp"}
+                        GetType(Control).GetMethod(m, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 8, p.Height \ 2, 0)})
+                    Next
+                    For Each ch As Char In t.Split("|"c)(1)
+                        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New KeyPressEventArgs(ch)})
+                    Next
+                Next
                 For Each hours As Boolean In {False, True, False}
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = hours
                     SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
@@ -377,5 +384,53 @@ Public Class CaisseTests
         End Using
         Dim both As String = arts(0) & "|2," & arts(1) & "|2"
         Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
+    End Sub
+
+    ' J-002-56 : deux magasins, trois ventes d'une catégorie (un article dans les deux) : le graphique la compte entière (2 + 4 + 3), et la rétrocession refuse le second destinataire comme expéditeur.
+    <Fact>
+    Public Sub Reassort_TwoShops_WalksEveryGroup()
+        Dim magB As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", "Zz" & Guid.NewGuid.ToString("N").Substring(0, 10))
+        Dim cat As String = Guid.NewGuid.ToString("N").Substring(0, 12)
+        Dim idSCat As Integer = NewId("INSERT INTO SousCategorie (nom, idCat) VALUES ('S', @p0)", NewId("INSERT INTO Categorie (nom) VALUES (@p0)", cat))
+        Dim idMod As Integer = NewId("INSERT INTO Model (nom, idSCat) VALUES ('M', @p0)", idSCat)
+        Dim arts As New List(Of Long)
+        For i As Integer = 0 To 1
+            arts.Add(CLng(Scalar("SELECT MAX(id) + 1 FROM Article")))
+            Scalar("INSERT INTO Article (id, idMod) VALUES (@p0, @p1)", arts(i), idMod)
+        Next
+        For Each sale As Integer() In {New Integer() {idMag, 0, 2}, New Integer() {magB, 0, 4}, New Integer() {idMag, 1, 3}}
+            Scalar("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite) VALUES (@p0, @p1, @p2, 0, 0, @p3, 10, 25, @p4)", sale(0), arts(sale(1)), idMod, Today, sale(2))
+        Next
+        gMagSelector = New cMagSel
+        GetType(cBaseElemSel).GetMethod("SetSelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(gMagSelector, New Object() {New List(Of Integer) From {idMag, magB}})
+        Dim points As New List(Of String), messages As New List(Of String), lists As Integer, retroOpened As Boolean
+        Using boxes = DetailTests.CloseBoxes(messages), dialogs = Bons2Tests.OnEach(Sub(dlg)
+                If TypeOf dlg Is Syvoza.Detail.frmReassort Then
+                    Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
+                    range.StartDate(Today) : range.EndDate(Today)
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    slBase.defs.MyPoste = New cPoste
+                    SlBaseTests.Ctl(Of Button)(dlg, "btRepartCat").PerformClick()
+                    SlBaseTests.Ctl(Of Button)(dlg, "btCreateRetro").PerformClick()
+                    SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                ElseIf TypeOf dlg Is frmGraph Then
+                    Dim ug = SlBaseTests.Ctl(Of ucGraph)(dlg, "ucGraph1")
+                    points.AddRange(Enumerable.Range(0, ug.PointCount(0)).Select(Function(i) ug.GetPoint(0, i)))
+                    dlg.Close()
+                ElseIf TypeOf dlg Is frmList Then
+                    lists += 1
+                    Dim lb = dlg.Controls.OfType(Of ListBox)().First()
+                    lb.SelectedIndex = Enumerable.Range(0, lb.Items.Count).First(Function(k) CType(lb.Items(k), cListItem).ID = magB)
+                    CType(If(lists = 1, dlg.AcceptButton, dlg.CancelButton), Button).PerformClick()
+                ElseIf TypeOf dlg Is Syvoza.slBons.frmReassortRetro Then
+                    retroOpened = True : dlg.Close()
+                End If
+            End Sub)
+            ClickRibbon("cmd_CaisseReassort")
+        End Using
+        Assert.Equal({cat & " : 9"}, points.ToArray())
+        Assert.Equal({"L'expéditeur ne peut être un des magasins destinataires sélectionnés"}, messages.ToArray())
+        Assert.Equal(2, lists)
+        Assert.False(retroOpened)
     End Sub
 End Class
