@@ -412,7 +412,8 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>Adds (or refreshes) a node row per group of rows equal in groupOn and the scrollable
         ''' columns on its left (one for all data when groupOn &lt; 0) holding the aggregate of totalOn;
-        ''' caption may hold {0}, the group value.</summary>
+        ''' caption may hold {0}, the group value, and goes in the tree column when that is a visible
+        ''' scrollable column, else in groupOn.</summary>
         Public Sub Subtotal(func As AggregateEnum, level As Integer, groupOn As Integer, totalOn As Integer, caption As String)
             If func = AggregateEnum.Clear Then Subtotal(func) : Return
             Dim l = _rows._list, below = SubtotalPosition = SubtotalPositionEnum.BelowData
@@ -458,7 +459,7 @@ Namespace C1.Win.C1FlexGrid
                     st = _rows.Insert(at)
                     st._isNode = True : st._subtotal = True : st._level = level : st._groupOn = groupOn
                     st.Style = _styles(If(level < 0, "GrandTotal", "Subtotal" & Math.Min(5, level)))
-                    Dim cc = If(groupOn >= 0, groupOn, If(_tree.Column >= 0, _tree.Column, _cols.Fixed))
+                    Dim tc = _tree.Column, cc = If(tc >= _cols.Fixed AndAlso tc < _cols.Count AndAlso _cols(tc).Visible, tc, If(groupOn >= 0, groupOn, If(tc >= 0, tc, _cols.Fixed)))
                     If cc <> totalOn AndAlso cc < _cols.Count Then SetData(st._idx, cc, String.Format(If(caption, ""), keys(gi)))
                 End If
                 SetData(st._idx, totalOn, SumOf(grp.Select(Function(r) r.GetValue(totCol))))

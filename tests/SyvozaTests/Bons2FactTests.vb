@@ -116,7 +116,7 @@ Public Class Bons2FactTests
     ''' Ferme, à chaque tour, la boite « No printers » de Mono, puis les aperçus (comptés dans previews(0)),
     ''' puis les fenêtres de détail restées ouvertes derrière un aperçu (impression Auto).
     ''' </summary>
-    Private Shared Function ClosePrints(ByVal previews As Integer()) As Timer
+    Friend Shared Function ClosePrints(ByVal previews As Integer()) As Timer
         Dim printed As New List(Of Form)
         Dim t As New Timer With {.Interval = 150}
         AddHandler t.Tick, Sub()
@@ -141,7 +141,7 @@ Public Class Bons2FactTests
     End Function
 
     ''' <summary>Fenêtres que ClosePrints ferme.</summary>
-    Private Shared Function IsPrint(ByVal f As Form) As Boolean
+    Friend Shared Function IsPrint(ByVal f As Form) As Boolean
         Return TypeOf f Is PrintPreviewDialog OrElse f.GetType.Name = "MessageBoxForm" OrElse TypeOf f Is frmDetailFA
     End Function
 

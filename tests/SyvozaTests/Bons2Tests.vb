@@ -508,19 +508,23 @@ Public Class Bons2Tests
         Assert.Equal(CInt(idFact), CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl2)))
         Assert.Equal(CInt(TypeFact.FactureClient), CInt(Sql("SELECT type FROM FactureAvoir WHERE id = @p0", idFact)))
         Assert.Equal(120D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
-        Dim libre As Object = Nothing, bons As Double = -1, detail As Object = Nothing
+        Dim libre As Object = Nothing, bons As Double = -1, detail As Object = Nothing, totals As New List(Of String), previews(0) As Integer
         WithClient(idClient, Sub()
-                                 Using frm As New frmRechFAClient
+                                 Using frm As New frmRechFAClient, closer = Bons2FactTests.ClosePrints(previews)
                                      RechClient(frm, Nothing, Sub(f)
                                                                   Dim r As Integer = FindRow(f, frmRechFAClient.colDef.id, CInt(idFact))
                                                                   libre = Ctl(Of C1FlexGrid)(f, "fgResult")(r, frmRechFAClient.colDef.libre)
                                                                   Zoom(f, r)
                                                               End Sub, Sub(d)
+                                                                           If Bons2FactTests.IsPrint(d) AndAlso Not TypeOf d Is frmDetailFA Then Return
                                                                            If TypeOf d Is frmDetailFA Then
                                                                                Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "fgResult")
                                                                                bons = Enumerable.Range(1, g.Rows.Count - 1).Sum(Function(r) CDbl(g(r, 1)))
                                                                                g = Ctl(Of C1FlexGrid)(d, "fgCumulModel")
                                                                                detail = g(g.Rows.Count - 1, 8)
+                                                                               Click(d, "btPrintDetail") ' Imprimer le détail (F6)
+                                                                               g = Ctl(Of C1FlexGrid)(d, "fgDetail")
+                                                                               totals.AddRange(From r In Enumerable.Range(1, g.Rows.Count - 1) Where g.Rows(r).IsNode Select CStr(g(r, 1)))
                                                                            End If
                                                                            d.Close()
                                                                        End Sub)
@@ -529,6 +533,8 @@ Public Class Bons2Tests
         Assert.False(CBool(libre), lastMessage)
         Assert.Equal(120.0, bons, 6)
         Assert.Equal(120.0, CDbl(detail), 6)
+        Assert.Equal({"Total", "Total bon N°" & bl1 & " du " & CStr(Date.Today), "Total bon N°" & bl2 & " du " & CStr(Date.Today)}, totals.OrderBy(Function(t) t))
+        Assert.Equal(1, previews(0))
     End Sub
 
     ''' <summary>J-003-12 : TVA saisie à la main (F2) dans les totaux : la facture garde ce montant (tvaFixe).</summary>
