@@ -24,10 +24,10 @@ End Class
 
 Public Class gridElemStockCom
     Inherits gridElem
-    Public qttRest As Integer, idLigne As Integer
+    Public qttRest As Integer, idLigne As Long
     Public Sub New(ByVal row As C1DataRow)
         ' The key ucCTLStockCom.CellSelectionInfo finds in its view, which is sorted by idArt.
-        idLigne = CInt(row("idArt"))
+        idLigne = CLng(row("idArt"))
         qtt = CInt(row("qteCom"))
         qttRest = CInt(row("qteRest"))
     End Sub
