@@ -7,7 +7,7 @@ Public Class ucFormatInventaire
 
     Public Sub New()
         Size = New Size(296, 50)
-        Controls.AddRange(New Control() {New Label With {.Text = "Format d'inventaire ({0} code, {1} qté)", .Location = New Point(0, 7), .Size = New Size(148, 30)}, tbFormat, lblExemple})
+        Controls.AddRange(New Control() {New Label With {.Text = "Format d'inventaire ({0} code, {1} qté)", .Location = New Point(0, 7), .Size = New Size(148, 34)}, tbFormat, lblExemple})
     End Sub
 
     Public Sub Initialize(ByVal format As String)

@@ -49,9 +49,11 @@ Partial Public Class frmDetailBon
         ClientSize = New Size(880, 520)
         gbInfo.SetBounds(8, 62, 864, 80) : gbResult.SetBounds(8, 146, 864, 292)
         p = New Object() {lblNum, 8, 22, 60, tbNum, 70, 18, 100, chkShowCoul, 200, 448, 100, btPrintEtiq, 300, 446, 90,
-            btOK, 606, 446, 80, btPrint, 692, 446, 80, btClose, 784, 446, 80}.Concat(p).ToArray()
+            btOK, 596, 446, 90, btPrint, 692, 446, 80, btClose, 784, 446, 80}.Concat(p).ToArray()
         For i As Integer = 0 To p.Length - 1 Step 4
             CType(p(i), Control).SetBounds(CInt(p(i + 1)), CInt(p(i + 2)), CInt(p(i + 3)), CType(p(i), Control).Height)
+            ' La ligne sous la grille suit le bas de la fenêtre agrandie, pour que la grille ne la couvre pas.
+            If CInt(p(i + 2)) > 440 Then CType(p(i), Control).Anchor = CType(p(i), Control).Anchor And Not AnchorStyles.Top Or AnchorStyles.Bottom
         Next
     End Sub
 

@@ -94,7 +94,8 @@ Public Class DialogLayoutTests
     End Sub
 
     ''' <summary>Contrôles visibles de la fenêtre que show affiche qui sortent de leur conteneur, à l'ouverture puis agrandie ;
-    ''' à l'ouverture aussi ceux qui en couvrent un autre, les libellés coupés et ceux en « : » sans champ à leur droite.</summary>
+    ''' à l'ouverture aussi ceux qui en couvrent un autre, les libellés et boutons coupés, ceux en « : » sans champ (autre qu'un bouton) à leur droite
+    ''' et les onglets sous des boutons.</summary>
     Private Shared Function Outside(ByVal show As Func(Of DialogResult)) As String()
         Dim bad As New List(Of String)
         Dim check As Action(Of Form, Control, Boolean) = Nothing
@@ -106,8 +107,10 @@ Public Class DialogLayoutTests
                         If Not p.ClientRectangle.Contains(c.Bounds) Then bad.Add(f.Name & "." & c.Name & " " & r.ToString)
                         If opening AndAlso shown.Any(Function(o) o IsNot c AndAlso o.Bounds.IntersectsWith(c.Bounds)) Then bad.Add(f.Name & "." & c.Name & " couvre " & r.ToString)
                         If opening AndAlso TypeOf c Is Label AndAlso Not c.AutoSize AndAlso c.PreferredSize.Width > c.Width AndAlso c.PreferredSize.Height * 2 > c.Height Then bad.Add(f.Name & "." & c.Name & " coupé " & c.Text)
+                        If opening AndAlso TypeOf c Is Button AndAlso TextRenderer.MeasureText(c.Text, c.Font).Width > c.Width Then bad.Add(f.Name & "." & c.Name & " coupé " & c.Text)
+                        If opening AndAlso TypeOf c Is TabControl AndAlso shown.Any(Function(o) TypeOf o Is Button AndAlso o.Bottom <= c.Top) Then bad.Add(f.Name & "." & c.Name & " sous des boutons")
                         If opening AndAlso TypeOf c Is Label AndAlso c.Text.TrimEnd().EndsWith(":") AndAlso
-                           Not shown.Any(Function(o) o IsNot c AndAlso Not o.Text.TrimEnd().EndsWith(":") AndAlso (o.Top < c.Bottom AndAlso c.Top < o.Bottom AndAlso o.Left >= c.Right - 4 AndAlso o.Left < c.Right + 150 OrElse o.Top >= c.Bottom AndAlso o.Top < c.Bottom + 8 AndAlso o.Left < c.Right AndAlso c.Left < o.Right)) Then bad.Add(f.Name & "." & c.Name & " seul " & c.Text)
+                           Not shown.Any(Function(o) o IsNot c AndAlso Not o.Text.TrimEnd().EndsWith(":") AndAlso Not TypeOf o Is Button AndAlso (o.Top < c.Bottom AndAlso c.Top < o.Bottom AndAlso o.Left >= c.Right - 4 AndAlso o.Left < c.Right + 150 OrElse o.Top >= c.Bottom AndAlso o.Top < c.Bottom + 8 AndAlso o.Left < c.Right AndAlso c.Left < o.Right)) Then bad.Add(f.Name & "." & c.Name & " seul " & c.Text)
                         If opening AndAlso TypeOf c Is TabControl Then
                             For Each tp As TabPage In CType(c, TabControl).TabPages
                                 CType(c, TabControl).SelectedTab = tp
@@ -201,6 +204,32 @@ Public Class DialogLayoutTests
         bad.AddRange(Opened(Of Admin.frmVersion)(Function(f) f.ShowDialog()))
         bad.AddRange(Opened(Of dtCateg.frmClient)(Function(f) f.ShowDialog()))
         bad.AddRange(Opened(Of dtCateg.frmFourn)(Function(f) f.ShowDialog()))
+        ' Issue 55 : options d'un poste de Détail, bon interne en réception.
+        slBase.defs.MyPoste = New cPoste With {.PosteId = 1, .DispPrintPrev = True}
+        bad.AddRange(Opened(Of frmOptions)(Function(f) f.ShowDialog()))
+        Dim bli As Integer = Bons2FactTests.NewBLI(m(0), m(1), 1)
+        bad.AddRange(Opened(Of slBons.frmDetailBLInterne)(Function(f)
+                                                               f.GetType.GetField("receptionMode", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, True)
+                                                               Return f.ShowDialog(bli)
+                                                           End Function))
+        slBase.defs.MyPoste = New cPoste With {.PosteId = 1, .IsDistant = True}
+        bad.AddRange(Opened(Of frmOptions)(Function(f) f.ShowDialog()))
+        ' Postes et magasins d'Admin, sur une base neuve que la licence DEMO (une caisse) ouvre.
+        Using p As Process = Process.Start(New ProcessStartInfo("bash", "../db/create-testdb PostesTest") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+        End Using
+        slConnect.defs.gTxMgr.Disconnect()
+        slConnect.defs.commandLineDatabaseName = "PostesTest"
+        slConnect.defs.gDBConfigMgr.LoadOptions()
+        Assert.True(slConnect.defs.gTxMgr.Login("Admin"))
+        Dim savedLic As String = Admin.adminOpt.licenseString, savedMgr As Admin.cLicMgr = Admin.licenseMgr
+        Admin.adminOpt.licenseString = "DEMO" : Admin.licenseMgr = New Admin.cLicMgr
+        Try
+            bad.AddRange(Opened(Of Admin.frmPostes)(Function(f) f.ShowDialog()))
+        Finally
+            Admin.adminOpt.licenseString = savedLic : Admin.licenseMgr = savedMgr
+        End Try
         Assert.True(bad.Count = 0, String.Join(vbLf, bad))
     End Sub
 End Class
