@@ -272,6 +272,7 @@ CREATE TABLE Depense (
     id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_Depense PRIMARY KEY,
     idMag int NOT NULL, date datetime NOT NULL, motif nvarchar(20) NULL, montant money NOT NULL CONSTRAINT DF_Depense_montant DEFAULT 0)
 GO
+-- idLivr: the customer note whose sales a row counts (AddStatVFromBL); none for tills and imports.
 CREATE TABLE StatVente (
     id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_StatVente PRIMARY KEY,
     idMag int NOT NULL, idArt bigint NOT NULL, idMod int NOT NULL, idCoul int NOT NULL, idTail int NOT NULL,
@@ -279,7 +280,8 @@ CREATE TABLE StatVente (
     date datetime NOT NULL, heure nvarchar(10) NULL,
     prixAchat money NOT NULL CONSTRAINT DF_StatVente_pa DEFAULT 0,
     prixVente money NOT NULL CONSTRAINT DF_StatVente_pv DEFAULT 0,
-    quantite int NOT NULL CONSTRAINT DF_StatVente_qte DEFAULT 0)
+    quantite int NOT NULL CONSTRAINT DF_StatVente_qte DEFAULT 0,
+    idLivr int NULL)
 GO
 CREATE TABLE StatAchat (
     id int IDENTITY(1,1) NOT NULL CONSTRAINT PK_StatAchat PRIMARY KEY,

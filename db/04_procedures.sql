@@ -1171,18 +1171,18 @@ CREATE PROCEDURE UpdateBLComRetro @idBL int, @comRetro float
 AS
 UPDATE Livraison SET comRetro = @comRetro WHERE id = @idBL
 GO
--- Sales statistics of a customer note (returns count negative).
+-- Sales statistics of a customer note (returns count negative), marked with the note.
 CREATE PROCEDURE AddStatVFromBL @idBL int, @sortieStock bit
 AS
-INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite)
+INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite, idLivr)
 SELECT l.idMag, ll.idArt, a.idMod, a.idCoul, a.idTail, l.dateLivr, ll.PA, ll.PV * (1 - l.remise / 100),
-    CASE WHEN @sortieStock = 1 THEN ll.quantite ELSE -ll.quantite END
+    CASE WHEN @sortieStock = 1 THEN ll.quantite ELSE -ll.quantite END, @idBL
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt WHERE ll.idLivr = @idBL
 GO
+-- Only this note's rows: other notes' and tills' sales of the day stay.
 CREATE PROCEDURE DeleteStatVFromBL @idBL int
 AS
-DELETE FROM StatVente WHERE EXISTS (SELECT 1 FROM Livraison l JOIN LigneLivr ll ON ll.idLivr = l.id
-    WHERE l.id = @idBL AND StatVente.idMag = l.idMag AND StatVente.idArt = ll.idArt AND StatVente.date = l.dateLivr)
+DELETE FROM StatVente WHERE idLivr = @idBL
 GO
 -- Purchase statistics (stock movements) of a note: out of the store when @sortieStock; the opposite
 -- in the destination store of an internal note when @applyMagDest.
