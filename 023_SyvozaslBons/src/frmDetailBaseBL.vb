@@ -73,8 +73,10 @@ Public Class frmDetailBaseBL
         ChangeVisualisation()
     End Sub
 
+    ''' <summary>Gain et marge ; montant du bon à l'ouverture, dont le journal d'un changement de remise ou de marge donne l'écart.</summary>
     Protected Overrides Sub PostFillGrid()
         SetTotalCols()
+        If initializingForm Then initialTotal = Enumerable.Range(firstDataRow, dataRows).Sum(Function(r) CDbl(fgResult(r, colVente)))
         If dataRows > 0 AndAlso selectAllOnInit AndAlso initializingForm Then fgResult.Select(firstDataRow, 0, lastDataRow, fgResult.Cols.Count - 1)
     End Sub
 

@@ -353,11 +353,15 @@ Public Class Bons2Tests
         Assert.Equal(1.5, CDbl(Sql("SELECT comretro FROM Commande WHERE id = @p0", idBC)), 6)
     End Sub
 
-    ''' <summary>J-003-25 : remise d'une livraison client changée : UpdateBLRemise, montants remisés dans la grille, statistiques de vente refaites.</summary>
+    ''' <summary>J-003-25 : remise d'une livraison client changée : UpdateBLRemise, montants remisés dans la grille, statistiques de vente du bon refaites (celles d'un autre bon et de la caisse du jour restent), journal de l'écart.</summary>
     <Fact>
     Public Sub DetailLivraisonClient_ChangeRemise()
         Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
         Dim bl As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 2, 10, 30)
+        For Each id In {NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 2, 10, 40), bl}
+            ExecSimpleProc("AddStatVFromBL", "idBL", id, "sortieStock", True)
+        Next
+        Sql("INSERT INTO StatVente (idMag, idArt, idMod, idCoul, idTail, date, prixAchat, prixVente, quantite) SELECT @p0, id, idMod, 0, 0, @p1, 10, 35, 2 FROM Article WHERE id = @p2", idDepot, Date.Today, art)
         Dim total As Object = Nothing
         Using frm As New frmDetailBLClient
             Using OnEach(Sub(f)
@@ -372,7 +376,9 @@ Public Class Bons2Tests
         End Using
         Assert.Equal(10.0, CDbl(Sql("SELECT remise FROM Livraison WHERE id = @p0", bl)), 6)
         Assert.Equal(54.0, CDbl(total), 6)
-        Assert.Equal(27D, CDec(Sql("SELECT prixVente FROM StatVente WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+        Assert.Equal(27D, CDec(Sql("SELECT prixVente FROM StatVente WHERE idArt = @p0 AND idMag = @p1 AND quantite = 2 AND prixVente NOT IN (35, 40)", art, idDepot)))
+        Assert.Equal(3, CInt(Sql("SELECT COUNT(*) FROM StatVente WHERE idArt = @p0 AND idMag = @p1", art, idDepot)))
+        Assert.Equal(-6D, CDec(Sql("SELECT montant FROM [Log] WHERE idInterne = @p0 AND operation LIKE 'Modification%'", bl)))
     End Sub
 
     ''' <summary>J-003-22 : sans stock au dépôt, la livraison de commande est refusée ; le bon fermé est supprimé et la commande reste à livrer.</summary>
