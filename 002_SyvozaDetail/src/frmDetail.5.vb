@@ -452,7 +452,7 @@ Partial Public Class frmDetail
     End Sub
 
     Private Sub ShowFactureAvoir(ByVal sender As Object, ByVal e As slBons.ShowFactureAvoirEventArgs)
-        Using frm As New dtBons2.frmDetailFA
+        Using frm As slBons.frmDetailBon = If(e.Libre, CType(New dtBons2.frmDetailFALibre, slBons.frmDetailBon), New dtBons2.frmDetailFA)
             frm.ShowDialog(e.IdBon, slBaseGrid.defs.AutoPrintMode.None)
         End Using
     End Sub

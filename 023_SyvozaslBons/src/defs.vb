@@ -72,6 +72,8 @@ End Class
 Public Class ShowFactureAvoirEventArgs
     Inherits EventArgs
     Public Property IdBon As Integer
+    ''' <summary>Facture ou avoir libre (qtt autre que -1), qui s'ouvre dans frmDetailFALibre.</summary>
+    Public Property Libre As Boolean
 End Class
 
 Public Class ShowInventEventArgs

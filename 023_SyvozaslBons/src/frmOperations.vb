@@ -77,7 +77,7 @@ Public Class frmOperations
             Case TypeOperation.BonClient, TypeOperation.BonLivraison, TypeOperation.BonPreparation
                 RaiseEvent ShowBonClient(Me, New ShowBonClientEventArgs With {.TypeOp = CType(CInt(gridRow(colTypeOp)), TypeOperation), .IdBon = id})
             Case TypeOperation.CreationFact
-                RaiseEvent ShowFactureAvoir(Me, New ShowFactureAvoirEventArgs With {.IdBon = id})
+                RaiseEvent ShowFactureAvoir(Me, New ShowFactureAvoirEventArgs With {.IdBon = id, .Libre = CInt(If(ExecScalar("SELECT qtt FROM FactureAvoir WHERE id = @p0", id), -1)) <> -1})
             Case TypeOperation.Inventaire
                 RaiseEvent ShowInvent(Me, New ShowInventEventArgs With {.IdInvent = id})
         End Select

@@ -283,6 +283,35 @@ Public Class DetailTests
         gDateShortcutMgr.DeleteShortcut(key)
     End Sub
 
+    ' J-002-30 : une facture libre (qtt 3) double-cliquée dans Opérations s'ouvre dans la fenêtre des factures libres, avec ses lignes
+    <Fact>
+    Public Sub Operations_FactureLibre_OuvreSaFenetreAvecSesLignes()
+        Dim idFact As Integer = NewId("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht, qtt) VALUES (4, @p0, @p1, 85.2, 71, 3)", "L" & idMag, Today)
+        Dim idBL As Integer = NewId("INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr, pointe, idFact) VALUES (7, @p0, @p0, @p1, @p2, 1, @p3)", idMag, "F_L" & idMag, Today, idFact)
+        Scalar("INSERT INTO LigneLivrLibre (idLivr, libelle, qte, prix) VALUES (@p0, 'Pose', 2, 15.5), (@p0, 'Conseil', 1, 40)", idBL)
+        Scalar("EXEC AddLog @p0, 'Création facture libre', 85.2, 3, @p1, @p2", idMag, CInt(TypeOperation.CreationFact), idFact)
+        Dim shown As String = Nothing, lines As New List(Of String)
+        WithDetail("Operations", Sub(f)
+                                     Using Bons2Tests.OnEach(Sub(dlg)
+                                                                 If Bons2Tests.IsMessage(dlg) Then Return
+                                                                 If TypeOf dlg Is slBons.frmOperations Then
+                                                                     Bons2Tests.Click(dlg, "btSearch")
+                                                                     Bons2Tests.Zoom(dlg, Bons2Tests.FindRow(dlg, 7, idFact))
+                                                                 Else
+                                                                     shown = dlg.GetType.Name
+                                                                     Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                                                                     lines.AddRange(Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Select(Function(r) CStr(g(r, 0))))
+                                                                 End If
+                                                                 dlg.Close()
+                                                             End Sub)
+                                         Press(f, "cmd_ConsOperations_Click")
+                                     End Using
+                                 End Sub)
+        Assert.True(shown = "frmDetailFALibre", If(Bons2Tests.lastMessage, shown))
+        Assert.Contains("Pose", lines)
+        Assert.Contains("Conseil", lines)
+    End Sub
+
     ' J-002-86
     <Fact>
     Public Sub DetailOptMgr_MovesOldConfigToDetailConfig2_Once()
