@@ -66,8 +66,8 @@ Public Class cTransferMgr
     End Sub
 
     ''' <summary>
-    ''' Télécharge la mise à jour du dossier Updates du serveur dans ClientUpdateDirectory, avec une
-    ''' fenêtre de progression que l'utilisateur peut annuler.
+    ''' Télécharge la mise à jour du dossier Updates du serveur dans ClientUpdateDirectory, sans fenêtre
+    ''' de progression (celle de Mono, MyProgressDialog, lève une exception dans son constructeur).
     ''' </summary>
     Public Sub StartUpdateTransfer(ByVal fileName As String)
         Dim dest As String = IO.Path.Combine(ClientUpdateDirectory, fileName)
@@ -75,7 +75,7 @@ Public Class cTransferMgr
         _transferCanceled = False
         Try
             IO.Directory.CreateDirectory(ClientUpdateDirectory)
-            My.Computer.Network.DownloadFile(baseUrl & "Updates/" & fileName, dest, "", "", True, 100000, True, FileIO.UICancelOption.DoNothing)
+            My.Computer.Network.DownloadFile(baseUrl & "Updates/" & fileName, dest, "", "", False, 100000, True)
             _transferCanceled = Not IO.File.Exists(dest)
         Catch ex As Exception
             tr.TraceMsg("Transfert de " & fileName & ": " & ex.Message, TraceLevel.Error)

@@ -187,6 +187,54 @@ Public Class CommunTests
         Assert.Equal(String.Format("{0}.{1}.{2}", v.Major, v.Minor, v.Build), CStr(Scalar("SELECT version FROM Poste WHERE id = @p0", id)))
     End Sub
 
+    ' J-011-6
+    <Fact>
+    Public Sub Update_BuildOnly_Oui_DownloadsFromTheSiteServer_BacksUpTheProgramAndStartsSlUpdate()
+        Dim v As Version = GetType(cUpdateMgr).Assembly.GetName().Version
+        slBase.defs.MyPoste = New cPoste With {.PosteId = CInt(Scalar("INSERT INTO Poste (description, reqVersion) VALUES ('TestMaj', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", String.Format("{0}.{1}.{2}", v.Major, v.Minor, v.Build + 1)))}
+        ' Le dossier Updates du serveur du site, servi sur le port 3454 comme par DalroNex ; slUpdate.exe est un programme .NET quelconque.
+        Dim site As String = IO.Path.Combine(IO.Path.GetTempPath(), "majsite"), zip As String = IO.Path.Combine(site, "DetailMinor.zip"), app As String = Application.StartupPath
+        IO.Directory.CreateDirectory(site)
+        IO.File.Copy(IO.Path.Combine(app, "tools", "TeamViewer.exe"), IO.Path.Combine(site, "slUpdate.exe"), True)
+        IO.File.Delete(zip)
+        Using z As New C1.C1Zip.C1ZipFile(zip, True)
+            z.Entries.Add(IO.Path.Combine(site, "slUpdate.exe"))
+        End Using
+        Dim root As New MiniHttpd.VirtualDirectory()
+        root.AddDirectory("Updates", site)
+        Dim web As New MiniHttpd.HttpWebServer(3454) With {.Root = root}
+        web.Start()
+        Dim openForms = CType(GetType(ReadOnlyCollectionBase).GetProperty("InnerList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Application.OpenForms), ArrayList)
+        Dim asked As New List(Of String), started As List(Of String) = Nothing, installed As Boolean
+        Try
+            Using f As New frmMainTest, guard As New Detail2Tests.frmExitGuard, opener = SlBaseTests.OnEachDialog(Sub(d)
+                                                                                                                    If Not TypeOf d Is frmMessageBox Then Return
+                                                                                                                    asked.Add(d.Text)
+                                                                                                                    d.AcceptButton.PerformClick()
+                                                                                                                End Sub)
+                ' La garde en tête des fenêtres : Application.Exit s'arrête avant celles des autres tests.
+                openForms.Insert(0, guard)
+                Try
+                    started = DetailTests.Launched(Sub() installed = f.MiseAJour("127.0.0.1"))
+                Finally
+                    openForms.Remove(guard)
+                End Try
+            End Using
+            Assert.True(installed)
+            Assert.Equal({"Mise à jour"}, asked.ToArray)
+            Assert.Equal(IO.File.ReadAllBytes(zip), IO.File.ReadAllBytes(IO.Path.Combine(ClientUpdateDirectory, "DetailMinor.zip")))
+            Assert.True(IO.File.Exists(IO.Path.Combine(app, "Backup", "SyvozaslCommun.dll")))
+            Assert.Contains("slupdate.exe", started.Single())
+            Assert.Contains("DetailMinor.zip", started.Single())
+        Finally
+            web.Stop()
+            For Each d As String In {IO.Path.Combine(app, "Backup"), ClientUpdateDirectory, site}
+                If IO.Directory.Exists(d) Then IO.Directory.Delete(d, True)
+            Next
+            IO.File.Delete(IO.Path.Combine(app, "slupdate.exe"))
+        End Try
+    End Sub
+
     ' J-011-7
     <Fact>
     Public Sub TeamViewer_AnsweringNo_DownloadsNothing()
@@ -341,6 +389,12 @@ Public Class CommunTests
         Public Sub Bloques()
             InitListMagBloques()
         End Sub
+        ''' <summary>Comme au démarrage de Détail : transferts avec le serveur du site server, puis la mise à jour proposée.</summary>
+        Public Function MiseAJour(ByVal server As String) As Boolean
+            myTransferMgr = New cTransferMgr(server, "")
+            MiseAJour = CheckForUpdate()
+            myTransferMgr.StopMessageTimer()
+        End Function
         Public ReadOnly Property StatusTexts As String()
             Get
                 Return {sbpConnection.Text, sbpLevel.Text}
