@@ -195,8 +195,7 @@ Public Module Utils
             ps.AddParam("toD", toD)
             ps.Exec()
         End Using
-        ' Stored period no longer that of ucDateRange: its next Store writes it again.
-        gLastStartDate = Date.MinValue
+        gTimeFilterStored = True
     End Sub
 
     ''' <summary>Numéro suivant du compteur de bons t du magasin idSrc (table NumBons).</summary>

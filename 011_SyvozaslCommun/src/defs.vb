@@ -75,6 +75,8 @@ Public Module defs
     Public gGlobalOptions As cGlobalOptions
     Public gLastStartDate As DateTime = Now
     Public gLastEndDate As DateTime = Now
+    ''' <summary>La période enregistrée est une plage horaire (SaveTimeFilter) : le prochain ucDateRange.Store réenregistre la sienne.</summary>
+    Public gTimeFilterStored As Boolean
 
     Public gPrixReventeMgr As cPrixReventeMgr
 

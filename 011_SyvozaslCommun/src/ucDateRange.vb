@@ -186,9 +186,10 @@ Public Class ucDateRange
 	End Sub
 	'Stockage de la période dans la base de données
     Public Sub Store()
-        ' The database is written only when the dates differ from the last stored ones. If Exec
-        ' throws, the exception propagates and the stored values keep their old dates.
-        If (gLastStartDate <> CDate(dtpDu.Value)) OrElse (gLastEndDate <> CDate(dtpAu.Value)) Then
+        ' The database is written only when the dates differ from the last stored ones, or when
+        ' SaveTimeFilter stored an hour window since. If Exec throws, the exception propagates and
+        ' the stored values keep their old dates.
+        If (gLastStartDate <> CDate(dtpDu.Value)) OrElse (gLastEndDate <> CDate(dtpAu.Value)) OrElse gTimeFilterStored Then
             Using ps As New cProcExec("SetDateFilter")
                 ps.AddParam("uid", gDBConfigMgr.userId)
                 ps.AddParam("fromD", CDate(dtpDu.Value).ToShortDateString)
@@ -198,6 +199,7 @@ Public Class ucDateRange
             End Using
             gLastStartDate = CDate(dtpDu.Value)
             gLastEndDate = CDate(dtpAu.Value)
+            gTimeFilterStored = False
         End If
     End Sub
     'Initialisation du stockage de la période dans la base de données
