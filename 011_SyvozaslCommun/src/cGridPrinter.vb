@@ -176,6 +176,10 @@ Public Class cGridPrinter
 
     ''' <summary>Imprime le document (copies exemplaires) ou l'affiche en aperçu.</summary>
     Public Sub LaunchPrintDoc(ByVal title As String, ByVal preview As Boolean, ByVal copies As Integer)
+        If Not preview AndAlso Not HasPrinterInstalled() Then
+            slBase.SyvozaMessage.Show("Aucune imprimante n'est installée.", "Impression")
+            Return
+        End If
         Using doc As New PrintDocument
             doc.DocumentName = title
             doc.DefaultPageSettings.Landscape = Landscape
