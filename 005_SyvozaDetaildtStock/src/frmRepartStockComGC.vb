@@ -64,6 +64,7 @@ Public Class frmRepartStockComGC
     Public Overloads Function ShowDialog(Optional ByVal clientMode As Boolean = False) As System.Windows.Forms.DialogResult
         SetIcon(My.Resources.Stock_Com_16)
         ElemSelectorType = FilterTableType.DestProd
+        UcProdFilter1.Init(False)
         Return MyBase.ShowDialog()
     End Function
 
