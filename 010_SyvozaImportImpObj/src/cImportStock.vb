@@ -393,6 +393,7 @@ Public Class cImportStock
                 theExec.Exec()
                 If theExec.IntParamValue("cnt") = 0 Then addedRecords += 1 Else changedRecords += 1
 
+                currentRecordNumber += 1
                 If (importMgr.stopNow = True) Then Exit Do
                 Thread.Sleep(0)
             Loop
