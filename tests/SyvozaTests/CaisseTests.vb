@@ -386,6 +386,39 @@ Public Class CaisseTests
         Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
     End Sub
 
+    ' J-002-56 : après un réassort filtré par heures, la validation des caisses s'ouvre sur la période d'avant et sa recherche y trouve la caisse d'hier (hors de la plage horaire).
+    <Fact>
+    Public Sub Reassort_ByHours_NextWindowKeepsThePeriod()
+        Dim s0 As Date = gLastStartDate, e0 As Date = gLastEndDate, opened As String = Nothing, ids As New List(Of Integer)
+        Dim idCaisse As Integer = NewCaisse(Today.AddDays(-1), True, 40)
+        gLastStartDate = Today.AddDays(-1) : gLastEndDate = Today
+        Try
+            Using dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
+                    If TypeOf dlg Is Syvoza.Detail.frmReassort Then
+                        Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
+                        range.StartDate(Today) : range.EndDate(Today)
+                        SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = True
+                    ElseIf TypeOf dlg Is Syvoza.Detail.frmCaisseValidStats Then
+                        Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "ucDateSel")
+                        opened = range.StartDateStr & "-" & range.EndDateStr
+                    Else
+                        Return
+                    End If
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    If opened IsNot Nothing Then ids.AddRange(Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(r) IsNumeric(g(r, 5))).Select(Function(r) CInt(g(r, 5))))
+                    SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+                End Sub)
+                ClickRibbon("cmd_CaisseReassort")
+                ClickRibbon("cmd_CsValidMultiMag")
+            End Using
+        Finally
+            gLastStartDate = s0 : gLastEndDate = e0
+        End Try
+        Assert.Equal(Today.AddDays(-1).ToShortDateString & "-" & Today.ToShortDateString, opened)
+        Assert.Contains(idCaisse, ids)
+    End Sub
+
     ' J-002-56 : deux magasins, trois ventes d'une catégorie (un article dans les deux) : le graphique la compte entière (2 + 4 + 3), et la rétrocession refuse le second destinataire comme expéditeur.
     <Fact>
     Public Sub Reassort_TwoShops_WalksEveryGroup()

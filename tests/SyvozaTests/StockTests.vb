@@ -798,6 +798,40 @@ Public Class StockTests
         Assert.StartsWith(n1 & " : 0,14", points(1))
     End Sub
 
+    ''' <summary>J-005-15 : répartition des commandes clients filtrée sur un fournisseur : le filtre produit liste fournisseurs et modèles, la grille ne compte que ses articles.</summary>
+    <Fact>
+    Public Sub StockCom_RepartitionClients_FiltreProduit()
+        Dim f1 As Integer = NewFournMag(1), f2 As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), cli As Integer = NewFournMag(3), mod1 As Integer, mod2 As Integer
+        NewCommande(cli, dep, NewModel(f1, mod1, 0, dep), 1, 1)
+        NewCommande(cli, dep, NewModel(f2, mod2, 0, dep), 3, 3)
+        Dim noms() As String = {f1, f2, cli}.Select(Function(id) CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", id))).ToArray()
+        Dim oldDepot As Integer = gGlobalOptions.IdDepot
+        gGlobalOptions.IdDepot = dep
+        gCliMagSelector = New cCliMagSel
+        Dim fourns, mods As String(), row As String = Nothing
+        Try
+            SelectMags(dep)
+            Using frm As New frmRepartStockComGC
+                Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                           Dim cbs = Ctl(Of Control)(f, "UcProdFilter1").Controls.OfType(Of ComboBox)().ToArray()
+                           Dim items = Function(cb As ComboBox) cb.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
+                           fourns = items(cbs(0))
+                           cbs(0).SelectedIndex = Array.IndexOf(fourns, noms(0))
+                           mods = items(cbs(3))
+                           Click(f, "btSearch")
+                           Dim g As C1FlexGrid = Grid(f)
+                           row = String.Join("|", Rows(g, 1, noms(2)).Select(Function(r) g(r, 2)))
+                          End Sub)
+            End Using
+        Finally
+            gGlobalOptions.IdDepot = oldDepot
+        End Try
+        Assert.Contains(noms(1), fourns)
+        Assert.Equal({"(tous)", CStr(Sql("SELECT nom FROM Model WHERE id = @p0", mod1))}, mods)
+        ' 2 articles commandés 1 fois chez f1 ; les 2 × 3 de f2 sont filtrés.
+        Assert.Equal("2", row)
+    End Sub
+
     ''' <summary>J-005-19 : impression des seuils d'un modèle depuis leur détail couleur × taille.</summary>
     <Fact>
     Public Sub Seuils_ConsultationDuModele_Impression()
