@@ -11,12 +11,18 @@ Public Class DialogLayoutTests
     Private ReadOnly savedMagSel As cMagSel = gMagSelector
     Private ReadOnly savedRights As cAccessRightsMgr = slBase.defs.gAccessRights
     Private ReadOnly savedGlobal As cGlobalOptions = gGlobalOptions
+    ' Positions des fenêtres : chaque vérification agrandit la fenêtre, qui garde cette taille à sa fermeture ; d'une
+    ' exécution à l'autre elle s'ouvrirait plus grande. Le test part d'un poste neuf et rend ensuite le fichier.
+    Private ReadOnly optFile As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Syvoza", "DialogOptions.xml")
+    Private ReadOnly savedOpts As Byte() = If(IO.File.Exists(optFile), IO.File.ReadAllBytes(optFile), Nothing)
 
     Public Sub New()
         Connect()
         slBase.defs.MyPoste = New cPoste With {.DispPrintPrev = True}
         gMagSelector = New cMagSel
         gGlobalOptions = New cGlobalOptions
+        IO.File.Delete(optFile)
+        gDialogOptMgr.LoadOptions()
         Dim ar As New cAccessRightsMgr
         ar.ChangePassword(AccessLevel.admin, "adm")
         ar.SetAccess(AccessLevel.admin, UserAccess.Write Or UserAccess.Administration Or UserAccess.acAnyAdmin, True)
@@ -29,6 +35,8 @@ Public Class DialogLayoutTests
         gMagSelector = savedMagSel
         slBase.defs.gAccessRights = savedRights
         gGlobalOptions = savedGlobal
+        If savedOpts Is Nothing Then IO.File.Delete(optFile) Else IO.File.WriteAllBytes(optFile, savedOpts)
+        gDialogOptMgr.LoadOptions()
         slConnect.defs.gTxMgr.Disconnect()
     End Sub
 
