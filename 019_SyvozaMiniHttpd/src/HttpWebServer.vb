@@ -5,11 +5,13 @@ Imports System.Threading
 
 ''' <summary>
 ''' Petit serveur HTTP de fichiers (GET et HEAD) sur un TcpListener, à l'écoute sur toutes les
-''' adresses locales. Une connexion par requête ; les événements arrivent sur le thread du client.
+''' adresses locales. Une connexion par requête ; ses événements et son journal passent au thread qui a démarré le
+''' serveur (celui de la fenêtre : Mono ne permet pas d'en changer les contrôles depuis un autre thread).
 ''' </summary>
 Public Class HttpWebServer
     Private ReadOnly port As Integer
     Private listener As TcpListener
+    Private context As SynchronizationContext
 
     Public Property LogConnections As Boolean
     Public Property LogRequests As Boolean
@@ -38,6 +40,7 @@ Public Class HttpWebServer
         l.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         l.Start()
         listener = l
+        context = SynchronizationContext.Current
         Dim t As New Thread(Sub() AcceptLoop(l))
         t.IsBackground = True
         t.Start()
@@ -68,8 +71,8 @@ Public Class HttpWebServer
 
     Private Sub Serve(ByVal tc As TcpClient)
         Dim client As New HttpClient(tc)
-        If LogConnections Then WriteLog("Connexion de " & client.RemoteAddress)
-        RaiseEvent ClientConnected(Me, New ClientEventArgs(client))
+        If LogConnections Then OnStarter(context, Log, Sub() WriteLog("Connexion de " & client.RemoteAddress))
+        OnStarter(context, ClientConnectedEvent, Sub() RaiseEvent ClientConnected(Me, New ClientEventArgs(client)))
         Try
             Using tc
                 Dim ns As NetworkStream = tc.GetStream()
@@ -84,23 +87,33 @@ Public Class HttpWebServer
                 End While
                 If parts.Length >= 2 Then
                     Dim req As New HttpRequest(client, parts(0).ToUpperInvariant(), New Uri("http://" & host & parts(1)))
-                    RaiseEvent RequestReceived(Me, New RequestEventArgs(req))
-                    req.Response.Send(ns, Root)
-                    If LogRequests Then WriteLog(String.Format("{0} {1} {2} {3}", client.RemoteAddress, req.Method, UrlEncoding.Decode(req.Uri.PathAndQuery), req.Response.ResponseCode))
+                    OnStarter(context, RequestReceivedEvent, Sub() RaiseEvent RequestReceived(Me, New RequestEventArgs(req)))
+                    ' Les gestionnaires de la réponse ne viennent que de ceux de RequestReceived.
+                    req.Response.Send(ns, Root, context, RequestReceivedEvent)
+                    If LogRequests Then OnStarter(context, Log, Sub() WriteLog(String.Format("{0} {1} {2} {3}", client.RemoteAddress, req.Method, UrlEncoding.Decode(req.Uri.PathAndQuery), req.Response.ResponseCode)))
                 End If
             End Using
         Catch ex As IOException
         Catch ex As SocketException
         Catch ex As ObjectDisposedException
         End Try
-        If LogConnections Then WriteLog("Déconnexion de " & client.RemoteAddress)
-        RaiseEvent ClientDisconnected(Me, New ClientEventArgs(client))
+        If LogConnections Then OnStarter(context, Log, Sub() WriteLog("Déconnexion de " & client.RemoteAddress))
+        OnStarter(context, ClientDisconnectedEvent, Sub() RaiseEvent ClientDisconnected(Me, New ClientEventArgs(client)))
     End Sub
 
     Private Sub WriteLog(ByVal s As String)
         SyncLock Me
             Log.WriteLine(String.Format("{0:dd/MM/yy HH:mm:ss}: {1}", DateTime.Now, s))
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Lance raise sur le thread du contexte de Start sans l'attendre, quand quelqu'un écoute (listener) : les appels
+    ''' d'une connexion y passent dans leur ordre et le serveur ne bloque jamais sur une fenêtre occupée ou qui
+    ''' l'attend. Tout de suite sans contexte ou sans personne à l'écoute.
+    ''' </summary>
+    Friend Shared Sub OnStarter(ByVal context As SynchronizationContext, ByVal listener As Object, ByVal raise As Action)
+        If context Is Nothing OrElse listener Is Nothing Then raise() Else context.Post(Sub(o) raise(), Nothing)
     End Sub
 End Class
 
@@ -164,7 +177,7 @@ Public Class HttpResponse
         Me.Request = request
     End Sub
 
-    Friend Sub Send(ByVal ns As Stream, ByVal root As VirtualDirectory)
+    Friend Sub Send(ByVal ns As Stream, ByVal root As VirtualDirectory, ByVal context As SynchronizationContext, ByVal listener As Object)
         Dim file As String = Nothing
         If Request.Method <> "GET" AndAlso Request.Method <> "HEAD" Then
             ResponseCode = "405"
@@ -179,7 +192,7 @@ Public Class HttpResponse
                                                ResponseCode, StatusCodes.GetDescription(ResponseCode), If(file Is Nothing, "text/plain; charset=utf-8", "application/octet-stream"), len)
             Dim hb() As Byte = Text.Encoding.ASCII.GetBytes(head)
             ns.Write(hb, 0, hb.Length)
-            RaiseEvent SendingResponse(Me, New ResponseEventArgs(Request.Client, Me, len))
+            HttpWebServer.OnStarter(context, listener, Sub() RaiseEvent SendingResponse(Me, New ResponseEventArgs(Request.Client, Me, len)))
             If Request.Method <> "HEAD" Then
                 Dim buf(65535) As Byte
                 Dim n As Integer = body.Read(buf, 0, buf.Length)
@@ -190,7 +203,7 @@ Public Class HttpResponse
                 End While
             End If
             ns.Flush()
-            RaiseEvent SentResponse(Me, New ResponseEventArgs(Request.Client, Me, len))
+            HttpWebServer.OnStarter(context, listener, Sub() RaiseEvent SentResponse(Me, New ResponseEventArgs(Request.Client, Me, len)))
         End Using
     End Sub
 End Class

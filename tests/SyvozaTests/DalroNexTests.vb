@@ -416,4 +416,24 @@ Public Class DalroNexTests
             Environment.SetEnvironmentVariable("DETAIL2DOWNLOADURL", Nothing)
         End Try
     End Sub
+
+    ' Issue 52 : Mono plante quand la liste des clients change hors du thread de la fenêtre ; le serveur passe les
+    ' événements d'un client à la fenêtre sur son thread, dans leur ordre.
+    <Fact>
+    Public Sub HttpServer_RaisesClientEventsOnTheWindowThread()
+        f = New frmDalroNex()
+        File.WriteAllText(Path.Combine(dir, "Images", "a.txt"), "a")
+        Dim server As MiniHttpd.HttpWebServer = CType(Member(f, "server"), MiniHttpd.HttpWebServer)
+        Dim lst As ListView = SlBaseTests.Ctl(Of ListView)(f, "lstTransfer"), window As Threading.Thread = Threading.Thread.CurrentThread
+        Dim seen As New List(Of String)
+        Dim note As Action(Of String) = Sub(name) seen.Add(name & If(Threading.Thread.CurrentThread Is window, " ", " hors fenêtre ") & lst.Items.Count)
+        AddHandler server.ClientConnected, Sub(s, e) note("connexion")
+        AddHandler server.RequestReceived, Sub(s, e) note("requête")
+        AddHandler server.ClientDisconnected, Sub(s, e) note("déconnexion")
+        Using wc As New WebClient()
+            Assert.Equal("a", wc.DownloadString("http://127.0.0.1:3454/Images/a.txt"))
+        End Using
+        WaitFor(Function() seen.Count = 3)
+        Assert.Equal({"connexion 1", "requête 1", "déconnexion 0"}, seen.ToArray())
+    End Sub
 End Class
