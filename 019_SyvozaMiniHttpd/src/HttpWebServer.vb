@@ -108,12 +108,13 @@ Public Class HttpWebServer
     End Sub
 
     ''' <summary>
-    ''' Lance raise sur le thread du contexte de Start sans l'attendre, quand quelqu'un écoute (listener) : les appels
-    ''' d'une connexion y passent dans leur ordre et le serveur ne bloque jamais sur une fenêtre occupée ou qui
-    ''' l'attend. Tout de suite sans contexte ou sans personne à l'écoute.
+    ''' Lance raise sur le thread du contexte de Start et l'attend, quand quelqu'un écoute (listener) : les appels d'une
+    ''' connexion y passent un à un dans leur ordre (sous Mono, des Post se doublent). Stop n'attend aucune connexion :
+    ''' la fenêtre qui arrête le serveur ne se bloque pas ; un client sur son propre thread l'attendrait sans fin.
+    ''' Tout de suite sans contexte ou sans personne à l'écoute.
     ''' </summary>
     Friend Shared Sub OnStarter(ByVal context As SynchronizationContext, ByVal listener As Object, ByVal raise As Action)
-        If context Is Nothing OrElse listener Is Nothing Then raise() Else context.Post(Sub(o) raise(), Nothing)
+        If context Is Nothing OrElse listener Is Nothing Then raise() Else context.Send(Sub(o) raise(), Nothing)
     End Sub
 End Class
 

@@ -63,6 +63,17 @@ Public Class DalroNexTests
         Assert.True(cond())
     End Sub
 
+    ''' <summary>Fichier lu par un client d'un autre thread : le serveur attend la fenêtre à chaque événement, elle reste à l'écoute.</summary>
+    Private Shared Function Download(ByVal url As String) As String
+        Dim t = Threading.Tasks.Task.Run(Function()
+                                             Using wc As New WebClient()
+                                                 Return wc.DownloadString(url)
+                                             End Using
+                                         End Function)
+        WaitFor(Function() t.IsCompleted)
+        Return t.GetAwaiter().GetResult()
+    End Function
+
     Private Sub WaitBackup()
         Dim bck As cBackup = CType(Member(f, "bck"), cBackup)
         WaitFor(Function() Not bck.IsBackingUp)
@@ -126,12 +137,10 @@ Public Class DalroNexTests
         File.WriteAllText(Path.Combine(dir, "Images", "photo.jpg"), "image 42")
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Updates"))
         File.WriteAllText(Path.Combine(Application.StartupPath, "Updates", "dalronex-test.txt"), "maj")
-        Using wc As New WebClient()
-            Assert.Equal("image 42", wc.DownloadString("http://127.0.0.1:3454/Images/photo.jpg"))
-            Assert.Equal("maj", wc.DownloadString("http://127.0.0.1:3454/Updates/dalronex-test.txt"))
-            Dim ex As WebException = Assert.Throws(Of WebException)(Function() wc.DownloadString("http://127.0.0.1:3454/Images/absente.jpg"))
-            Assert.Equal(HttpStatusCode.NotFound, CType(ex.Response, HttpWebResponse).StatusCode)
-        End Using
+        Assert.Equal("image 42", Download("http://127.0.0.1:3454/Images/photo.jpg"))
+        Assert.Equal("maj", Download("http://127.0.0.1:3454/Updates/dalronex-test.txt"))
+        Dim ex As WebException = Assert.Throws(Of WebException)(Function() Download("http://127.0.0.1:3454/Images/absente.jpg"))
+        Assert.Equal(HttpStatusCode.NotFound, CType(ex.Response, HttpWebResponse).StatusCode)
         File.Delete(Path.Combine(Application.StartupPath, "Updates", "dalronex-test.txt"))
         Assert.Contains("Répertoire des images : " & dir & "/Images", Log("txtTransferOutput"))
     End Sub
@@ -154,8 +163,11 @@ Public Class DalroNexTests
             Assert.Equal("/Images/gros.bin", lst.Items(0).SubItems(1).Text)
             Assert.Equal("OK", lst.Items(0).SubItems(2).Text)
             Assert.Contains("32.00 MB", lst.Items(0).SubItems(3).Text)
-            While tc.GetStream().Read(buf, 0, buf.Length) > 0
-            End While
+            Dim rest = Threading.Tasks.Task.Run(Sub()
+                                                    While tc.GetStream().Read(buf, 0, buf.Length) > 0
+                                                    End While
+                                                End Sub)
+            WaitFor(Function() rest.IsCompleted)
         End Using
         WaitFor(Function() lst.Items.Count = 0)
     End Sub
@@ -388,11 +400,9 @@ Public Class DalroNexTests
         Press("mnuTrayStop_Click")
         Assert.True(f.ContextMenuStrip.Items("mnuTrayStart").Enabled)
         Assert.False(f.ContextMenuStrip.Items("mnuTrayStop").Enabled)
-        Using wc As New WebClient()
-            Assert.Throws(Of WebException)(Function() wc.DownloadString("http://127.0.0.1:3454/Images/a.txt"))
-            Press("mnuTrayStart_Click")
-            Assert.Equal("a", wc.DownloadString("http://127.0.0.1:3454/Images/a.txt"))
-        End Using
+        Assert.Throws(Of WebException)(Function() Download("http://127.0.0.1:3454/Images/a.txt"))
+        Press("mnuTrayStart_Click")
+        Assert.Equal("a", Download("http://127.0.0.1:3454/Images/a.txt"))
         Assert.False(f.ContextMenuStrip.Items("mnuTrayStart").Enabled)
     End Sub
 
@@ -430,9 +440,7 @@ Public Class DalroNexTests
         AddHandler server.ClientConnected, Sub(s, e) note("connexion")
         AddHandler server.RequestReceived, Sub(s, e) note("requête")
         AddHandler server.ClientDisconnected, Sub(s, e) note("déconnexion")
-        Using wc As New WebClient()
-            Assert.Equal("a", wc.DownloadString("http://127.0.0.1:3454/Images/a.txt"))
-        End Using
+        Assert.Equal("a", Download("http://127.0.0.1:3454/Images/a.txt"))
         WaitFor(Function() seen.Count = 3)
         Assert.Equal({"connexion 1", "requête 1", "déconnexion 0"}, seen.ToArray())
     End Sub
