@@ -218,10 +218,8 @@ Public Class BaseGridTests
         Next
     End Sub
 
-    ''' <summary>J-001-19 : Postes et magasins : les boutons suivent la ligne cliquée (poste détail, puis caisse et son magasin).</summary>
-    <Fact>
-    Public Sub Postes_LesBoutonsSuiventLaLigneCliquee()
-        ' Base neuve : la licence DEMO (une caisse) n'ouvre la fenêtre que sans magasin.
+    ''' <summary>act sur une base neuve PostesTest, session Admin, que la licence DEMO (une caisse) laisse ouvrir Postes et magasins (sans magasin).</summary>
+    Friend Shared Sub OnFreshDemoBase(ByVal act As Action)
         Using p As Process = Process.Start(New ProcessStartInfo("bash", "../db/create-testdb PostesTest") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             p.StandardOutput.ReadToEnd()
             p.WaitForExit()
@@ -233,20 +231,28 @@ Public Class BaseGridTests
         Assert.True(gTxMgr.Login("Admin"))
         Dim savedLic As String = adminOpt.licenseString, savedMgr As cLicMgr = licenseMgr
         adminOpt.licenseString = "DEMO" : licenseMgr = New cLicMgr
-        Dim states As New List(Of String)
         Try
-            Using frm As New frmPostes
-                Run(AddressOf frm.ShowDialog, frm, Sub(f)
-                        Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
-                        For Each mag As String In {"", "DEMO_CAISSE"}
-                            ClickCell(g, Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(r) CStr(g(r, frmPostes.coldef.nomMag)) = mag), frmPostes.coldef.nom)
-                            states.Add(String.Join(",", {"btEditMag", "btDeleteMag", "btAddCaisse", "btDelCaisse", "btDelDetail"}.Where(Function(b) SlBaseTests.Ctl(Of Button)(f, b).Enabled)))
-                        Next
-                    End Sub)
-            End Using
+            act()
         Finally
             adminOpt.licenseString = savedLic : licenseMgr = savedMgr
         End Try
+    End Sub
+
+    ''' <summary>J-001-19 : Postes et magasins : les boutons suivent la ligne cliquée (poste détail, puis caisse et son magasin).</summary>
+    <Fact>
+    Public Sub Postes_LesBoutonsSuiventLaLigneCliquee()
+        Dim states As New List(Of String)
+        OnFreshDemoBase(Sub()
+                            Using frm As New frmPostes
+                                Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                                        Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
+                                        For Each mag As String In {"", "DEMO_CAISSE"}
+                                            ClickCell(g, Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(r) CStr(g(r, frmPostes.coldef.nomMag)) = mag), frmPostes.coldef.nom)
+                                            states.Add(String.Join(",", {"btEditMag", "btDeleteMag", "btAddCaisse", "btDelCaisse", "btDelDetail"}.Where(Function(b) SlBaseTests.Ctl(Of Button)(f, b).Enabled)))
+                                        Next
+                                    End Sub)
+                            End Using
+                        End Sub)
         Assert.Equal(New String() {"btDelDetail", "btEditMag,btDeleteMag,btAddCaisse,btDelCaisse"}, states.ToArray())
     End Sub
 End Class

@@ -223,21 +223,7 @@ Public Class DialogLayoutTests
         slBase.defs.MyPoste = New cPoste With {.PosteId = 1, .IsDistant = True}
         bad.AddRange(Opened(Of frmOptions)(Function(f) f.ShowDialog()))
         ' Postes et magasins d'Admin, sur une base neuve que la licence DEMO (une caisse) ouvre.
-        Using p As Process = Process.Start(New ProcessStartInfo("bash", "../db/create-testdb PostesTest") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-        End Using
-        slConnect.defs.gTxMgr.Disconnect()
-        slConnect.defs.commandLineDatabaseName = "PostesTest"
-        slConnect.defs.gDBConfigMgr.LoadOptions()
-        Assert.True(slConnect.defs.gTxMgr.Login("Admin"))
-        Dim savedLic As String = Admin.adminOpt.licenseString, savedMgr As Admin.cLicMgr = Admin.licenseMgr
-        Admin.adminOpt.licenseString = "DEMO" : Admin.licenseMgr = New Admin.cLicMgr
-        Try
-            bad.AddRange(Opened(Of Admin.frmPostes)(Function(f) f.ShowDialog()))
-        Finally
-            Admin.adminOpt.licenseString = savedLic : Admin.licenseMgr = savedMgr
-        End Try
+        BaseGridTests.OnFreshDemoBase(Sub() bad.AddRange(Opened(Of Admin.frmPostes)(Function(f) f.ShowDialog())))
         Assert.True(bad.Count = 0, String.Join(vbLf, bad))
     End Sub
 End Class
