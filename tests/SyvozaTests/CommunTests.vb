@@ -173,24 +173,27 @@ Public Class CommunTests
 
     ' J-011-6
     <Theory>
-    <InlineData("0.0.7", True, True)>
-    <InlineData("1.2.0", True, False)>
+    <InlineData("{0}.{1}.7", True, True)>
+    <InlineData("{0}.{2}.0", True, False)>
     <InlineData(Nothing, False, True)>
     Public Sub UpdateMgr_ComparesVersionsFromDatabase(ByVal req As String, ByVal hasUpdate As Boolean, ByVal buildOnly As Boolean)
+        ' la version du programme lancé, lue comme My.Application.Info : l'assemblage d'entrée, sinon slCommun
+        Dim v As Version = If(Reflection.Assembly.GetEntryAssembly(), GetType(cUpdateMgr).Assembly).GetName().Version
+        If req IsNot Nothing Then req = String.Format(req, v.Major, v.Minor, v.Minor + 1)
         Dim id As Integer = CInt(Scalar("INSERT INTO Poste (description, reqVersion) VALUES ('TestMaj', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", If(CObj(req), DBNull.Value)))
         slBase.defs.MyPoste = New cPoste With {.PosteId = id}
         Using u As New cUpdateMgr(Nothing, Nothing)
             Assert.Equal(hasUpdate, u.HasUpdate)
             Assert.Equal(buildOnly, u.IsBuildUpdate)
         End Using
-        Dim v As Version = GetType(cUpdateMgr).Assembly.GetName().Version
         Assert.Equal(String.Format("{0}.{1}.{2}", v.Major, v.Minor, v.Build), CStr(Scalar("SELECT version FROM Poste WHERE id = @p0", id)))
     End Sub
 
     ' J-011-6
     <Fact>
     Public Sub Update_BuildOnly_Oui_DownloadsFromTheSiteServer_BacksUpTheProgramAndStartsSlUpdate()
-        Dim v As Version = GetType(cUpdateMgr).Assembly.GetName().Version
+        ' la version du programme lancé, lue comme My.Application.Info : l'assemblage d'entrée, sinon slCommun
+        Dim v As Version = If(Reflection.Assembly.GetEntryAssembly(), GetType(cUpdateMgr).Assembly).GetName().Version
         slBase.defs.MyPoste = New cPoste With {.PosteId = CInt(Scalar("INSERT INTO Poste (description, reqVersion) VALUES ('TestMaj', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", String.Format("{0}.{1}.{2}", v.Major, v.Minor, v.Build + 1)))}
         ' Le dossier Updates du serveur du site, servi sur le port 3454 comme par DalroNex ; slUpdate.exe est un programme .NET quelconque.
         Dim site As String = IO.Path.Combine(IO.Path.GetTempPath(), "majsite"), zip As String = IO.Path.Combine(site, "DetailMinor.zip"), app As String = Application.StartupPath
