@@ -886,6 +886,7 @@ Partial Public Class frmPostes
                     dvPoste.Item(row).Item("distant") = fgResult.Item(i, coldef.distant)
                     dvPoste.Item(row).Item("assigned") = fgResult.Item(i, coldef.utilisé)
                 Next
+                dvPoste.Sort = "description"
                 BindingContext(dvPoste).EndCurrentEdit()
 
                 tr.TraceMsg("sauvegarde en base des postes", TraceLevel.Verbose)

@@ -10,6 +10,7 @@ Public Class frmRechBC
 
     Public Sub New()
         Name = "frmRechBC"
+        gbFilter.Controls.Add(Label1)
         colList = New cGridColDesc() {New cGridColDesc("", cGridColDesc.gridColType.Bool, COL_EDITABLE), New cGridColDesc("id", cGridColDesc.gridColType.Hidden, COL_HIDDEN),
             New cGridColDesc("Numéro"), New cGridColDesc("Date", cGridColDesc.gridColType.Date), New cGridColDesc("Fournisseur"), New cGridColDesc("Magasin"),
             New cGridColDesc("Qté cdée", cGridColDesc.gridColType.Int, COL_TOTAL), New cGridColDesc("Qté reste", cGridColDesc.gridColType.Int, COL_TOTAL),

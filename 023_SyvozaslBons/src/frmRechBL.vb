@@ -7,7 +7,7 @@ Public Class frmRechBL
 
     Public Sub New()
         Name = "frmRechBL"
-        gbFilter.Controls.Add(chkAvecFact)
+        gbFilter.Controls.AddRange(New Control() {Label1, chkAvecFact})
         colList = New cGridColDesc() {New cGridColDesc("", cGridColDesc.gridColType.Bool, COL_EDITABLE), New cGridColDesc("id", cGridColDesc.gridColType.Hidden, COL_HIDDEN),
             New cGridColDesc("Numéro"), New cGridColDesc("Type"), New cGridColDesc("Date", cGridColDesc.gridColType.Date), New cGridColDesc("Fournisseur"), New cGridColDesc("Magasin"),
             New cGridColDesc("Qté", cGridColDesc.gridColType.Int, COL_TOTAL), New cGridColDesc("Montant", cGridColDesc.gridColType.Money, COL_TOTAL)}

@@ -16,7 +16,7 @@ Public Class frmRechBLInterne
         Name = "frmRechBLInterne"
         fournMagType = 2
         Label1.Text = "Destinataire"
-        gbFilter.Controls.AddRange(New Control() {chkAvecFact, lblPointage, cbPointe})
+        gbFilter.Controls.AddRange(New Control() {Label1, chkAvecFact, lblPointage, cbPointe})
         szDialog.Controls.Add(btCreaStock)
         cbPointe.DisplayMember = "Value"
         cbPointe.ValueMember = "ID"

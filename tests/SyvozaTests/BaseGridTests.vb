@@ -255,4 +255,30 @@ Public Class BaseGridTests
                         End Sub)
         Assert.Equal(New String() {"btDelDetail", "btEditMag,btDeleteMag,btAddCaisse,btDelCaisse"}, states.ToArray())
     End Sub
+
+    ''' <summary>Issue 61 : premier lancement sur une base qui a un magasin et aucun poste : sa caisse, créée et enregistrée, se renomme dans la même fenêtre et OK enregistre le nouveau nom.</summary>
+    <Fact>
+    Public Sub Postes_PremierLancement_RenommeLaCaisseCreee()
+        Dim names As Object = Nothing
+        OnFreshDemoBase(Sub()
+                            Sql("INSERT INTO FournMag (type, raison_sociale) VALUES (2, 'Lyon')")
+                            Assert.Equal(slSQL.cSQLServerMgr.SQLRetCodeEnum.SQLOK, serverMgr.SetServer(gDBConfigMgr.server, "Admin"))
+                            Using frm As New frmPostes
+                                Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                                        Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
+                                        ClickCell(g, Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(r) CStr(g(r, frmPostes.coldef.nomMag)) = "Lyon"), frmPostes.coldef.nom)
+                                        Click(f, "btRename")
+                                        Click(f, "btOK")
+                                    End Sub, Function(d)
+                                        If TypeOf d Is frmEnterName Then
+                                            SlBaseTests.Ctl(Of TextBox)(d, "tbName").Text = "Paris"
+                                            Click(d, "btOK")
+                                        End If
+                                        Return Not TypeOf d Is frmMessageBox
+                                    End Function)
+                            End Using
+                            names = Sql("SELECT m.raison_sociale + ' ' + p.description FROM Poste p JOIN FournMag m ON m.id = p.idMag")
+                        End Sub)
+        Assert.Equal("Paris Paris_1", names)
+    End Sub
 End Class

@@ -158,7 +158,7 @@ Public Class DialogLayoutTests
         End Using
     End Function
 
-    ' Issues 29 et 48 : détail d'une ligne de commande, graphique, purge, stats de caisse et les fenêtres de stock, factures, caisse et fiches tiennent dans leur fenêtre, chaque libellé à côté de son champ.
+    ' Issues 29, 48 et 61 : détail d'une ligne de commande, graphique, purge, stats de caisse et les fenêtres de stock, factures, caisse et fiches tiennent dans leur fenêtre, chaque libellé à côté de son champ.
     <Fact>
     Public Sub Dialogs_OpenWithEveryControlInsideTheirWindow()
         Dim gri As Integer = CInt(Sql("INSERT INTO Grille (nom) VALUES (@p0); SELECT CAST(SCOPE_IDENTITY() AS int)", Uniq("G")))
@@ -222,6 +222,15 @@ Public Class DialogLayoutTests
                                                            End Function))
         slBase.defs.MyPoste = New cPoste With {.PosteId = 1, .IsDistant = True}
         bad.AddRange(Opened(Of frmOptions)(Function(f) f.ShowDialog()))
+        ' Issue 61 : commandes, livraisons et bons internes, leur libellé au-dessus du choix Tous / liste ; Export comptable.
+        For Each rech As slBons.frmRechBon In New slBons.frmRechBon() {New slBons.frmRechBC, New slBons.frmRechBL, New slBons.frmRechBLInterne}
+            Using rech
+                Dim lbl As Control = SlBaseTests.Ctl(Of Label)(rech, "Label1"), choice As Control = SlBaseTests.Ctl(Of RadioButton)(rech, "rbAllFournMag")
+                If lbl.Parent IsNot choice.Parent OrElse lbl.Bottom > choice.Top Then bad.Add(rech.Name & ".Label1 loin du choix")
+                bad.AddRange(Outside(AddressOf rech.ShowDialog))
+            End Using
+        Next
+        bad.AddRange(Opened(Of Admin.frmExportComptable)(Function(f) f.ShowDialog()))
         ' Postes et magasins d'Admin, sur une base neuve que la licence DEMO (une caisse) ouvre.
         BaseGridTests.OnFreshDemoBase(Sub() bad.AddRange(Opened(Of Admin.frmPostes)(Function(f) f.ShowDialog())))
         Assert.True(bad.Count = 0, String.Join(vbLf, bad))
