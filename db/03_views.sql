@@ -295,11 +295,12 @@ SELECT idLigne, idCom, idArt, idMod, idCoul, couleur, idTail, taille, idLong, lo
 FROM LigneComInfo WHERE typeFourn NOT IN (1, 2)
 GO
 
--- Stock thresholds (StockMag.alarm1..3) with the quantities still on supplier and internal orders;
+-- Stock thresholds (StockMag.alarm1..3) with the quantities still on supplier and internal orders (period on the delivery date);
 -- searches: stores; pa: the stock value.
 CREATE VIEW RechSeuilCom2 AS
 SELECT lc.idArt, c.idMag, a.idFourn, a.idCat, a.idSCat, a.idMod, SUM(lc.quantiteRest) AS qteRest
 FROM LigneCom lc JOIN Commande c ON c.id = lc.idCom JOIN ArtInfo a ON a.idArt = lc.idArt
+JOIN DateFilter df ON df.uid = USER_ID() AND c.dateLiv >= df.fromD AND c.dateLiv < df.toD
 JOIN FournMag f ON f.id = c.idFourn WHERE f.type IN (1, 2)
 GROUP BY lc.idArt, c.idMag, a.idFourn, a.idCat, a.idSCat, a.idMod
 GO

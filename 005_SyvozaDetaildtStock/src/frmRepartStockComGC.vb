@@ -95,8 +95,8 @@ Public Class frmRepartStockComGC
             rowRes(colDef.qteCom) = CInt(rowRes(colDef.qteCom)) + CInt(r("qteCom"))
             rowRes(colDef.qteRest) = CInt(rowRes(colDef.qteRest)) + CInt(r("qteRest"))
             qteTot += CInt(r("qteCom"))
-            rowRes(colDef.montantCom) = CDbl(rowRes(colDef.montantCom)) + CInt(r("PACom"))
-            rowRes(colDef.montantRest) = CDbl(rowRes(colDef.montantRest)) + CInt(r("PARest"))
+            rowRes(colDef.montantCom) = CDbl(rowRes(colDef.montantCom)) + CDbl(r("PACom"))
+            rowRes(colDef.montantRest) = CDbl(rowRes(colDef.montantRest)) + CDbl(r("PARest"))
         Next
         ' Data rows start after the two fixed header rows.
         For i = MyBase.fixedRows To fgResult.Rows.Count - 1
@@ -249,6 +249,8 @@ Public Class frmRepartStockComGC
         Else
             e.Filter.Add(New C1.Data.FilterCondition(DSRepartStockComGC, Me.dvRepartStockComGC.TableViewName, ucDateSel.SearchInterval("dateCom")))
         End If
+        Dim dest As String = gCliMagSelector.BuildElemFilter("idMag")
+        If dest.Length Then e.Filter.Add(New C1.Data.FilterCondition(DSRepartStockComGC, Me.dvRepartStockComGC.TableViewName, dest))
         ' Results are always restricted to the current depot, whatever the other filters are.
         e.Filter.Add(New C1.Data.FilterCondition(DSRepartStockComGC, Me.dvRepartStockComGC.TableViewName, "idExp = " & gGlobalOptions.IdDepot))
     End Sub

@@ -195,6 +195,8 @@ Public Module Utils
             ps.AddParam("toD", toD)
             ps.Exec()
         End Using
+        gLastStartDate = fromD.Date
+        gLastEndDate = toD.Date
         gTimeFilterStored = True
     End Sub
 

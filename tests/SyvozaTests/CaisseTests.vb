@@ -386,11 +386,11 @@ Public Class CaisseTests
         Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
     End Sub
 
-    ' J-002-56 : après un réassort filtré par heures, la validation des caisses s'ouvre sur la période d'avant et sa recherche y trouve la caisse d'hier (hors de la plage horaire).
+    ' J-002-56 : après un réassort du jour filtré par heures, la validation des caisses s'ouvre sur ce jour et sa recherche y trouve la caisse de minuit (hors de la plage horaire).
     <Fact>
-    Public Sub Reassort_ByHours_NextWindowKeepsThePeriod()
+    Public Sub Reassort_ByHours_NextWindowOpensOnItsDay()
         Dim s0 As Date = gLastStartDate, e0 As Date = gLastEndDate, opened As String = Nothing, ids As New List(Of Integer)
-        Dim idCaisse As Integer = NewCaisse(Today.AddDays(-1), True, 40)
+        Dim idCaisse As Integer = NewCaisse(Today, True, 40)
         gLastStartDate = Today.AddDays(-1) : gLastEndDate = Today
         Try
             Using dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
@@ -398,6 +398,7 @@ Public Class CaisseTests
                         Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "UcDateRange1")
                         range.StartDate(Today) : range.EndDate(Today)
                         SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = True
+                        SlBaseTests.Ctl(Of DateTimePicker)(dlg, "dtFrom").Value = Today.AddHours(10)
                     ElseIf TypeOf dlg Is Syvoza.Detail.frmCaisseValidStats Then
                         Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "ucDateSel")
                         opened = range.StartDateStr & "-" & range.EndDateStr
@@ -415,7 +416,7 @@ Public Class CaisseTests
         Finally
             gLastStartDate = s0 : gLastEndDate = e0
         End Try
-        Assert.Equal(Today.AddDays(-1).ToShortDateString & "-" & Today.ToShortDateString, opened)
+        Assert.Equal(Today.ToShortDateString & "-" & Today.ToShortDateString, opened)
         Assert.Contains(idCaisse, ids)
     End Sub
 

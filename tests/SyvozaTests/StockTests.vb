@@ -709,6 +709,37 @@ Public Class StockTests
         Assert.Equal(2, gMagSelector.SelectedElemCount)
     End Sub
 
+    ''' <summary>J-005-20 : seuils avec le stock en commande sur une période de livraison : seule la commande livrable dans la période compte.</summary>
+    <Fact>
+    Public Sub Seuils_Verification_PeriodeDeLivraison()
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 1, m1)
+        Sql("UPDATE StockMag SET alarm1 = 4 WHERE idArt = @p0 AND idMag = @p1", arts(0), m1)
+        NewCommande(fourn, m1, {arts(0)}, 2, 2)
+        Sql("UPDATE Commande SET dateLiv = @p1 WHERE id = @p0", NewCommande(fourn, m1, {arts(0)}, 5, 5), Today.AddMonths(1))
+        SelectMags(m1)
+        Dim com As Object = Nothing
+        Using OnEach(Sub(f)
+                  If IsMessage(f) Then Return
+                  If TypeOf f Is frmSeuilSelectLevel Then
+                   Click(f, "btOK")
+                   Return
+                  ElseIf TypeOf f Is frmSeuilRech Then
+                   Ctl(Of CheckBox)(f, "chkStockCom").Checked = True
+                   Dim range = Ctl(Of ucDateRange)(f, "ucDateSel")
+                   range.StartDate(Today) : range.EndDate(Today)
+                   Click(f, "btSearch")
+                   com = Grid(f)(Rows(Grid(f), 1, CStr(arts(0)))(0), 11)
+                  End If
+                  f.Close()
+                 End Sub)
+            CaisseTests.ClickRibbon("cmd_StockSeuilVerif")
+        End Using
+        Assert.Null(uiError)
+        ' La ligne livrable dans un mois (5) est hors de la période.
+        Assert.Equal(2, CInt(com))
+    End Sub
+
     ''' <summary>Aperçu avant impression : ses pages sont rendues (nombre dans pages, titre dans titles) puis il est fermé, avec la boite « No printers are installed. » de Mono.</summary>
     Private Shared Function Preview(ByVal pages As List(Of Integer), Optional ByVal titles As List(Of String) = Nothing) As Func(Of Form, Boolean)
         Return Function(f)
@@ -830,6 +861,35 @@ Public Class StockTests
         Assert.Equal({"(tous)", CStr(Sql("SELECT nom FROM Model WHERE id = @p0", mod1))}, mods)
         ' 2 articles commandés 1 fois chez f1 ; les 2 × 3 de f2 sont filtrés.
         Assert.Equal("2", row)
+    End Sub
+
+    ''' <summary>J-005-14 : répartition des commandes clients sur le seul client coché dans « Destinataires », montant au centime (3 × 12,60 €).</summary>
+    <Fact>
+    Public Sub StockCom_RepartitionClients_Destinataires()
+        Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), c1 As Integer = NewFournMag(3), c2 As Integer = NewFournMag(3), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, dep)
+        Sql("UPDATE LigneCom SET prixAchat = 12.6 WHERE idCom = @p0", NewCommande(c1, dep, {arts(0)}, 3, 3))
+        NewCommande(c2, dep, arts, 1, 1)
+        gGlobalOptions.IdDepot = dep
+        gCliMagSelector = New cCliMagSel
+        Dim n() As String = {c1, c2}.Select(Function(id) CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", id))).ToArray(), found As String = Nothing
+        Using frm As New frmRepartStockComGC
+            Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                       Click(Ctl(Of Control)(f, "elemSel"), "btSelect")
+                       Click(f, "btSearch")
+                       Dim g As C1FlexGrid = Grid(f)
+                       found = CDbl(g(Rows(g, 1, n(0))(0), 6)) & "|" & Rows(g, 1, n(1)).Count
+                      End Sub, Function(d)
+                          If d.GetType.Name <> "frmChkList" Then Return False
+                          Dim lb As CheckedListBox = Ctl(Of CheckedListBox)(d, "lstItems")
+                          For k As Integer = 0 To lb.Items.Count - 1
+                           lb.SetItemChecked(k, CType(lb.Items(k), cListItem).ID = c1)
+                          Next
+                          Click(d, "btOK")
+                          Return True
+                         End Function)
+        End Using
+        Assert.Equal(37.8 & "|0", found)
     End Sub
 
     ''' <summary>J-005-19 : impression des seuils d'un modèle depuis leur détail couleur × taille.</summary>
