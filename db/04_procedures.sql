@@ -1,7 +1,8 @@
 -- Stored procedures (added with the tasks of the jobs that call them).
 
 -- Connection layer: version of each poste, read and set through cProcExec (011/cUpdateMgr on a
--- connection of its own, 001/frmVersion). opt = 1 when the administration requires another version.
+-- connection of its own, 001/frmVersion). opt = 1 would ask for the update whatever the versions; nothing sets it, so
+-- cUpdateMgr compares reqVersion with the running program's version (version may be an older program's).
 CREATE PROCEDURE SetPosteVersion @idPoste int, @version nvarchar(10)
 AS
 UPDATE Poste SET version = @version WHERE id = @idPoste
@@ -9,7 +10,7 @@ GO
 CREATE PROCEDURE GetPosteVersionInfo @idPoste int, @currentVersion nvarchar(10) OUTPUT, @reqVersion nvarchar(10) OUTPUT, @opt int OUTPUT
 AS
 SELECT @currentVersion = version, @reqVersion = reqVersion,
-       @opt = CASE WHEN reqVersion IS NOT NULL AND reqVersion <> ISNULL(version, '') THEN 1 ELSE 0 END
+       @opt = 0
 FROM Poste WHERE id = @idPoste
 GO
 

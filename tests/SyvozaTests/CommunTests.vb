@@ -176,10 +176,11 @@ Public Class CommunTests
     <InlineData("{0}.{1}.7", True, True)>
     <InlineData("{0}.{2}.0", True, False)>
     <InlineData(Nothing, False, True)>
+    <InlineData("{0}.{1}.{3}", False, True)>
     Public Sub UpdateMgr_ComparesVersionsFromDatabase(ByVal req As String, ByVal hasUpdate As Boolean, ByVal buildOnly As Boolean)
         ' la version du programme lancé, lue comme My.Application.Info : l'assemblage d'entrée, sinon slCommun
         Dim v As Version = If(Reflection.Assembly.GetEntryAssembly(), GetType(cUpdateMgr).Assembly).GetName().Version
-        If req IsNot Nothing Then req = String.Format(req, v.Major, v.Minor, v.Minor + 1)
+        If req IsNot Nothing Then req = String.Format(req, v.Major, v.Minor, v.Minor + 1, v.Build)
         Dim id As Integer = CInt(Scalar("INSERT INTO Poste (description, reqVersion) VALUES ('TestMaj', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", If(CObj(req), DBNull.Value)))
         slBase.defs.MyPoste = New cPoste With {.PosteId = id}
         Using u As New cUpdateMgr(Nothing, Nothing)
