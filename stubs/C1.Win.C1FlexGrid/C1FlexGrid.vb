@@ -189,6 +189,7 @@ Namespace C1.Win.C1FlexGrid
                 Return _redraw
             End Get
             Set(value As Boolean)
+                If OnOwnThread(Sub() Redraw = value) Then Return
                 _redraw = value
                 If value Then LayoutChanged()
             End Set
@@ -209,6 +210,12 @@ Namespace C1.Win.C1FlexGrid
             LayoutChanged()
         End Sub
 
+        ''' <summary>Runs change on the grid's thread and waits for it when a worker (Détail's panels) changes the grid;
+        ''' False on the grid's thread. Under Mono a control changed off its thread breaks while it paints.</summary>
+        Private Function OnOwnThread(change As Action) As Boolean
+            If Not InvokeRequired Then Return False
+            Invoke(change) : Return True
+        End Function
         Friend Sub Repaint()
             If _updating = 0 AndAlso _redraw Then Invalidate()
         End Sub
@@ -250,6 +257,7 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>Stores a value, converted to the column's DataType; bound rows write to their list item.</summary>
         Public Function SetData(row As Integer, col As Integer, value As Object) As Boolean
+            If OnOwnThread(Sub() SetData(row, col, value)) Then Return True
             Dim rw = _rows(row), cl = _cols(col)
             Dim t = If(cl.DataType IsNot Nothing, If(Nullable.GetUnderlyingType(cl.DataType), cl.DataType), Nothing)
             If t IsNot Nothing AndAlso value IsNot Nothing AndAlso Not TypeOf value Is DBNull AndAlso Not t.IsInstanceOfType(value) AndAlso row >= _rows.Fixed Then
@@ -341,6 +349,7 @@ Namespace C1.Win.C1FlexGrid
             Clear(ClearFlags.All)
         End Sub
         Public Sub Clear(flags As ClearFlags)
+            If OnOwnThread(Sub() Clear(flags)) Then Return
             FinishEditing(True)
             For Each r In _rows._list.ToList()
                 If (flags And ClearFlags.Content) <> 0 Then r._data = Nothing : r._check = Nothing
@@ -547,6 +556,7 @@ Namespace C1.Win.C1FlexGrid
                 Return _dataSource
             End Get
             Set(value As Object)
+                If OnOwnThread(Sub() DataSource = value) Then Return
                 _dataSource = value
                 If Not _init Then Bind()
             End Set
@@ -626,7 +636,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Private Sub OnListChanged(sender As Object, e As ListChangedEventArgs)
-            If InvokeRequired Then BeginInvoke(New ListChangedEventHandler(AddressOf OnListChanged), sender, e) : Return
+            If OnOwnThread(Sub() OnListChanged(sender, e)) Then Return
             Select Case e.ListChangedType
                 Case ListChangedType.ItemChanged : Repaint()
                 Case ListChangedType.PropertyDescriptorAdded, ListChangedType.PropertyDescriptorDeleted, ListChangedType.PropertyDescriptorChanged : Bind()
@@ -953,6 +963,7 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         Public Sub AutoSizeCols()
+            If OnOwnThread(Sub() AutoSizeCols()) Then Return
             EnsureLayout()
             Using bmp As New Bitmap(1, 1), g = Graphics.FromImage(bmp)
                 For Each c In _dcols

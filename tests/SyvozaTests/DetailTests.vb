@@ -407,6 +407,20 @@ Public Class DetailTests
         Return SlBaseTests.Ctl(Of Panel)(f, pnl).Controls.OfType(Of ucBasePanelControl)().SingleOrDefault()
     End Function
 
+    ' J-002-11 : le travail de fond du panneau des traces change la grille sur le thread de la fenêtre (sous Mono, sinon erreur au dessin)
+    <Fact>
+    Public Sub TracePanel_RefreshFromItsWorker_ChangesTheGridOnTheWindowsThread()
+        WithDetail("Traces", Sub(f)
+                                 Dim ev = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstEvents"), n As Integer = ev.Rows.Count
+                                 Scalar("INSERT INTO [Log] (idMag, date, nomLieu, operation, montant, typeOp) VALUES (@p0, @p1, 'Lyon', 'Note client T', 9, 1)", idMag, Now)
+                                 Press(f, "traceInfoPanel_Tick")
+                                 Threading.Thread.Sleep(1000)
+                                 Assert.Equal(n, ev.Rows.Count)
+                                 WaitWorkers(f)
+                                 Assert.Equal("Note client T", CStr(ev(ev.Rows.Fixed, 2)))
+                             End Sub)
+    End Sub
+
     ' J-002-9
     <Fact>
     Public Sub TopPanels_ContextMenuFillsThePanelUnderTheMouse_ConfigIsSaved_DeleteClears()
