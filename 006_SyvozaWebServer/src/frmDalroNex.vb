@@ -536,6 +536,7 @@ Public Class frmDalroNex
     End Sub
 
     Private Sub BackupStatus(ByVal backupType As cBackup.BackupTypeEnum, ByVal status As cBackup.BackupStatusEnum, ByVal nextBackup As String) Handles bck.BackupStatus
+        If InvokeRequired Then Invoke(New Action(Sub() BackupStatus(backupType, status, nextBackup))) : Return
         Dim backupItem As BackupListItem = Nothing
         'Déterminer le type de sauvegarde
         Select Case backupType
@@ -650,6 +651,7 @@ Public Class frmDalroNex
 
 #Region "Update"
     Private Sub BackupTrace(ByVal log As String, ByVal timestamp As Boolean) Handles bck.BackupTrace
+        If InvokeRequired Then Invoke(New Action(Sub() BackupTrace(log, timestamp))) : Return
         WriteLog(LogTypeEnum.backup, log, timestamp)
     End Sub
 

@@ -205,9 +205,15 @@ Public Class DalroNexTests
     <Fact>
     Public Sub ManualBackup_WritesBakFilesAndKeepsTheConfiguredNumber()
         f = New frmDalroNex()
+        f.Show()
         For i As Integer = 1 To 3
-            Press("mnuTrayBackup_Click")
+            Dim before As String = Log("txtBackupOutput")
+            CType(Member(f, "mnuTrayBackup"), ToolStripMenuItem).PerformClick()
+            ' Le fil de la sauvegarde écrit par le thread de la fenêtre : rien tant qu'elle ne traite pas ses messages.
+            Threading.Thread.Sleep(300)
+            Assert.Equal(before, Log("txtBackupOutput"))
             WaitBackup()
+            Assert.Contains("Sauvegarde effectuée avec succès", Log("txtBackupOutput").Substring(before.Length))
         Next
         Assert.Equal(2, Directory.GetFiles(Path.Combine(dir, "Backup"), Db & "_*.bak").Length)
         For Each sysDb As String In {"master", "model", "msdb"}
