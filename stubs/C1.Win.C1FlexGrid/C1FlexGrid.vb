@@ -217,6 +217,7 @@ Namespace C1.Win.C1FlexGrid
             Invoke(change) : Return True
         End Function
         Friend Sub Repaint()
+            If OnOwnThread(AddressOf Repaint) Then Return
             If _updating = 0 AndAlso _redraw Then Invalidate()
         End Sub
         Friend Sub LayoutChanged()

@@ -411,13 +411,15 @@ Public Class DetailTests
     <Fact>
     Public Sub TracePanel_RefreshFromItsWorker_ChangesTheGridOnTheWindowsThread()
         WithDetail("Traces", Sub(f)
-                                 Dim ev = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstEvents"), n As Integer = ev.Rows.Count
+                                 Dim ev = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstEvents"), n As Integer = ev.Rows.Count, offThread As Boolean
+                                 AddHandler ev.Invalidated, Sub() offThread = offThread OrElse ev.InvokeRequired
                                  Scalar("INSERT INTO [Log] (idMag, date, nomLieu, operation, montant, typeOp) VALUES (@p0, @p1, 'Lyon', 'Note client T', 9, 1)", idMag, Now)
                                  Press(f, "traceInfoPanel_Tick")
                                  Threading.Thread.Sleep(1000)
                                  Assert.Equal(n, ev.Rows.Count)
                                  WaitWorkers(f)
                                  Assert.Equal("Note client T", CStr(ev(ev.Rows.Fixed, 2)))
+                                 Assert.False(offThread)
                              End Sub)
     End Sub
 
