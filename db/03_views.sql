@@ -350,7 +350,7 @@ GO
 CREATE VIEW HistTicketMod AS SELECT * FROM HistTicketArt
 GO
 CREATE VIEW HistInventArt AS
-SELECT d.idArt, a.idMod, i.dateOp AS date, m.raison_sociale, -d.ecart AS quantite, CAST(NULL AS int) AS type
+SELECT d.idArt, a.idMod, CAST(CAST(i.dateOp AS date) AS datetime) AS date, m.raison_sociale, -d.ecart AS quantite, CAST(NULL AS int) AS type
 FROM InventLogDetail d JOIN InventLog i ON i.id = d.idLog JOIN Article a ON a.id = d.idArt LEFT JOIN FournMag m ON m.id = i.idMag
 JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = i.idMag
 GO

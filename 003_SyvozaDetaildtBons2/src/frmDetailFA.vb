@@ -446,7 +446,7 @@ Public Class frmDetailFA
         Next
 
         With Me.fgCumulModel
-            Dim gd As C1.Win.C1FlexGrid.CellRange = .GetCellRange(1, colDefModel.fourn, currentDV.Count + 1, colDefModel.model)
+            Dim gd As C1.Win.C1FlexGrid.CellRange = .GetCellRange(1, If(.Cols(colDefModel.numero).Visible, colDefModel.numero, colDefModel.fourn), currentDV.Count + 1, colDefModel.model)
             ' Sorting must happen before Subtotal, since subtotals are inserted between runs of
             ' equal values.
             .Sort(C1.Win.C1FlexGrid.SortFlags.Ascending, gd)

@@ -120,10 +120,11 @@ Public Class frmDetailBaseBL
                 If Not CBool(fgResult(r, colEnStock)) Then Throw New slBase.Utils.SyvozaException(String.Format("Stock insuffisant : {0} {1} {2}.", fgResult(r, 0), fgResult(r, 1), fgResult(r, 4)))
             Next
         End If
-        Using c As New SqlCommand("UPDATE Livraison SET numero = @n, dateLivr = @d, type = @t WHERE id = @id", gTxMgr.cx, gTxMgr.tx)
+        Using c As New SqlCommand("UPDATE Livraison SET numero = @n, dateLivr = @d, type = @t, obs = @o WHERE id = @id", gTxMgr.cx, gTxMgr.tx)
             c.Parameters.AddWithValue("@n", num)
             c.Parameters.AddWithValue("@t", dvBon(0)("type"))
             c.Parameters.AddWithValue("@d", Date.Today)
+            c.Parameters.AddWithValue("@o", tbObs.Text)
             c.Parameters.AddWithValue("@id", idBon)
             c.ExecuteNonQuery()
         End Using

@@ -338,7 +338,7 @@ Public Class frmSaisieBon
     ''' <summary>Journal : création du bon, avec son montant et sa quantité (un bon client sous BonClient / BonLivraison, que les Opérations ouvrent par ShowBonClient).</summary>
     Protected Overridable Sub WriteLog()
         Dim idLog As Integer = If(typeDeBon = TypeBon.InterCommande, SelectedId(cbFourn), SelectedId(cbMag))
-        Dim other As String = If(cbFourn.Visible, " (" & cbFourn.Text & ")", "")
+        Dim other As String = If(cbFourn.Visible, " (" & If(typeDeBon = TypeBon.InterCommande, cbMag.Text, cbFourn.Text) & ")", "")
         AddLog(idLog, String.Format(If(typeDeBon = TypeBon.Entree, "{0} N°{1}{2}", "Création {0} N°{1}{2}"), TypeBonText(), numBon, other), CDbl(lblTotal.Value), CInt(lblQtt.Value),
                If(modeClient, If(IsCommande, TypeOperation.BonClient, TypeOperation.BonLivraison), If(IsCommande, TypeOperation.CreationCommande, TypeOperation.CreationLivraison)), IdBon)
     End Sub

@@ -485,12 +485,13 @@ Public Class Bons2Tests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM FactureAvoir WHERE id = @p0", ids(0))))
     End Sub
 
-    ''' <summary>J-003-7, 8, 19 : facture client de deux livraisons (F8) : facture client au total des prix de vente, bons liés, ouverte dans frmDetailFA ; dans la recherche elle n'est pas libre, le double-clic l'ouvre dans frmDetailFA, bons et modèles aux prix de vente.</summary>
+    ''' <summary>J-003-7, 8, 19 : facture client de deux livraisons (F8) : facture client au total des prix de vente, bons liés, ouverte dans frmDetailFA ; dans la recherche elle n'est pas libre, le double-clic l'ouvre dans frmDetailFA, bons et modèles aux prix de vente, un sous-total par bon quand les deux bons ont les mêmes modèles (issue 64).</summary>
     <Fact>
     Public Sub FactureClientDeDeuxLivraisons()
-        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
+        Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0), art2 As Long = NewArticle(0)
         Dim bl1 As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 2, 10, 30)
         Dim bl2 As Integer = NewBL(CInt(TypeBonLivraison.BLClient), idDepot, idClient, 0, art, 3, 10, 20)
+        Sql("INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) SELECT id, @p0, 1, 10, 10, 10 FROM Livraison WHERE id IN (@p1, @p2)", art2, bl1, bl2)
         Dim sawFA As Boolean
         WithClient(idClient, Sub()
                                  Using frm As New frmRechBLFactClient
@@ -524,8 +525,8 @@ Public Class Bons2Tests
         Assert.False(IsDBNull(idFact), lastMessage)
         Assert.Equal(CInt(idFact), CInt(Sql("SELECT idFact FROM Livraison WHERE id = @p0", bl2)))
         Assert.Equal(CInt(TypeFact.FactureClient), CInt(Sql("SELECT type FROM FactureAvoir WHERE id = @p0", idFact)))
-        Assert.Equal(120D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
-        Dim libre As Object = Nothing, bons As Double = -1, detail As Object = Nothing, totals As New List(Of String), previews(0) As Integer
+        Assert.Equal(140D, CDec(Sql("SELECT montantht FROM FactureAvoir WHERE id = @p0", idFact)))
+        Dim libre As Object = Nothing, bons As Double = -1, detail As Object = Nothing, totals As New List(Of String), subtotals As New List(Of String), previews(0) As Integer
         WithClient(idClient, Sub()
                                  Using frm As New frmRechFAClient, closer = Bons2FactTests.ClosePrints(previews)
                                      RechClient(frm, Nothing, Sub(f)
@@ -539,6 +540,7 @@ Public Class Bons2Tests
                                                                                bons = Enumerable.Range(1, g.Rows.Count - 1).Sum(Function(r) CDbl(g(r, 1)))
                                                                                g = Ctl(Of C1FlexGrid)(d, "fgCumulModel")
                                                                                detail = g(g.Rows.Count - 1, 8)
+                                                                               subtotals.AddRange(From r In Enumerable.Range(1, g.Rows.Count - 2) Where g.Rows(r).IsNode Select CStr(g(r, 1)) & "|" & CStr(g(r, 6)))
                                                                                Click(d, "btPrintDetail") ' Imprimer le détail (F6)
                                                                                g = Ctl(Of C1FlexGrid)(d, "fgDetail")
                                                                                totals.AddRange(From r In Enumerable.Range(1, g.Rows.Count - 1) Where g.Rows(r).IsNode Select CStr(g(r, 1)))
@@ -548,8 +550,9 @@ Public Class Bons2Tests
                                  End Using
                              End Sub)
         Assert.False(CBool(libre), lastMessage)
-        Assert.Equal(120.0, bons, 6)
-        Assert.Equal(120.0, CDbl(detail), 6)
+        Assert.Equal(140.0, bons, 6)
+        Assert.Equal(140.0, CDbl(detail), 6)
+        Assert.Equal({"Total bon N°" & bl1 & " du " & CStr(Date.Today) & "|3", "Total bon N°" & bl2 & " du " & CStr(Date.Today) & "|4"}, subtotals)
         Assert.Equal({"Total", "Total bon N°" & bl1 & " du " & CStr(Date.Today), "Total bon N°" & bl2 & " du " & CStr(Date.Today)}, totals.OrderBy(Function(t) t))
         Assert.Equal(1, previews(0))
     End Sub

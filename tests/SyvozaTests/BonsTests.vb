@@ -174,13 +174,17 @@ Public Class BonsTests
 
         Using rc As New frmRechBC
             rc.SetModeSaisie()
-            AssertOK(Rech(rc, Sub(f) Zoom(f, FindRow(f, idBC)), Sub(d) Click(d, "btOK")))
+            AssertOK(Rech(rc, Sub(f) Zoom(f, FindRow(f, idBC)), Sub(d)
+                                                                     Ctl(Of TextBox)(d, "tbObs").Text = "sweep"
+                                                                     Click(d, "btOK")
+                                                                 End Sub))
         End Using
         Assert.Equal(2, Stock(a1(0), mag))
         Assert.Equal(1, Stock(a1(1), mag))
         Assert.Equal(3, Stock(a2(1), mag))
         Assert.Equal(0, CInt(Sql("SELECT SUM(quantiteRest) FROM LigneCom WHERE idCom = @p0", idBC)))
         Dim idBL As Integer = CInt(Sql("SELECT id FROM Livraison WHERE idCom = @p0", idBC))
+        Assert.Equal("sweep", CStr(Sql("SELECT obs FROM Livraison WHERE id = @p0", idBL)))
         Assert.Equal(10D, CDec(Sql("SELECT prixAchatMoy FROM StockMag WHERE idArt = @p0 AND idMag = @p1", a1(0), mag)))
 
         Dim opRow As Integer = -1, opQte As Integer
@@ -302,6 +306,8 @@ Public Class BonsTests
         Assert.Equal(2, Stock(a(0), mag))
         Assert.Equal(11D, CDec(Sql("SELECT PA FROM LigneLivr WHERE idLivr = @p0", idBL)))
         Assert.Equal(10D, CDec(Sql("SELECT PAExp FROM LigneLivr WHERE idLivr = @p0", idBL)))
+        ' Issue 64 : le journal de l'expéditeur nomme le destinataire.
+        Assert.EndsWith("(" & CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", mag)) & ")", CStr(Sql("SELECT operation FROM Log WHERE idInterne = @p0 AND idMag = @p1", idBL, depot)))
     End Sub
 
     ''' <summary>J-002-22/23, 64 : une livraison puis un retour fournisseur écrivent leurs lignes de StatAchat (quantités signées, prix d'achat).</summary>

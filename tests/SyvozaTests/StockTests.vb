@@ -166,12 +166,12 @@ Public Class StockTests
         Assert.All(found, Sub(s) Assert.Contains("/" & n1 & "/-2", s))
     End Sub
 
-    ''' <summary>J-005-1/2 : historique d'un article : stock des magasins choisis, mouvements, courbe du stock.</summary>
+    ''' <summary>J-005-1/2 : historique d'un article : stock des magasins choisis, mouvements (l'inventaire fait à l'instant dans une période qui finit aujourd'hui, issue 64), courbe du stock.</summary>
     <Fact>
     Public Sub HistArt_StockMouvementsEtCourbe()
         Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), idMod As Integer
         Dim arts() As Long = NewModel(fourn, idMod, 4, m1)
-        Dim idLog As Integer = CInt(Sql("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, @p1, 'x'); SELECT CAST(SCOPE_IDENTITY() AS int)", m1, Date.Today))
+        Dim idLog As Integer = CInt(Sql("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, GETDATE(), 'x'); SELECT CAST(SCOPE_IDENTITY() AS int)", m1))
         Sql("INSERT INTO InventLogDetail (idLog, idArt, ecart) VALUES (@p0, @p1, -3)", idLog, arts(0))
         SelectMags(m1)
         Dim stockText As String = Nothing, qtes As New List(Of String), graph As Boolean
@@ -180,7 +180,8 @@ Public Class StockTests
                    If IsMessage(f) Then Return
                    If f Is frm Then
                     Ctl(Of TextBox)(f, "tbCodeBarre").Text = CStr(arts(0))
-                    Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                    Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = False
+                    Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today.AddDays(-1), Date.Today)
                     Click(f, "btSearch")
                     stockText = Ctl(Of Label)(f, "lblStock").Text
                     Dim g As C1FlexGrid = Grid(f)
@@ -793,13 +794,14 @@ Public Class StockTests
         Assert.True(pages(0) >= 1)
     End Sub
 
-    ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, la plus grosse commande d'abord.</summary>
+    ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, même quand ses lignes de commande ne se suivent pas (issue 64), la plus grosse commande d'abord.</summary>
     <Fact>
     Public Sub StockCom_RepartitionClients_Graphique()
         Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), c1 As Integer = NewFournMag(3), c2 As Integer = NewFournMag(3), idMod As Integer
         Dim arts() As Long = NewModel(fourn, idMod, 0, dep)
         NewCommande(c1, dep, {arts(0)}, 1, 1)
         NewCommande(c2, dep, arts, 3, 2)
+        NewCommande(c1, dep, {arts(0)}, 1, 1)
         Dim n1 As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", c1)), n2 As String = CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", c2))
         Dim oldDepot As Integer = gGlobalOptions.IdDepot
         gGlobalOptions.IdDepot = dep
@@ -825,8 +827,8 @@ Public Class StockTests
             gGlobalOptions.IdDepot = oldDepot
         End Try
         Assert.Equal(2, points.Count)
-        Assert.StartsWith(n2 & " : 0,86", points(0))
-        Assert.StartsWith(n1 & " : 0,14", points(1))
+        Assert.StartsWith(n2 & " : 0,75", points(0))
+        Assert.StartsWith(n1 & " : 0,25", points(1))
     End Sub
 
     ''' <summary>J-005-15 : répartition des commandes clients filtrée sur un fournisseur : le filtre produit liste fournisseurs et modèles, la grille ne compte que ses articles.</summary>
