@@ -101,6 +101,8 @@ Public Class frmRechFA
         MyBase.New()
 
         InitializeComponent()
+        ' The supplier caption stands above its Tous / list choice.
+        gbFilter.Controls.Add(Label1)
 
         ' This overrides the None value set in InitializeComponent, so it must come after that
         ' call.

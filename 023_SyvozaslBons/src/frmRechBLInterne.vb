@@ -35,6 +35,8 @@ Public Class frmRechBLInterne
         modeSaisie = True
         typeBL = type
         Text = "Réception des rétrocessions"
+        ' En réception, la liste choisit l'expéditeur (les magasins choisis sont les destinataires).
+        Label1.Text = "Expéditeur"
         btCreaStock.Visible = False
     End Sub
 

@@ -32,7 +32,7 @@ Public Class frmRechBon
     Public Sub New()
         Name = "frmRechBon"
         gbFilter.Controls.AddRange(New Control() {ucDateSel, rbAllFournMag, rbFournMag, cbFournMag})
-        ' Label1 reste dans pnlSolde, où frmRechFAInterne (dtBons2) le cherche ; les recherches de commandes et de bons le mettent dans gbFilter.
+        ' Label1 reste dans pnlSolde, où frmRechFAInterne (dtBons2) le cherche ; les recherches de commandes, de bons et de factures fournisseur le mettent dans gbFilter.
         pnlSolde.Controls.AddRange(New Control() {Label1, lblSolde})
         szDialog.Controls.AddRange(New Control() {gbFilter, pnlSolde, btDelete})
         gbResult.Location = New Point(8, 132)

@@ -20,8 +20,9 @@ Public Class frmBaseRechCaisse
         SetDefaultHeaderTable(ucDateSel)
     End Sub
 
-    ''' <summary>Période choisie sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
+    ''' <summary>Période choisie (retenue pour les fenêtres suivantes) sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
     Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
+        ucDateSel.Store()
         Dim f As String = String.Format("{0} >= @p{1} AND {0} < @p{2}", colDate, args.Count, args.Count + 1)
         args.Add(ucDateSel.StartDate.Date)
         args.Add(ucDateSel.EndDate.Date.AddDays(1))

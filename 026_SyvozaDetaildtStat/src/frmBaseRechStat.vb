@@ -47,8 +47,9 @@ Public Class frmBaseRechStat
         If Not initializingForm Then OnElemChanged()
     End Sub
 
-    ''' <summary>Période choisie sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
+    ''' <summary>Période choisie (retenue pour les fenêtres suivantes) sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
     Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
+        ucDateSel.Store()
         Return PeriodFilter(colDate, colMag, args, ucDateSel.StartDate.Date, ucDateSel.EndDate.Date)
     End Function
 

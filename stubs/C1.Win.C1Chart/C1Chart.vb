@@ -147,9 +147,9 @@ Namespace C1.Win.C1Chart
 
     Public Class ChartGroup
         Private ReadOnly m_chart As C1Chart, m_index As Integer
-        Public ReadOnly Property ChartData As New ChartData
+        Public ReadOnly Property ChartData As ChartData
         Friend Sub New(chart As C1Chart, index As Integer)
-            m_chart = chart : m_index = index
+            m_chart = chart : m_index = index : ChartData = New ChartData(chart)
         End Sub
 
         Friend Function Points(Optional series As Integer = 0) As PointPairList
@@ -175,16 +175,21 @@ Namespace C1.Win.C1Chart
     End Class
 
     Public Class ChartData
-        Public ReadOnly Property SeriesList As New ChartDataSeriesCollection
+        Public ReadOnly Property SeriesList As ChartDataSeriesCollection
+        Friend Sub New(chart As C1Chart)
+            SeriesList = New ChartDataSeriesCollection(chart)
+        End Sub
     End Class
 
     Public Class ChartDataSeriesCollection
         Inherits List(Of ChartDataSeries)
-        Friend Sub New()
+        Private ReadOnly m_chart As C1Chart
+        Friend Sub New(chart As C1Chart)
+            m_chart = chart
             AddNewSeries()
         End Sub
         Public Function AddNewSeries() As ChartDataSeries
-            Add(New ChartDataSeries)
+            Add(New ChartDataSeries(m_chart))
             Return Me(Count - 1)
         End Function
     End Class
@@ -192,15 +197,24 @@ Namespace C1.Win.C1Chart
     Public Class ChartDataSeries
         Public Property Label As String = ""
         Public ReadOnly Property LineStyle As New LineStyle
-        Public ReadOnly Property X As New ChartDataArray
-        Public ReadOnly Property Y As New ChartDataArray
+        Public ReadOnly Property X As ChartDataArray
+        Public ReadOnly Property Y As ChartDataArray
+        Friend Sub New(chart As C1Chart)
+            X = New ChartDataArray(chart) : Y = New ChartDataArray(chart)
+        End Sub
     End Class
 
     Public Class ChartDataArray
         Friend Values As Object() = {}
-        ' Copies any array (String(), Double(), Integer()…).
+        Private ReadOnly m_chart As C1Chart
+        Friend Sub New(chart As C1Chart)
+            m_chart = chart
+        End Sub
+        ' Copies any array (String(), Double(), Integer()…); the chart is drawn again (with what else
+        ' was set before the next paint, such as the header).
         Public Sub CopyDataIn(data As Object)
             Values = CType(data, Array).Cast(Of Object)().ToArray()
+            m_chart.Invalidate()
         End Sub
     End Class
 

@@ -21,7 +21,14 @@ Public Class CaisseTests
         gMagSelector.MonoSelection = idMag
     End Sub
 
+    ' Les recherches retiennent leur période (gLastStartDate, DateFilter) : les tests suivants retrouvent la leur.
+    Private ReadOnly savedStart As Date = gLastStartDate, savedEnd As Date = gLastEndDate
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        gLastStartDate = savedStart : gLastEndDate = savedEnd
+        Using dr As New ucDateRange
+            dr.InitStore()
+        End Using
         gTxMgr.Disconnect()
     End Sub
 
@@ -418,6 +425,27 @@ Public Class CaisseTests
         End Try
         Assert.Equal(Today.ToShortDateString & "-" & Today.ToShortDateString, opened)
         Assert.Contains(idCaisse, ids)
+    End Sub
+
+    ' Issue 65 : la période cherchée dans Recherche caisses, Synthèse des ventes puis Statistiques est celle où s'ouvre la fenêtre suivante.
+    <Fact>
+    Public Sub CaisseEtStats_NextWindowOpensOnTheSearchedPeriod()
+        Dim opened As New List(Of String)
+        gLastStartDate = Today : gLastEndDate = Today
+        Dim period As Func(Of Integer, String) = Function(n) Today.AddDays(-6 - n).ToShortDateString & "-" & Today.AddDays(-n).ToShortDateString
+        Using dialogs = SlBaseTests.OnEachDialog(Sub(dlg)
+                If dlg.Controls.Find("ucDateSel", True).Length = 0 Then Return
+                Dim range = SlBaseTests.Ctl(Of ucDateRange)(dlg, "ucDateSel")
+                opened.Add(range.StartDateStr & "-" & range.EndDateStr)
+                range.StartDate(Today.AddDays(-6 - opened.Count)) : range.EndDate(Today.AddDays(-opened.Count))
+                SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
+            End Sub)
+            For Each cmd As String In {"cmd_CaisseRech", "cmd_StatCASyntVente", "cmd_StatVConsultation", "cmd_CaisseRech"}
+                ClickRibbon(cmd)
+            Next
+        End Using
+        Assert.Equal({Today.ToShortDateString & "-" & Today.ToShortDateString, period(1), period(2), period(3)}, opened.ToArray())
     End Sub
 
     ' J-002-56 : deux magasins, trois ventes d'une catégorie (un article dans les deux) : le graphique la compte entière (2 + 4 + 3), et la rétrocession refuse le second destinataire comme expéditeur.

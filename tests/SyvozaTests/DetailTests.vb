@@ -253,6 +253,16 @@ Public Class DetailTests
                 uc.GetType.GetMethod("myChart_MouseMove", flags).Invoke(uc, New Object() {chart, New MouseEventArgs(MouseButtons.None, 0, x, chart.Height \ 2, 0)})
                 If info.Visible AndAlso Not tips.Contains(info.Text) Then tips.Add(info.Text)
             Next
+            ' Issue 65 : le rafraîchissement du panneau (sa minuterie) redessine le graphique sans qu'on le découvre.
+            Dim painted As Integer
+            AddHandler chart.Paint, Sub() painted += 1
+            Application.DoEvents()
+            painted = 0
+            uc.RefreshData()
+            For i As Integer = 1 To 10
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Next
+            Assert.True(painted > 0)
             host.Close()
         End Using
         Dim mine As String = CStr(Scalar("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag))

@@ -222,11 +222,17 @@ Public Class DialogLayoutTests
                                                            End Function))
         slBase.defs.MyPoste = New cPoste With {.PosteId = 1, .IsDistant = True}
         bad.AddRange(Opened(Of frmOptions)(Function(f) f.ShowDialog()))
-        ' Issue 61 : commandes, livraisons et bons internes, leur libellé au-dessus du choix Tous / liste ; Export comptable.
-        For Each rech As slBons.frmRechBon In New slBons.frmRechBon() {New slBons.frmRechBC, New slBons.frmRechBL, New slBons.frmRechBLInterne}
+        ' Issues 61 et 65 : commandes, livraisons, bons internes (en réception, l'expéditeur) et factures fournisseur, leur libellé au-dessus du choix Tous / liste,
+        ' sans bande vide ; Export comptable.
+        Dim reception As New slBons.frmRechBLInterne
+        reception.SetModeSaisie(TypeBonLivraison.LivraisonInterne)
+        For Each rech As slBons.frmRechBon In New slBons.frmRechBon() {New slBons.frmRechBC, New slBons.frmRechBL, New slBons.frmRechBLInterne, reception, New dtBons2.frmRechFA}
             Using rech
                 Dim lbl As Control = SlBaseTests.Ctl(Of Label)(rech, "Label1"), choice As Control = SlBaseTests.Ctl(Of RadioButton)(rech, "rbAllFournMag")
                 If lbl.Parent IsNot choice.Parent OrElse lbl.Bottom > choice.Top Then bad.Add(rech.Name & ".Label1 loin du choix")
+                If rech Is reception AndAlso lbl.Text <> "Expéditeur" Then bad.Add(rech.Name & ".Label1 " & lbl.Text & " en réception")
+                Dim crit As Control = SlBaseTests.Ctl(Of GroupBox)(rech, "gbFilter"), shops As Control = SlBaseTests.Ctl(Of Control)(rech, "elemSel")
+                If crit.Top > shops.Bottom + 8 OrElse SlBaseTests.Ctl(Of Panel)(rech, "pnlSolde").Height > 30 Then bad.Add(rech.Name & " : bande vide")
                 bad.AddRange(Outside(AddressOf rech.ShowDialog))
             End Using
         Next

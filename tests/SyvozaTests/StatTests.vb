@@ -35,7 +35,14 @@ Public Class StatTests
         gMagSelector = sel
     End Sub
 
+    ' Les recherches retiennent leur période (gLastStartDate, DateFilter) : les tests suivants retrouvent la leur.
+    Private ReadOnly savedStart As Date = gLastStartDate, savedEnd As Date = gLastEndDate
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        gLastStartDate = savedStart : gLastEndDate = savedEnd
+        Using dr As New ucDateRange
+            dr.InitStore()
+        End Using
         gTxMgr.Disconnect()
     End Sub
 
