@@ -20,9 +20,14 @@ Public Class frmBaseRechCaisse
         SetDefaultHeaderTable(ucDateSel)
     End Sub
 
-    ''' <summary>Période choisie (retenue pour les fenêtres suivantes) sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
-    Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
+    ''' <summary>La période cherchée est retenue pour les fenêtres suivantes, comme dans les autres recherches.</summary>
+    Protected Overrides Function PreProcessSearch() As Boolean
         ucDateSel.Store()
+        Return MyBase.PreProcessSearch()
+    End Function
+
+    ''' <summary>Période choisie sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
+    Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
         Dim f As String = String.Format("{0} >= @p{1} AND {0} < @p{2}", colDate, args.Count, args.Count + 1)
         args.Add(ucDateSel.StartDate.Date)
         args.Add(ucDateSel.EndDate.Date.AddDays(1))

@@ -45,7 +45,6 @@ Public Class frmBaseEvolution
 
     Protected Overrides Function FillGrid() As Integer
         BeginDatabaseSearch()
-        ucDateSel.Store()
         Dim du As Date = ucDateSel.StartDate.Date, au As Date = ucDateSel.EndDate.Date
         Dim cur As List(Of Double()) = SumsByMonth(du, au), prev As List(Of Double()) = SumsByMonth(du.AddYears(-1), au.AddYears(-1))
         Dim d As Date = New Date(du.Year, du.Month, 1)

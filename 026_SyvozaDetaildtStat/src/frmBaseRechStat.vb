@@ -47,9 +47,14 @@ Public Class frmBaseRechStat
         If Not initializingForm Then OnElemChanged()
     End Sub
 
-    ''' <summary>Période choisie (retenue pour les fenêtres suivantes) sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
-    Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
+    ''' <summary>La période cherchée est retenue pour les fenêtres suivantes, comme dans les autres recherches.</summary>
+    Protected Overrides Function PreProcessSearch() As Boolean
         ucDateSel.Store()
+        Return MyBase.PreProcessSearch()
+    End Function
+
+    ''' <summary>Période choisie sur colDate et magasins sélectionnés sur colMag ; args reçoit les dates.</summary>
+    Protected Function PeriodFilter(ByVal colDate As String, ByVal colMag As String, ByVal args As List(Of Object)) As String
         Return PeriodFilter(colDate, colMag, args, ucDateSel.StartDate.Date, ucDateSel.EndDate.Date)
     End Function
 
