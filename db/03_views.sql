@@ -162,6 +162,7 @@ GO
 CREATE VIEW RechFacture AS
 SELECT i.id, i.numero, i.dateFact AS dateFacture, i.nomDest AS nomFourn, i.idDest AS idFourn, i.type, i.montant, i.totAtypique, i.echeance
 FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateFact >= df.fromD AND i.dateFact < df.toD
+WHERE i.idMag IN (SELECT id FROM filterMag WHERE uid = USER_ID())
 GO
 CREATE VIEW RechFactureEch AS
 SELECT i.id, i.numero, i.dateFact AS dateFacture, i.nomDest AS nomFourn, i.idDest AS idFourn, i.type, i.montant, i.totAtypique, i.echeance

@@ -19,7 +19,7 @@ Public Class cGridColDesc
         txt = Text : gridText = Text : colString = Text : [String] = Text : Str = Text : stringType = Text : texte = Text
         cString = Text : cellType_AutoString = Text : dataCol = Text : coString = Text : cGcTypeString = Text
         [Integer] = Int : intCol = Int : intType = Int : [cInt] = Int : entier = Int : cGcTypeInt = Int : cNumEdit = Int
-        cellType_Number = Int : numerique = Int : Number = Int : Numeric = Int
+        cellType_Number = Int : numerique = Int : Number = Int
         finance = Money : gridNum_Money = Money : colCurrency = Money : Currency = Money : cCurEdit = Money
         cellType_Currency = Money : cGcTypeMontant = Money
         date_ = [Date] : dateDMY = [Date] : gridDate = [Date] : colDate = [Date] : coDate = [Date] : dateType = [Date] : cellType_Date = [Date]
@@ -28,7 +28,7 @@ Public Class cGridColDesc
         checkBoxReadOnly = BoolReadOnly : ColBooleanReadOnly = BoolReadOnly
         HiddenKey = Hidden : gridHidden = Hidden : ColInvisible = Hidden : Invisible = Hidden : colId = Hidden
         gridNum_Percent = Percent : CoefVar = Percent
-        dblCol = DoubleType
+        dblCol = DoubleType : Numeric = DoubleType
     End Enum
 
     Public Property Caption As String

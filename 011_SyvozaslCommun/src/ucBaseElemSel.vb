@@ -76,9 +76,9 @@ Public Class ucBaseElemSel
         RefreshSelection()
     End Sub
 
-    ''' <summary>Réécrit la sélection simple en cours là où les vues la lisent.</summary>
+    ''' <summary>Réécrit la sélection simple en cours là où les vues la lisent ; une sélection multiple reste telle quelle.</summary>
     Public Sub StoreMonoSelection()
-        Selector.MonoSelection = Selector.SelectedElemId
+        If SingleSelection Then Selector.MonoSelection = Selector.SelectedElemId
     End Sub
 
     Public Sub RefreshSelection()

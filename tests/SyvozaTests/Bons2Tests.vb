@@ -596,14 +596,16 @@ Public Class Bons2Tests
         Assert.Equal(2.0, CDbl(v("PEscompte")), 6)
     End Sub
 
-    ''' <summary>J-003-16 : la recherche des factures fournisseur mémorise la période choisie (vue RechFacture) et trouve la facture du jour de ses bons.</summary>
+    ''' <summary>J-003-16 : la recherche des factures fournisseur mémorise la période choisie (vue RechFacture) et trouve la facture du jour de ses bons, dont le détail
+    ''' montre chaque bon à son montant ; avec tous les magasins la sélection reste entière, un autre magasin seul ne la trouve pas (issue 68).</summary>
     <Fact>
     Public Sub RechercheFactures_PeriodeMemorisee()
-        Dim idMag As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1)
-        Dim bl As Integer = NewBL(1, idMag, idFourn, 0, NewArticle(idFourn), 1, 50)
-        Dim idFact As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht) VALUES (0, 'R1', @p0, 60, 50); SELECT CAST(SCOPE_IDENTITY() AS int)", Date.Today))
+        Dim idMag As Integer = NewFournMag(2), other As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1)
+        Dim bl As Integer = NewBL(1, idMag, idFourn, 0, NewArticle(idFourn), 1, 127.5)
+        Dim idFact As Integer = CInt(Sql("INSERT INTO FactureAvoir (type, numero, dateFact, montant, montantht) VALUES (0, 'R1', @p0, 153, 127.5); SELECT CAST(SCOPE_IDENTITY() AS int)", Date.Today))
         Sql("UPDATE Livraison SET idFact = @p0 WHERE id = @p1", idFact, bl)
-        Dim s0 As Date = gLastStartDate, e0 As Date = gLastEndDate, row As Integer = -1
+        Dim s0 As Date = gLastStartDate, e0 As Date = gLastEndDate, rows As New List(Of Integer), title As String = "", montant As String = ""
+        gMagSelector = New cMagSel ' tous les magasins, comme au démarrage
         Try
             gLastStartDate = #1/1/2000# : gLastEndDate = #1/31/2000#
             Using dr As New ucDateRange
@@ -612,9 +614,19 @@ Public Class Bons2Tests
             Using frm As New frmRechFA
                 Using OnEach(Sub(f)
                                  If IsMessage(f) Then Return
+                                 If TypeOf f Is frmDetailFA Then
+                                     montant = Ctl(Of C1FlexGrid)(f, "fgResult").GetDataDisplay(1, 1)
+                                     f.Close()
+                                     Return
+                                 End If
                                  Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
                                  Click(f, "btSearch")
-                                 row = FindRow(f, 2, idFact)
+                                 title = gMagSelector.Title
+                                 rows.Add(FindRow(f, 2, idFact))
+                                 Zoom(f, rows(0))
+                                 Ctl(Of ucBaseElemSel)(f, "elemSel").MonoSelectionId = other
+                                 Click(f, "btSearch")
+                                 rows.Add(FindRow(f, 2, idFact))
                                  f.Close()
                              End Sub)
                     frm.ShowDialog()
@@ -626,6 +638,9 @@ Public Class Bons2Tests
                 dr.InitStore()
             End Using
         End Try
-        Assert.True(row > 0, lastMessage)
+        Assert.True(rows(0) > 0, lastMessage)
+        Assert.Equal("Tous les magasins", title)
+        Assert.Equal("127,50", montant)
+        Assert.Equal(-1, rows(1))
     End Sub
 End Class
