@@ -42,10 +42,10 @@ Public Class ucGraph
     Public Sub SetData(ByVal xp As String(), ByVal yp As Integer(), ByVal serieNumber As Integer)
         SetSerie(xp, yp, serieNumber)
     End Sub
-    ''' <summary>ypFormat : format .NET des valeurs dans les info-bulles ("c", "g"…).</summary>
+    ''' <summary>Série serieNumber des barres, toutes sur l'axe Y ; ypFormat : format .NET des valeurs dans les info-bulles ("c", "g"…).</summary>
     Public Sub SetData(ByVal xp As String(), ByVal yp As Double(), ByVal ypFormat As String, ByVal serieNumber As Integer)
         Me.ypFormat = ypFormat
-        SetSerie(xp, yp, serieNumber)
+        SetSerie(xp, yp, 0, serieNumber)
     End Sub
 
     ''' <summary>Valeurs de la colonne col de dv en série serieNumber du groupe group (0 : barres) ; labelCol donne les libellés de l'axe X.</summary>

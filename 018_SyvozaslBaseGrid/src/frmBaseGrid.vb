@@ -487,6 +487,11 @@ Public Class frmBaseGrid
         If r >= firstDataRow AndAlso r <= lastDataRow AndAlso r <> totalRow Then ZoomGrid(fgResult.Rows(r))
     End Sub
 
+    ''' <summary>La colonne que l'utilisateur vient de trier devient currentSortCol.</summary>
+    Private Sub fgResult_AfterSort(ByVal sender As Object, ByVal e As SortColEventArgs) Handles fgResult.AfterSort
+        currentSortCol = e.Col
+    End Sub
+
     Private Sub fgResult_RowColChange(ByVal sender As Object, ByVal e As EventArgs) Handles fgResult.RowColChange
         If Not initializingForm AndAlso Not searchingMode AndAlso fgResult.Row >= fixedRows Then ChangeRowPosition()
     End Sub

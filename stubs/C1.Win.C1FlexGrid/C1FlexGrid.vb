@@ -50,6 +50,7 @@ Namespace C1.Win.C1FlexGrid
         Public Event MouseEnterCell As RowColEventHandler
         Public Event MouseLeaveCell As RowColEventHandler
         Public Event RowColChange As EventHandler
+        Public Event AfterSort As SortColEventHandler
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
@@ -1162,6 +1163,7 @@ Namespace C1.Win.C1FlexGrid
             If ht.Row < _rows.Fixed Then
                 If ht.Row = _rows.Fixed - 1 AndAlso AllowSorting <> AllowSortingEnum.None AndAlso ht.Column >= _cols.Fixed AndAlso _cols(ht.Column).AllowSorting Then
                     Sort(If(_sortCol Is _cols(ht.Column) AndAlso (_sortCol.Sort And SortFlags.Ascending) <> 0, SortFlags.Descending, SortFlags.Ascending), ht.Column)
+                    RaiseEvent AfterSort(Me, New SortColEventArgs(ht.Column))
                 End If
                 Return
             End If

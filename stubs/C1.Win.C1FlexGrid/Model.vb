@@ -3,6 +3,7 @@ Imports System.ComponentModel
 Namespace C1.Win.C1FlexGrid
     Public Delegate Sub RowColEventHandler(sender As Object, e As RowColEventArgs)
     Public Delegate Sub ValidateEditEventHandler(sender As Object, e As ValidateEditEventArgs)
+    Public Delegate Sub SortColEventHandler(sender As Object, e As SortColEventArgs)
 
     Public Class RowColEventArgs
         Inherits EventArgs
@@ -30,6 +31,15 @@ Namespace C1.Win.C1FlexGrid
         Public Sub New(row As Integer, col As Integer, Optional checkbox As CheckEnum = CheckEnum.None)
             MyBase.New(row, col)
             Me.Checkbox = checkbox
+        End Sub
+    End Class
+
+    ''' <summary>The column a header click has just sorted on.</summary>
+    Public Class SortColEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Col As Integer
+        Public Sub New(col As Integer)
+            Me.Col = col
         End Sub
     End Class
 

@@ -210,7 +210,7 @@ Public Class BaseGridTests
     End Sub
 
     ''' <summary>Clic de la souris dans la colonne col de la ligne r, là où la grille la dessine.</summary>
-    Private Shared Sub ClickCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal col As Integer)
+    Friend Shared Sub ClickCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal col As Integer)
         Dim p As Point = (From y In Enumerable.Range(0, g.Height) From x In Enumerable.Range(0, g.Width)
                           Let ht = g.HitTest(x, y) Where ht.Row = r AndAlso ht.Column = col Select New Point(x, y)).First()
         For Each m As String In {"OnMouseDown", "OnMouseUp"}

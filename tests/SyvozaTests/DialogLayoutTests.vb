@@ -11,6 +11,7 @@ Public Class DialogLayoutTests
     Private ReadOnly savedMagSel As cMagSel = gMagSelector
     Private ReadOnly savedRights As cAccessRightsMgr = slBase.defs.gAccessRights
     Private ReadOnly savedGlobal As cGlobalOptions = gGlobalOptions
+    Private ReadOnly savedStart As Date = gLastStartDate, savedEnd As Date = gLastEndDate
     ' Positions des fenêtres : chaque vérification agrandit la fenêtre, qui garde cette taille à sa fermeture ; d'une
     ' exécution à l'autre elle s'ouvrirait plus grande. Le test part d'un poste neuf et rend ensuite le fichier.
     Private ReadOnly optFile As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Syvoza", "DialogOptions.xml")
@@ -37,6 +38,11 @@ Public Class DialogLayoutTests
         gGlobalOptions = savedGlobal
         If savedOpts Is Nothing Then IO.File.Delete(optFile) Else IO.File.WriteAllBytes(optFile, savedOpts)
         gDialogOptMgr.LoadOptions()
+        ' Les recherches de statistiques retiennent leur période (gLastStartDate, DateFilter).
+        gLastStartDate = savedStart : gLastEndDate = savedEnd
+        Using dr As New ucDateRange
+            dr.InitStore()
+        End Using
         slConnect.defs.gTxMgr.Disconnect()
     End Sub
 
@@ -237,6 +243,20 @@ Public Class DialogLayoutTests
             End Using
         Next
         bad.AddRange(Opened(Of Admin.frmExportComptable)(Function(f) f.ShowDialog()))
+        ' Issue 69 : « Aucun résultat » se voit dans les recherches de statistiques.
+        For Each stat As Form In New Form() {New dtStat.frmCASyntVente, New dtStat.frmStatRecherche, New dtStat.frmHitParade, New dtStat.frmSyntCAVendeur}
+            Using s As Form = stat, t = SlBaseTests.OnEachDialog(Sub(f)
+                                                                     Dim range = SlBaseTests.Ctl(Of ucDateRange)(f, "ucDateSel")
+                                                                     range.StartDate(#12/20/2099#) : range.EndDate(#12/25/2099#)
+                                                                     SlBaseTests.Ctl(Of Button)(f, "btSearch").PerformClick()
+                                                                     Dim lbl As Label = SlBaseTests.Ctl(Of Label)(f, "lblNoResult")
+                                                                     If Not lbl.Visible OrElse Not lbl.Parent.ClientRectangle.Contains(lbl.Bounds) OrElse
+                                                                        lbl.Parent.Controls.Cast(Of Control)().Any(Function(o) o IsNot lbl AndAlso o.Visible AndAlso o.Bounds.IntersectsWith(lbl.Bounds)) Then bad.Add(f.Name & ".lblNoResult caché " & lbl.Bounds.ToString)
+                                                                     f.Close()
+                                                                 End Sub)
+                stat.ShowDialog()
+            End Using
+        Next
         ' Postes et magasins d'Admin, sur une base neuve que la licence DEMO (une caisse) ouvre.
         BaseGridTests.OnFreshDemoBase(Sub() bad.AddRange(Opened(Of Admin.frmPostes)(Function(f) f.ShowDialog())))
         Assert.True(bad.Count = 0, String.Join(vbLf, bad))

@@ -271,6 +271,24 @@ Public Class StatTests
             Assert.Null(g(2, 4))
             Assert.Equal(170.0, CDbl(g(3, 2)))
         End Using
+        ' Issue 69 : le bouton Graphe met les deux années en barres sur le même axe.
+        Dim groups As Integer() = Nothing
+        slBase.defs.MyPoste = New cPoste With {.DispPrintPrev = True}
+        Using f As New frmCAEvolution, t = Bons2Tests.OnEach(Sub(dlg)
+                                                                 If TypeOf dlg Is frmGraph Then
+                                                                     Dim ug As ucGraph = Ctl(Of ucGraph)(dlg, "ucGraph1")
+                                                                     groups = {ug.GetChart().ChartGroups(0).ChartData.SeriesList.Count, ug.PointCount(1)} ' barres ; points de la courbe (axe Y2)
+                                                                     dlg.Close()
+                                                                     Return
+                                                                 End If
+                                                                 Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                                                                 Ctl(Of Button)(dlg, "btGraph").PerformClick()
+                                                                 dlg.Close()
+                                                             End Sub)
+            f.ShowDialog()
+        End Using
+        slBase.defs.MyPoste = Nothing
+        Assert.Equal({2, 0}, groups)
     End Sub
 
     ' J-002-69

@@ -794,7 +794,8 @@ Public Class StockTests
         Assert.True(pages(0) >= 1)
     End Sub
 
-    ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, même quand ses lignes de commande ne se suivent pas (issue 64), la plus grosse commande d'abord.</summary>
+    ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, même quand ses lignes de commande ne se suivent pas (issue 64), la plus grosse commande d'abord ;
+    ''' après un clic sur l'en-tête d'un montant, les montants commandés, et sur celui d'une quantité, les parts (issue 69).</summary>
     <Fact>
     Public Sub StockCom_RepartitionClients_Graphique()
         Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), c1 As Integer = NewFournMag(3), c2 As Integer = NewFournMag(3), idMod As Integer
@@ -806,13 +807,21 @@ Public Class StockTests
         Dim oldDepot As Integer = gGlobalOptions.IdDepot
         gGlobalOptions.IdDepot = dep
         gCliMagSelector = New cCliMagSel
-        Dim points As New List(Of String)
+        Dim points As New List(Of String), rights As cAccessRightsMgr = slBase.defs.gAccessRights, ar As New cAccessRightsMgr
+        ar.ChangePassword(AccessLevel.admin, "adm")
+        ar.SetAccess(AccessLevel.admin, UserAccess.VisuMarges, True) ' les colonnes de montants se voient
+        Assert.True(ar.ChangeLevel("adm"))
+        slBase.defs.gAccessRights = ar
         Try
             SelectMags(dep)
             Using frm As New frmRepartStockComGC
                 Run(Function() frm.ShowDialog(False), frm, Sub(f)
                            Click(f, "btSearch")
                            Click(f, "btGraph")
+                           For Each col As Integer In {7, 2} ' A rec. (montant), puis Com. (quantité)
+                            BaseGridTests.ClickCell(Grid(f), 1, col)
+                            Click(f, "btGraph")
+                           Next
                           End Sub, Function(d)
                               If Not TypeOf d Is frmGraph Then Return False
                               Dim ug As ucGraph = Ctl(Of ucGraph)(d, "ucGraph1")
@@ -824,11 +833,15 @@ Public Class StockTests
                              End Function)
             End Using
         Finally
-            gGlobalOptions.IdDepot = oldDepot
+            gGlobalOptions.IdDepot = oldDepot : slBase.defs.gAccessRights = rights
         End Try
-        Assert.Equal(2, points.Count)
+        Assert.Equal(6, points.Count)
         Assert.StartsWith(n2 & " : 0,75", points(0))
         Assert.StartsWith(n1 & " : 0,25", points(1))
+        Assert.StartsWith(n1 & " : 20,00", points(2))
+        Assert.StartsWith(n2 & " : 60,00", points(3))
+        Assert.StartsWith(n1 & " : 0,25", points(4))
+        Assert.StartsWith(n2 & " : 0,75", points(5))
     End Sub
 
     ''' <summary>J-005-15 : répartition des commandes clients filtrée sur un fournisseur : le filtre produit liste fournisseurs et modèles, la grille ne compte que ses articles.</summary>
