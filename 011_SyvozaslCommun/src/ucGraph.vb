@@ -30,7 +30,6 @@ Public Class ucGraph
             .X.CopyDataIn(xp)
             .Y.CopyDataIn(yp)
         End With
-        chart.Invalidate()
     End Sub
 
     Public Sub SetData(ByVal xp As Integer(), ByVal yp As Integer(), ByVal serieNumber As Integer)
