@@ -163,10 +163,11 @@ Public Class frmRepartStockComGC
         Dim num(nbVal - 1) As String
         Dim labels(nbVal - 1) As String
         Dim currentCol As Integer = Me.currentSortCol
-        ' Quantity sorts chart the share column and amount sorts chart the ordered amount; any
-        ' other sort column is charted as it is.
+        ' Quantity sorts, and the names column that holds no figure, chart the share column (as when
+        ' the window opens); amount sorts chart the ordered amount; any other
+        ' sort column (the rank…) is charted as it is.
         Select Case currentSortCol
-            Case colDef.qteRecu, colDef.qteCom
+            Case colDef.qteRecu, colDef.qteCom, colDef.dest
                 currentCol = colDef.percentqteCom
             Case colDef.montantRest, colDef.montantRecu
                 currentCol = colDef.montantCom

@@ -9,6 +9,8 @@ Public Class ucBaseElemSel
     Protected Friend lblSel As New Label With {.Name = "lblSel", .Location = New Point(86, 4), .Size = New Size(124, 16), .AutoEllipsis = True, .ForeColor = Color.Blue, .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
     Protected Friend WithEvents btSelect As New Button With {.Name = "btSelect", .Text = "...", .Location = New Point(212, 0), .Size = New Size(28, 22), .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
     Private m_selector As cBaseElemSel
+    ' Élément affiché par une sélection simple ; le sélecteur a pu tout sélectionner depuis (« Tous les magasins »).
+    Private shownId As Integer
 
     Public Event ElemChanged As EventHandler
 
@@ -50,7 +52,7 @@ Public Class ucBaseElemSel
 
     Public Property MonoSelectionId() As Integer
         Get
-            Return Selector.SelectedElemId
+            Return If(SingleSelection AndAlso shownId <> 0, shownId, Selector.SelectedElemId)
         End Get
         Set(ByVal value As Integer)
             ' Valeur du concepteur, posée avant que la fenêtre ne donne au contrôle son sélecteur : rien à choisir.
@@ -62,7 +64,7 @@ Public Class ucBaseElemSel
 
     Public ReadOnly Property MonoSelectionName() As String
         Get
-            Return Selector.SelectedElemName
+            Return Selector.ElemName(MonoSelectionId)
         End Get
     End Property
 
@@ -76,13 +78,15 @@ Public Class ucBaseElemSel
         RefreshSelection()
     End Sub
 
-    ''' <summary>Réécrit la sélection simple en cours là où les vues la lisent ; une sélection multiple reste telle quelle.</summary>
+    ''' <summary>Réécrit la sélection simple affichée là où les vues la lisent ; une sélection multiple reste telle quelle.</summary>
     Public Sub StoreMonoSelection()
-        If SingleSelection Then Selector.MonoSelection = Selector.SelectedElemId
+        If SingleSelection Then Selector.MonoSelection = MonoSelectionId
     End Sub
 
     Public Sub RefreshSelection()
-        If Selector IsNot Nothing Then lblSel.Text = Selector.Title
+        If Selector Is Nothing Then Return
+        lblSel.Text = Selector.Title
+        shownId = Selector.SelectedElemId
     End Sub
 
     Private Sub btSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSelect.Click

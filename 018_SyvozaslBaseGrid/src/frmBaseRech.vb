@@ -10,7 +10,7 @@ Public Class frmBaseRech
 
     Protected Friend WithEvents elemSel As New ucBaseElemSel With {.Name = "elemSel", .Location = New Point(8, 8)}
     Protected Friend WithEvents btSearch As New Button With {.Name = "btSearch", .Text = "Rechercher", .Location = New Point(395, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-    Protected Friend WithEvents lblNoResult As New Label With {.Name = "lblNoResult", .Text = "Aucun résultat", .ForeColor = Color.Red, .Location = New Point(8, 388), .AutoSize = True, .Visible = False, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left}
+    Protected Friend WithEvents lblNoResult As New Label With {.Name = "lblNoResult", .Text = "Aucun résultat", .ForeColor = Color.Red, .Location = New Point(8, 388), .AutoSize = True, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left}
     Private m_ElemSelectorType As FilterTableType = FilterTableType.Detail
 
     ''' <summary>La recherche peut être mémorisée avec les options de la fenêtre.</summary>
@@ -52,10 +52,10 @@ Public Class frmBaseRech
                     sel.MonoSelection = gGlobalOptions.IdDepot
                     AddHandler FormClosed, Sub() sel.RestoreMagSelection()
                 End If
-            Case Else
-                elemSel.Title = "Magasins"
         End Select
         If elemSel.Selector IsNot Nothing Then elemSel.InitSelectionMode()
+        ' Caché une fois la fenêtre à sa taille : sous Mono un contrôle caché ne suit pas ses ancres (la ligne des boutons).
+        lblNoResult.Visible = False
         EnableActionButtons(False)
     End Sub
 

@@ -16,8 +16,6 @@ Public Class frmBaseRechStat
         szDialog.Controls.Add(ucDateSel)
         gbResult.Location = New Point(8, 80)
         gbResult.Size = New Size(684, 336)
-        ' « Aucun résultat » reste sur la ligne des boutons, sous la grille.
-        lblNoResult.Top = btSearch.Top + 4
         hasTotalRow = True
         totalLabelCol = 1
     End Sub

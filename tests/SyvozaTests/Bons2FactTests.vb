@@ -419,6 +419,45 @@ Public Class Bons2FactTests
         Assert.True(rows.All(Function(r) r > 0), Bons2Tests.lastMessage)
     End Sub
 
+    ''' <summary>J-003-18, issue 72 : l'émetteur choisi par « ... » reste celui cherché après « Tous les magasins » décoché ; les choix s'intitulent Emetteur / Expéditeur.</summary>
+    <Fact>
+    Public Sub RechFactInterne_TousDecoche_ChercheLEmetteurAffiche()
+        Dim m As Integer() = NewMags(2)
+        Dim first As Integer = CInt(gMagSelector.ElemList()(0)("id")), shown As Integer = m.First(Function(x) x <> first)
+        Dim factShown As Integer = NewFactInterne(TypeFact.FactureInterne, shown, first, NewBLI(shown, first, 2))
+        Dim factFirst As Integer = NewFactInterne(TypeFact.FactureInterne, first, shown, NewBLI(first, shown, 1))
+        Dim rows(1) As Integer, texts As New List(Of String)
+        Using frm As New frmRechFAInterne, frm2 As New frmRechBLFactInterne
+            Using Bons2Tests.OnEach(Sub(f)
+                                        If Bons2Tests.IsMessage(f) Then Return
+                                        If TypeOf f Is frmList Then
+                                            Dim lb As ListBox = f.Controls.OfType(Of ListBox)().First()
+                                            lb.SelectedIndex = Enumerable.Range(0, lb.Items.Count).First(Function(k) CType(lb.Items(k), cListItem).ID = shown)
+                                            f.AcceptButton.PerformClick()
+                                            Return
+                                        End If
+                                        texts.Add(Ctl(Of Label)(f, "lblTitle").Text)
+                                        If f Is frm Then
+                                            Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
+                                            Bons2Tests.Click(f, "btSelect")
+                                            Ctl(Of CheckBox)(f, "chkAllMag").Checked = True
+                                            Bons2Tests.Click(f, "btSearch")
+                                            Ctl(Of CheckBox)(f, "chkAllMag").Checked = False
+                                            Ctl(Of RadioButton)(f, "rbAllFournMag").PerformClick()
+                                            Bons2Tests.Click(f, "btSearch")
+                                            rows = {Bons2Tests.FindRow(f, 2, factShown), Bons2Tests.FindRow(f, 2, factFirst)}
+                                            texts.Add(Ctl(Of Label)(f, "lblSel").Text)
+                                        End If
+                                        f.Close()
+                                    End Sub)
+                frm.ShowDialog()
+                frm2.ShowDialog(TypeFact.FactureInterne)
+            End Using
+        End Using
+        Assert.True(rows(0) > 0 AndAlso rows(1) = -1, Bons2Tests.lastMessage)
+        Assert.Equal({"Emetteur", gMagSelector.ElemName(shown), "Expéditeur"}, texts.ToArray())
+    End Sub
+
     ''' <summary>J-003-1, 29 : la facture libre et la pièce atypique ouvertes puis annulées laissent la sélection des magasins telle quelle.</summary>
     <Fact>
     Public Sub FactureLibreEtAtypique_Annulees_SelectionGardee()

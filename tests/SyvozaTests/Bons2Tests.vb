@@ -597,7 +597,7 @@ Public Class Bons2Tests
     End Sub
 
     ''' <summary>J-003-16 : la recherche des factures fournisseur mémorise la période choisie (vue RechFacture) et trouve la facture du jour de ses bons, dont le détail
-    ''' montre chaque bon à son montant ; avec tous les magasins la sélection reste entière, un autre magasin seul ne la trouve pas (issue 68).</summary>
+    ''' montre chaque bon à son montant, le magasin et le fournisseur sous leur nom (issue 72) ; avec tous les magasins la sélection reste entière, un autre magasin seul ne la trouve pas (issue 68).</summary>
     <Fact>
     Public Sub RechercheFactures_PeriodeMemorisee()
         Dim idMag As Integer = NewFournMag(2), other As Integer = NewFournMag(2), idFourn As Integer = NewFournMag(1)
@@ -615,7 +615,7 @@ Public Class Bons2Tests
                 Using OnEach(Sub(f)
                                  If IsMessage(f) Then Return
                                  If TypeOf f Is frmDetailFA Then
-                                     montant = Ctl(Of C1FlexGrid)(f, "fgResult").GetDataDisplay(1, 1)
+                                     montant = String.Join(" ", {"lblTSource", "lblSource", "lblTDest", "lblDest"}.Select(Function(n) Ctl(Of Control)(f, n).Text)) & " " & Ctl(Of C1FlexGrid)(f, "fgResult").GetDataDisplay(1, 1)
                                      f.Close()
                                      Return
                                  End If
@@ -640,7 +640,7 @@ Public Class Bons2Tests
         End Try
         Assert.True(rows(0) > 0, lastMessage)
         Assert.Equal("Tous les magasins", title)
-        Assert.Equal("127,50", montant)
+        Assert.Equal(String.Format("Magasin : {0} Fournisseur : {1} 127,50", Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag), Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idFourn)), montant)
         Assert.Equal(-1, rows(1))
     End Sub
 End Class

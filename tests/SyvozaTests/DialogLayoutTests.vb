@@ -243,11 +243,16 @@ Public Class DialogLayoutTests
             End Using
         Next
         bad.AddRange(Opened(Of Admin.frmExportComptable)(Function(f) f.ShowDialog()))
-        ' Issue 69 : « Aucun résultat » se voit dans les recherches de statistiques.
-        For Each stat As Form In New Form() {New dtStat.frmCASyntVente, New dtStat.frmStatRecherche, New dtStat.frmHitParade, New dtStat.frmSyntCAVendeur}
+        ' Issues 69 et 73 : « Aucun résultat » se voit dans les recherches de statistiques, le stock détaillé d'un code inconnu et le stock par modèle d'un magasin sans stock.
+        gMagSelector.MonoSelection = idMag
+        For Each stat As Form In New Form() {New dtStat.frmCASyntVente, New dtStat.frmStatRecherche, New dtStat.frmHitParade, New dtStat.frmSyntCAVendeur, New slStock.frmArticleRecherche, New slStock.frmModeleRech}
             Using s As Form = stat, t = SlBaseTests.OnEachDialog(Sub(f)
-                                                                     Dim range = SlBaseTests.Ctl(Of ucDateRange)(f, "ucDateSel")
-                                                                     range.StartDate(#12/20/2099#) : range.EndDate(#12/25/2099#)
+                                                                     For Each range As ucDateRange In f.Controls.Find("ucDateSel", True)
+                                                                         range.StartDate(#12/20/2099#) : range.EndDate(#12/25/2099#)
+                                                                     Next
+                                                                     For Each code As Control In f.Controls.Find("tbCode", True)
+                                                                         code.Text = "999999"
+                                                                     Next
                                                                      SlBaseTests.Ctl(Of Button)(f, "btSearch").PerformClick()
                                                                      Dim lbl As Label = SlBaseTests.Ctl(Of Label)(f, "lblNoResult")
                                                                      If Not lbl.Visible OrElse Not lbl.Parent.ClientRectangle.Contains(lbl.Bounds) OrElse

@@ -795,7 +795,7 @@ Public Class StockTests
     End Sub
 
     ''' <summary>J-005-15 : graphique de la répartition des commandes clients : une barre par client, même quand ses lignes de commande ne se suivent pas (issue 64), la plus grosse commande d'abord ;
-    ''' après un clic sur l'en-tête d'un montant, les montants commandés, et sur celui d'une quantité, les parts (issue 69).</summary>
+    ''' après un clic sur l'en-tête d'un montant, les montants commandés, et sur celui d'une quantité, les parts (issue 69) ; sur celui des noms, les parts, et du rang, les rangs (issue 73).</summary>
     <Fact>
     Public Sub StockCom_RepartitionClients_Graphique()
         Dim fourn As Integer = NewFournMag(1), dep As Integer = NewFournMag(2), c1 As Integer = NewFournMag(3), c2 As Integer = NewFournMag(3), idMod As Integer
@@ -818,7 +818,7 @@ Public Class StockTests
                 Run(Function() frm.ShowDialog(False), frm, Sub(f)
                            Click(f, "btSearch")
                            Click(f, "btGraph")
-                           For Each col As Integer In {7, 2} ' A rec. (montant), puis Com. (quantité)
+                           For Each col As Integer In {7, 2, 1, 0} ' A rec. (montant), Com. (quantité), Magasin/Client, Rang
                             BaseGridTests.ClickCell(Grid(f), 1, col)
                             Click(f, "btGraph")
                            Next
@@ -835,13 +835,15 @@ Public Class StockTests
         Finally
             gGlobalOptions.IdDepot = oldDepot : slBase.defs.gAccessRights = rights
         End Try
-        Assert.Equal(6, points.Count)
+        Assert.Equal(10, points.Count)
         Assert.StartsWith(n2 & " : 0,75", points(0))
         Assert.StartsWith(n1 & " : 0,25", points(1))
         Assert.StartsWith(n1 & " : 20,00", points(2))
         Assert.StartsWith(n2 & " : 60,00", points(3))
         Assert.StartsWith(n1 & " : 0,25", points(4))
         Assert.StartsWith(n2 & " : 0,75", points(5))
+        Assert.Equal(2, points.Skip(6).Take(2).Intersect({n1 & " : 0,25 €", n2 & " : 0,75 €"}).Count())
+        Assert.Equal({n2 & " : 1", n1 & " : 2"}, points.Skip(8))
     End Sub
 
     ''' <summary>J-005-15 : répartition des commandes clients filtrée sur un fournisseur : le filtre produit liste fournisseurs et modèles, la grille ne compte que ses articles.</summary>
