@@ -43,7 +43,7 @@ Partial Class frmPointeuse
         Me.elemSel.LabelVisibility = False
         resources.ApplyResources(Me.elemSel, "elemSel")
         Me.elemSel.SingleSelection = True
-        Me.elemSel.Title = "Magasins"
+        Me.elemSel.Title = "test"
         '
         'lblNoResult
         '

@@ -164,8 +164,7 @@ Public Class frmRepartStockComGC
         Dim labels(nbVal - 1) As String
         Dim currentCol As Integer = Me.currentSortCol
         ' Quantity sorts, and the names column that holds no figure, chart the share column (as when
-        ' the window opens); amount sorts chart the ordered amount; any other
-        ' sort column (the rank…) is charted as it is.
+        ' the window opens); amount sorts chart the ordered amount; any other column (the rank) as it is.
         Select Case currentSortCol
             Case colDef.qteRecu, colDef.qteCom, colDef.dest
                 currentCol = colDef.percentqteCom
