@@ -63,13 +63,17 @@ CREATE VIEW CTImportTail AS
 SELECT i.id, i.pos, i.idCat, t.nom FROM ImportTail i JOIN Taille t ON t.id = i.id
 GO
 
--- Loyalty cards; fidelRechPeriode: period.
-CREATE VIEW fidelRech AS
+-- Loyalty cards: fidelCarte every store's (search by number or name), fidelRech the user's stores
+-- (filterMag); fidelRechPeriode: period.
+CREATE VIEW fidelCarte AS
 SELECT c.id, c.idMag, c.intitule, c.nom, c.prenom, c.adr, c.cp, c.ville, c.email, c.mobile, c.moisNaiss, c.anneeNaiss,
     c.dateCreation, d.dernierAchat, m.raison_sociale AS nomMag, c.totMontant AS montantTot, c.nbrArt AS nbrArtTot, c.nbrPass AS nbrPassTot
 FROM CarteFidel c
 LEFT JOIN FournMag m ON m.id = c.idMag
 LEFT JOIN (SELECT idCarteFid, MAX(date) AS dernierAchat FROM CarteFidelDetail GROUP BY idCarteFid) d ON d.idCarteFid = c.id
+GO
+CREATE VIEW fidelRech AS
+SELECT f.* FROM fidelCarte f JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = f.idMag
 GO
 CREATE VIEW fidelRechPeriode AS
 SELECT f.*, p.montantPer, p.nbrArtPer, p.nbrPassPer
@@ -328,14 +332,23 @@ GO
 -- An article's history: purchases and customer sales (delivery notes), tills (StatVente), inventory
 -- variances, deferred sales, at the user's stores (filterMag) with the store's name. The model views
 -- hold the same rows, filtered on idMod.
+-- Notes from a supplier or a store (HistAchatArt) with the stock move AddStockFromBL makes: supplier
+-- return (2) and internal note (3) out of idMag, the other types in; an internal note to another store
+-- also comes into that store (idFourn). Customer notes (HistVenteArt, read as sales): a return (6) is
+-- negative. HistTicketArt leaves out a customer note's sales (idLivr), already in HistVenteArt.
 CREATE VIEW HistAchatArt AS
-SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, ll.quantite, l.type
+SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, CASE WHEN l.type IN (2, 3) THEN -ll.quantite ELSE ll.quantite END AS quantite, l.type
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt JOIN FournMag f ON f.id = l.idFourn
 JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = l.idMag LEFT JOIN FournMag m ON m.id = l.idMag
-WHERE f.type = 1
+WHERE f.type IN (1, 2)
+UNION ALL
+SELECT ll.idArt, a.idMod, l.dateLivr, m.raison_sociale, ll.quantite, l.type
+FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt
+JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = l.idFourn LEFT JOIN FournMag m ON m.id = l.idFourn
+WHERE l.type = 3 AND l.idFourn <> l.idMag
 GO
 CREATE VIEW HistVenteArt AS
-SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, ll.quantite, l.type
+SELECT ll.idArt, a.idMod, l.dateLivr AS date, m.raison_sociale, CASE WHEN l.type = 6 THEN -ll.quantite ELSE ll.quantite END AS quantite, l.type
 FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN Article a ON a.id = ll.idArt JOIN FournMag f ON f.id = l.idFourn
 JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = l.idMag LEFT JOIN FournMag m ON m.id = l.idMag
 WHERE f.type NOT IN (1, 2)
@@ -343,6 +356,7 @@ GO
 CREATE VIEW HistTicketArt AS
 SELECT s.idArt, s.idMod, s.date, m.raison_sociale, s.quantite, CAST(NULL AS int) AS type
 FROM StatVente s JOIN filterMag fm ON fm.uid = USER_ID() AND fm.id = s.idMag LEFT JOIN FournMag m ON m.id = s.idMag
+WHERE s.idLivr IS NULL
 GO
 CREATE VIEW HistAchatMod AS SELECT * FROM HistAchatArt
 GO

@@ -206,6 +206,11 @@ Public Class frmRepartStockComGC
             If Not gr Is Nothing Then gr.Dispose()
         End Try
     End Sub
+    ' Le graphique suit les autres actions : rien à représenter tant qu'aucun résultat n'est affiché.
+    Protected Overrides Sub EnableActionButtons(ByVal enabled As Boolean)
+        btGraph.Enabled = enabled
+        MyBase.EnableActionButtons(enabled)
+    End Sub
     ' Invalidation de la recherche si changement de filtre produit
     Private Sub UcProdFilter1_FilterChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles UcProdFilter1.FilterChanged
         ' Disables the action buttons so results from the old filter cannot be printed or charted.

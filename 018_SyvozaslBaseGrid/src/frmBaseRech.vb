@@ -61,7 +61,13 @@ Public Class frmBaseRech
 
     Protected Overrides Sub ShowResultCount(ByVal rows As Integer)
         MyBase.ShowResultCount(rows)
-        lblNoResult.Visible = (rows = 0)
+        ' Un autre texte que « Aucun résultat » posé par PostFillGrid (le nombre de cartes…) reste affiché.
+        If rows = 0 Then
+            lblNoResult.Text = "Aucun résultat"
+            lblNoResult.Visible = True
+        ElseIf lblNoResult.Text = "Aucun résultat" Then
+            lblNoResult.Visible = False
+        End If
     End Sub
 
     ''' <summary>La sélection a changé : les résultats affichés ne correspondent plus.</summary>

@@ -16,7 +16,7 @@ Public Class cFidelMgr
         If result IsNot Nothing Then result.Dispose()
         Dim num As Integer
         If Not Integer.TryParse(txt.Trim(), num) Then num = -1
-        result = GetTable("SELECT id, intitule, nom, prenom, cp, ville, mobile, nomMag, nbrPassTot, montantTot, dernierAchat FROM fidelRech " &
+        result = GetTable("SELECT id, intitule, nom, prenom, cp, ville, mobile, nomMag, nbrPassTot, montantTot, dernierAchat FROM fidelCarte " &
             "WHERE id = @num OR nom LIKE @txt OR prenom LIKE @txt OR nom + ' ' + prenom LIKE @txt ORDER BY nom, prenom", "@num", num, "@txt", txt.Trim() & "%")
         Return result
     End Function

@@ -175,18 +175,23 @@ Public Class Detail2Tests
             ids.Add(id)
         Next
         Dim messages As New List(Of String), found As New List(Of Integer), names As New List(Of String)
-        Dim counts As New List(Of Integer)
+        Dim counts As New List(Of Integer), shown As New List(Of String), day As Date
         Try
             Using f As New frmFidelRecherche, boxes = DetailTests.CloseBoxes(messages),
                 dates = OnEach(Of frmEnterDates)(Sub(d)
-                    d.StartDate = created : d.EndDate = created
+                    d.StartDate = day : d.EndDate = day
                     SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
                 End Sub),
                 opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
                     Dim count = SlBaseTests.Ctl(Of C1.Win.C1Input.C1Label)(dlg, "lblPrintCount")
                     counts.Add(CInt(count.Value))
-                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
-                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    For Each day In {created, New Date(1899, 1, 1), created} ' 2 cartes, aucune, 2 cartes (issue 76)
+                        SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = False
+                        SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
+                        SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                        Dim lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult")
+                        shown.Add(If(lbl.Visible, lbl.Text, ""))
+                    Next
                     Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
                     For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
                         found.Add(CInt(g(r, 0))) : names.Add(CStr(g(r, 2)))
@@ -197,6 +202,7 @@ Public Class Detail2Tests
                 End Sub)
                 f.ShowDialog()
             End Using
+            Assert.Equal({"2 cartes", "Aucun résultat", "2 cartes"}, shown)
             Assert.Equal(ids, found.OrderBy(Function(i) i))
             Assert.Contains("Mme " & nom & " Anne", names)
             Assert.Equal(counts(0) + 2, counts(1))
@@ -204,6 +210,48 @@ Public Class Detail2Tests
             Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM FidelPrintQueue WHERE opt = @p0 AND idFidel IN (@p1, @p2)", CInt(EtiqPrintOpt.EtiqFidel), ids(0), ids(1))))
         Finally
             Sql("DELETE FROM FidelPrintQueue WHERE idFidel IN (@p0, @p1); DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
+        End Try
+    End Sub
+
+    ' J-002-76 : la recherche étendue ne liste que les cartes des magasins choisis (issue 77)
+    <Fact>
+    Public Sub FidelRecherche_MagasinsChoisis_LeursCartesSeulement()
+        Dim created As Date = New Date(1900, 1, 1).AddDays(New Random().Next(0, 18000))
+        Dim m2 As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", Uniq("Det2"))
+        gMagSelector = New cMagSel ' avec m2
+        Dim ids As New List(Of Integer), chosen As Integer() = Nothing, found As New List(Of String)
+        For Each m In {idMag, m2}
+            ids.Add(CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel")))
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, dateCreation) VALUES (@p0, @p1, 2, @p2, 'Anne', @p3)", ids.Last(), m, Uniq("F").Substring(0, 11), created)
+        Next
+        Try
+            Using f As New frmFidelRecherche,
+                dates = OnEach(Of frmEnterDates)(Sub(d)
+                    d.StartDate = created : d.EndDate = created
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                choice = SlBaseTests.OnEachDialog(Sub(d)
+                    If d.GetType.Name <> "frmChkList" Then Return
+                    Dim lb = SlBaseTests.Ctl(Of CheckedListBox)(d, "lstItems")
+                    For k As Integer = 0 To lb.Items.Count - 1
+                        lb.SetItemChecked(k, chosen Is Nothing OrElse chosen.Contains(CType(lb.Items(k), cListItem).ID))
+                    Next
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
+                    For Each chosen In {({idMag}), ({m2}), Nothing}
+                        SlBaseTests.Ctl(Of Button)(SlBaseTests.Ctl(Of Control)(dlg, "elemSel"), "btSelect").PerformClick()
+                        SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                        Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                        found.Add(String.Join(",", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Select(Function(r) CStr(g(r, 0))).Where(Function(v) ids.Contains(CInt(Val(v)))).OrderBy(Function(v) v)))
+                    Next
+                End Sub)
+                f.ShowDialog()
+            End Using
+            Assert.Equal({CStr(ids(0)), CStr(ids(1)), ids(0) & "," & ids(1)}, found)
+        Finally
+            Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
         End Try
     End Sub
 

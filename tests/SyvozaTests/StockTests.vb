@@ -174,15 +174,23 @@ Public Class StockTests
         Dim idLog As Integer = CInt(Sql("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, GETDATE(), 'x'); SELECT CAST(SCOPE_IDENTITY() AS int)", m1))
         Sql("INSERT INTO InventLogDetail (idLog, idArt, ecart) VALUES (@p0, @p1, -3)", idLog, arts(0))
         SelectMags(m1)
-        Dim stockText As String = Nothing, qtes As New List(Of String), graph As Boolean
+        Dim stockText As String = Nothing, qtes As New List(Of String), graph As Boolean, shown As New List(Of String)
         Using frm As New frmHistArt
             Using OnEach(Sub(f)
                    If IsMessage(f) Then Return
                    If f Is frm Then
+                    Dim lbl As Label = Ctl(Of Label)(f, "lblNoResult")
+                    Ctl(Of TextBox)(f, "tbCodeBarre").Text = "999999999"
+                    Click(f, "btSearch")
+                    shown.Add(lbl.Text)
                     Ctl(Of TextBox)(f, "tbCodeBarre").Text = CStr(arts(0))
                     Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = False
+                    Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today.AddDays(-9), Date.Today.AddDays(-8))
+                    Click(f, "btSearch")
+                    shown.Add(If(lbl.Visible, lbl.Text, ""))
                     Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today.AddDays(-1), Date.Today)
                     Click(f, "btSearch")
+                    shown.Add(If(lbl.Visible, lbl.Text, ""))
                     stockText = Ctl(Of Label)(f, "lblStock").Text
                     Dim g As C1FlexGrid = Grid(f)
                     For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
@@ -199,6 +207,7 @@ Public Class StockTests
             End Using
         End Using
         Assert.Null(uiError)
+        Assert.Equal({"Code inexistant", "Aucun résultat", ""}, shown) ' issue 76
         Assert.Equal("4", stockText)
         Assert.Contains(qtes, Function(q) q.StartsWith("-3|"))
         Assert.True(graph)
@@ -243,15 +252,19 @@ Public Class StockTests
         Dim arts() As Long = NewModel(fourn, idMod, 0, m1)
         gMagSelector = New cMagSel
         gMagSelector.SelectAllElem()
-        Dim stockText As String = Nothing, graph As Boolean, purge As Boolean
+        Dim stockText As String = Nothing, graph As Boolean, purge As Boolean, shown As New List(Of String)
         Using frm As New frmHistMod
             Using OnEach(Sub(f)
                    If IsMessage(f) Then Return
                    If f Is frm Then
+                    Dim lbl As Label = Ctl(Of Label)(f, "lblNoResult")
+                    Click(f, "btSearch")
+                    shown.Add(lbl.Text)
                     Dim mf As Syvoza.slBons.ucModelFilter2 = Ctl(Of Syvoza.slBons.ucModelFilter2)(f, "modelFilter")
                     Ctl(Of ComboBox)(mf, "cbModel").SelectedValue = idMod
                     Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
                     Click(f, "btSearch")
+                    shown.Add(If(lbl.Visible, lbl.Text, ""))
                     stockText = Ctl(Of Label)(f, "lblStock").Text
                     purge = Ctl(Of Button)(f, "btPurge").Enabled
                     Click(f, "btPurge")
@@ -264,10 +277,55 @@ Public Class StockTests
             End Using
         End Using
         Assert.Null(uiError)
+        Assert.Equal({"Modèle invalide", "Aucun résultat"}, shown) ' issue 76
         Assert.Equal("0", stockText)
         Assert.True(purge)
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Model WHERE id = @p0", idMod)))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Article WHERE idMod = @p0", idMod)))
+    End Sub
+
+    ''' <summary>J-005-1/4 : historique article et modèle des bons de chaque sorte : une ligne par magasin dont le bon a fait bouger le stock, au signe de ce mouvement ; le total est le mouvement du stock (issue 77).</summary>
+    <Fact>
+    Public Sub HistArtMod_BonsDeChaqueSorte_UneLigneParMagasinAuSigneDuStock()
+        Dim fourn As Integer = NewFournMag(1), nord As Integer = NewFournMag(2), sud As Integer = NewFournMag(2), cli As Integer = NewFournMag(3), idMod As Integer
+        Dim arts() As Long = NewModel(fourn, idMod, 0, nord, sud)
+        ' type, magasin, fournisseur / client / destinataire, quantité, sortie : comme frmSaisieBon les enregistre
+        For Each b As Integer() In {({1, nord, fourn, 4, 0}), ({2, nord, fourn, 1, 1}), ({5, nord, cli, 2, 1}), ({6, nord, cli, 1, 0}), ({3, nord, sud, 2, 1}), ({3, sud, sud, 1, 1}), ({4, sud, sud, 3, 0})}
+            Dim id As Integer = CInt(Sql("INSERT INTO Livraison (type, idMag, idFourn, numero, dateLivr) VALUES (@p0, @p1, @p2, 'H', @p3); SELECT CAST(SCOPE_IDENTITY() AS int)", b(0), b(1), b(2), Date.Today))
+            Sql("INSERT INTO LigneLivr (idLivr, idArt, quantite, PA, PV, PAExp) VALUES (@p0, @p1, @p2, 10, 20, 10)", id, arts(0), b(3))
+            Sql("EXEC AddStockFromBL @p0, @p1, @p2, 0", id, b(4) = 1, b(0) = 3)
+            If b(2) = cli Then Sql("EXEC AddStatVFromBL @p0, @p1", id, b(4) = 1)
+        Next
+        Dim n As String() = {nord, sud}.Select(Function(m) CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", m))).ToArray()
+        Dim expected As String() = {n(0) & "|Entrée stock: Bon de livraison|4", n(0) & "|Sortie stock: Bon de retour|-1", n(0) & "|Vente|-2", n(0) & "|Vente|1",
+            n(0) & "|Sortie stock: Bon de livraison interne|-2", n(1) & "|Entrée stock: Bon de livraison interne|2", n(1) & "|Sortie stock: Bon de livraison interne|-1", n(1) & "|Entrée stock: Bon de retour interne|3"}
+        SelectMags(nord, sud)
+        Dim lines As New List(Of String)(), stocks As New List(Of String)()
+        Dim read As Action(Of Form) = Sub(f)
+                                          Ctl(Of CheckBox)(f, "chkToutesPeriodes").Checked = True
+                                          Click(f, "btSearch")
+                                          Dim g As C1FlexGrid = Grid(f)
+                                          For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                                              If g(r, 2) IsNot Nothing Then lines.Add(g(r, 1) & "|" & g(r, 2) & "|" & g(r, 3))
+                                          Next
+                                          stocks.Add(Ctl(Of Label)(f, "lblStock").Text)
+                                      End Sub
+        Using frm As New frmHistArt
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                                                   Ctl(Of TextBox)(f, "tbCodeBarre").Text = CStr(arts(0))
+                                                   read(f)
+                                               End Sub)
+        End Using
+        Using frm As New frmHistMod
+            Run(AddressOf frm.ShowDialog, frm, Sub(f)
+                                                   Ctl(Of ComboBox)(Ctl(Of Control)(f, "modelFilter"), "cbModel").SelectedValue = idMod
+                                                   read(f)
+                                               End Sub)
+        End Using
+        Assert.Equal(expected.OrderBy(Function(x) x), lines.Take(8).OrderBy(Function(x) x))
+        Assert.Equal(expected.OrderBy(Function(x) x), lines.Skip(8).OrderBy(Function(x) x))
+        Assert.Equal({"4", "4"}, stocks)
+        Assert.Equal({0, 4}, {nord, sud}.Select(Function(m) CInt(Sql("SELECT quantite FROM StockMag WHERE idArt = @p0 AND idMag = @p1", arts(0), m))))
     End Sub
 
     ''' <summary>Commande fournisseur datée du jour : une ligne par article, qtés commandée / restante.</summary>
@@ -816,6 +874,11 @@ Public Class StockTests
             SelectMags(dep)
             Using frm As New frmRepartStockComGC
                 Run(Function() frm.ShowDialog(False), frm, Sub(f)
+                           Click(f, "btGraph") ' à l'ouverture puis après une recherche vide : pas de graphique (issue 76)
+                           Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today.AddDays(-9), Date.Today.AddDays(-8))
+                           Click(f, "btSearch")
+                           Click(f, "btGraph")
+                           Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(Date.Today, Date.Today)
                            Click(f, "btSearch")
                            Click(f, "btGraph")
                            For Each col As Integer In {7, 2, 1, 0} ' A rec. (montant), Com. (quantité), Magasin/Client, Rang
