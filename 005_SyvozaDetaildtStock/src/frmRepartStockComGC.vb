@@ -214,11 +214,11 @@ Public Class frmRepartStockComGC
     ' Invalidation de la recherche si changement de filtre produit
     Private Sub UcProdFilter1_FilterChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles UcProdFilter1.FilterChanged
         ' Disables the action buttons so results from the old filter cannot be printed or charted.
-        MyBase.EnableActionButtons(False)
+        EnableActionButtons(False)
     End Sub
     ' Invalidation de la recherche si changement de période
     Private Sub ucDateSel_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ucDateSel.ValueChanged
-        MyBase.EnableActionButtons(False)
+        EnableActionButtons(False)
     End Sub
     ' Invalidation de la recherche et changement libellé du ucDateRange si changement du statut livré
     Private Sub chkLivr_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkLivr.CheckedChanged
@@ -227,7 +227,7 @@ Public Class frmRepartStockComGC
         Else
             Me.ucDateSel.TitleText = "&Période de commande"
         End If
-        MyBase.EnableActionButtons(False)
+        EnableActionButtons(False)
     End Sub
     ' Déclenchement du graphique en cliquant sur le bouton
     Private Sub btGraph_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btGraph.Click

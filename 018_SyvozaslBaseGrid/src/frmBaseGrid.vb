@@ -17,7 +17,7 @@ Public Class frmBaseGrid
     Protected Friend WithEvents btPrint As New Button With {.Name = "btPrint", .Text = "Imprimer", .Location = New Point(476, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right, .Enabled = False}
     Protected Friend WithEvents btClose As New Button With {.Name = "btClose", .Text = "Fermer", .Location = New Point(557, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right, .DialogResult = DialogResult.Cancel}
     Protected Friend WithEvents C1StatusBar1 As New C1.Win.C1Ribbon.C1StatusBar With {.Name = "C1StatusBar1"}
-    Private ReadOnly statusText As New C1.Win.C1Ribbon.RibbonLabel
+    Protected ReadOnly statusText As New C1.Win.C1Ribbon.RibbonLabel
     Private WithEvents mnuCustom1 As New ToolStripMenuItem With {.Visible = False}
     Private WithEvents mnuPrint As New ToolStripMenuItem("Imprimer")
     Private WithEvents mnuExport As New ToolStripMenuItem("Exporter la grille...")

@@ -70,9 +70,11 @@ Public Class frmBaseRech
         End If
     End Sub
 
-    ''' <summary>La sélection a changé : les résultats affichés ne correspondent plus.</summary>
+    ''' <summary>La sélection a changé : les résultats affichés ne correspondent plus, ni leur nombre.</summary>
     Protected Overridable Sub OnElemChanged()
         CleanGrid()
+        lblNoResult.Visible = False
+        statusText.Text = ""
         EnableActionButtons(False)
     End Sub
 

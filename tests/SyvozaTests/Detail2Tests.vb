@@ -219,7 +219,7 @@ Public Class Detail2Tests
         Dim created As Date = New Date(1900, 1, 1).AddDays(New Random().Next(0, 18000))
         Dim m2 As Integer = NewId("INSERT INTO FournMag (type, raison_sociale) VALUES (2, @p0)", Uniq("Det2"))
         gMagSelector = New cMagSel ' avec m2
-        Dim ids As New List(Of Integer), chosen As Integer() = Nothing, found As New List(Of String)
+        Dim ids As New List(Of Integer), chosen As Integer() = Nothing, found As New List(Of String), shown As New List(Of String)
         For Each m In {idMag, m2}
             ids.Add(CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel")))
             Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, dateCreation) VALUES (@p0, @p1, 2, @p2, 'Anne', @p3)", ids.Last(), m, Uniq("F").Substring(0, 11), created)
@@ -240,9 +240,12 @@ Public Class Detail2Tests
                 End Sub),
                 opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
+                    Dim lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult"), bar = SlBaseTests.Ctl(Of Control)(dlg, "C1StatusBar1").Controls.OfType(Of StatusStrip)().First()
                     For Each chosen In {({idMag}), ({m2}), Nothing}
                         SlBaseTests.Ctl(Of Button)(SlBaseTests.Ctl(Of Control)(dlg, "elemSel"), "btSelect").PerformClick()
+                        shown.Add(lbl.Visible & "|" & String.Join("", bar.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))) ' grille vidée : ni « N cartes » ni « N ligne(s) » (issue 81)
                         SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                        shown.Add(lbl.Visible & "|" & lbl.Text.EndsWith(" cartes"))
                         Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
                         found.Add(String.Join(",", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Select(Function(r) CStr(g(r, 0))).Where(Function(v) ids.Contains(CInt(Val(v)))).OrderBy(Function(v) v)))
                     Next
@@ -250,6 +253,7 @@ Public Class Detail2Tests
                 f.ShowDialog()
             End Using
             Assert.Equal({CStr(ids(0)), CStr(ids(1)), ids(0) & "," & ids(1)}, found)
+            Assert.Equal({"False|", "True|True", "False|", "True|True", "False|", "True|True"}, shown)
         Finally
             Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
         End Try

@@ -885,6 +885,22 @@ Public Class StockTests
                             BaseGridTests.ClickCell(Grid(f), 1, col)
                             Click(f, "btGraph")
                            Next
+                           ' Filtre, période ou « livré » changé : ni Graphique ni F6 jusqu'à la recherche suivante (issue 81)
+                           Dim f6 As Action = Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {New KeyEventArgs(Keys.F6)})
+                           Dim cbFourn As ComboBox = Ctl(Of Control)(f, "UcProdFilter1").Controls.OfType(Of ComboBox)().First()
+                           For Each change As Action In {Sub() cbFourn.SelectedIndex = cbFourn.FindStringExact(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", fourn))),
+                                                         Sub() Ctl(Of C1.Win.C1Input.C1DateEdit)(f, "dtpDu").Value = Date.Today.AddDays(-1),
+                                                         Sub() Ctl(Of CheckBox)(f, "chkLivr").Checked = Not Ctl(Of CheckBox)(f, "chkLivr").Checked}
+                            Click(f, "btSearch")
+                            Assert.True(Ctl(Of Button)(f, "btGraph").Enabled)
+                            change()
+                            Assert.False(Ctl(Of Button)(f, "btGraph").Enabled)
+                            Click(f, "btGraph")
+                            f6()
+                           Next
+                           Ctl(Of CheckBox)(f, "chkLivr").Checked = False
+                           Click(f, "btSearch")
+                           f6()
                           End Sub, Function(d)
                               If Not TypeOf d Is frmGraph Then Return False
                               Dim ug As ucGraph = Ctl(Of ucGraph)(d, "ucGraph1")
@@ -898,7 +914,7 @@ Public Class StockTests
         Finally
             gGlobalOptions.IdDepot = oldDepot : slBase.defs.gAccessRights = rights
         End Try
-        Assert.Equal(10, points.Count)
+        Assert.Equal(12, points.Count) ' aucun graphique entre les changements et la recherche suivante
         Assert.StartsWith(n2 & " : 0,75", points(0))
         Assert.StartsWith(n1 & " : 0,25", points(1))
         Assert.StartsWith(n1 & " : 20,00", points(2))
@@ -906,7 +922,9 @@ Public Class StockTests
         Assert.StartsWith(n1 & " : 0,25", points(4))
         Assert.StartsWith(n2 & " : 0,75", points(5))
         Assert.Equal(2, points.Skip(6).Take(2).Intersect({n1 & " : 0,25 €", n2 & " : 0,75 €"}).Count())
-        Assert.Equal({n2 & " : 1", n1 & " : 2"}, points.Skip(8))
+        Assert.Equal({n2 & " : 1", n1 & " : 2"}, points.Skip(8).Take(2))
+        Assert.StartsWith(n2 & " : 0,75", points(10))
+        Assert.StartsWith(n1 & " : 0,25", points(11))
     End Sub
 
     ''' <summary>J-005-15 : répartition des commandes clients filtrée sur un fournisseur : le filtre produit liste fournisseurs et modèles, la grille ne compte que ses articles.</summary>
