@@ -6,15 +6,13 @@ Imports Syvoza.slCommun
 ''' Échéancier : pour chaque magasin sélectionné trois lignes (échues, à échoir, total) et douze
 ''' colonnes de mois à partir du mois de référence dtpRef (la ligne 0 porte la date du mois).
 ''' Colonnes : 0 magasin, 1 libellé, 2 id du magasin, 3 type de ligne, 4 à 15 les mois.
+''' Le choix des magasins, Rechercher et « Aucun résultat » sont ceux de frmBaseRech.
 ''' </summary>
 Public Class frmBaseEch
-    Inherits frmBaseGrid
+    Inherits frmBaseRech
 
-    Protected Friend WithEvents elemSel As New ucBaseElemSel With {.Name = "elemSel", .Location = New Point(8, 8)}
     Protected Friend WithEvents Label1 As New Label With {.Name = "Label1", .Text = "Mois de référence", .Location = New Point(300, 12), .AutoSize = True}
     Protected Friend WithEvents dtpRef As New C1DateEdit With {.Name = "dtpRef", .Location = New Point(410, 8), .Size = New Size(100, 20)}
-    Protected Friend WithEvents btSearch As New Button With {.Name = "btSearch", .Text = "Rechercher", .Location = New Point(395, 384), .Size = New Size(75, 23), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-    Protected Friend WithEvents lblNoResult As New Label With {.Name = "lblNoResult", .Text = "Aucun résultat", .ForeColor = Color.Red, .Location = New Point(8, 388), .AutoSize = True, .Visible = False, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left}
 
     Protected Const FirstMonthCol As Integer = 4
     Protected Const NbMonths As Integer = 12
@@ -25,15 +23,10 @@ Public Class frmBaseEch
     Private ReadOnly magRows As New Dictionary(Of Integer, Integer)
 
     Public Sub New()
-        szDialog.Controls.AddRange(New Control() {elemSel, Label1, dtpRef, btSearch, lblNoResult})
-        AcceptButton = btSearch
+        szDialog.Controls.AddRange(New Control() {Label1, dtpRef})
         dtpRef.Value = Today
         hasTotalRow = False
     End Sub
-
-    Public Overloads Function ShowDialog() As DialogResult
-        Return MyBase.ShowDialog()
-    End Function
 
     Private Function RefMonth() As Date
         Dim d As Date = CDate(dtpRef.Value)
@@ -91,14 +84,5 @@ Public Class frmBaseEch
                 fgResult(r + 2, c) = CDbl(If(fgResult(r, c), 0.0)) + CDbl(If(fgResult(r + 1, c), 0.0))
             Next
         Next
-    End Sub
-
-    Protected Overrides Sub ShowResultCount(ByVal rows As Integer)
-        MyBase.ShowResultCount(rows)
-        lblNoResult.Visible = (rows = 0)
-    End Sub
-
-    Private Sub btSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSearch.Click
-        ProcessStartSearch()
     End Sub
 End Class

@@ -223,7 +223,9 @@ Public Class frmBaseGrid
                 Next
             End If
             PostFillGrid()
-            If hasTotalRow AndAlso dataRows > 0 Then ComputeTotal()
+            ' Sans ligne, les chiffres que ComputeTotal écrit hors de la grille (gain, marge…) passent à 0 ; la grille reste sans total.
+            If hasTotalRow Then ComputeTotal()
+            If dataRows = 0 Then RemoveTotalRow()
         Finally
             fgResult.Redraw = True
             searchingMode = False

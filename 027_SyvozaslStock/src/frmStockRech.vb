@@ -58,7 +58,6 @@ Public Class frmStockRech
     End Sub
 
     Private Sub UcProdFilter1_FilterChanged(ByVal sender As Object, ByVal e As EventArgs) Handles UcProdFilter1.FilterChanged
-        CleanGrid()
-        EnableActionButtons(False)
+        OnElemChanged()
     End Sub
 End Class

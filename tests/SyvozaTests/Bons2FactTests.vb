@@ -269,24 +269,42 @@ Public Class Bons2FactTests
         Return idFact
     End Function
 
-    ''' <summary>J-003-15 : échéancier d'un magasin : les échéances du mois prochain dans les lignes de leur décade.</summary>
+    ''' <summary>J-003-15 : échéancier d'un magasin : les échéances du mois prochain dans les lignes de leur décade ; le magasin choisi est affiché, un autre choix vide la grille (issue 84).</summary>
     <Fact>
     Public Sub Echeancier_MontantsParDecade()
-        Dim idMag As Integer = NewMags(1)(0)
+        Dim m As Integer() = NewMags(2), idMag As Integer = m(0)
         NewFactEch(idMag)
         gMagSelector.MonoSelection = idMag
-        Dim g As C1FlexGrid = Nothing
+        Dim g As C1FlexGrid = Nothing, chosen As Integer, shown As New List(Of String)
         Using frm As New frmEchFourn
             Using Bons2Tests.OnEach(Sub(f)
                                         If Bons2Tests.IsMessage(f) Then Return
-                                        Bons2Tests.Click(f, "btSearch")
+                                        If f.GetType.Name = "frmChkList" Then
+                                            Dim lb = Ctl(Of CheckedListBox)(f, "lstItems")
+                                            For k As Integer = 0 To lb.Items.Count - 1
+                                                lb.SetItemChecked(k, CType(lb.Items(k), cListItem).ID = chosen)
+                                            Next
+                                            Bons2Tests.Click(f, "btOK")
+                                            Return
+                                        End If
+                                        Dim sel As Control = Ctl(Of Control)(f, "elemSel")
                                         g = Ctl(Of C1FlexGrid)(f, "fgResult")
+                                        shown.Add(Ctl(Of Label)(sel, "lblSel").Text)
+                                        ' Après une recherche (lignes, puis « Aucun résultat »), un autre magasin : grille vide, sans compte, Imprimer éteint.
+                                        For Each chosen In {m(1), idMag}
+                                            Bons2Tests.Click(f, "btSearch")
+                                            Bons2Tests.Click(sel, "btSelect")
+                                            shown.Add(String.Join("|", Ctl(Of Label)(sel, "lblSel").Text, g.Rows.Count, Ctl(Of Label)(f, "lblNoResult").Visible, SlBaseTests.StatusText(f), Ctl(Of Button)(f, "btPrint").Enabled))
+                                        Next
+                                        Bons2Tests.Click(f, "btSearch")
                                         f.Close()
                                     End Sub)
                 frm.ShowDialog()
             End Using
         End Using
         Assert.True(g IsNot Nothing, Bons2Tests.lastMessage)
+        Dim names As String() = m.Select(Function(id) CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", id))).ToArray()
+        Assert.Equal({names(0), names(1) & "|1|False||False", names(0) & "|1|False||False"}, shown)
         Assert.Equal(100.0, CDbl(g(1, 5)))
         Assert.Equal(50.0, CDbl(g(2, 5)))
         Assert.Null(g(3, 5))

@@ -454,7 +454,7 @@ Public Class Bons2Tests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM Commande WHERE id = @p0", bc2)))
     End Sub
 
-    ''' <summary>J-003-19 : factures et avoirs d'un client (état N), solde ; l'avoir coché est supprimé (DeleteFacture) et son bon n'est plus facturé.</summary>
+    ''' <summary>J-003-19 : factures et avoirs d'un client (état N), solde ; l'avoir coché est supprimé (DeleteFacture) et son bon n'est plus facturé ; une recherche sans résultat ne garde aucun chiffre de la précédente (issue 84).</summary>
     <Fact>
     Public Sub RechercheFacturesClient_SoldeEtSuppression()
         Dim idDepot As Integer = NewFournMag(2), idClient As Integer = NewFournMag(3), art As Long = NewArticle(0)
@@ -465,7 +465,7 @@ Public Class Bons2Tests
             bls(i) = NewBL(If(i = 0, CInt(TypeBonLivraison.BLClient), CInt(TypeBonLivraison.blClientARetourner)), idDepot, idClient, 0, art, 1, 10, 30)
             Sql("UPDATE Livraison SET idFact = @p0 WHERE id = @p1", ids(i), bls(i))
         Next
-        Dim rows(1) As Integer, solde As Object = Nothing, etat As Object = Nothing
+        Dim rows(1) As Integer, solde As Object = Nothing, etat As Object = Nothing, figures As New List(Of String)
         WithClient(idClient, Sub()
                                  Using frm As New frmRechFAClient
                                      RechClient(frm, Nothing, Sub(f)
@@ -474,10 +474,16 @@ Public Class Bons2Tests
                                                                   etat = Ctl(Of C1FlexGrid)(f, "fgResult")(rows(0), frmRechFAClient.colDef.etat)
                                                                   Tick(f, rows(1))
                                                                   Click(f, "btDelete")
+                                                                  For Each day As Date In {Date.Today, New Date(1990, 1, 1)}
+                                                                      Ctl(Of ucDateRange)(f, "ucDateSel").InitValues(day, day)
+                                                                      Click(f, "btSearch")
+                                                                      figures.Add(String.Join("|", {"lblSoldeHT", "lblGain", "lblMarge"}.Select(Function(n) Ctl(Of Label)(f, n).Text)))
+                                                                  Next
                                                               End Sub)
                                  End Using
                              End Sub)
         Assert.True(rows(0) > 0 AndAlso rows(1) > 0, lastMessage)
+        Assert.Equal({String.Format("Solde H.T.: {0:C} |Gain: {1:C} |Marge: 10", 100.0, 90.0), String.Format("Solde H.T.: {0:C} |Gain: {0:C} |Marge: 0", 0.0)}, figures)
         Assert.Equal(90.0, CDbl(solde), 6)
         Assert.Equal("N", CStr(etat))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM FactureAvoir WHERE id = @p0", ids(1))))

@@ -240,10 +240,10 @@ Public Class Detail2Tests
                 End Sub),
                 opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
-                    Dim lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult"), bar = SlBaseTests.Ctl(Of Control)(dlg, "C1StatusBar1").Controls.OfType(Of StatusStrip)().First()
+                    Dim lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult")
                     For Each chosen In {({idMag}), ({m2}), Nothing}
                         SlBaseTests.Ctl(Of Button)(SlBaseTests.Ctl(Of Control)(dlg, "elemSel"), "btSelect").PerformClick()
-                        shown.Add(lbl.Visible & "|" & String.Join("", bar.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))) ' grille vidée : ni « N cartes » ni « N ligne(s) » (issue 81)
+                        shown.Add(lbl.Visible & "|" & SlBaseTests.StatusText(dlg)) ' grille vidée : ni « N cartes » ni « N ligne(s) » (issue 81)
                         SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
                         shown.Add(lbl.Visible & "|" & lbl.Text.EndsWith(" cartes"))
                         Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")

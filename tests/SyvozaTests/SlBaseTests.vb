@@ -22,6 +22,11 @@ Public Class SlBaseTests
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>Texte de la barre d'état d'une fenêtre à grille, tel qu'il est affiché.</summary>
+    Friend Shared Function StatusText(ByVal f As Control) As String
+        Return String.Join("", Ctl(Of Control)(f, "C1StatusBar1").Controls.OfType(Of StatusStrip)().First().Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+    End Function
+
     Private Shared Sub Click(ByVal f As Control, ByVal name As String)
         Ctl(Of Button)(f, name).PerformClick()
     End Sub

@@ -566,20 +566,29 @@ Public Class StockTests
         Assert.Equal(New String() {"10", "4", "6"}, line.Split("|"c).Skip(1).Where(Function(x) x <> "").OrderBy(Function(x) x).ToArray())
     End Sub
 
-    ''' <summary>J-002-44/45 : recherche détaillée du stock, et consultation par code article.</summary>
+    ''' <summary>J-002-44/45 : recherche détaillée du stock, et consultation par code article ; un autre fournisseur dans le filtre vide la grille et son compte (issue 84).</summary>
     <Fact>
     Public Sub ArticleRecherche_EtStockParCode()
-        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer
+        Dim fourn As Integer = NewFournMag(1), m1 As Integer = NewFournMag(2), m2 As Integer = NewFournMag(2), idMod As Integer, autre As Integer = NewFournMag(1)
         Dim arts() As Long = NewModel(fourn, idMod, 2, m1, m2)
         SelectMags(m1)
-        Dim n As Integer, total As Object = Nothing
+        Dim n As Integer, total As Object = Nothing, shown As New List(Of String)
         Using frm As New frmArticleRecherche
             Run(AddressOf frm.ShowDialog, frm, Sub(f)
                         Click(f, "btSearch")
                         n = Rows(Grid(f), 0, CStr(arts(0))).Count + Rows(Grid(f), 0, CStr(arts(1))).Count
+                        Dim cbFourn As ComboBox = Ctl(Of Control)(f, "szDialog").Controls.OfType(Of slStVt.ucBaseProdFilter)().First().Controls.OfType(Of ComboBox)().First()
+                        For Each id In {autre, fourn}
+                         shown.Add(SlBaseTests.StatusText(f) & "|" & Ctl(Of Label)(f, "lblNoResult").Visible)
+                         cbFourn.SelectedIndex = cbFourn.FindStringExact(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", id)))
+                         shown.Add(SlBaseTests.StatusText(f) & "|" & Ctl(Of Label)(f, "lblNoResult").Visible & "|" & (Grid(f).Rows.Count - Grid(f).Rows.Fixed) & "|" & Ctl(Of Button)(f, "btPrint").Enabled)
+                         Click(f, "btSearch")
+                        Next
+                        shown.Add(SlBaseTests.StatusText(f))
                        End Sub)
         End Using
         Assert.Equal(2, n)
+        Assert.Equal({"2 ligne(s)|False", "|False|0|False", "Aucun résultat|True", "|False|0|False", "2 ligne(s)"}, shown)
         Dim rowsFound As New List(Of String)
         Using OnEach(Sub(f)
                   If TypeOf f IsNot frmArticleRecherche Then f.Close() : Return
