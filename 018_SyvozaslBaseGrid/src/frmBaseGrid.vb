@@ -6,7 +6,7 @@ Imports Syvoza.slCommun
 ''' <summary>
 ''' Fenêtre à grille de résultats : colonnes décrites par colList, remplissage par FillGrid,
 ''' ligne de total, zoom sur une ligne (double-clic), impression de la grille avec son en-tête.
-''' Base des fenêtres de recherche (frmBaseRech), d'échéancier (frmBaseEch) et de détail.
+''' Base des fenêtres de recherche (frmBaseRech, et par elle l'échéancier frmBaseEch) et de détail.
 ''' </summary>
 Public Class frmBaseGrid
     Inherits frmBaseDlg
