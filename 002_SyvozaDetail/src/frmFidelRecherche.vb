@@ -295,9 +295,9 @@ Public Class frmFidelRecherche
             fexCmd(colDef.email) = row.Item("email")
             fexCmd(colDef.mobile) = row.Item("mobile")
 
-            ' The period box alone chooses the Per or Tot columns, so it must match the view
-            ' selected above.
-            If (chkFilterPeriode.Checked) Then
+            ' The Per columns are only in the period view, so they are read when FillGrid filled it
+            ' above, and the Tot columns of the totals view otherwise.
+            If (currentDV Is dvFidelRechPeriode) Then
                 fexCmd(colDef.nbrPassages) = row.Item("nbrPassPer")
                 fexCmd(colDef.nbrArt) = row.Item("nbrArtPer")
                 fexCmd(colDef.montant) = row.Item("montantPer")

@@ -171,7 +171,7 @@ Public Class Detail2Tests
         Dim ids As New List(Of Integer)
         For Each p In {"Anne", "Paul"}
             Dim id As Integer = CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel"))
-            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, ville, dateCreation) VALUES (@p0, @p1, 2, @p2, @p3, 'Lyon', @p4)", id, idMag, nom, p, created)
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, ville, dateCreation, nbrPass, nbrArt, totMontant) VALUES (@p0, @p1, 2, @p2, @p3, 'Lyon', @p4, 3, 5, 89)", id, idMag, nom, p, created)
             ids.Add(id)
         Next
         Dim messages As New List(Of String), found As New List(Of Integer), names As New List(Of String)
@@ -183,18 +183,20 @@ Public Class Detail2Tests
                     SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
                 End Sub),
                 opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
-                    Dim count = SlBaseTests.Ctl(Of C1.Win.C1Input.C1Label)(dlg, "lblPrintCount")
+                    Dim count = SlBaseTests.Ctl(Of C1.Win.C1Input.C1Label)(dlg, "lblPrintCount"), lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult")
                     counts.Add(CInt(count.Value))
                     For Each day In {created, New Date(1899, 1, 1), created} ' 2 cartes, aucune, 2 cartes (issue 76)
                         SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = False
                         SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDateCrea").Checked = True
                         SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
-                        Dim lbl = SlBaseTests.Ctl(Of Label)(dlg, "lblNoResult")
                         shown.Add(If(lbl.Visible, lbl.Text, ""))
                     Next
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterPeriode").Checked = True ' seule, sans CA ni passages : les totaux (issue 87)
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    shown.Add(lbl.Text & "|" & SlBaseTests.StatusText(dlg))
                     Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
                     For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
-                        found.Add(CInt(g(r, 0))) : names.Add(CStr(g(r, 2)))
+                        found.Add(CInt(g(r, 0))) : names.Add(g(r, 2) & "|" & g(r, 8) & "|" & g(r, 9) & "|" & CDec(g(r, 10)))
                     Next
                     SlBaseTests.Ctl(Of Button)(dlg, "btPrintEtiq").PerformClick()
                     counts.Add(CInt(count.Value))
@@ -202,9 +204,9 @@ Public Class Detail2Tests
                 End Sub)
                 f.ShowDialog()
             End Using
-            Assert.Equal({"2 cartes", "Aucun résultat", "2 cartes"}, shown)
+            Assert.Equal({"2 cartes", "Aucun résultat", "2 cartes", "2 cartes|2 ligne(s)"}, shown)
             Assert.Equal(ids, found.OrderBy(Function(i) i))
-            Assert.Contains("Mme " & nom & " Anne", names)
+            Assert.Contains("Mme " & nom & " Anne|3|5|89", names)
             Assert.Equal(counts(0) + 2, counts(1))
             Assert.Equal("2 cartes de fidélité ont été ajoutées à la liste d'impression", messages.Single())
             Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM FidelPrintQueue WHERE opt = @p0 AND idFidel IN (@p1, @p2)", CInt(EtiqPrintOpt.EtiqFidel), ids(0), ids(1))))
