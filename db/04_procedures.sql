@@ -1229,11 +1229,10 @@ AS
 SELECT @idMod = a.idMod, @idCoul = a.idCoul, @idTail = a.idTail, @idLong = a.idLong
 FROM Article a JOIN Model m ON m.id = a.idMod WHERE a.id = @idArt AND m.visible = 1
 GO
--- slFidele (020): a card into the print list of opt (1 chosen cards, 2 new cards), once per list.
+-- slFidele (020): a card into the print list of opt (1 chosen cards, 2 new cards), once per call.
 CREATE PROCEDURE AddFidelPrint @idFidel int, @opt int
 AS
-IF NOT EXISTS (SELECT 1 FROM FidelPrintQueue WHERE idFidel = @idFidel AND opt = @opt)
-    INSERT INTO FidelPrintQueue (idFidel, opt) VALUES (@idFidel, @opt)
+INSERT INTO FidelPrintQueue (idFidel, opt) VALUES (@idFidel, @opt)
 GO
 -- Admin (001) frmPostes/frmCaisseFilter: drops pairs of vanished postes/shops, each till sees its own shop.
 CREATE PROCEDURE InitMagView

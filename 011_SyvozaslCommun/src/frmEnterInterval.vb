@@ -29,7 +29,7 @@ Public Class frmEnterInterval
 
     Public Property De() As Double
         Get
-            Return CDbl(If(tbDe.Value, 0))
+            Return CDbl(If(IsDBNull(tbDe.Value), 0, tbDe.Value)) ' un champ vidé (DBNull) vaut 0
         End Get
         Set(ByVal value As Double)
             tbDe.Value = value
@@ -38,7 +38,7 @@ Public Class frmEnterInterval
 
     Public Property A() As Double
         Get
-            Return CDbl(If(tbA.Value, 0))
+            Return CDbl(If(IsDBNull(tbA.Value), 0, tbA.Value))
         End Get
         Set(ByVal value As Double)
             tbA.Value = value

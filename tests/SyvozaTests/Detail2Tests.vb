@@ -198,8 +198,11 @@ Public Class Detail2Tests
                     For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
                         found.Add(CInt(g(r, 0))) : names.Add(g(r, 2) & "|" & g(r, 8) & "|" & g(r, 9) & "|" & CDec(g(r, 10)))
                     Next
-                    SlBaseTests.Ctl(Of Button)(dlg, "btPrintEtiq").PerformClick()
-                    counts.Add(CInt(count.Value))
+                    For k As Integer = 1 To 2 ' deux fois : chaque clic les ajoute (issue 90)
+                        SlBaseTests.Ctl(Of Button)(dlg, "btPrintEtiq").PerformClick()
+                        counts.Add(CInt(count.Value))
+                    Next
+                    counts.Add(SqlUtils.ExecReturnProc("CountFidelPrint", "opt", EtiqPrintOpt.EtiqFidel, "cnt", 0))
                     SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
                 End Sub)
                 f.ShowDialog()
@@ -207,9 +210,9 @@ Public Class Detail2Tests
             Assert.Equal({"2 cartes", "Aucun résultat", "2 cartes", "2 cartes|2 ligne(s)"}, shown)
             Assert.Equal(ids, found.OrderBy(Function(i) i))
             Assert.Contains("Mme " & nom & " Anne|3|5|89", names)
-            Assert.Equal(counts(0) + 2, counts(1))
-            Assert.Equal("2 cartes de fidélité ont été ajoutées à la liste d'impression", messages.Single())
-            Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM FidelPrintQueue WHERE opt = @p0 AND idFidel IN (@p1, @p2)", CInt(EtiqPrintOpt.EtiqFidel), ids(0), ids(1))))
+            Assert.Equal({counts(0) + 2, counts(0) + 4, counts(0) + 4}, counts.Skip(1))
+            Assert.Equal(Enumerable.Repeat("2 cartes de fidélité ont été ajoutées à la liste d'impression", 2), messages)
+            Assert.Equal(4, CInt(Sql("SELECT COUNT(*) FROM FidelPrintQueue WHERE opt = @p0 AND idFidel IN (@p1, @p2)", CInt(EtiqPrintOpt.EtiqFidel), ids(0), ids(1))))
         Finally
             Sql("DELETE FROM FidelPrintQueue WHERE idFidel IN (@p0, @p1); DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
         End Try
@@ -258,6 +261,43 @@ Public Class Detail2Tests
             Assert.Equal({"False|", "True|True", "False|", "True|True", "False|", "True|True"}, shown)
         Finally
             Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
+        End Try
+    End Sub
+    ' J-002-76 : dans l'Intervalle, « De » vidé vaut 0 : le chiffre d'affaires de 0 à 300 ; le département (dès 1) refusé par le dialogue (issue 90)
+    <Fact>
+    Public Sub FidelRecherche_IntervalleDeVide_VautZero()
+        Dim ids As New List(Of Integer)
+        For Each montant In {89, 250, 400}
+            ids.Add(CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel")))
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, dateCreation, nbrPass, nbrArt, totMontant) VALUES (@p0, @p1, 2, @p2, 'Anne', GETDATE(), 1, 1, @p3)", ids.Last(), idMag, Uniq("F").Substring(0, 11), montant)
+        Next
+        Dim messages As New List(Of String), results As New List(Of String), amounts As New List(Of Decimal), ticked As Boolean
+        Try
+            Using f As New frmFidelRecherche, boxes = DetailTests.CloseBoxes(messages),
+                bounds = OnEach(Of frmEnterInterval)(Sub(d)
+                    SlBaseTests.Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbDe").Text = ""
+                    SlBaseTests.Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbA").Text = "300"
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                    results.Add(d.DialogResult.ToString)
+                End Sub),
+                opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDepartement").Checked = True
+                    ticked = SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDepartement").Checked
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkCA").Checked = True
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    For r As Integer = g.Rows.Fixed To g.Rows.Count - 2 ' sans la ligne de total
+                        If ids.Contains(CInt(g(r, 0))) Then amounts.Add(CDec(g(r, 10)))
+                    Next
+                End Sub)
+                f.ShowDialog()
+            End Using
+            Assert.Equal({"Les valeurs doivent être croissantes et comprises entre 1 et 99999."}, messages)
+            Assert.Equal({"None", "OK"}, results) ' le département refusé garde le dialogue ouvert
+            Assert.False(ticked)
+            Assert.Equal({89D, 250D}, amounts.OrderBy(Function(m) m))
+        Finally
+            Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1, @p2)", ids(0), ids(1), ids(2))
         End Try
     End Sub
 

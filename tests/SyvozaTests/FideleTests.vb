@@ -76,12 +76,12 @@ Public Class FideleTests
     End Sub
 
     <Fact>
-    Public Sub AddFidelPrint_RaisesCountFidelPrintByOne_Once()
+    Public Sub AddFidelPrint_RaisesCountFidelPrintByOne_EachTime()
         Dim before As Integer = SqlUtils.ExecReturnProc("CountFidelPrint", "opt", EtiqPrintOpt.EtiqFidel, "cnt", 0)
         AddFidelPrint(ids(0), EtiqPrintOpt.EtiqFidel)
         Assert.Equal(before + 1, SqlUtils.ExecReturnProc("CountFidelPrint", "opt", EtiqPrintOpt.EtiqFidel, "cnt", 0))
-        AddFidelPrint(ids(0), EtiqPrintOpt.EtiqFidel)
-        Assert.Equal(before + 1, SqlUtils.ExecReturnProc("CountFidelPrint", "opt", EtiqPrintOpt.Fidel, "cnt", 0))
+        AddFidelPrint(ids(0), EtiqPrintOpt.EtiqFidel) ' la même carte encore : une ligne de plus (issue 90)
+        Assert.Equal(before + 2, SqlUtils.ExecReturnProc("CountFidelPrint", "opt", EtiqPrintOpt.Fidel, "cnt", 0))
         Assert.Equal("Mme", slFidele.utils.GetIntitule(2))
         Assert.Equal("", slFidele.utils.GetIntitule(DBNull.Value))
     End Sub
