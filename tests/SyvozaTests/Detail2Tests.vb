@@ -263,6 +263,7 @@ Public Class Detail2Tests
             Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1)", ids(0), ids(1))
         End Try
     End Sub
+
     ' J-002-76 : dans l'Intervalle, « De » vidé vaut 0 : le chiffre d'affaires de 0 à 300 ; le département (dès 1) refusé par le dialogue (issue 90)
     <Fact>
     Public Sub FidelRecherche_IntervalleDeVide_VautZero()
