@@ -302,6 +302,38 @@ Public Class Detail2Tests
         End Try
     End Sub
 
+    ' J-002-76 : « Département » entre deux codes postaux complets, puis entre deux départements (issue 93)
+    <Fact>
+    Public Sub FidelRecherche_Departement_CodePostalOuDepartement()
+        Dim ids As New List(Of Integer), cps = {"75011", "75021", "13002", "33000", "97400"}
+        For Each cp In cps
+            ids.Add(CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel")))
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, cp, dateCreation) VALUES (@p0, @p1, 2, @p2, 'Anne', @p3, GETDATE())", ids.Last(), idMag, Uniq("F").Substring(0, 11), cp)
+        Next
+        Dim bounds As New Queue(Of String)({"75001", "75020", "1", "75"}), found As New List(Of String)
+        Try
+            Using f As New frmFidelRecherche,
+                interval = OnEach(Of frmEnterInterval)(Sub(d)
+                    SlBaseTests.Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbDe").Text = bounds.Dequeue()
+                    SlBaseTests.Ctl(Of C1.Win.C1Input.C1NumericEdit)(d, "tbA").Text = bounds.Dequeue()
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
+                    Dim dep = SlBaseTests.Ctl(Of CheckBox)(dlg, "chkDepartement"), g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    For i As Integer = 1 To 2
+                        dep.Checked = False : dep.Checked = True
+                        SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                        found.Add(dep.Text & ": " & String.Join(" ", cps.Where(Function(cp, k) RowsWhere(g, 0, ids(k)).Any())))
+                    Next
+                End Sub)
+                f.ShowDialog()
+            End Using
+            Assert.Equal({"Département entre 75001 et 75020: 75011", "Département entre 1 et 75: 75011 75021 13002 33000"}, found)
+        Finally
+            Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1, @p2, @p3, @p4)", ids(0), ids(1), ids(2), ids(3), ids(4))
+        End Try
+    End Sub
+
     ' J-002-88
     <Fact>
     Public Sub InventDetail_ShowsTheLogWithItsVariances()
