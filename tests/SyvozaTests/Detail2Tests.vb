@@ -342,20 +342,22 @@ Public Class Detail2Tests
         Dim idLog As Integer = NewId("INSERT INTO InventLog (idMag, dateOp, description) VALUES (@p0, @p1, @p2)", idMag, Today, desc)
         Sql("INSERT INTO InventLogDetail (idLog, idArt, ecart) VALUES (@p0, @p1, -3), (@p0, 0, 5)", idLog, art)
         Dim labels As New List(Of String), lines As New List(Of String)
-        Using f As New frmInventDetail, opener = OnEach(Of frmInventDetail)(Sub(dlg)
-                Dim until As Date = Now.AddSeconds(10)
-                While Now < until AndAlso SlBaseTests.Ctl(Of Label)(dlg, "lblDesc").Text <> desc
-                    Application.DoEvents() : Threading.Thread.Sleep(20)
-                End While
+        Using f As New frmInventDetail, reader As New Timer With {.Interval = 100}
+            ' La recherche lancée à Shown laisse passer les messages (BeginDatabaseSearch) : la fenêtre se lit une fois la recherche finie, sans attendre sous elle.
+            AddHandler reader.Tick, Sub()
+                Dim status As String = SlBaseTests.StatusText(f)
+                If Not status.EndsWith("ligne(s)") AndAlso status <> "Aucun résultat" Then Return
+                reader.Stop()
                 For Each n In {"lblMag", "lblDesc"}
-                    labels.Add(SlBaseTests.Ctl(Of Label)(dlg, n).Text)
+                    labels.Add(SlBaseTests.Ctl(Of Label)(f, n).Text)
                 Next
-                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgResult")
                 For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
                     lines.Add(String.Join("|", g(r, 0), g(r, 1), g(r, 2)))
                 Next
-                SlBaseTests.Ctl(Of Button)(dlg, "btClose").PerformClick()
-            End Sub)
+                SlBaseTests.Ctl(Of Button)(f, "btClose").PerformClick()
+            End Sub
+            reader.Start()
             f.ShowDialog(idLog)
         End Using
         Assert.Equal(CStr(Sql("SELECT raison_sociale FROM FournMag WHERE id = @p0", idMag)), labels(0))
