@@ -348,14 +348,16 @@ Public Class Bons2FactTests
         Assert.Contains("20/", title)
     End Sub
 
-    ''' <summary>J-003-14 : l'impression d'une facture interne de sortie de stock (expéditeur = destinataire) demande l'adresse du destinataire.</summary>
+    ''' <summary>J-003-14 : une facture interne de sortie de stock (expéditeur = destinataire, lignes sans PAExp comme frmSaisieBon les enregistre) vaut le PA de son bon, et son impression demande l'adresse du destinataire.</summary>
     <Fact>
     Public Sub FactureSortieStock_AdresseDemandee()
         Dim idMag As Integer = NewMags(1)(0)
-        Dim bl As Integer = NewBLI(idMag, idMag, 1)
+        Dim bl As Integer = NewBLI(idMag, idMag, 3)
+        Sql("UPDATE LigneLivr SET PAExp = 0 WHERE idLivr = @p0", bl)
         Dim t As Type = GetType(frmDetailFA).Assembly.GetType("Syvoza.Detail.dtBons2.cCreateFactInterne")
         Dim c As Object = Activator.CreateInstance(t, idMag, idMag, New List(Of Integer) From {bl})
         Assert.True(CBool(t.GetMethod("Create").Invoke(c, New Object() {TypeFact.FactureInterne, Date.Today, True, 0.0})))
+        Assert.Equal(30.0, CDbl(Sql("SELECT montantht FROM FactureAvoir WHERE id = (SELECT idFact FROM Livraison WHERE id = @p0)", bl)), 3)
         Dim previews(0) As Integer, nom As String = Nothing
         Using closer = ClosePrints(previews)
             Using Bons2Tests.OnEach(Sub(f)
