@@ -16,10 +16,10 @@ Partial Public Class frmDetail
     Private Sub LoadPanelOptions()
         panelOptions = (ConfigurationManager.Read("PanelConfig"))
 
-        ' An empty info list counts as missing too, because in VB a string compared with = Nothing
-        ' is also true when it is empty. Both top panels are then reset to 0 (no panel) and the
-        ' defaults are saved at once.
-        If panelOptions.m_InfoList = Nothing Then
+        ' A PanelConfig never saved reads back with no info list (Nothing); an empty list is a saved
+        ' choice of no information. When it is missing, both top panels are set to 0 (no panel)
+        ' and the defaults are saved at once.
+        If panelOptions.m_InfoList Is Nothing Then
             panelOptions.m_InfoList = ""
             panelOptions.m_PanelLeft = 0
             panelOptions.m_PanelRight = 0

@@ -509,7 +509,7 @@ Public Class Detail2Tests
         Return CType(If(f.GetType.GetField(name, flags), GetType(frmMain).GetField(name, flags)).GetValue(f), T)
     End Function
 
-    ' J-002-3 à J-002-6, J-002-8, J-002-11, J-002-12
+    ' J-002-3 à J-002-6, J-002-8, J-002-11, J-002-12 ; un panneau du haut choisi sans aucune information cochée reste au démarrage
     <Fact>
     Public Sub Detail_Start_MenusKeysQatStyleBackupTracesAndPanelConfig()
         Dim idPoste As Integer = NewId("INSERT INTO Poste (description, assigned) VALUES (@p0, 1)", Uniq("Bureau"))
@@ -524,7 +524,7 @@ Public Class Detail2Tests
         Dim style As C1.Win.C1Ribbon.VisualStyle = slBase.defs.gVisualStyle, main As Form = slBase.defs.mainForm
         WithSavedOptions(Sub()
             slConfigMgr.ConfigurationManager.Write("DetailConfig2", New cDetailOptMgr.detOpt With {.m_posteId = idPoste})
-            slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "0"})
+            slConfigMgr.ConfigurationManager.Write("PanelConfig", New frmDetail.panelOpt With {.m_InfoList = "", .m_PanelLeft = CInt(frmDetail.SupportedQueries.StatVenteModMois)})
             slConfigMgr.ConfigurationManager.Write("QATConfig", "1;0;7")
             slBase.defs.MyPoste = Nothing
             Dim messages As New List(Of String)
@@ -533,6 +533,7 @@ Public Class Detail2Tests
                 Using boxes = DetailTests.CloseBoxes(messages), pass = DetailTests.TypePassword(password)
                     f.Show()
                     DetailTests.WaitWorkers(f)
+                    Assert.Equal(CInt(frmDetail.SupportedQueries.StatVenteModMois), Field(Of frmDetail.panelOpt)(f, "panelOptions").m_PanelLeft)
                     ' J-002-8 : base jamais sauvegardée (ou sauvegardée sur le disque de l'application)
                     Assert.Contains(messages, Function(m) m.StartsWith("Attention, il n'y a pas eu de sauvegarde de la base depuis le") OrElse m.StartsWith("Attention, la sauvegarde de la base s'effectue sur le disque local"))
                     ' J-002-3 : une catégorie et un fournisseur existent, le poste ne voit qu'un magasin
@@ -583,11 +584,11 @@ Public Class Detail2Tests
                     DetailTests.WaitWorkers(f)
                     Assert.Equal(2, tab)
                     Dim opt = CType(slConfigMgr.ConfigurationManager.Read("PanelConfig"), frmDetail.panelOpt)
-                    Assert.Equal("0|1", opt.m_InfoList)
+                    Assert.Equal("1", opt.m_InfoList)
                     Assert.True(opt.m_hideTrace)
                     Assert.Equal("", ev.GetDataDisplay(r, 2))
                     Dim infos = SlBaseTests.Ctl(Of C1FlexGrid)(f, "lstInfos")
-                    Assert.Equal("CA de la journée", CStr(infos(1, 0)))
+                    Assert.Equal("CA de la journée", CStr(infos(0, 0)))
                 End Using
                 f.Close()
                 Assert.Equal("1;0;7;8", CStr(slConfigMgr.ConfigurationManager.Read("QATConfig")))
