@@ -124,13 +124,10 @@ SELECT idLivr, txTVA, totPV AS montantHT, totPV * (1 - remise / 100) AS montantH
     totPV * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
 FROM LivrTVA
 GO
--- An internal note is valued at its expediter's price (PAExp); a stock exit or creation (idMag = idFourn)
--- has no expediter and is valued at PA, as the internal notes' search lists it.
+-- An internal note is invoiced at its PA, what the destination is charged; PAExp stays the expediter's cost.
 CREATE VIEW ListeBLInterne AS
-SELECT t.idLivr, t.txTVA, CASE WHEN l.idMag = l.idFourn THEN t.totPA ELSE t.totPAExp END AS montantHT,
-    CASE WHEN l.idMag = l.idFourn THEN t.totPA ELSE t.totPAExp END * t.txTVA / 100 AS montantTVA, t.quantite, t.obs, t.totAtypique
-FROM LivrTVA t
-JOIN Livraison l ON l.id = t.idLivr
+SELECT idLivr, txTVA, totPA AS montantHT, totPA * txTVA / 100 AS montantTVA, quantite, obs, totAtypique
+FROM LivrTVA
 GO
 -- A note with its totals and counterpart (idFourn: supplier, customer or destination store).
 CREATE VIEW LivrInfo AS

@@ -58,7 +58,7 @@ Public Class frmRechBLInterne
         If cbPointe.SelectedValue IsNot Nothing AndAlso CInt(cbPointe.SelectedValue) < 2 Then f &= " AND l.pointe = " & CInt(cbPointe.SelectedValue)
         Return FillFromQuery("SELECT l.id, l.numero, CASE WHEN l.type = @p1 THEN CASE WHEN l.idMag = l.idFourn THEN 'Création stock' ELSE 'Retour' END " &
             "ELSE CASE WHEN l.idMag = l.idFourn THEN 'Sortie stock' ELSE 'Rétrocession' END END, l.dateLivr, m.raison_sociale, f.raison_sociale, " &
-            "COALESCE(SUM(ll.quantite), 0), COALESCE(SUM(ll.quantite * CASE WHEN l.idMag = l.idFourn THEN ll.PA ELSE ll.PAExp END), 0), l.pointe " &
+            "COALESCE(SUM(ll.quantite), 0), COALESCE(SUM(ll.quantite * ll.PA), 0), l.pointe " &
             "FROM Livraison l JOIN FournMag f ON f.id = l.idFourn JOIN FournMag m ON m.id = l.idMag LEFT JOIN LigneLivr ll ON ll.idLivr = l.id " &
             "WHERE l.type IN (@p0, @p1) AND l.numero IS NOT NULL AND " & f & " GROUP BY l.id, l.numero, l.type, l.dateLivr, m.raison_sociale, f.raison_sociale, l.idMag, l.idFourn, l.pointe ORDER BY l.dateLivr, l.id", args)
     End Function

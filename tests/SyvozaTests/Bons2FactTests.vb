@@ -241,12 +241,14 @@ Public Class Bons2FactTests
         Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM [Log] WHERE idInterne = @p0 AND operation LIKE @p1", idFact, "Création % N°" & numero & " (%")))
     End Sub
 
-    ''' <summary>J-003-4 : facture interne validée (cCreateFactInterne) : remise, escompte et taxe parafiscale sur le HT et la TVA, transport ajouté avec sa TVA, bon lié.</summary>
+    ''' <summary>J-003-4 : facture interne validée (cCreateFactInterne) : au PA du bon, remise, escompte et taxe parafiscale sur le HT et la TVA, transport ajouté avec sa TVA, bon lié.</summary>
     <Fact>
     Public Sub CreateFactInterne_RemiseEscompteTPTransport()
         Dim m As Integer() = NewMags(2)
         Sql("UPDATE FournMag SET remise = 5, pEscompte = 2, transportMontant = 5, transportTVA = 20 WHERE id = @p0", m(1))
         Dim bl As Integer = NewBLI(m(0), m(1), 10)
+        ' Le bon est facturé à son PA (10), non au prix de l'expéditeur (issue 104).
+        Sql("UPDATE LigneLivr SET PAExp = 8 WHERE idLivr = @p0", bl)
         Dim t As Type = GetType(frmDetailFA).Assembly.GetType("Syvoza.Detail.dtBons2.cCreateFactInterne")
         Dim c As Object = Activator.CreateInstance(t, m(0), m(1), New List(Of Integer) From {bl})
         Assert.True(CBool(t.GetMethod("Create").Invoke(c, New Object() {TypeFact.FactureInterne, Date.Today, True, 1.0})))
