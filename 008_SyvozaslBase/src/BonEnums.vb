@@ -21,7 +21,7 @@ Public Enum TypeBon
     BonLivraisonClient = BLClient : BonRetourClient = BRClient : FactureClient = Facture : AvoirClient = Avoir : TounFactureClient = Facture
     FactureInterne = Facture : AvoirInterne = Avoir : FactureAvoirInterne = Facture : tbFact = Facture
     cTBRetroMag = InterCommande : cTBMagSpontanee = InterRetro
-    Achat = Modele : eVTE_COM = Modele : Vente = CommandeClient : ePVC = CommandeClient : Location = InterRetro : eCVDir = InterRetro : cRet = InterRetro
+    Achat = Modele : eVTE_COM = Modele : Vente = CommandeClient : ePVC = CommandeClient : Location = InterRetro : eCVDir = InterRetro : cRet = InterCommande
 End Enum
 
 ''' <summary>Type d'un bon de livraison (colonne type de Livraison). Les entrées et sorties de stock sont des bons internes d'un magasin vers lui-même.</summary>

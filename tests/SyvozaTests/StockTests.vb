@@ -762,7 +762,7 @@ Public Class StockTests
                     Click(d, "btOK")
                 ElseIf TypeOf d Is Syvoza.slBons.frmSaisieCB Then
                     Dim cb As Syvoza.slBons.frmSaisieCB = CType(d, Syvoza.slBons.frmSaisieCB)
-                    bons.Add(cb.IdMag & ">" & cb.IdDest & ":" & String.Join(",", IO.File.ReadAllLines(cb.CodeFileName)))
+                    bons.Add(cb.Text & " " & Ctl(Of Label)(cb, "lblFournT").Text & " " & cb.IdMag & ">" & cb.IdDest & ":" & String.Join(",", IO.File.ReadAllLines(cb.CodeFileName)))
                     d.Close()
                 Else
                     Return False
@@ -771,7 +771,8 @@ Public Class StockTests
             End Function)
         End Using
         bons.Sort()
-        Dim expected As New List(Of String) From {m3 & ">" & m1 & ":" & arts(0) & ";3", m3 & ">" & m2 & ":" & arts(0) & ";3"}
+        ' L'entrée de la rétrocession (Expéditeur / Destinataire), pas celle d'une commande interne.
+        Dim expected As New List(Of String) From {"Rétrocession Expéditeur " & m3 & ">" & m1 & ":" & arts(0) & ";3", "Rétrocession Expéditeur " & m3 & ">" & m2 & ":" & arts(0) & ";3"}
         expected.Sort()
         Assert.Equal(expected, bons)
         Assert.Equal(2, gMagSelector.SelectedElemCount)
