@@ -25,6 +25,7 @@ Public Class frmDetailBCInterne
         modeDeBon = ModeBon.Interne
         lblTSource.Text = "Fourni par"
         lblTDest.Text = "Commandé par"
+        colPAExp = 7
     End Sub
     ''' <summary>La commande est lue par LoadBon.</summary>
     Protected Overrides ReadOnly Property BonTableView As String

@@ -23,6 +23,7 @@ Public Class frmDetailBLInterne
     Public Sub New()
         Name = "frmDetailBLInterne"
         modeDeBon = ModeBon.Interne
+        colPAExp = 11
     End Sub
 
     Protected Overrides Sub LoadBon()

@@ -244,10 +244,28 @@ Public Class BonsTests
         Dim idBCI As Integer = SaisieModele(TypeBon.InterRetro, depot, mag, m, New Integer() {4, 0})
         Assert.Equal(depot, CInt(Sql("SELECT idFourn FROM Commande WHERE id = @p0", idBCI)))
 
+        ' Le détail d'une commande interne et celui de sa rétrocession montrent « PA exp. » et son montant quand la case est cochée.
+        Sql("UPDATE LigneCom SET prixAchatExpediteur = 7 WHERE idCom = @p0", idBCI)
+        Dim savedRights As cAccessRightsMgr = slBase.defs.gAccessRights, ar As New cAccessRightsMgr
+        ar.ChangePassword(AccessLevel.admin, "adm")
+        ar.ChangeLevel("ADM")
+        slBase.defs.gAccessRights = ar
+        Dim paExp As New List(Of String)
+        Dim tick As Action(Of Form, Integer) = Sub(d, c)
+                                                   Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "fgResult"), hidden As Boolean = Not g.Cols(c).Visible
+                                                   Ctl(Of CheckBox)(d, "chkAffichageDesPrixDachatExpediteur").Checked = True
+                                                   paExp.Add(d.Name & " " & hidden & " " & g.Cols(c - 1).Visible & " " & g.Cols(c).Visible & " " & CDbl(g(g.Rows.Fixed, c)))
+                                               End Sub
         Dim parMag, parGroupe As Boolean
         gMagSelector.MonoSelection = mag
         Using r As New frmRechBCInterne
-            Rech(r, Sub(f) parMag = FindRow(f, idBCI) >= 0)
+            Rech(r, Sub(f)
+                        parMag = FindRow(f, idBCI) >= 0
+                        Zoom(f, FindRow(f, idBCI))
+                    End Sub, Sub(d)
+                                 tick(d, 7)
+                                 d.Close()
+                             End Sub)
         End Using
         gMagSelector.MonoSelection = depot
         Using r As New frmRechBCIG
@@ -259,8 +277,13 @@ Public Class BonsTests
         gMagSelector = New cMagSel
         Using r As New frmRechBCInterne
             r.SetModeSaisie()
-            AssertOK(Rech(r, Sub(f) Zoom(f, FindRow(f, idBCI)), Sub(d) Click(d, "btOK")))
+            AssertOK(Rech(r, Sub(f) Zoom(f, FindRow(f, idBCI)), Sub(d)
+                                                                   tick(d, 11)
+                                                                   Click(d, "btOK")
+                                                               End Sub))
         End Using
+        slBase.defs.gAccessRights = savedRights
+        Assert.Equal({"frmDetailBCInterne True True True 7", "frmDetailBLInterne True True True 7"}, paExp)
         Assert.Equal(6, Stock(a(0), depot))
         Assert.Equal(4, Stock(a(0), mag))
         Dim idBLI As Integer = CInt(Sql("SELECT id FROM Livraison WHERE idCom = @p0", idBCI))
