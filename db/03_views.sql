@@ -189,10 +189,10 @@ FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateFact >= df.fr
 JOIN (SELECT l.idFact, SUM(ll.qte) AS quantite FROM Livraison l JOIN LigneLivrLibre ll ON ll.idLivr = l.id GROUP BY l.idFact) q ON q.idFact = i.id
 WHERE i.type IN (4, 5)
 GO
--- Internal invoices: period.
+-- Internal invoices: period. A stock exit or creation (idMag = idDest) has no expediter's price: NULL, so that its PA is the cost.
 CREATE VIEW RechFactureInterne AS
 SELECT i.id, i.numero, i.dateFact, i.type, i.idMag, i.idDest, i.nomMag, i.nomDest, i.montant, i.montantht AS montantHT,
-    i.totalPAExp AS totalPAExpediteur, COALESCE(i.totalPA, 0) AS totalDernierPA, COALESCE(i.quantite, 0) AS quantite, i.ech
+    CASE WHEN i.idMag = i.idDest THEN NULL ELSE i.totalPAExp END AS totalPAExpediteur, COALESCE(i.totalPA, 0) AS totalDernierPA, COALESCE(i.quantite, 0) AS quantite, i.ech
 FROM FactInfo i JOIN DateFilter df ON df.uid = USER_ID() AND i.dateFact >= df.fromD AND i.dateFact < df.toD
 GO
 CREATE VIEW ConsultEcheance AS

@@ -393,10 +393,14 @@ Public Class Bons2FactTests
     <Fact>
     Public Sub RechFactInterne_EmisesEtAvoirsRecus()
         Dim m As Integer() = NewMags(2)
-        Dim fact As Integer = NewFactInterne(TypeFact.FactureInterne, m(0), m(1), NewBLI(m(0), m(1), 2))
+        Dim bl As Integer = NewBLI(m(0), m(1), 2), sortie As Integer = NewBLI(m(0), m(0), 3)
+        ' La rétrocession coûte son PA exp. (8) ; la sortie de stock, sans expéditeur (PA exp. 0), son PA.
+        Sql("UPDATE LigneLivr SET PAExp = CASE WHEN idLivr = @p0 THEN 8 ELSE 0 END WHERE idLivr IN (@p0, @p1)", bl, sortie)
+        Dim fact As Integer = NewFactInterne(TypeFact.FactureInterne, m(0), m(1), bl)
         Dim avoir As Integer = NewFactInterne(TypeFact.AvoirInterne, m(0), m(1), NewBLI(m(1), m(0), 1))
+        NewFactInterne(TypeFact.FactureInterne, m(0), m(0), sortie)
         gMagSelector.MonoSelection = m(0)
-        Dim rows As New List(Of Integer), solde As Object = Nothing
+        Dim rows As New List(Of Integer), solde As Object = Nothing, gainMarge As String = ""
         Using frm As New frmRechFAInterne
             Using Bons2Tests.OnEach(Sub(f)
                                         If Bons2Tests.IsMessage(f) Then Return
@@ -405,13 +409,16 @@ Public Class Bons2FactTests
                                         rows.Add(Bons2Tests.FindRow(f, 2, fact))
                                         rows.Add(Bons2Tests.FindRow(f, 2, avoir))
                                         solde = Ctl(Of C1.Win.C1Input.C1Label)(f, "lblSolde").Value
+                                        gainMarge = Ctl(Of Label)(f, "lblGain").Text & Ctl(Of Label)(f, "lblMarge").Text
                                         f.Close()
                                     End Sub)
                 frm.ShowDialog()
             End Using
         End Using
         Assert.True(rows.Count = 2 AndAlso rows.All(Function(r) r > 0), Bons2Tests.lastMessage)
-        Assert.Equal(24.0 - 12.0, CDbl(solde), 3)
+        Assert.Equal(24.0 + 36.0 - 12.0, CDbl(solde), 3)
+        ' H.T. 20 + 30 - 10, coût 16 + 30 - 10.
+        Assert.Equal(String.Format("Gain: {0:C} Marge: {1}", 4.0, 1.11), gainMarge)
     End Sub
 
     ''' <summary>J-003-18 : la recherche ouvre sur un émetteur nommé (le premier magasin), dont elle trouve la facture ; « Tous les magasins » cherche par le destinataire pris parmi les magasins.</summary>
