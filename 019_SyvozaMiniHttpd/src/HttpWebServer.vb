@@ -66,6 +66,7 @@ Public Class HttpWebServer
             Loop
         Catch ex As SocketException
         Catch ex As ObjectDisposedException
+        Catch ex As InvalidOperationException
         End Try
     End Sub
 
