@@ -176,22 +176,37 @@ Public Class frmSaisieBon
             SyvozaMessage.Show(String.Format("L'article {0} est inconnu.", idArt), Text)
             Return False
         End If
-        Dim idStock As Integer = If(IsInterne, SelectedId(cbFourn), SelectedId(cbMag))
-        Dim pa As Double = 0, pv As Double = 0
-        Dim s As DataTable = LoadTable("SELECT prixAchatMoy, prixVente FROM StockMag WHERE idArt = @p0 AND idMag = @p1", idArt, idStock)
-        If s.Rows.Count > 0 Then pa = CDbl(s.Rows(0)(0)) : pv = CDbl(s.Rows(0)(1))
         Dim row As Row = fgRecap.Rows.Add()
         row(colIdArt) = idArt
         row(colMod) = t.Rows(0)("nomMod")
         row(colCoul) = t.Rows(0)("couleur")
         row(colTail) = t.Rows(0)("taille")
         row(colQte) = qte
-        row(colPV) = pv
-        row(colPAExp) = If(IsInterne OrElse modeClient, pa, 0.0)
-        row(colPA) = If(IsInterne, RetroPrice(idArt, pa), pa)
+        ReadPrices(row)
         ComputeTotals()
         Return True
     End Function
+
+    ''' <summary>PV, PA exp. et PA d'une ligne, lus dans le stock du magasin (de l'expéditeur d'un bon interne).</summary>
+    Private Sub ReadPrices(ByVal row As Row)
+        Dim idArt As Long = CLng(row(colIdArt))
+        Dim idStock As Integer = If(IsInterne, SelectedId(cbFourn), SelectedId(cbMag))
+        Dim pa As Double = 0, pv As Double = 0
+        Dim s As DataTable = LoadTable("SELECT prixAchatMoy, prixVente FROM StockMag WHERE idArt = @p0 AND idMag = @p1", idArt, idStock)
+        If s.Rows.Count > 0 Then pa = CDbl(s.Rows(0)(0)) : pv = CDbl(s.Rows(0)(1))
+        row(colPV) = pv
+        row(colPAExp) = If(IsInterne OrElse modeClient, pa, 0.0)
+        row(colPA) = If(IsInterne, RetroPrice(idArt, pa), pa)
+    End Sub
+
+    ''' <summary>Bon interne : les prix des lignes suivent l'expéditeur, le destinataire et le mode de prix choisis.</summary>
+    Private Sub Interne_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles cbFourn.SelectedIndexChanged, cbMag.SelectedIndexChanged, cbTypeRetro.SelectedIndexChanged
+        If Not IsInterne Then Return
+        For r As Integer = fgRecap.Rows.Fixed To fgRecap.Rows.Count - 1
+            ReadPrices(fgRecap.Rows(r))
+        Next
+        ComputeTotals()
+    End Sub
 
     ''' <summary>Prix d'achat du destinataire d'un bon interne selon le mode de rétrocession choisi.</summary>
     Private Function RetroPrice(ByVal idArt As Long, ByVal paExp As Double) As Double

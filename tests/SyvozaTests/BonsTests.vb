@@ -320,9 +320,10 @@ Public Class BonsTests
         IO.File.WriteAllText(file, a(0) & ";2" & vbCrLf)
         Dim idBL As Integer
         Using cb As New frmSaisieCB
-            cb.IdMag = depot : cb.IdDest = mag : cb.CodeFileName = file
+            ' Un seul destinataire : l'expéditeur est choisi dans la fenêtre, après la lecture du fichier (issue 113).
+            cb.IdDest = mag : cb.CodeFileName = file
             cb.InitialTypeRetro = mode : cb.MargeRetro = marge
-            idBL = SaisieCB(cb, TypeBon.InterCommande, 0, 0)
+            idBL = SaisieCB(cb, TypeBon.InterCommande, depot, 0)
         End Using
         IO.File.Delete(file)
         Assert.Equal(3, Stock(a(0), depot))
