@@ -33,11 +33,11 @@ Public Class frmDetailBaseBC
         If Not IsDBNull(r(8)) Then dtpLivraison.Value = r(8)
     End Sub
 
-    ''' <summary>Lignes (colList) ; montants de vente remisés ; Stock : celui du magasin qui commande.</summary>
+    ''' <summary>Lignes (colList) ; montants de vente remisés ; coût au PA exp., au PA sans expéditeur (PA exp. 0) ; Stock : celui du magasin qui commande.</summary>
     Protected Overrides Function FillGrid() As Integer
-        Return FillFromSql("SELECT a.nomMod, a.couleur, lc.idArt, a.taille, lc.quantiteCom AS qte, lc.quantiteRest, lc.quantiteCom * lc.prixAchatExpediteur, lc.prixAchatExpediteur, " &
+        Return FillFromSql("SELECT a.nomMod, a.couleur, lc.idArt, a.taille, lc.quantiteCom AS qte, lc.quantiteRest, lc.quantiteCom * COALESCE(NULLIF(lc.prixAchatExpediteur, 0), lc.prixAchat), COALESCE(NULLIF(lc.prixAchatExpediteur, 0), lc.prixAchat), " &
                            "lc.prixAchat, lc.quantiteCom * lc.prixAchat, lc.quantiteRest * lc.prixAchat, " &
-                           "CASE WHEN lc.prixAchatExpediteur = 0 THEN 0 ELSE lc.prixVente * (1 - COALESCE(c.remise, 0) / 100) / lc.prixAchatExpediteur END, lc.prixVente, " &
+                           "CASE WHEN COALESCE(NULLIF(lc.prixAchatExpediteur, 0), lc.prixAchat) = 0 THEN 0 ELSE lc.prixVente * (1 - COALESCE(c.remise, 0) / 100) / COALESCE(NULLIF(lc.prixAchatExpediteur, 0), lc.prixAchat) END, lc.prixVente, " &
                            "lc.quantiteCom * lc.prixVente * (1 - COALESCE(c.remise, 0) / 100), lc.quantiteRest * lc.prixVente * (1 - COALESCE(c.remise, 0) / 100), a.cat, COALESCE(s.quantite, 0) " &
                            "FROM LigneCom lc JOIN Commande c ON c.id = lc.idCom JOIN ArtInfo a ON a.idArt = lc.idArt LEFT JOIN StockMag s ON s.idArt = lc.idArt AND s.idMag = c.idMag " &
                            "WHERE lc.idCom = @p0 ORDER BY a.nomMod, a.idCoul, a.idTail")

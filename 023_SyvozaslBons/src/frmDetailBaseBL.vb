@@ -54,11 +54,11 @@ Public Class frmDetailBaseBL
         btOK.Visible = modeSaisie
     End Sub
 
-    ''' <summary>Lignes (colList) ; montants de vente remisés ; En stock : le stock du magasin couvre la ligne.</summary>
+    ''' <summary>Lignes (colList) ; montants de vente remisés ; coût au PA exp., au PA sans expéditeur (PA exp. 0) ; En stock : le stock du magasin couvre la ligne.</summary>
     Protected Overrides Function FillGrid() As Integer
         Return FillFromSql("SELECT a.nomMod, a.couleur, CAST(CASE WHEN COALESCE(s.quantite, 0) >= ll.quantite THEN 1 ELSE 0 END AS bit), ll.idArt, a.taille, ll.quantite AS qte, " &
-                           "ll.PA, ll.quantite * ll.PA, COALESCE(s.quantite, 0), COALESCE(s.prixVente, 0), ll.quantite * ll.PAExp, ll.PAExp, " &
-                           "CASE WHEN ll.PAExp = 0 THEN 0 ELSE ll.PV * (1 - l.remise / 100) / ll.PAExp END, ll.PV, ll.quantite * ll.PV * (1 - l.remise / 100), a.fourn, a.cat " &
+                           "ll.PA, ll.quantite * ll.PA, COALESCE(s.quantite, 0), COALESCE(s.prixVente, 0), ll.quantite * COALESCE(NULLIF(ll.PAExp, 0), ll.PA), COALESCE(NULLIF(ll.PAExp, 0), ll.PA), " &
+                           "CASE WHEN COALESCE(NULLIF(ll.PAExp, 0), ll.PA) = 0 THEN 0 ELSE ll.PV * (1 - l.remise / 100) / COALESCE(NULLIF(ll.PAExp, 0), ll.PA) END, ll.PV, ll.quantite * ll.PV * (1 - l.remise / 100), a.fourn, a.cat " &
                            "FROM LigneLivr ll JOIN Livraison l ON l.id = ll.idLivr JOIN ArtInfo a ON a.idArt = ll.idArt LEFT JOIN StockMag s ON s.idArt = ll.idArt AND s.idMag = l.idMag " &
                            "WHERE ll.idLivr = @p0 ORDER BY a.nomMod, a.idCoul, a.idTail")
     End Function

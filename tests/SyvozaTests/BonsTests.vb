@@ -166,19 +166,33 @@ Public Class BonsTests
         Assert.Equal(6, CInt(Sql("SELECT SUM(quantiteRest) FROM LigneCom WHERE idCom = @p0", idBC)))
         Assert.Equal(0, Stock(a1(0), mag))
 
-        Dim found As Boolean
+        ' Issue 114 : sans prix d'achat expéditeur, la marge d'une ligne et du bon est PV / PA.
+        Sql("UPDATE LigneCom SET prixVente = 25 WHERE idCom = @p0", idBC)
+        Dim found As Boolean, marges As New List(Of String)
+        Dim marge As Action(Of Form, Integer) = Sub(d, c)
+                                                    Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "fgResult")
+                                                    marges.Add(CDbl(g(g.Rows.Fixed, c)) & " " & Ctl(Of C1.Win.C1Input.C1Label)(d, "lblMargeGlobale").Text)
+                                                End Sub
         Using rc As New frmRechBC
-            Rech(rc, Sub(f) found = FindRow(f, idBC) >= 0)
+            Rech(rc, Sub(f)
+                         found = FindRow(f, idBC) >= 0
+                         Zoom(f, FindRow(f, idBC))
+                     End Sub, Sub(d)
+                                  marge(d, 11)
+                                  d.Close()
+                              End Sub)
         End Using
         Assert.True(found)
 
         Using rc As New frmRechBC
             rc.SetModeSaisie()
             AssertOK(Rech(rc, Sub(f) Zoom(f, FindRow(f, idBC)), Sub(d)
+                                                                     marge(d, 12)
                                                                      Ctl(Of TextBox)(d, "tbObs").Text = "sweep"
                                                                      Click(d, "btOK")
                                                                  End Sub))
         End Using
+        Assert.Equal({"2,5 2,50", "2,5 2,50"}, marges)
         Assert.Equal(2, Stock(a1(0), mag))
         Assert.Equal(1, Stock(a1(1), mag))
         Assert.Equal(3, Stock(a2(1), mag))
