@@ -9,9 +9,9 @@ Public Class frmDetailBon
 
     Protected Friend WithEvents gbInfo As New GroupBox With {.Name = "gbInfo", .Text = "Bon", .Location = New Point(8, 4), .Size = New Size(624, 64), .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
     Protected Friend WithEvents lblTSource As New Label With {.Name = "lblTSource", .Text = "Expéditeur", .Location = New Point(8, 18), .AutoSize = True}
-    Protected Friend WithEvents lblSource As New C1Label With {.Name = "lblSource", .Location = New Point(90, 18), .Size = New Size(180, 20)}
+    Protected Friend WithEvents lblSource As New C1Label With {.Name = "lblSource", .Location = New Point(100, 18), .Size = New Size(180, 20)}
     Protected Friend WithEvents lblTDest As New Label With {.Name = "lblTDest", .Text = "Destinataire", .Location = New Point(8, 40), .AutoSize = True}
-    Protected Friend WithEvents lblDest As New C1Label With {.Name = "lblDest", .Location = New Point(90, 40), .Size = New Size(180, 20)}
+    Protected Friend WithEvents lblDest As New C1Label With {.Name = "lblDest", .Location = New Point(100, 40), .Size = New Size(180, 20)}
     Protected Friend WithEvents lblTDate As New Label With {.Name = "lblTDate", .Text = "Date", .Location = New Point(290, 18), .AutoSize = True}
     Protected Friend WithEvents lblDate As New C1Label With {.Name = "lblDate", .Location = New Point(350, 18), .Width = 100}
     Protected Friend WithEvents lblNum As New Label With {.Name = "lblNum", .Text = "Numéro", .Location = New Point(290, 40), .AutoSize = True}
