@@ -128,6 +128,8 @@ Public Class frmDalroNex
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Show the tray icon.
         notifyIcon.Visible = True
+        ' An Application.Exit at start-up ends the program without closing the window: the icon goes then.
+        AddHandler Application.ApplicationExit, Sub() notifyIcon.Visible = False
 
         ' Minimize to tray.
         Me.Hide()
@@ -299,6 +301,8 @@ Public Class frmDalroNex
             ' Stop the server.
             server.Stop()
         End If
+        ' The tray icon goes with the window, not with the finalizer once the message loop has ended.
+        If Me.forceClose Then notifyIcon.Visible = False
 
     End Sub
 
