@@ -42,8 +42,8 @@ Public Class frmCommande
         fgRecap.Cols(colIdArt).Width = 100
     End Sub
 
-    ''' <summary>Total au prix d'achat expéditeur et marge (montant / total d'achat) des lignes du bon.</summary>
-    Private Sub lblTotal_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lblTotal.ValueChanged
+    ''' <summary>Total au prix d'achat expéditeur et marge (montant / total d'achat) des lignes du bon, quand le montant ou l'expéditeur change.</summary>
+    Private Sub lblTotal_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lblTotal.ValueChanged, cbFourn.SelectedIndexChanged
         Dim pa As Double
         For r As Integer = 1 To fgRecap.Rows.Count - 1
             pa += CInt(fgRecap(r, colQte)) * CDbl(If(modeClient OrElse IsInterne, fgRecap(r, colPAExp), fgRecap(r, colPA)))
