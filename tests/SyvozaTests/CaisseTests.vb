@@ -355,7 +355,7 @@ Public Class CaisseTests
         Assert.Equal(59D, CDec(Scalar("SELECT totAchat FROM StatMag WHERE idMag = @p0", idMag)))
     End Sub
 
-    ' J-002-56 : ventes du jour à 10 h 30 et à 15 h : la journée les montre toutes deux, la plage de 10 h à 12 h, tapée dans les heures des sélecteurs, la première seule, puis la journée de nouveau les deux.
+    ' J-002-56 : ventes du jour à 10 h 30 et à 15 h : la journée les montre toutes deux, la plage de 10 h à 12 h, tapée dans les heures des sélecteurs (dessinés avant le clic, comme l'utilisateur les voit), la première seule, puis la journée de nouveau les deux.
     <Fact>
     Public Sub Reassort_FromTheRibbon_ListsTheSalesOfTheChosenHours()
         Dim arts As New List(Of Long)
@@ -372,12 +372,14 @@ Public Class CaisseTests
                 range.StartDate(Today) : range.EndDate(Today)
                 For Each t In {"dtFrom|10", "dtTo|12"}
                     Dim p = SlBaseTests.Ctl(Of DateTimePicker)(dlg, t.Split("|"c)(0))
+                    p.Refresh()
                     For Each m As String In {"OnMouseDown", "OnMouseUp"}
                         GetType(Control).GetMethod(m, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 8, p.Height \ 2, 0)})
                     Next
                     For Each ch As Char In t.Split("|"c)(1)
                         GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, New Object() {New KeyPressEventArgs(ch)})
                     Next
+                    found.Add(p.Value.ToString("HH"))
                 Next
                 For Each hours As Boolean In {False, True, False}
                     SlBaseTests.Ctl(Of CheckBox)(dlg, "chkFilterTime").Checked = hours
@@ -390,7 +392,7 @@ Public Class CaisseTests
             ClickRibbon("cmd_CaisseReassort")
         End Using
         Dim both As String = arts(0) & "|2," & arts(1) & "|2"
-        Assert.Equal({both, arts(0) & "|2", both}, found.ToArray())
+        Assert.Equal({"10", "12", both, arts(0) & "|2", both}, found.ToArray())
     End Sub
 
     ' J-002-56 : après un réassort du jour filtré par heures, la validation des caisses s'ouvre sur ce jour et sa recherche y trouve la caisse de minuit (hors de la plage horaire).
