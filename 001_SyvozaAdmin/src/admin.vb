@@ -93,8 +93,9 @@ Public Module Admin
                 zipFile.Entries.Extract(sqlScript, inputFile)
             Catch ex As Exception
                 Throw New SyvozaException("Impossible d'extraire le script " & sqlScript, ex)
+            Finally
+                zipFile.Close()
             End Try
-            zipFile.Close()
 
         Else
             inputFile = sqlScript
