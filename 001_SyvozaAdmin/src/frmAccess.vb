@@ -152,8 +152,8 @@ Public Class frmAccess
     Private Sub frmAccess_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F8 Then
             If btOK.Enabled = True AndAlso btOK.Visible = True Then
-                Call SaveData()
                 Me.DialogResult = Windows.Forms.DialogResult.OK
+                Call SaveData()
             End If
         End If
     End Sub
