@@ -654,7 +654,7 @@ Partial Class frmAdmin
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.DefaultExt = "*.sql"
+        Me.OpenFileDialog1.DefaultExt = "sql"
         resources.ApplyResources(Me.OpenFileDialog1, "OpenFileDialog1")
         Me.OpenFileDialog1.RestoreDirectory = True
         '

@@ -514,7 +514,7 @@ Public Class frmAdmin
 
         Dim backupDirectory As String = GetSetting("Syvoza", "DB" & slConnect.defs.gDBConfigMgr.database, "BackupDirectory", Application.StartupPath & "\Backup") & "\"
 
-        OpenFileDialog1.DefaultExt = "*.bak"
+        OpenFileDialog1.DefaultExt = "bak"
         OpenFileDialog1.Filter = My.Resources.TxtFichierDeSauvegarde & "|*.bak|" & My.Resources.TxtTousLesFichiers & "*.*"
         OpenFileDialog1.RestoreDirectory = True
         OpenFileDialog1.Title = My.Resources.TitleSelectionDuFichierDeRestauration
@@ -602,7 +602,7 @@ Public Class frmAdmin
     End Sub
 
     Private Sub mnuDbExecScript_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles mnuDbExecScript.Click
-        OpenFileDialog1.DefaultExt = "*.sql"
+        OpenFileDialog1.DefaultExt = "sql"
         OpenFileDialog1.Filter = My.Resources.TxtScriptSQL & "|*.sql|" & My.Resources.TousLesFichiers & "|*.*"
         OpenFileDialog1.RestoreDirectory = True
         OpenFileDialog1.Title = My.Resources.TitleSelectionDuScriptSQL

@@ -176,7 +176,7 @@ Partial Class frmBackupOptions
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.DefaultExt = "*.sql"
+        Me.OpenFileDialog1.DefaultExt = "sql"
         resources.ApplyResources(Me.OpenFileDialog1, "OpenFileDialog1")
         Me.OpenFileDialog1.RestoreDirectory = True
         '

@@ -592,7 +592,7 @@ entr:
             dlgSetup.InitialDirectory = Application.StartupPath
             dlgSetup.Title = "Sélection du fichier"
             dlgSetup.RestoreDirectory = True
-            dlgSetup.DefaultExt = "*.etiq"
+            dlgSetup.DefaultExt = "etiq"
             dlgSetup.Filter = "Masque prédéfini (*.etiq)|*.etiq|Tous les fichiers|*.*"
             If dlgSetup.ShowDialog = Windows.Forms.DialogResult.OK Then
                 FichierNorme = dlgSetup.FileName
