@@ -40,12 +40,12 @@ Public Class frmBackupOptions
             ' A stored 0 means no workstation was chosen, so the first entry in the list is
             ' selected.
             If backupPoste = 0 Then
-                cbBackupPoste1.SelectedIndex = 0
+                If cbBackupPoste1.Items.Count > 0 Then cbBackupPoste1.SelectedIndex = 0
             Else
                 cbBackupPoste1.SelectedValue = CInt(GetSetting("Syvoza", dbName, "BackupPoste1", "0"))
             End If
             ' A stored workstation that no longer exists falls back to the first entry as well.
-            If cbBackupPoste1.SelectedIndex < 0 Then cbBackupPoste1.SelectedIndex = 0
+            If cbBackupPoste1.SelectedIndex < 0 AndAlso cbBackupPoste1.Items.Count > 0 Then cbBackupPoste1.SelectedIndex = 0
         End If
     End Sub
     Private Sub ChangeBackupDirectory()
@@ -77,7 +77,7 @@ Public Class frmBackupOptions
         ' entries, the stored values stay as they were.
         If gMagSelector.ElemCount <> 0 Then
             SaveSetting("Syvoza", dbName, "TransferBackup", chkTransfertDesSauvegardesSurUnPoste.Checked.ToString)
-            SaveSetting("Syvoza", dbName, "BackupPoste1", CStr(cbBackupPoste1.SelectedValue))
+            SaveSetting("Syvoza", dbName, "BackupPoste1", If(cbBackupPoste1.SelectedValue Is Nothing, "0", CStr(cbBackupPoste1.SelectedValue)))
         End If
         If chkBackupLog.Checked Then
             ' Log backups on or off decides the recovery model. It is switched on every save, even
