@@ -76,7 +76,7 @@ Public Class frmExportComptable
     Private Sub CopySelection()
         Dim rg As CellRange = fgExport.Selection
         ' Copying needs exactly one selected column with another column to its right.
-        If rg.c2 = fgExport.RightCol Then Return
+        If rg.c2 = fgExport.Cols.Count - 1 Then Return
         If rg.c1 <> rg.c2 Then Return
         Using frm As New frmExportComptable_CopyOpt()
             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -86,7 +86,7 @@ Public Class frmExportComptable
                         ' Each column takes the previous one plus the increment, so 411000 with
                         ' increment 1 gives 411001, 411002 and so on; an empty source cell leaves
                         ' the target as it was.
-                        For c As Integer = col + 1 To fgExport.RightCol
+                        For c As Integer = col + 1 To fgExport.Cols.Count - 1
                             If fgExport(row, c - 1) IsNot Nothing Then _
                                 fgExport(row, c) = CInt(fgExport(row, c - 1)) + frm.Increment
                         Next
