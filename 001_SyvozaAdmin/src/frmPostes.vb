@@ -449,6 +449,11 @@ Partial Public Class frmPostes
             dvMag.Item(rowNo).Item("raison_sociale") = newName
             dvMag.Item(rowNo).EndEdit()
 
+            If lstAddedMag.Contains(oldName) Then
+                lstAddedMag.Add(newName, lstAddedMag.Item(oldName))
+                lstAddedMag.Remove(oldName)
+            End If
+
             ' on renomme tous les postes affectés à ce magasin aussi...
             For i = 1 To fgResult.Rows.Count - 1
                 If CStr(fgResult.Item(i, coldef.nomMag)) = oldName Then
@@ -525,6 +530,11 @@ Partial Public Class frmPostes
         ' bug 30321 vérification si pas un nom systeme
         If IsSystemName(newName) Then Return
 
+        If lstAddedMag.Contains(newName) Then
+            SyvozaMessage.Show(My.Resources.ErrorCeNomDeMagasinNePeutEtreAjouteVerifiezQueVousNAvezPas, My.Resources.TitleNouveauMagasin, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End If
+
         Try
             ' si 1 magasin... on récupère idMag de ce magasin en vue de la copie des groupes et profils
             Select Case initialMagCount
@@ -547,7 +557,7 @@ Partial Public Class frmPostes
         Catch ex As Exception
             SyvozaMessage.Show(My.Resources.ErrorCeNomDeMagasinNePeutEtreAjouteVerifiezQueVousNAvezPas, My.Resources.TitleNouveauMagasin, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
 
-            ' Hashtable.Add throws on a name already pending, and AddMagRow can fail. The entry
+            ' A name already pending is refused before the Try, and AddMagRow can fail. The entry
             ' for this name is removed so SaveData does not run CreateMagStocks for it.
             lstAddedMag.Remove(newName)
         End Try
@@ -622,9 +632,20 @@ Partial Public Class frmPostes
             ' first caisse gets 0.
             options = dvPoste.Item(0).Item("options") ' on récupère les options d'un magasin déjà paramétré 
         End If
-        ' Caisse names are "<shop>_<count+1>": the third caisse of "Lyon" is "Lyon_3". SaveData
+        ' Caisse names are "<shop>_<n>", n starting at count+1 and raised past any name the shop
+        ' already uses: the third caisse of "Lyon" is "Lyon_3". SaveData
         ' and RenamePoste rely on this shape.
-        nomPoste = nomMag & "_" & (dvPoste.Count + 1)
+        Dim num As Integer = dvPoste.Count + 1
+        Dim i As Integer = 0
+        While i < dvPoste.Count
+            If CStr(dvPoste.Item(i).Item("description")) = nomMag & "_" & num Then
+                num += 1
+                i = 0
+            Else
+                i += 1
+            End If
+        End While
+        nomPoste = nomMag & "_" & num
         rowPoste = dvPoste.AddNew
         rowPoste.Item("description") = nomPoste
         rowPoste.Item("assigned") = False
