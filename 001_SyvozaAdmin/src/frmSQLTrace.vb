@@ -114,8 +114,12 @@ Public Class frmSQLTrace
 
             ' Envoi du mail
             Dim SmtpMail As New SmtpClient(tbSMTP.Text.Trim)
-            SmtpMail.Send(myMail)
-            myMail.Dispose()
+            Try
+                SmtpMail.Send(myMail)
+            Finally
+                myMail.Dispose()
+                SmtpMail.Dispose()
+            End Try
 
             ' Affichage du statut
             lblMailStatus.Text = "Message envoyé"
@@ -128,7 +132,7 @@ Public Class frmSQLTrace
             SyvozaMessage.Show("Erreur d'envoi: ", Utils.GetFullExceptionText(ex), "Envoir email",
                                SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
 
-        Catch ex As ArgumentException
+        Catch ex As Exception When TypeOf ex Is ArgumentException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidOperationException
             lblMailStatus.Text = "ERREUR DE PARAMETRE: " & ex.Message
             SyvozaMessage.Show("Erreur de paramètre: ", Utils.GetFullExceptionText(ex), "Envoir email",
                                SyvozaMessageBoxButtons.OK, MessageBoxIcon.Warning)
