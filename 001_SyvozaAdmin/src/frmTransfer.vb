@@ -17,6 +17,7 @@ Public Class frmTransfer
             Catch ex As Exception
                 SyvozaMessage.Show(My.Resources.ErrorErreurLorsDeLaCreationDuRepertoireDesImages & adminOpt.imageDirectory, ex.Message, My.Resources.TxtErreur, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                 Me.Close()
+                Return DialogResult.Cancel
             End Try
         End If
         For Each fileName As String In My.Computer.FileSystem.GetFiles(adminOpt.imageDirectory _
