@@ -157,9 +157,15 @@ Public Class frmCaisseValidStats
                 Application.DoEvents()
                 dataRow = fgResult.Rows(i)
                 If dataRow.Node.Children = 0 AndAlso Not CBool(dataRow(coldef.dejaValide)) And Not CBool(dataRow(coldef.pasCloture)) Then
-                    If Not ValidStatsJour(CInt(dataRow(coldef.idCaisse))) Then
+                    Dim ok As Boolean
+                    Try
+                        ok = ValidStatsJour(CInt(dataRow(coldef.idCaisse)))
+                    Catch ex As Exception
+                        ok = False
+                    End Try
+                    If Not ok Then
                         errors += 1
-                        assistText &= CStr(dataRow(coldef.nomMag)) & ", " & CStr(dataRow(coldef.dateCaisse))
+                        assistText &= CStr(dataRow(coldef.nomMag)) & ", " & CStr(dataRow(coldef.dateCaisse)) & vbCrLf
                     Else
                         valids += 1
                     End If
