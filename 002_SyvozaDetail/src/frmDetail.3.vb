@@ -272,7 +272,7 @@ Partial Public Class frmDetail
             BonModFilter.SaveXML()
             BonModFilter = Nothing
 
-            File.Create(lastCxFile)
+            File.Create(lastCxFile).Dispose()
         Catch ex As Exception
             ' Erreur de synchro
             SyvozaMessage.Show(My.Resources.TxtLaSynchronisationDesDonneesAEchoue, slBase.Utils.GetFullExceptionText(ex), My.Resources.TitleErreurDeSynchro, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -367,7 +367,10 @@ Partial Public Class frmDetail
     ''' left behind it.
     ''' </summary>
     Private Sub backupBackgroundWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles backupBackgroundWorker.RunWorkerCompleted
-        If Not e.Result Is Nothing Then
+        If e.Error IsNot Nothing Then
+            HideSplashScreen()
+            SyvozaMessage.Show(e.Error.Message, slBase.Utils.GetFullExceptionText(e.Error), My.Resources.TitleSauvegardeDeLaBase, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf Not e.Result Is Nothing Then
             HideSplashScreen()
             ' The Boolean False from DoWork reads as "False". Any other result is the Date, which
             ' fills the message placeholder.
