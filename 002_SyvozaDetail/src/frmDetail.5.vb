@@ -284,7 +284,8 @@ Partial Public Class frmDetail
 #Region " worker 'info panel' "
 
     Private Sub workerInfo_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles workerInfo.DoWork
-        ProcessInfoPanel()
+        ' The fill touches the grid and reads displayInfoList, so it runs on the UI thread.
+        Me.Invoke(New MethodInvoker(AddressOf ProcessInfoPanel))
     End Sub
 
     Private Sub ProcessInfoPanel()
