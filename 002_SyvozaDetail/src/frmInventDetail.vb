@@ -82,6 +82,7 @@ Public Class frmInventDetail
             Me.lblDesc.Text = ""
             Me.lblMag.Text = ""
 
+            Me.EndDatabaseSearch()
             Return 0
         End If
 
