@@ -181,11 +181,10 @@ Public Class frmOptions
             mustReboot = True
         End If
 
-        ' Hidden tabs are not saved, so first assignment leaves those preferences untouched. The
-        ' mail settings below are written in every mode.
+        ' Hidden tabs are not saved, so first assignment leaves those preferences untouched.
         If tpApps.TabVisible Then
 
-            If Not System.IO.Directory.Exists(tbImageDir.Text) Then
+            If Not MyPoste.IsDistant AndAlso Not System.IO.Directory.Exists(tbImageDir.Text) Then
                 SyvozaMessage.Show(String.Format(My.Resources.TxtFormatLeRepertoireDeStockageDesImages0EstIntrouvableVeuillez, tbImageDir.Text), _
                                    My.Resources.TitleErreurDAcces, _
                                    slBase.SyvozaMessageBoxButtons.OK, _
@@ -212,10 +211,9 @@ Public Class frmOptions
             MyPoste.LoadSimpleProductFilter = rbFilterDoNotLoad.Checked
             MyPoste.EnterPReventeOnNewArt = chkSaisieDesPrixDeReventeLorsDeLaCreationDunArticle.Checked
             MyPoste.ShowEAN = chkShowEAN.Checked
+            MyPoste.MailSender = tbEmail.Text
+            MyPoste.SMTPServer = tbSMTP.Text
         End If
-
-        MyPoste.MailSender = tbEmail.Text
-        MyPoste.SMTPServer = tbSMTP.Text
 
         defs.gDetailOptMgr.SaveOptions()
 
