@@ -95,8 +95,8 @@ Partial Public Class frmPointeuse
         Me.dvPointageVendeurs.RowFilter = ""
         Me.DSPointageVendeurs.Clear()
         Me.DSPointageVendeurs.Fill()
-        If Me.dvPointageVendeurs.Count = 0 Then Return 0
         Me.EndDatabaseSearch()
+        If Me.dvPointageVendeurs.Count = 0 Then Return 0
 
         If Me.rbMagasin.Checked Then
             ' Sorting by key and then by date keeps each group's events together and in time
