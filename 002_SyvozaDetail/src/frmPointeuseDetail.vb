@@ -153,6 +153,7 @@ Public Class frmPointeuseDetail
                         If frmEnterTime.ShowDialog(gridRow(fgResult.Col)) = Windows.Forms.DialogResult.OK Then
                             Dim heureDebut As Date = gridRow(colDef.evtDate)
                             Dim heureFin As Date
+                            Dim autreJour As Boolean
                             If gridRow(fgResult.Col) Is Nothing Then
                                 Using cmdAdd As New cProcExec("AddPointage")
                                     cmdAdd.AddParam("idVendeur", IdVendeur)
@@ -169,7 +170,13 @@ Public Class frmPointeuseDetail
                             Else
                                 ' heureFin holds the cell's old time, whether the column is start
                                 ' or end. ChangePointage uses it to find the record to move.
-                                heureFin = gridRow(fgResult.Col)
+                                ' An end on a later day shows its full date and keeps its own day.
+                                autreJour = FinAutreJour(gridRow(fgResult.Col), heureFin)
+                                If autreJour Then
+                                    heureDebut = heureFin
+                                Else
+                                    heureFin = gridRow(fgResult.Col)
+                                End If
 
                                 Using cmdChange As New cProcExec("ChangePointage")
                                     cmdChange.AddParam("idVendeur", IdVendeur)
@@ -184,11 +191,15 @@ Public Class frmPointeuseDetail
                             ' The old duration is removed before the cell changes and the new one
                             ' is added after, so the running total stays consistent. Columns 1, 2
                             ' and 3 are start, end and duration.
-                            If Not gridRow(2) Is Nothing Then
+                            If Not gridRow(3) Is Nothing Then
                                 DureeTotalMin -= CInt(CType(gridRow(2), Date).Subtract(gridRow(1)).TotalMinutes)
                             End If
-                            gridRow(fgResult.Col) = frmEnterTime.Result.ToShortTimeString
-                            If Not gridRow(2) Is Nothing Then
+                            If autreJour Then
+                                gridRow(fgResult.Col) = New Date(heureDebut.Year, heureDebut.Month, heureDebut.Day, frmEnterTime.Result.Hour, frmEnterTime.Result.Minute, 0).ToString("dd/MM/yy HH:mm")
+                            Else
+                                gridRow(fgResult.Col) = frmEnterTime.Result.ToShortTimeString
+                            End If
+                            If Not gridRow(1) Is Nothing AndAlso Not gridRow(2) Is Nothing AndAlso Not FinAutreJour(gridRow(2), heureFin) Then
                                 gridRow(3) = String.Format(My.Resources.TxtFormatH1Min, CType(gridRow(2), Date).Subtract(gridRow(1)).Hours, CType(gridRow(2), Date).Subtract(gridRow(1)).Minutes)
                                 DureeTotalMin += CInt(CType(gridRow(2), Date).Subtract(gridRow(1)).TotalMinutes)
                                 lblDureeTotale.Text = String.Format(My.Resources.TxtFormatH1Min, _
@@ -203,6 +214,10 @@ Public Class frmPointeuseDetail
                 End If
         End Select
     End Sub
+
+    Private Function FinAutreJour(ByVal valeur As Object, ByRef jour As Date) As Boolean
+        Return valeur IsNot Nothing AndAlso Date.TryParseExact(valeur.ToString, "dd/MM/yy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, jour)
+    End Function
 
 	Protected Overrides Function GetTextReportHeader() As String
 		Return My.Resources.TitleDetailDesPointages
