@@ -112,7 +112,7 @@ Public Class ucCaisseTBGrid
 
         Me.fgResult.AutoSizeCols()
 
-        If sortOrderType <> -1 Then Me.fgResult.Sort(sortOrderType, c)
+        If c <> -1 Then Me.fgResult.Sort(sortOrderType, c)
         Me.fgResult.Redraw = True
 
     End Sub
