@@ -84,7 +84,7 @@ Partial Public Class frmDetailBLClient
 
             Case Else
                 ' Any other slip type stops the dialog here.
-                Throw New SyvozaException(String.Format(My.Resources.TxtFormatTypeDeBonClientInconnu0BonN1NInterne2, dvBon(0)("type"), lblNum.Text, idBon))
+                Throw New SyvozaException(String.Format(My.Resources.TxtFormatTypeDeBonClientInconnu0BonN1NInterne2, dvBon(0)("type"), tbNum.Text, idBon))
         End Select
 
         ' In read-only mode or when modeSaisieCB is set, the margin and discount can't be
@@ -235,6 +235,9 @@ Partial Public Class frmDetailBLClient
             ' If the value is unchanged, nothing is written.
             If res <> CDbl(tbRemise.Value) Then
 
+                Dim prevRemise As Double = CDbl(tbRemise.Value)
+                Dim prevCoef As Double = coefRemiseMarge
+                Dim prevCoefChanged As Boolean = coefChanged
                 tbRemise.Value = res
                 coefRemiseMarge = (1 - res / 100) * CDbl(tbMarge.Value)
                 coefChanged = True
@@ -252,6 +255,12 @@ Partial Public Class frmDetailBLClient
                     UpdateStatsOnCoefChange()
 
                 Catch tadaa As Exception
+                    ' Once UpdateStatsOnCoefChange has committed, the base holds the new value.
+                    If gTxMgr.tx IsNot Nothing Then
+                        tbRemise.Value = prevRemise
+                        coefRemiseMarge = prevCoef
+                        coefChanged = prevCoefChanged
+                    End If
                     gTxMgr.RollbackTransaction()
                     Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, tadaa)
                 End Try
@@ -264,6 +273,9 @@ Partial Public Class frmDetailBLClient
         If EnterDecimalNumber(My.Resources.TxtEntrezLaNouvelleMarge, res) Then
             If res <> CDbl(tbMarge.Value) Then
 
+                Dim prevMarge As Double = CDbl(tbMarge.Value)
+                Dim prevCoef As Double = coefRemiseMarge
+                Dim prevCoefChanged As Boolean = coefChanged
                 tbMarge.Value = res
                 coefRemiseMarge = res * (1 - CDbl(tbRemise.Value) / 100)
                 coefChanged = True
@@ -280,6 +292,11 @@ Partial Public Class frmDetailBLClient
                     UpdateStatsOnCoefChange()
 
                 Catch tadaa As Exception
+                    If gTxMgr.tx IsNot Nothing Then
+                        tbMarge.Value = prevMarge
+                        coefRemiseMarge = prevCoef
+                        coefChanged = prevCoefChanged
+                    End If
                     gTxMgr.RollbackTransaction()
                     Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, tadaa)
                 End Try
