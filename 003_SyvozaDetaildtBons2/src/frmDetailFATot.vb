@@ -105,9 +105,12 @@ Public Class frmDetailFATot
 
         procU2.AddParam("tvaFixe", IIf(skipTVACalc, 1, 0))
 
-        procU2.Exec()
-        procU2.Dispose()
-        procU2 = Nothing
+        Try
+            procU2.Exec()
+        Finally
+            procU2.Dispose()
+            procU2 = Nothing
+        End Try
 
         ' Set only after Exec returns, so if Exec throws the dialog is not closed with OK.
         Me.DialogResult = DialogResult.OK
