@@ -163,6 +163,7 @@ Public Class frmRechBCClient
         DSRechBCClient.Fill(rl)
 
         If Me.currentDV.Count = 0 Then
+            EndDatabaseSearch()
             Return Me.currentDV.Count
         End If
         EndDatabaseSearch()
