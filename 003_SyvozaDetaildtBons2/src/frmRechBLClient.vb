@@ -96,8 +96,8 @@ Public Class frmRechBLClient
         DSRechBLClient.Clear()
         DSRechBLClient.Fill()
 
-        If dvLivrClient.Count = 0 Then Return 0
         EndDatabaseSearch()
+        If dvLivrClient.Count = 0 Then Return 0
         Me.fgResult.Cols(colDef.isFact).Visible = chkAvecFact.Checked
         For curRowNum = 0 To dvLivrClient.Count - 1
             StepProgressBar(curRowNum / dvLivrClient.Count)
