@@ -177,7 +177,7 @@ Public Class frmRechBLFactClient
     End Sub
 
     Private Sub frmRechBLFactClient_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F8 And btFactAv.Visible Then
+        If e.KeyCode = Keys.F8 And btFactAv.Visible And btFactAv.Enabled Then
             ProcessFactAvClient()
             e.Handled = True
         End If

@@ -100,7 +100,7 @@ Public Class frmRechBLFactInterne
     End Sub
 
     Private Sub frmRechBLFact_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F8 And btFactAv.Visible Then
+        If e.KeyCode = Keys.F8 And btFactAv.Visible And btFactAv.Enabled Then
             ProcessFactAv()
             e.Handled = True
         End If
