@@ -148,6 +148,7 @@ Public Class frmRechFA
         DSRechFA.Clear()
         DSRechFA.Fill(filtre)
         If dvFact.Count = 0 Then
+            EndDatabaseSearch()
             Return 0
         End If
 
