@@ -107,6 +107,7 @@ Public Class frmRechFAClient
         ' Both views are counted together, so rows in only one of them still fill the grid. When
         ' both are empty, the method returns 0 before any rows are added.
         If (dvFactureClient.Count + dvFactureClientLibre.Count = 0) Then
+            Me.EndDatabaseSearch()
             Return 0
         End If
 
