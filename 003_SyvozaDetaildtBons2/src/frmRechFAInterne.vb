@@ -150,11 +150,11 @@ Public Class frmRechFAInterne
         'Demande d'execution la Dl
         DSRechFactureInterne.Fill()
 
-        'Test si on a un resultat
-        If dvFactureInterne.Count = 0 Then Return 0
-
         'Termine le thermometre
         EndDatabaseSearch()
+
+        'Test si on a un resultat
+        If dvFactureInterne.Count = 0 Then Return 0
 
         'On boucle pour remplir la grille
         For cptRow = 0 To dvFactureInterne.Count - 1 Step 1
