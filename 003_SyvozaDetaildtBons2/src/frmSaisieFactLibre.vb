@@ -214,9 +214,9 @@ Public Class frmSaisieFactLibre
 
 
     Private Sub fgSaisie_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgSaisie.AfterEdit
-        ' Column 2 is the unit price, and only an edit of it recomputes the line total as
-        ' quantity times price.
-        If e.Col = 2 Then
+        ' Column 1 is the quantity and column 2 the unit price; an edit of either recomputes
+        ' the line total as quantity times price.
+        If e.Col = 1 OrElse e.Col = 2 Then
             fgSaisie(e.Row, 3) = CInt(fgSaisie(e.Row, 1)) * CDbl(fgSaisie(e.Row, 2))
         End If
         ComputeTotal()
