@@ -485,7 +485,7 @@ Public Class cSQLServerMgr
             db = srv.Databases.Item(dbName)
             For Each f As LogFile In db.LogFiles
                 ' Files already at or below 2 are left alone.
-                If f.Size > 2.0 Then     ' toujours laisser 2 Mo, sinon la DB ne peut pas donner plus de place
+                If f.Size > 2048.0 Then     ' toujours laisser 2 Mo, sinon la DB ne peut pas donner plus de place
                     f.Shrink(2, ShrinkMethod.Default)
                 End If
             Next
