@@ -369,7 +369,7 @@ Public Class frmHistArt
     Private Sub frmHistArt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Keys.F6
-                PrintGraph()
+                If btGraph.Enabled Then PrintGraph()
 
         End Select
     End Sub

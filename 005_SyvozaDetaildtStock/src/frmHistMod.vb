@@ -290,7 +290,7 @@ Public Class frmHistMod
     End Sub
 
     Private Sub frmHistArt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F6 Then
+        If e.KeyCode = Keys.F6 AndAlso btGraph.Enabled Then
             PrintGraph()
         End If
     End Sub
