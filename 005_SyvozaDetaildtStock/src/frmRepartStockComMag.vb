@@ -104,7 +104,7 @@ Public Class frmRepartStockComMag
 
         dvMagList = gMagSelector.SelectedElemList
 
-        For nCol As Integer = 0 To dvMagList.Count - 1
+        For nCol As Integer = 0 To fgResult.Cols.Count - 3
             If colType = cGridColDesc.gridColType.intCol Then
                 fgResult.Cols(nCol + 1).DataType = GetType(Integer)
                 ' With the "##" format, a zero shows as a blank cell.
@@ -251,7 +251,7 @@ Public Class frmRepartStockComMag
 
         totCol = Me.fgResult.Cols.Count - 1
 
-        If Me.fgResult.Cols(totCol).GetType.Equals(GetType(Integer)) Then
+        If Me.fgResult.Cols(totCol).DataType Is GetType(Integer) Then
             For nRow = Me.firstDataRow To Me.lastDataRow
                 For nCol = 1 To totCol - 1
                     Me.fgResult.Item(nRow, totCol) = CInt(Me.fgResult.Item(nRow, totCol)) + CInt(Me.fgResult.Item(nRow, nCol))
