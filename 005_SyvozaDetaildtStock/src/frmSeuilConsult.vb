@@ -183,7 +183,7 @@ Public Class frmSeuilConsult
             End If
 
             ' test si modele CTL
-            If CType(dvZoomSeuil(0)("idLong"), Integer) <> 0 Then
+            If dvZoomSeuil.Count > 0 AndAlso CType(dvZoomSeuil(0)("idLong"), Integer) <> 0 Then
                 isCTL = True
                 UcDetSeuilArt1.FixeCoul()
             Else
