@@ -381,6 +381,8 @@ Public Class frmSeuilRech
                     ComputeTotal()
                     gMagSelector.RestoreMagSelection()
                     GroupArticles()
+                Else
+                    gMagSelector.RestoreMagSelection()
                 End If
             End Using
         Else
@@ -455,7 +457,10 @@ Public Class frmSeuilRech
             Exit Sub
         End If
         Dim tempFile As String = My.Computer.FileSystem.GetTempFileName
-        MyExportToPHL(firstDataRow, lastDataRow, tempFile)
+        If MyExportToPHL(firstDataRow, lastDataRow, tempFile) = 0 Then
+            My.Computer.FileSystem.DeleteFile(tempFile)
+            Exit Sub
+        End If
         Using dlg As New frmSaisieCB()
             dlg.IdDest = UcProdFilter1.idFourn
             dlg.IdMag = gMagSelector.SelectedElemId
