@@ -116,6 +116,7 @@ Public Class frmSeuilSaisie
         DSRechSeuilSaisie.Fill()
 
         If dvRechSeuilSaisie.Count = 0 Then
+            EndDatabaseSearch()
             Return 0
         End If
 
