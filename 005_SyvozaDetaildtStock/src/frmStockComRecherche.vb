@@ -255,6 +255,7 @@ Public Class frmStockComRecherche
         DSRechStockCom.Clear()
         DSRechStockCom.Fill(views)
         If currentDV.Count = 0 Then
+            EndDatabaseSearch()
             Return 0
         End If
         Dim currentRow As C1.Data.C1DataRow
@@ -370,6 +371,7 @@ Public Class frmStockComRecherche
                     ucStockCom.SetModeBon(slBase.TypeBon.CommandeFourn, slBase.ModeVisualisation.EnLecture)
                     ucStockCom.RefreshCtrl(isProdLigne)
                     ucStockCom.PrintControl(cp)
+                    ucStockCom.Dispose()
                 End If
             Next
         Catch tae As Threading.ThreadAbortException
