@@ -13,7 +13,7 @@ Friend Class ReadableDataLength
             Return (CDec(bytes) / 1024D).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " KB"
         ElseIf bytes < 1030792151.04 Then
             Return (CDec(bytes) / 1048576D).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " MB"
-        ElseIf CDec(bytes) < 549755813888.0D Then
+        ElseIf CDec(bytes) < 1055531162664.96D Then
             Return (CDec(bytes) / 1073741824D).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " GB"
         Else
             Return (CDec(bytes) / 1099511627776D).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " TB"
