@@ -44,15 +44,18 @@ Public Class cPublish
 
     Private Sub publishFile()
         Try
-            ' The query comes from resources with today's short date inserted. A query error makes
-            ' GetXMLStringFromBase return "", and that empty file is still uploaded.
+            ' The query comes from resources with today's short date inserted. A query error
+            ' propagates from GetXMLStringFromBase and nothing is uploaded.
             Dim caisseXML As String = GetXMLStringFromBase(String.Format(My.Resources.GetCaissesStatus, Now.ToShortDateString))
             Dim tmpFileName As String = My.Computer.FileSystem.GetTempFileName()
-            My.Computer.FileSystem.WriteAllText(tmpFileName, caisseXML, False)
+            Try
+                My.Computer.FileSystem.WriteAllText(tmpFileName, caisseXML, False)
 
-            My.Computer.Network.UploadFile(tmpFileName, "ftp://ftp.example/www/private/" & iPhoneCode & "/TBCaisse.xml", "ftpuser", "<password>")
-            ' The temporary file is deleted only after the upload succeeds.
-            My.Computer.FileSystem.DeleteFile(tmpFileName)
+                My.Computer.Network.UploadFile(tmpFileName, "ftp://ftp.example/www/private/" & iPhoneCode & "/TBCaisse.xml", "ftpuser", "<password>")
+            Finally
+                ' The temporary file is deleted whether or not the upload succeeds.
+                My.Computer.FileSystem.DeleteFile(tmpFileName)
+            End Try
         Catch ex As Exception
             RaiseEvent PublishError(ex.Message & " - Code " & iPhoneCode)
         End Try
@@ -63,8 +66,7 @@ Public Class cPublish
         Me.iPhoneCode = GetSetting("Syvoza", configName, "iPhoneCode", "")
     End Sub
     ''' <summary>
-    ''' A failure to open the connection propagates to the caller; only errors while reading are
-    ''' turned into "".
+    ''' A failure to open the connection or to read the result propagates to the caller.
     ''' </summary>
     Private Function GetXMLStringFromBase(ByVal request As String) As String
         Dim connStr As String = "Server=" & Me.serverName & ";Database=" & Me.dbName & ";User id=sa;Password=<password>"
@@ -90,7 +92,7 @@ Public Class cPublish
 
                     Return sb.ToString
                 Catch ex As Exception
-                    Return ""
+                    Throw
                 End Try
             End Using
         End Using
