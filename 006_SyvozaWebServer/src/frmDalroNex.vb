@@ -20,6 +20,7 @@ Public Class frmDalroNex
     Private updating As Boolean = False
     Private WithEvents upd As cUpdate
     Private WithEvents pub As cPublish
+    Private adminErrorIcon As System.Drawing.Icon = My.Resources.AdminError
 
     Private Enum LogTypeEnum
         transfer
@@ -60,7 +61,7 @@ Public Class frmDalroNex
                 Me.Text = Me.Text + " - " + serverPath
                 notifyIcon.Text = notifyIcon.Text + " - " + serverPath
                 backupOnlyMode = True
-                commandLineArgs = "-d " + serverPath
+                commandLineArgs = "-d """ + serverPath + """"
             Else
                 MessageBox.Show(My.Resources.ErrorLigneDeCommandeNonValideLeNomDeLaBaseDoitSuivreLeParametre, My.Resources.TitleSyvozaServeur, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.Exit()
@@ -535,7 +536,7 @@ Public Class frmDalroNex
         Try
             bck.CheckBackup()
         Catch ex As System.Exception
-            ' Eat the exception.
+            WriteLog(LogTypeEnum.backup, ex.Message, True)
         End Try
     End Sub
 
@@ -555,7 +556,7 @@ Public Class frmDalroNex
         'Traiter le statut
         Select Case status
             Case cBackup.BackupStatusEnum.BackupFailed
-                notifyIcon.Icon = My.Resources.AdminError
+                notifyIcon.Icon = adminErrorIcon
                 If Not backupItem Is Nothing Then
                     backupItem.LastRun = Now.ToShortDateString & " " & Now.ToShortTimeString
                     backupItem.Result = My.Resources.TxtEchec '"Failed"
@@ -586,7 +587,7 @@ Public Class frmDalroNex
                     bck.SaveConfig()
                 End If
             Case cBackup.BackupStatusEnum.NoBackup
-                If notifyIcon.Icon.Equals(My.Resources.AdminError) = False Then
+                If notifyIcon.Icon IsNot adminErrorIcon Then
                     notifyIcon.Icon = My.Resources.Admin
                 End If
             Case cBackup.BackupStatusEnum.Initialize
@@ -617,8 +618,11 @@ Public Class frmDalroNex
 
                 'Créer le zip
                 Dim zip As New C1.C1Zip.C1ZipFile(zipFile, True)
-                zip.Entries.Add(fichier)
-                zip.Close()
+                Try
+                    zip.Entries.Add(fichier)
+                Finally
+                    zip.Close()
+                End Try
 
                 'Envoyer un message à la DB
                 Dim connectionString As String = "Server=" & bck.serverName & ";Database=" & bck.dbName & ";User id=sa;Password=<password>"
@@ -700,6 +704,7 @@ Public Class frmDalroNex
             Case cUpdate.CheckForUpdateStatus.UpdateCanceled
                 lblUpdateNotification.Text = ""
                 WriteLog(LogTypeEnum.update, My.Resources.TxtMiseAJourDisponible, True)
+                EnableCheckForUpdate()
         End Select
 
         Return result
@@ -735,6 +740,7 @@ Public Class frmDalroNex
             Application.Exit()
         Catch ex As Exception
             WriteLog(LogTypeEnum.update, My.Resources.ErrorErreurDeMiseAJour & vbCrLf & ex.Message, True)
+            If Not server.IsRunning Then server.Start()
             lblUpdateNotification.Text = ""
             EnableCheckForUpdate()
         End Try
