@@ -173,8 +173,8 @@ Public Class frmCat
         Else
             Dim nbLien As Integer = SqlUtils.GetIntegerFromBase(String.Format("SELECT COUNT(*) FROM Model WHERE (idSCat = {0})", idScat))
             If nbLien = 0 Then
-                ' Hashtable.Add throws if this name is already a pending key.
-                hashModifSCat.Add(lstScat.Text, -idScat)
+                ' A pending entry under this name is replaced by the delete.
+                hashModifSCat(lstScat.Text) = -idScat
                 Me.lstScat.Items.RemoveAt(lstScat.SelectedIndex)
             Else
                 SyvozaMessage.Show(String.Format("Cette sous catégorie est liée à {0} modèles.", nbLien), My.Resources.ErrorTxtSonEffacementEstImpossible, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -201,7 +201,7 @@ Public Class frmCat
             ' A pending insert is re-keyed under the new name, so only the new name is inserted.
             ' An existing row gets an entry mapping the new name to its id, which saves as an
             ' UPDATE.
-            If idScat = -1 Then hashModifSCat.Remove(lstScat.Text)
+            hashModifSCat.Remove(lstScat.Text)
             hashModifSCat.Add(newName, idScat)
             Me.lstScat.Items.RemoveAt(lstScat.SelectedIndex)
             Me.lstScat.Items.Add(New cListItem(newName, idScat))
@@ -223,8 +223,8 @@ Public Class frmCat
         If slBase.Utils.FindStringInListBox(lstScat, newName) >= 0 Then
             SyvozaMessage.Show(My.Resources.TxtCeNomExisteDejaDansLaListe, "Gestion des catégories", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
         ElseIf slBase.Utils.FindStringInHashTableKeys(hashModifSCat, newName) Then
-            Me.lstScat.Items.Add(New cListItem(newName, CInt(hashModifSCat(newName))))
-            hashModifSCat.Remove(newName)
+            Me.lstScat.Items.Add(New cListItem(newName, -CInt(hashModifSCat(newName))))
+            hashModifSCat(newName) = -CInt(hashModifSCat(newName))
         Else
             hashModifSCat.Add(newName, -1)
             Me.lstScat.Items.Add(New cListItem(newName, -1))
