@@ -83,8 +83,8 @@ Partial Public Class frmClient
             ' Needed when the list was empty at load, because changing was left True then.
             changing = False
             lstClient.SelectedValue = row("id")
-            btRename.Enabled = True
-            Me.dTabClient.Enabled = True
+            btRename.Enabled = lstClient.Items.Count > 0
+            Me.dTabClient.Enabled = lstClient.Items.Count > 0
         End If
     End Sub
 
