@@ -56,6 +56,8 @@ Public Class frmGam
             Return False
         End If
 
+        Dim oldIdGam As Integer = idGam
+        Dim committed As Boolean = False
         Try
             ' 2) Commencer transaction (insert update delete)
             ' -----------------------------------------------
@@ -95,6 +97,7 @@ Public Class frmGam
             ' 4) Commit = tout est bon !!
             ' ---------------------------
             gTxMgr.CommitTransaction()
+            committed = True
 
             Return True
 
@@ -103,6 +106,10 @@ Public Class frmGam
             gTxMgr.RollbackTransaction()
 
             Return False
+        Finally
+            ' A range created in a transaction that did not commit does not exist, so its id is
+            ' dropped and the next save creates it again.
+            If Not committed Then idGam = oldIdGam
         End Try
     End Function
 

@@ -51,6 +51,8 @@ Public Class frmGri
             Return False
         End If
 
+        Dim oldIdGri As Integer = idGri
+        Dim committed As Boolean = False
         Try
 
             gTxMgr.StartTransaction()
@@ -110,12 +112,17 @@ Public Class frmGri
             Next
 
             gTxMgr.CommitTransaction()
+            committed = True
             Return True
 
         Catch ex As Exception
             SyvozaMessage.Show(My.Resources.ErrorUneErreurSEstProduiteDurantLeStockageDeLaGrille, ex.Message, My.Resources.TitleGestionDesGrilles, SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
             gTxMgr.RollbackTransaction()
             Return False
+        Finally
+            ' A grid created in a transaction that did not commit does not exist, so its id is
+            ' dropped and the next save creates it again.
+            If Not committed Then idGri = oldIdGri
         End Try
     End Function
 
