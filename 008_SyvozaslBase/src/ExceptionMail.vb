@@ -90,7 +90,7 @@ Public Class ExceptionMail
         End If
 
         Dim mailer As SmtpClient
-        Dim mail As MailMessage
+        Dim mail As MailMessage = Nothing
         lblStatus.Text = "Message en cours d'envoi"
         lblStatus.Refresh()
         Cursor = Cursors.WaitCursor
@@ -138,19 +138,26 @@ Public Class ExceptionMail
             lastException = Utils.GetFullExceptionText(argEx)
             Return False
         Finally
+            If mail IsNot Nothing Then mail.Dispose()
             Cursor = Cursors.Default
         End Try
     End Function
 
     Private Sub btTerminate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btTerminate.Click
         ' DialogResult None cancels the close, so a failed send leaves the dialog open.
-        If chkMail.Checked AndAlso SendMail() = False Then Me.DialogResult = Windows.Forms.DialogResult.None
-        File.Delete(scrFileName)
+        If chkMail.Checked AndAlso SendMail() = False Then
+            Me.DialogResult = Windows.Forms.DialogResult.None
+        Else
+            File.Delete(scrFileName)
+        End If
     End Sub
 
     Private Sub btRetry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRetry.Click
-        If chkMail.Checked AndAlso SendMail() = False Then Me.DialogResult = Windows.Forms.DialogResult.None
-        File.Delete(scrFileName)
+        If chkMail.Checked AndAlso SendMail() = False Then
+            Me.DialogResult = Windows.Forms.DialogResult.None
+        Else
+            File.Delete(scrFileName)
+        End If
     End Sub
 
     Private Sub btMore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btMore.Click
