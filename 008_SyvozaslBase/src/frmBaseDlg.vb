@@ -74,7 +74,32 @@ Public Class frmBaseDlg
     ''' </summary>
     Protected Sub SetIcon(ByVal img As System.Drawing.Bitmap)
         Me.hasIcon = True
-        Me.Icon = System.Drawing.Icon.FromHandle(img.GetHicon)
+        ApplyIcon(img)
+    End Sub
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' Icon created by ApplyIcon and currently held by the form.
+    ''' </summary>
+    Private ownedIcon As System.Drawing.Icon
+
+    ''' <summary>
+    ''' Builds an icon from the bitmap, sets it on the form and releases the native handle.
+    ''' </summary>
+    Private Sub ApplyIcon(ByVal img As System.Drawing.Bitmap)
+        Dim hIcon As IntPtr = img.GetHicon
+        Try
+            Using tmp As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                Dim newIcon As System.Drawing.Icon = CType(tmp.Clone(), System.Drawing.Icon)
+                Me.Icon = newIcon
+                If ownedIcon IsNot Nothing Then ownedIcon.Dispose()
+                ownedIcon = newIcon
+            End Using
+        Finally
+            ' Under Mono the handle is not a Windows icon and user32 is not there.
+            If Environment.OSVersion.Platform <> PlatformID.Unix Then DestroyIcon(hIcon)
+        End Try
     End Sub
 
     ''' <summary>
@@ -91,7 +116,7 @@ Public Class frmBaseDlg
             End If
         End If
 
-        If Not hasIcon Then Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Syvoza_corners_16.GetHicon)
+        If Not hasIcon Then ApplyIcon(My.Resources.Syvoza_corners_16)
         ' Replaces the designer's tooltip title with the form text at show time.
         tTip.ToolTipTitle = MyBase.Text
         Return MyBase.ShowDialog
@@ -218,9 +243,9 @@ Public Class frmBaseDlg
     Protected Function CheckRights(Optional ByVal noMessage As Boolean = False) As Boolean
         ' Captured before any ChangeLevel call, so a revert goes back to the level held on entry.
         oldLevel = gAccessRights.GetLevel
-        ' Marked as checked whatever the outcome, so a later ShowDialog on this instance will not
-        ' check again.
-        rightsChecked = True
+        ' Marked as checked only when the check passes, so a later ShowDialog on this instance
+        ' will not check again.
+        rightsChecked = False
         CheckRights = True
         If Not gAccessRights.HasLevel(Me.RequiredLevel) Then
             If noMessage Then
@@ -256,10 +281,11 @@ Public Class frmBaseDlg
             End If
         End If
 
+        rightsChecked = CheckRights
     End Function
 
     ''' <summary>
-    ''' Only ever set to True, and only in CheckRights.
+    ''' Set only in CheckRights; True only when the last check passed.
     ''' </summary>
     Private rightsChecked As Boolean
 
