@@ -388,6 +388,9 @@ entr:
             frmEt.Show()
             currentEtiq = etiq
             UpdateMenu()
+        Else
+            frmEt.Dispose()
+            frmEt = Nothing
         End If
     End Sub
     '-----------------------------------------------------------------------------
