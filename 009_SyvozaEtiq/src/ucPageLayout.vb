@@ -108,7 +108,7 @@ Public Class ucPageLayout
         ' leaves no selection.
         If chkUsePrinter.Checked AndAlso etiqPage.printerName.Length Then
             ' select an item in the list if possible
-            cbPrinterList.SelectedItem = etiqPage.printerName
+            cbPrinterList.SelectedIndex = cbPrinterList.Items.IndexOf(etiqPage.printerName)
         Else
             cbPrinterList.SelectedItem = Nothing
         End If
