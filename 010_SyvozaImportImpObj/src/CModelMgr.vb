@@ -213,6 +213,7 @@ Friend Class cModelMgr
             ProcessImportModel = GetExistingModelId(code, modele, champV)
         Else
             ProcessImportModel = GetExistingModelId(code, modele, "")
+            currentChampV = champV
         End If
 
         'Modèle doublon?
@@ -224,7 +225,7 @@ Friend Class cModelMgr
                 ProcessImportModel = -AddModel(0, visible)
             Else
                 Dim oldCV As String
-                oldCV = CType(dvImportMod.Item(ind).Item("champV"), String)
+                oldCV = dvImportMod.Item(ind).Item("champV").ToString()
                 If defs.importMgr.isPartial Then
                     Select Case lastRenameDecision
                         Case LastRenameDecisions.none
@@ -262,7 +263,7 @@ Friend Class cModelMgr
                     ' model would keep both sets.
                     SqlUtils.ExecSimpleProc("Import_DeleteModCrit", "idMod", ProcessImportModel)
                     If Not AddModCrit(ProcessImportModel, currentChampV) Then Return 0
-                    dvImportMod.Item(ind).Item("champV") = currentChampV
+                    dvImportMod.Item(ind).Item("champV") = If(defs.importOptMgr.varAsCrit = 0, currentChampV, "")
                     dvImportMod.Item(ind).EndEdit()
                     importClass.DoAddWarning(String.Format("Modèle {0}: Champ variable renommé de {1} à {2}", currentModel, oldCV, currentChampV), defs.warningLevelEnum.Information)
                 Else
@@ -306,7 +307,7 @@ Friend Class cModelMgr
                 Dim listviewitem1 As New System.Windows.Forms.ListViewItem(CType(dvImportMod.Item(ind).Item("idMod"), String))
                 listviewitem1.ForeColor = Color.Red
                 listviewitem1.SubItems.Add(currentModel & defs.MODEL_SEPARATOR & "1")
-                listviewitem1.SubItems.Add(CType(dvImportMod.Item(ind).Item("champV"), String))
+                listviewitem1.SubItems.Add(dvImportMod.Item(ind).Item("champV").ToString())
                 listviewitem1.SubItems.Add(code)
                 listviewitem1.SubItems.Add(CType(dvImportFourn.Item(dvImportFourn.Find(idFourn)).Item("raison_sociale"), String))
                 listviewitem1.SubItems.Add(CType(dvImportCat.Item(dvImportCat.Find(idCat)).Item("nom"), String))
