@@ -415,6 +415,7 @@ Public Class cBaseImport
         ' Uses fileTable from InitMultipleFiles, so that must run first. Files whose id is
         ' negative are skipped. Dates are day-first: a file for 03/1995 deletes from
         ' "01/03/1995" to "31/03/1995".
+        Try
         For Each currentFile In fileTable
             idMag = commonFunc.MagIdFromFileName(currentFile, 6)
             If idMag >= 0 Then
@@ -424,7 +425,9 @@ Public Class cBaseImport
                 sqlDelete.Exec()
             End If
         Next currentFile
-        sqlDelete.Dispose()
+        Finally
+            sqlDelete.Dispose()
+        End Try
     End Sub
 
     Protected styleDisplayRowError As C1.Win.C1FlexGrid.CellStyle
