@@ -66,6 +66,7 @@ Public Class cBaseImportBL
         lsvResult.Visible = False
         Me.Display(fgResult)
         If Not Me.InitMultipleFiles(defs.pieceDir) Then
+            spCheckArt.Dispose()
             Exit Sub
         End If
 
@@ -312,6 +313,7 @@ Public Class cBaseImportBL
             .Refresh()
         End With
         Me.TerminateMultipleFile()
+        spCheckArt.Dispose()
         Me.DoAddWarning("Nombre de bons valides: " & validBonCount.ToString, defs.warningLevelEnum.Title)
 
     End Sub
@@ -366,13 +368,14 @@ Public Class cBaseImportBL
         Try
             While Me.OpenNextFile()
                 Me.idMag = commonFunc.MagIdFromFileName(Me.currentFileName, 6)
-                ' Without a stop, the file is still imported with a negative idMag.
+                ' Without a stop, the file is skipped.
                 If Me.idMag < 0 Then
                     Me.DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", Me.currentFileName, vbCrLf), _
                         defs.warningLevelEnum.Fatal)
                     If defs.importMgr.stopOnFatalError Then
                         Exit While
                     End If
+                    Continue While
                 End If
                 Me.currentRecordNumber = 1
 
@@ -532,6 +535,7 @@ Public Class cBaseImportBL
                 ' The header already exists, so it is deleted to leave no note without its lines.
                 Me.spDeleteBL.ChangeParamValue("idBon", idx)
                 Me.spDeleteBL.Exec()
+                Exit Sub
             Else
                 Me.spAddLigneBL.ChangeParamValue("idLivr", idx)
                 For Each det In livDet
@@ -610,10 +614,10 @@ Public Class cBaseImportBL
             ' Only rows with bonClient = 0 are deleted, and only those whose pos sign matches the
             ' current mode.
             filter = _
-                String.Format("fichier={0} AND bonClient = 0 AND pos < 0", fichier)
+                String.Format("fichier='{0}' AND bonClient = 0 AND pos < 0", fichier.Replace("'", "''"))
         Else
             filter = _
-                String.Format("fichier={0} AND bonClient = 0 AND pos > 0", fichier)
+                String.Format("fichier='{0}' AND bonClient = 0 AND pos > 0", fichier.Replace("'", "''"))
         End If
         ' The view must have been filled by DSLivr.Fill before this filter is applied.
         Me.dvImportLiv.RowFilter = filter

@@ -91,13 +91,14 @@ Partial Public Class cImportBLClient
                 While Me.OpenNextFile()
                     'Recherche du magasin correspondant au fichier
                     Me.idMag = commonFunc.MagIdFromFileName(currentFileName, 6)
-                    ' A negative id means no store matches the file name. The file is still
-                    ' read unless stopOnFatalError is set.
+                    ' A negative id means no store matches the file name. The file is
+                    ' skipped, and the import stops if stopOnFatalError is set.
                     If Me.idMag < 0 Then
                         Me.DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", currentFileName, ControlChars.NewLine), defs.warningLevelEnum.Fatal)
                         If defs.importMgr.stopOnFatalError Then
                             Exit While
                         End If
+                        Continue While
                     End If
 
                     'on itère sur les enregistrements du fichier
@@ -223,6 +224,7 @@ Partial Public Class cImportBLClient
             ' Malformed lines leave no empty header behind.
             spDeleteBL.ChangeParamValue("idBon", bonId.Value)
             spDeleteBL.Exec()
+            Exit Sub
         Else
             spAddLigneBL.ChangeParamValue("idLivr", bonId.Value)
             Dim ligLivConso As CLigneLivClient
@@ -294,7 +296,7 @@ Partial Public Class cImportBLClient
         fileNo = cTools.SubstringBefore(fileNo, ".").Substring(2, 4)
 
         ' The key must match the one written by FillLivraisonRow.
-        dvImportLiv.RowFilter = "fichier=" & fileNo & " AND bonClient=1"
+        dvImportLiv.RowFilter = "fichier='" & fileNo.Replace("'", "''") & "' AND bonClient=1"
         For i As Integer = 0 To dvImportLiv.Count - 1
             Me.spDeleteBL.ChangeParamValue("idBon", dvImportLiv(i).Item("idLivr"))
             Me.spDeleteBL.Exec()
