@@ -53,8 +53,9 @@ Public Class cBaseImportCat
 
         DoAddWarning("Effacement des catégories / couleurs / tailles", defs.warningLevelEnum.Information)
 
-        Dim myExecProc As New cProcExec("Import_DeleteCategAndCo")
-        myExecProc.Exec()
+        Using myExecProc As New cProcExec("Import_DeleteCategAndCo")
+            myExecProc.Exec()
+        End Using
 
     End Sub
 
