@@ -463,8 +463,8 @@ Public Class cBaseImportFacture
 
                 BLIdLivr = spFindBL.IntParamValue("idLivr")
                 ' A negative idLivr means the delivery note was not found. The links already made
-                ' for this invoice are then set back to idFact 0 and the remaining lines are
-                ' skipped. alreadyThere keeps the invoice out of due dates, the import record and
+                ' for this invoice are then set back to idFact 0, the invoice is deleted and the
+                ' remaining lines are skipped. alreadyThere keeps the invoice out of due dates, the import record and
                 ' addedRecords.
                 If BLIdLivr < 0 Then
                     If modeImport = ModeImportEnum.Fournisseur Then
@@ -478,6 +478,8 @@ Public Class cBaseImportFacture
                         spLinkFactBL.ChangeParamValue("invertPosMag", InvertFact)
                         spLinkFactBL.Exec()
                     Next
+                    spDeleteFact.ChangeParamValue("idBon", idFact)
+                    spDeleteFact.Exec()
                     alreadyThere = True
                     Exit For
                 Else
@@ -563,9 +565,9 @@ Public Class cBaseImportFacture
         If modeImport = ModeImportEnum.Interne Then
             ' The interne value must match what Import writes through Import_AddImportFact for the
             ' same mode, or earlier imports are not found for deletion.
-            range = String.Format("fichier={0} AND bonClient = 0 AND interne = 1", curFileName)
+            range = String.Format("fichier='{0}' AND bonClient = 0 AND interne = 1", curFileName.Replace("'", "''"))
         Else
-            range = String.Format("fichier={0} AND bonClient = 0 AND interne = 0", curFileName)
+            range = String.Format("fichier='{0}' AND bonClient = 0 AND interne = 0", curFileName.Replace("'", "''"))
         End If
 
         dvImportFact.RowFilter = range
