@@ -181,6 +181,7 @@ Public Class cImportAvAc
                         If defs.importMgr.stopOnFatalError Then
                             Exit Do
                         End If
+                        Continue Do
                     End If
                     currentRecordNumber = 1
                     Try
@@ -218,14 +219,18 @@ Public Class cImportAvAc
             End Try
             TerminateMultipleFile()
         End If
+        cmd.Dispose()
     End Sub
 
     Public Overloads Overrides Sub Delete()
 
         DoAddWarning("Effacement des avoirs et acomptes ...", warningLevelEnum.Information)
         Dim cmd As New Syvoza.slConnect.cProcExec("Import_DeleteAvAc")
-        cmd.Exec()
-        cmd.Dispose()
+        Try
+            cmd.Exec()
+        Finally
+            cmd.Dispose()
+        End Try
 
     End Sub
 
