@@ -44,7 +44,10 @@ Public Class cImportBC
         Dim com As New CCom()
         lsvResult.Visible = False
         Display(fgResult)
-        If Not InitMultipleFiles(defs.pieceDir) Then Exit Sub
+        If Not InitMultipleFiles(defs.pieceDir) Then
+            procCheckArt.Dispose()
+            Exit Sub
+        End If
         ' Init des entetes de la grille
         With fgResult
             .Cols.Count = 20
@@ -198,6 +201,7 @@ Public Class cImportBC
             ' This runs after every exit path, so the open files are released even after a fatal
             ' warning or an error.
             TerminateMultipleFile()
+            procCheckArt.Dispose()
             DoAddWarning("Nombre de bons valides: " & CStr(idComOk), warningLevelEnum.Title)
             .AutoSizeCols()
             .Tree.Show(1)
@@ -223,6 +227,7 @@ Public Class cImportBC
                 If idMag < 0 Then
                     DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}" & vbCrLf, currentFileName), warningLevelEnum.Fatal)
                     If defs.importMgr.stopOnFatalError Then Exit While
+                    Continue While
                 End If
                 currentRecordNumber = 1
                 Try

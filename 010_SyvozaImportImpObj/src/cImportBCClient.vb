@@ -71,6 +71,7 @@ Public Class cImportBCClient
                         If importMgr.stopOnFatalError Then
                             Exit Do
                         End If
+                        Continue Do
                     End If
                     currentRecordNumber = 1
                     Try
