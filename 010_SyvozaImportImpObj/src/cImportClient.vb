@@ -84,10 +84,10 @@ Public Class cImportClient
                 ' from the Pays and ModeReglClient views.
                 DSImportClient.Fill()
                 If Not ImportPays() Then
-                    Exit Sub
+                    Exit Try
                 End If
                 If Not ImportModeRegl() Then
-                    Exit Sub
+                    Exit Try
                 End If
                 ' The loop has no end-of-file test. Reading past the last record raises
                 ' IOException, which ends the loop and leads to the handler that saves the
