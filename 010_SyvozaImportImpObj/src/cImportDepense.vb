@@ -203,10 +203,11 @@ Public Class cImportDepense
                         'erreur fatale (magasin non trouvé !) : on arrete tout
                         DoAddWarning("Magasin non trouvé dans la base. Fichier=" & Me.currentFileName & vbCrLf, defs.warningLevelEnum.Fatal)
                         ' Because the constructor leaves this False, the warning is logged and the
-                        ' file's records are still read.
+                        ' file is skipped.
                         If defs.importMgr.stopOnFatalError = True Then
                             Exit While
                         End If
+                        Continue While
                     End If
 
                     'effacement de la période concernée
@@ -283,6 +284,8 @@ Public Class cImportDepense
             'fin de traitement
             TerminateMultipleFile()
         End If
+
+        procAddDep.Dispose()
     End Sub
 
     ''' <summary>
