@@ -181,13 +181,14 @@ Public Class cImportEtiq
                 While OpenNextFile()
                     idMag = commonFunc.MagIdFromFileName(Me.currentFileName, 4)
                     ' Because the constructor leaves this False, the warning is logged and the
-                    ' file's records are still inserted.
+                    ' file is skipped.
                     If idMag < 0 Then
                         'erreur fatale (magasin non trouvé !) : on arrete tout
                         DoAddWarning("Magasin non trouvé dans la base. Fichier=" & Me.currentFileName & vbCrLf, defs.warningLevelEnum.Fatal)
                         If defs.importMgr.stopOnFatalError = True Then
                             Exit While
                         End If
+                        Continue While
                     End If
 
                     Me.currentRecordNumber = 1
@@ -240,6 +241,8 @@ Public Class cImportEtiq
             'fin de traitement
             TerminateMultipleFile()
         End If
+
+        procAddEtiq.Dispose()
     End Sub
 
     ''' <summary>
