@@ -271,6 +271,8 @@ Public Class cImportFactureClient
                         spLinkFactBL.ChangeParamValue("invertPosMag", False)
                         spLinkFactBL.Exec()
                     Next
+                    spDeleteFact.ChangeParamValue("idBon", newFactId)
+                    spDeleteFact.Exec()
                     ' Skips the due date, the import record and the addedRecords count for this
                     ' invoice.
                     isPayee = True
@@ -395,7 +397,7 @@ Public Class cImportFactureClient
         fichier = cTools.SubstringBefore(fichier, ".").Substring(2)
 
         ' bonClient = 1 limits the deletion to rows written by this client import.
-        dvImportFact.RowFilter = "fichier=" & fichier & " AND bonClient = 1"
+        dvImportFact.RowFilter = "fichier='" & fichier.Replace("'", "''") & "' AND bonClient = 1"
         For i = 0 To dvImportFact.Count - 1
             ' Only idFact is needed. The stored procedure receives it as idBon.
             spDeleteFact.ChangeParamValue("idBon", dvImportFact(i)("idFact"))
