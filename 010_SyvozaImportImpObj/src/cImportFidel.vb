@@ -269,6 +269,8 @@ Public Class cImportFidel
         Try
             If (FidelFiles.Length = 0) Then
                 Me.DoAddWarning("Pas de fichier de cartes de fidélité", defs.warningLevelEnum.Attention)
+                prFidel.Dispose()
+                prFidelDetail.Dispose()
                 Exit Sub
             End If
             Dim FInfo As New System.IO.FileInfo(FidelFiles(0))
@@ -285,10 +287,16 @@ Public Class cImportFidel
             End If
         Catch ex As Exception
             Me.DoAddWarning("Erreur d'ouverture du fichier " + FidelFiles(0) + ". Pas de traitement des cartes de fidélité", defs.warningLevelEnum.Attention)
+            prFidel.Dispose()
+            prFidelDetail.Dispose()
             Exit Sub
         End Try
 
-        If Not Me.InitMultipleFiles(defs.rootDir) Then Exit Sub
+        If Not Me.InitMultipleFiles(defs.rootDir) Then
+            prFidel.Dispose()
+            prFidelDetail.Dispose()
+            Exit Sub
+        End If
 
         With prFidel
             .AddParam("id", 0, ParameterDirection.InputOutput)
@@ -518,6 +526,8 @@ Public Class cImportFidel
             End Try
             .TerminateMultipleFile()
         End With
+        prFidel.Dispose()
+        prFidelDetail.Dispose()
 
     End Sub
 
@@ -597,8 +607,8 @@ Public Class cImportFidel
             ' A one-digit year is read in the 1900s, e.g. "25/12/5" becomes "25/12/1905".
             Case 7
                 strDate = strDate.Substring(0, 6) & "190" & strDate.Substring(6, 1)
-            Case 10
-            ' For lengths 8, 9 and above 10, the first six characters are kept and the last two
+            Case 9, 10
+            ' For length 8 and above 10, the first six characters are kept and the last two
             ' are read as a 1900s year, e.g. "25/12/65" becomes "25/12/1965".
             Case Else
                 strDate = strDate.Substring(0, 6) & "19" & strDate.Substring(strDate.Length - 2, 2)
