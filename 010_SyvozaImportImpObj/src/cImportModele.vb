@@ -150,8 +150,11 @@ Public Class cImportModele
                 ' on commence en initialisant à 1 la table des code annule et caution
                 Dim p As New slConnect.cProcExec("Import_InitModelTables")
                 ' Runs only on a full import, before any record is processed.
-                p.Exec()
-                p.Dispose()
+                Try
+                    p.Exec()
+                Finally
+                    p.Dispose()
+                End Try
             End If
 
             tr.TraceMsg("Boucle de création des modèles", Diagnostics.TraceLevel.Verbose)
@@ -255,8 +258,11 @@ Public Class cImportModele
 
         DoAddWarning("Effacement des modèles", defs.warningLevelEnum.Information)
         Dim proc As New slConnect.cProcExec("Import_DeleteModel")
-        proc.Exec()
-        proc.Dispose()
+        Try
+            proc.Exec()
+        Finally
+            proc.Dispose()
+        End Try
     End Sub
 
 End Class
