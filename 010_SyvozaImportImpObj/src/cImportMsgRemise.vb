@@ -83,7 +83,13 @@ Public Class cImportMsgRemise
         Catch ex As IOException ' end of file is reached in all likelyhood
             ' Saved only when reading ends with an IOException; a stop through stopNow leaves the
             ' database unchanged.
-            DSRemise.Update()
+            Try
+                DSRemise.Update()
+            Catch updEx As Exception When slTools.cTools.ExceptionContains(updEx, "IX_TypeRemise")
+                DoAddWarning("Un doublon a été détecté dans les messages de remise: " & s & ". Lancez Start et modifiez le message.", defs.warningLevelEnum.Fatal)
+            Catch updEx As Exception
+                DoAddWarning("Une exception a été levée dans les messages de remise: " & updEx.Message & ".", defs.warningLevelEnum.Attention)
+            End Try
         Catch ex As SqlClient.SqlException
             If slTools.cTools.ExceptionContains(ex, "IX_TypeRemise") Then
                 DoAddWarning("Un doublon a été détecté dans les messages de remise: " & s & ". Lancez Start et modifiez le message.", defs.warningLevelEnum.Fatal)
