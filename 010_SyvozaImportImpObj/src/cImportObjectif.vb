@@ -268,8 +268,7 @@ Partial Public Class cImportObjectif : Inherits cBaseImport
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     idMag = commonFunc.MagIdFromFileName(Me.currentFileName, 6)
                     ' A negative idMag means the store was not found. With stopOnFatalError False,
-                    ' the warning is logged and the file's records are still sent with that
-                    ' negative id.
+                    ' the warning is logged and the file is skipped.
                     If idMag < 0 Then
                         Me.DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", currentFileName, vbCrLf), defs.warningLevelEnum.Fatal)
                         If defs.importMgr.stopOnFatalError = True Then
@@ -278,6 +277,7 @@ Partial Public Class cImportObjectif : Inherits cBaseImport
                             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                             Exit While
                         End If
+                        Continue While
                     End If
 
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -368,6 +368,7 @@ Partial Public Class cImportObjectif : Inherits cBaseImport
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Me.TerminateMultipleFile()
         End If
+        procAddStatHebdo.Dispose()
     End Sub
 
     ''' <summary>
@@ -379,8 +380,11 @@ Partial Public Class cImportObjectif : Inherits cBaseImport
         Me.DoAddWarning("Effacement des objectifs...", defs.warningLevelEnum.Information)
 
         Dim process As New cProcExec("Import_DeleteObjectif")
-        ' If Exec throws, Dispose below is not reached and the exception goes to the caller.
-        process.Exec()
-        process.Dispose()
+        ' If Exec throws, Dispose below still runs and the exception goes to the caller.
+        Try
+            process.Exec()
+        Finally
+            process.Dispose()
+        End Try
     End Sub
 End Class
