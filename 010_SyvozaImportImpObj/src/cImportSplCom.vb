@@ -151,10 +151,12 @@ Public Class cImportSplCom
                             Threading.Thread.Sleep(0)
                         Loop
                     Catch eIo As IO.IOException
-                        Exit Do
+                        ' Fin du fichier : passer au fichier suivant
                     Catch ex As Exception
                         DoRaiseException(ex)
-                        Exit Do
+                        If importMgr.stopOnFatalError Then
+                            Exit Do
+                        End If
                     End Try
                     If importMgr.stopNow Then Exit Do
                 Loop
@@ -205,7 +207,7 @@ Public Class cImportSplCom
                             position += 2
                         Loop
                     Catch eIo As IO.IOException
-                        Exit Do
+                        ' Fin du fichier : passer au fichier suivant
                     Catch ex As Exception
                         DoRaiseException(ex)
                         If importMgr.stopOnFatalError Then
