@@ -30,9 +30,12 @@ Partial Public Class cImportStatAchat : Inherits cBaseImportStatAV
         Me.DoAddWarning("Effacement des statistiques achat...", defs.warningLevelEnum.Information)
 
         process = New cProcExec("Import_DeleteStatAchat")
-        ' Same explicit timeout as the store statistics delete.
-        process.SetExecutionTimeout(720)
-        process.Exec()
-        process.Dispose()
+        Try
+            ' Same explicit timeout as the store statistics delete.
+            process.SetExecutionTimeout(720)
+            process.Exec()
+        Finally
+            process.Dispose()
+        End Try
     End Sub
 End Class
