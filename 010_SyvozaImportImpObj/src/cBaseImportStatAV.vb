@@ -141,6 +141,7 @@ Public Class cBaseImportStatAV
                     If defs.importMgr.stopOnFatalError Then
                         Exit While
                     End If
+                    Continue While
                 End If
                 ' Reads and discards the first record of each file, as skipFirstRecord states.
                 FileGet(currentFileNum, buffer)

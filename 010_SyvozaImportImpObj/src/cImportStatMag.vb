@@ -289,7 +289,7 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     idMag = commonFunc.MagIdFromFileName(Me.currentFileName, 6)
                     ' A negative idMag means the store was not found. With stopOnFatalError False,
-                    ' the file's records are still sent with the negative id.
+                    ' the file is skipped and the next one is read.
                     If idMag < 0 Then
                         Me.DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", currentFileName, vbCrLf), defs.warningLevelEnum.Fatal)
                         If defs.importMgr.stopOnFatalError = True Then
@@ -298,6 +298,7 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
                             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                             Exit While
                         End If
+                        Continue While
                     End If
 
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -420,6 +421,7 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Me.TerminateMultipleFile()
         End If
+        procAddStatHebdo.Dispose()
     End Sub
 
     ''' <summary>
@@ -434,8 +436,11 @@ Partial Public Class cImportStatMag : Inherits cBaseImport
         ' Same explicit timeout as the purchase statistics delete. The targets delete keeps the
         ' default.
         process.SetExecutionTimeout(720)
-        ' If Exec throws, Dispose below is not reached and the exception goes to the caller.
-        process.Exec()
-        process.Dispose()
+        ' If Exec throws, Dispose below still runs and the exception goes to the caller.
+        Try
+            process.Exec()
+        Finally
+            process.Dispose()
+        End Try
     End Sub
 End Class
