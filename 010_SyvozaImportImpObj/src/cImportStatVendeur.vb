@@ -197,6 +197,7 @@ Public Class cImportStatVendeur
                     If idMag < 0 Then
                         DoAddWarning(String.Format("Magasin non trouvé dans la base. Fichier={0}{1}", currentFileName, vbCrLf), defs.warningLevelEnum.Fatal)
                         If defs.importMgr.stopOnFatalError Then Exit Do
+                        Continue Do
                     End If
 
                     'importer lignes un a un
@@ -252,6 +253,7 @@ Public Class cImportStatVendeur
             'fermer fichier
             TerminateMultipleFile()
         End If
+        addVend.Dispose()
     End Sub
 
     Public Overrides Sub Delete()
