@@ -150,7 +150,10 @@ Public Class cImportTrace
 
         MyBase.Import()
 
-        If InitMultipleFiles(defs.rootDir) = False Then Exit Sub
+        If InitMultipleFiles(defs.rootDir) = False Then
+            pro.Dispose()
+            Exit Sub
+        End If
         Try
             ' Initialise les paramètres de la procédure stockée
             pro.AddParam("idMag", 0)
@@ -168,6 +171,7 @@ Public Class cImportTrace
                     ' The constructor sets stopOnFatalError to False, so by default processing
                     ' goes on.
                     If defs.importMgr.stopOnFatalError Then Exit While
+                    Continue While
                 End If
 
                 ' si import partiel on efface d'abord tout ce qu'il y a dans la période à traiter
@@ -241,6 +245,8 @@ Public Class cImportTrace
             End While
         Catch ex As Exception
             DoRaiseException(ex)
+        Finally
+            pro.Dispose()
         End Try
 
         Call TerminateMultipleFile()
@@ -257,9 +263,12 @@ Public Class cImportTrace
         pro.AddParam("idMag", idMag)
         ' ToShortDateString formats with the current culture.
         pro.AddParam("dateDebut", defs.importMgr.dateStart.ToShortDateString)
-        pro.AddParam("dateFin", defs.importMgr.dateStop.ToShortDateString)
-        pro.Exec()
-        pro.Dispose()
+        Try
+            pro.AddParam("dateFin", defs.importMgr.dateStop.ToShortDateString)
+            pro.Exec()
+        Finally
+            pro.Dispose()
+        End Try
 
     End Sub
 
