@@ -325,6 +325,7 @@ Public Module commonFunc
                     statDir = records.nom.Substring(0, records.sNom)
                     FileClose(sourceFile)
                 Catch ex As Exception
+                    If sourceFile <> 0 Then FileClose(sourceFile)
                     SyvozaMessage.Show("Erreur lors de la lecture de " & directoryFile, "Erreur d'environnement", CType(0, SyvozaMessageBoxButtons), MessageBoxIcon.Error)
                     Return False
                 End Try
