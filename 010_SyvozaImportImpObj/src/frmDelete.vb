@@ -18,12 +18,12 @@ Public Class frmDelete
         dlgNextButton.Enabled = True
     End Function
     Public Overrides Function OnNext() As String
-        tbWarning.Clear()
-        lblStatus.Text = "EFFACEMENT EN COURS ..."
         If chkLstDelete.CheckedItems.Count = 0 Then
             SyvozaMessage.Show("Sélectionnez au moins 1 composant", "Import")
             Return Nothing
         End If
+        tbWarning.Clear()
+        lblStatus.Text = "EFFACEMENT EN COURS ..."
         Cursor.Current = Cursors.WaitCursor
         ' Disable navigation buttons
         dlgFinishButton.Enabled = False
