@@ -134,13 +134,19 @@ Public Class cUpdateMgr : Implements IDisposable
                 tr.TraceVar("destinationFileName", destinationFileName, TraceLevel.Verbose)
             End If
         Else
-            If MyPoste.IsCaisse Then
+            _currentVersion = appVersion
+            _reqVersion = reqVersion
+            If IsBuildUpdate Then
+                If MyPoste.IsCaisse Then
+                    updateFileName = "CaisseMinor.zip"
+                Else
+                    updateFileName = "DetailMinor.zip"
+                End If
+            ElseIf MyPoste.IsCaisse Then
                 updateFileName = "InstallCaisse.exe"
             Else
                 updateFileName = "InstallDetail.exe"
             End If
-            _currentVersion = appVersion
-            _reqVersion = reqVersion
             destinationFileName = String.Format("{0}\{1}", slConnect.defs.ClientUpdateDirectory, updateFileName)
             tr.TraceVar("Force update. DestinationFileName", destinationFileName, TraceLevel.Verbose)
         End If
@@ -187,8 +193,8 @@ Public Class cUpdateMgr : Implements IDisposable
                 ' mise à jour build - format zip
                 ' 1. Extraire slUpdate.exe qui va faire toute la mise à jour
                 ' 2. lancer slUpdate qui va faire toute la mise à jour puis se vider.
+                Dim z As New C1ZipFile()
                 Try
-                    Dim z As New C1ZipFile()
                     z.Open(destinationFileName)
                     Dim entryFile As C1ZipEntry = z.Entries("slUpdate.exe")
                     If entryFile Is Nothing Then
@@ -196,12 +202,13 @@ Public Class cUpdateMgr : Implements IDisposable
                                             "Syvoza - mise à jour", SyvozaMessageBoxButtons.OK, _
                                             MessageBoxIcon.Error)
                         z.Close()
-                        Exit Try
+                        Return False
                     End If
                     z.Entries.Extract("slUpdate.exe", System.Windows.Forms.Application.StartupPath + "\slupdate.exe")
                     z.Close()
                     Call Shell("""" + Application.StartupPath + "\slupdate.exe"" """ + destinationFileName + """", vbNormalFocus)
                 Catch ex As Exception
+                    z.Close()
                     tr.TraceMsg("Erreur de mise à jour:" + ControlChars.NewLine + GetFullExceptionText(ex), TraceLevel.Verbose)
                     SyvozaMessage.Show("Erreur de mise à jour:", GetFullExceptionText(ex), _
                                        "Syvoza - mise à jour", SyvozaMessageBoxButtons.OK, _
@@ -231,7 +238,7 @@ Public Class cUpdateMgr : Implements IDisposable
                                              "", "", True, 10000, True)
             If My.Computer.FileSystem.FileExists(destinationFileName) Then
                 BackupApp()
-                Return InstallWebUpdate()
+                Return InstallUpdate()
             End If
         Catch ex As Exception
             tr.TraceMsg("Erreur: " & GetFullExceptionText(ex), TraceLevel.Verbose)
