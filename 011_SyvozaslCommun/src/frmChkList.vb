@@ -49,8 +49,17 @@ Partial Class frmChkList
                 Return Nothing
             End If
             Dim lst As New List(Of Integer)
-            For Each moi In lstItems.CheckedItems
-                id = moi.DataRow.Item("id")
+            For Each o As Object In lstItems.CheckedItems
+                If TypeOf o Is cListItem Then
+                    id = CType(o, cListItem).ID
+                Else
+                    moi = o
+                    If String.IsNullOrEmpty(lstItems.ValueMember) Then
+                        id = moi.DataRow.Item("id")
+                    Else
+                        id = CInt(moi.DataRow.Item(lstItems.ValueMember))
+                    End If
+                End If
                 lst.Add(id)
             Next
             Return lst
