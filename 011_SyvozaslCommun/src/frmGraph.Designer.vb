@@ -3,8 +3,8 @@ Partial Class frmGraph
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso Not (components Is Nothing) Then
-            components.Dispose()
+        If disposing Then
+            If Not (components Is Nothing) Then components.Dispose()
             If Not myFlex Is Nothing Then
                 myFlex.Dispose()
                 myFlex = Nothing
