@@ -99,6 +99,7 @@ Public Class frmGraph
         End If
         ' Holding Shift forces a preview even when DispPrintPrev is off.
         cp.LaunchPrintDoc(Me.Text, slBase.defs.MyPoste.DispPrintPrev Or forcePreview, 1)
+        cp.Dispose()
         cp = Nothing
     End Sub
 
