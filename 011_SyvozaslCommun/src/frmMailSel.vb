@@ -21,6 +21,8 @@ Public Class frmMailSel
                     ' book.
                     If slBase.Utils.ExceptionContains(ex, "IX_MailDest") Then
                         slBase.SyvozaMessage.Show("Ce nom existe déjà dans le carnet d'adresse", "Erreur de saisie")
+                    Else
+                        Throw
                     End If
                 End Try
             End If
