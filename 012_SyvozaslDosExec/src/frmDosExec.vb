@@ -137,8 +137,9 @@ Public Class frmDosExec
         m_cmd.Close()
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
-    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        If m_cmd.IsRunning Then
+    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' After an abort, btClose is enabled so that the window can be closed.
+        If m_cmd.IsRunning AndAlso Not btClose.Enabled Then
             e.Cancel = True
             lblError.Text = lblError.Text & vbCrLf & "Commande en cours, fermeture de la fenêtre impossible."
         End If
