@@ -248,7 +248,8 @@ Public Class Bons2SaisieTests
                                             Dim g As C1FlexGrid = SlBaseTests.Ctl(Of C1FlexGrid)(f, "fgSaisie")
                                             For Each l In {New Object() {"Pose", 2, 15.5}, New Object() {"Conseil", 1, 40}}
                                                 Dim r As Integer = g.Rows.Count - 1
-                                                For c As Integer = 0 To 2
+                                                ' The price is typed before the quantity: the quantity edit computes the line total too.
+                                                For Each c As Integer In {0, 2, 1}
                                                     Edit(g, r, c, l(c))
                                                 Next
                                             Next

@@ -291,6 +291,26 @@ Public Class CategTests
         Assert.Equal(3, CInt(Sql("SELECT idTVA FROM Categorie WHERE id = @p0", cat)))
     End Sub
 
+    ' J-007-3 : une sous-catégorie renommée puis effacée avant OK est effacée.
+    <Fact>
+    Public Sub Cat_RenameThenDelete_DeletesTheSubCategory()
+        Dim nom As String = Uniq("Cat")
+        Dim cat As Integer = NewCateg(nom, NewGrille(Uniq("T")), NewGamme(Uniq("C")), "Vestes", "Gilets")
+        Using frm As New frmCat
+            Run(Function() frm.ShowDialog(cat, nom, 2), DialogResult.OK,
+                Sub(f)
+                    SelectText(f, "lstScat", "Gilets")
+                    Click(f, "btRenameSCat")
+                    SelectText(f, "lstScat", "Cardigans")
+                    Click(f, "btDeleteSCat")
+                    Click(f, "btOK")
+                End Sub,
+                Input("Cardigans"))
+        End Using
+        Assert.Null(Sql("SELECT id FROM SousCategorie WHERE idCat = @p0 AND nom IN ('Gilets', 'Cardigans')", cat))
+        Assert.True(SCat(cat, "Vestes") > 0)
+    End Sub
+
     ' J-007-4 : renommage d'une catégorie ; un nom déjà pris est refusé.
     <Fact>
     Public Sub CatList_Rename_SavesNewName_RefusesTakenName()
@@ -617,6 +637,23 @@ Public Class CategTests
                 End Sub)
         End Using
         Assert.Equal("12 rue des Lilas", adr)
+    End Sub
+
+    ' J-007-14 : un client ajouté hors du filtre laisse la liste vide, où « Renommer » n'ouvre rien.
+    <Fact>
+    Public Sub Client_AddedOutsideTheFilter_RenameDisabled()
+        Dim nom As String = Uniq("Client")
+        Using frm As New frmClient
+            Run(Function() frm.ShowDialog(), DialogResult.OK,
+                Sub(f)
+                    Ctl(Of TextBox)(f, "tbClientFilter").Text = "zzz" & nom
+                    Click(f, "btAddClient")
+                    Click(f, "btRename")
+                    Click(f, "btOK")
+                End Sub,
+                Input(nom))
+        End Using
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM FournMag WHERE raison_sociale = @p0", nom)))
     End Sub
 
     ' J-007-15 : impression de la liste des clients.

@@ -556,6 +556,8 @@ Public Class ImportTests
         Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM ImportLivr WHERE fichier = '03241' AND bonClient = 0")))
         Assert.Equal(3, CInt(Scalar("SELECT COUNT(*) FROM LigneLivr WHERE idLivr IN (SELECT idLivr FROM ImportLivr)")))
         Assert.Equal(CInt(Syvoza.slBase.TypeBonLivraison.Retour), CInt(Scalar("SELECT l.type FROM Livraison l JOIN ImportLivr i ON i.idLivr = l.id WHERE i.pos = -2")))
+        ' Another store's file key holds letters; the partial replace still finds its own notes.
+        Scalar("INSERT INTO ImportLivr (fichier, pos, idLivr, bonClient) VALUES ('0324AB', 1, 0, 0)")
         importMgr.isPartial = True : importMgr.dateStart = #3/1/2024# : importMgr.dateStop = #3/31/2024#
         Run(New cImportBL)
         Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM Livraison WHERE id IN (SELECT idLivr FROM ImportLivr)")))
