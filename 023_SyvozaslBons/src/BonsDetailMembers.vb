@@ -7,7 +7,7 @@ Partial Public Class frmDetailBon
     Protected Friend WithEvents dvBon As New C1DataView With {.DataSet = DSBon}
     Protected Friend WithEvents btPrintEtiq As New Button With {.Name = "btPrintEtiq", .Text = "Etiquettes", .Visible = False}
     Protected Friend WithEvents chkShowCoul As New CheckBox With {.Name = "chkShowCoul", .Text = "Couleurs", .Visible = False}
-    Private ReadOnly placed003 As Boolean = AddTo(szDialog, btPrintEtiq, chkShowCoul)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(szDialog, btPrintEtiq, chkShowCoul)
     Protected typeDeBon As TypeBon
     Protected modeSaisieCB As Boolean
     Protected sourceInfo As cFournMagInfo
@@ -137,7 +137,7 @@ Partial Public Class frmDetailBaseBC
     Protected Friend WithEvents lblTMargeGlobale As New Label With {.Name = "lblTMargeGlobale", .Text = "Marge globale"}
     Protected Friend WithEvents lblTGainGlobal As New Label With {.Name = "lblTGainGlobal", .Text = "Gain global"}
     Protected Friend WithEvents chkAffichageDesPrixDachatExpediteur As New CheckBox With {.Name = "chkAffichageDesPrixDachatExpediteur", .Text = "Prix d'achat expéditeur"}
-    Private ReadOnly placed003 As Boolean = AddTo(gbInfo, tbObs, lblTObs, tbRemise, lblRemise, lblTDateLiv, dtpLivraison, lblMargeGlobale, lblGainGlobal, lblTMargeGlobale, lblTGainGlobal, chkAffichageDesPrixDachatExpediteur)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(gbInfo, tbObs, lblTObs, tbRemise, lblRemise, lblTDateLiv, dtpLivraison, lblMargeGlobale, lblGainGlobal, lblTMargeGlobale, lblTGainGlobal, chkAffichageDesPrixDachatExpediteur)
     ''' <summary>Colonnes du prix de vente et du prix d'achat expéditeur (-1 : aucune).</summary>
     Protected colPVM As Integer = -1
     Protected colPAExp As Integer = -1
@@ -191,7 +191,7 @@ Partial Public Class frmDetailBaseBL
     Protected Friend WithEvents chkPrint As New CheckBox With {.Name = "chkPrint", .Text = "Imprimer"}
     Protected Friend WithEvents chkEtiq As New CheckBox With {.Name = "chkEtiq", .Text = "Etiquettes"}
     Protected Friend WithEvents chkAffichageDesPrixDachatExpediteur As New CheckBox With {.Name = "chkAffichageDesPrixDachatExpediteur", .Text = "Prix d'achat expéditeur"}
-    Private ReadOnly placed003 As Boolean = AddTo(gbInfo, lblMargeGlobale, lblGainGlobal, lblTMargeGlobale, lblTGainGlobal, tbObs, lblTObs, chkAffichageDesPrixDachatExpediteur) AndAlso AddTo(szDialog, dtpDate, chkPrint, chkEtiq)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(gbInfo, lblMargeGlobale, lblGainGlobal, lblTMargeGlobale, lblTGainGlobal, tbObs, lblTObs, chkAffichageDesPrixDachatExpediteur) AndAlso AddTo(szDialog, dtpDate, chkPrint, chkEtiq)
     Protected selectAllOnInit As Boolean
     Protected CheckStocks As Boolean
     Protected colPVM As Integer = -1
@@ -262,7 +262,7 @@ Partial Public Class frmCommande
     Protected Friend WithEvents ucCTLBon1 As New Panel With {.Name = "ucCTLBon1"}
     Protected Friend WithEvents UcSaisieArt2 As New Panel With {.Name = "UcSaisieArt2"}
     Private rowsView As C1DataView
-    Private ReadOnly placed003 As Boolean = AddTo(Me, C1Sizer1, C1Sizer2, C1Sizer3, C1Sizer4, C1Sizer5, pnBas, pnTotaux, lblTPAExp, lblTotalPAExp, lblTMarge, lblMarge, lblMissingArt, chkEtiq, ucCTLBon1, UcSaisieArt2)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(Me, C1Sizer1, C1Sizer2, C1Sizer3, C1Sizer4, C1Sizer5, pnBas, pnTotaux, lblTPAExp, lblTotalPAExp, lblTMarge, lblMarge, lblMissingArt, chkEtiq, ucCTLBon1, UcSaisieArt2)
 
     ''' <summary>Le bon enregistré (ligne de Commande ou de Livraison ; vue faite au chargement de frmCommande).</summary>
     Protected ReadOnly Property rowsBon As C1DataView
@@ -277,7 +277,7 @@ Partial Public Class frmSaisieCB
     Protected Friend WithEvents dtpDateLivr As New C1.Win.C1Input.C1DateEdit With {.Name = "dtpDateLivr"}
     Protected Friend WithEvents tbMotif As New C1.Win.C1Input.C1TextBox With {.Name = "tbMotif"}
     Protected Friend WithEvents lblFourn As New Label With {.Name = "lblFourn"}
-    Private ReadOnly placed003 As Boolean = AddTo(gbInfo, dtpDateLivr, tbMotif, lblFourn)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(gbInfo, dtpDateLivr, tbMotif, lblFourn)
 End Class
 
 Partial Public Class frmRechBon
@@ -303,7 +303,7 @@ Partial Public Class frmRechBLInterne
     Protected Friend WithEvents chkDisplayCA As New CheckBox With {.Name = "chkDisplayCA", .Text = "Chiffres", .Visible = False}
     Protected Friend WithEvents chkAllMag As New CheckBox With {.Name = "chkAllMag", .Text = "Tous les magasins", .Visible = False}
     Protected Friend WithEvents pnlCA As New Panel With {.Name = "pnlCA", .Visible = False}
-    Private ReadOnly placed003 As Boolean = AddTo(szDialog, chkDisplayCA, chkAllMag, pnlCA)
+    Private ReadOnly controlsPlaced As Boolean = AddTo(szDialog, chkDisplayCA, chkAllMag, pnlCA)
 
     ''' <summary>Sélection des rétrocessions à facturer.</summary>
     Public Sub SetModeSaisie()
