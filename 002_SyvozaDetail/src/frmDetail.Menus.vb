@@ -295,8 +295,8 @@ Partial Public Class frmDetail
         Me.lstInfos.Clear(C1.Win.C1FlexGrid.ClearFlags.Content)
 
         Dim info As SupportedInfos
-        Dim interl As Integer
-        Dim interr As Integer
+        Dim leftRow As Integer
+        Dim rightRow As Integer
         Dim strData As String
 
         ' Each side holds at most 4 rows. Further items for a full side are dropped without
@@ -306,16 +306,16 @@ Partial Public Class frmDetail
             ' culture). An empty dataType gives "{0:}", which is the value's default text.
             strData = String.Format("{0:" & infoList.Item(info).dataType & "}", GetInfo(info))
             If infoList.Item(info).dataCol = 0 Then
-                If interl < 4 Then
-                    Me.lstInfos.Item(interl, 0) = infoList.Item(info).labelText
-                    Me.lstInfos.Item(interl, 1) = strData
-                    interl += 1
+                If leftRow < 4 Then
+                    Me.lstInfos.Item(leftRow, 0) = infoList.Item(info).labelText
+                    Me.lstInfos.Item(leftRow, 1) = strData
+                    leftRow += 1
                 End If
             Else
-                If interr < 4 Then
-                    Me.lstInfos.Item(interr, 3) = infoList.Item(info).labelText
-                    Me.lstInfos.Item(interr, 4) = strData
-                    interr += 1
+                If rightRow < 4 Then
+                    Me.lstInfos.Item(rightRow, 3) = infoList.Item(info).labelText
+                    Me.lstInfos.Item(rightRow, 4) = strData
+                    rightRow += 1
                 End If
             End If
         Next

@@ -254,7 +254,7 @@ Partial Public Class frmDetailBLClient
                     ' Recalcul des stats
                     UpdateStatsOnCoefChange()
 
-                Catch tadaa As Exception
+                Catch ex As Exception
                     ' Once UpdateStatsOnCoefChange has committed, the base holds the new value.
                     If gTxMgr.tx IsNot Nothing Then
                         tbRemise.Value = prevRemise
@@ -262,7 +262,7 @@ Partial Public Class frmDetailBLClient
                         coefChanged = prevCoefChanged
                     End If
                     gTxMgr.RollbackTransaction()
-                    Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, tadaa)
+                    Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, ex)
                 End Try
             End If
         End If
@@ -291,14 +291,14 @@ Partial Public Class frmDetailBLClient
                     ' Recalcul des stats
                     UpdateStatsOnCoefChange()
 
-                Catch tadaa As Exception
+                Catch ex As Exception
                     If gTxMgr.tx IsNot Nothing Then
                         tbMarge.Value = prevMarge
                         coefRemiseMarge = prevCoef
                         coefChanged = prevCoefChanged
                     End If
                     gTxMgr.RollbackTransaction()
-                    Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, tadaa)
+                    Throw New SyvozaException(My.Resources.ErrorErreurDeMiseAJourDuBonDeLivraison, ex)
                 End Try
             End If
         End If

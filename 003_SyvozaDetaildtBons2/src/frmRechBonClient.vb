@@ -108,19 +108,19 @@ Public Class frmRechBonClient
                              MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
             Return
         End If
-        Using exc As New cProcExec(proc)
+        Using cmd As New cProcExec(proc)
             ' The parameter is added once with 0 and only its value changes for each row. Column 2
             ' holds the document id.
-            exc.AddParam("idBon", 0)
+            cmd.AddParam("idBon", 0)
             For r = firstDataRow To lastDataRow
                 If fgResult(r, 0) Then
-                    exc.ChangeParamValue("idBon", CInt(fgResult(r, 2)))
+                    cmd.ChangeParamValue("idBon", CInt(fgResult(r, 2)))
                     Try
                         ' The box is cleared before Exec and set again on failure, so afterwards
                         ' only the rows that failed stay checked. The error list below relies on
                         ' this.
                         fgResult(r, 0) = False
-                        exc.Exec()
+                        cmd.Exec()
                         ' If the log write throws, the row counts as failed and stays checked even
                         ' though Exec has already deleted the document.
                         WriteDeleteLog(r)

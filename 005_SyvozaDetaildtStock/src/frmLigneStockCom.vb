@@ -15,7 +15,7 @@ Public Class frmLigneStockCom
     ''' once the grid is loaded.
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal idMod As Integer, ByVal filterLiv As Boolean) As System.Windows.Forms.DialogResult
-        Dim mission As Boolean
+        Dim isCTL As Boolean
         SetIcon(My.Resources.Stock_Com_16)
 
         ucBon = ucCTLStockCom1
@@ -29,7 +29,7 @@ Public Class frmLigneStockCom
 
         ucCTLStockCom1.SetModeBon(typeDeBon)
 
-        ucCTLStockCom1.RefreshCtrl(mission)
+        ucCTLStockCom1.RefreshCtrl(isCTL)
 
         ucDetArtBon1.SetMode(typeDeBon)
 

@@ -374,9 +374,9 @@ Public Class frmStockComRecherche
                     ucStockCom.Dispose()
                 End If
             Next
-        Catch tae As Threading.ThreadAbortException
+        Catch ex As Threading.ThreadAbortException
 
-        Catch tie As Threading.ThreadInterruptedException
+        Catch ex As Threading.ThreadInterruptedException
 
         Finally
             If Not progress Is Nothing Then

@@ -362,7 +362,7 @@ Public Class ucCTLSeuil
         Dim t As Integer
         Dim c As Integer
         Dim m As Integer
-        Dim mengrider As gridElemSeuil
+        Dim elem As gridElemSeuil
 
         Dim idx As Integer
         ' Key values in the order idMod, idArt, idMag; CellSelectionInfo searches with the same
@@ -378,21 +378,21 @@ Public Class ucCTLSeuil
             For c = 0 To gridData.GetUpperBound(1)
                 For t = 0 To gridData.GetUpperBound(2)
                     If Not gridData(m, c, t) Is Nothing Then
-                        mengrider = gridData(m, c, t)
-                        searchQuery(1) = mengrider.idArt
-                        searchQuery(2) = mengrider.idMag
+                        elem = gridData(m, c, t)
+                        searchQuery(1) = elem.idArt
+                        searchQuery(2) = elem.idMag
                         idx = dvSeuil.Find(searchQuery)
                         ' A missing row aborts the whole write-back. Rows already handled keep
                         ' their new values, since EndEdit has been called on them.
                         If idx < 0 Then
                             Dim ex As New slBase.Utils.SyvozaException("impossible de trouver l'article ")
-                            ex.AddParam("idArt", mengrider.idArt)
-                            ex.AddParam("idMag", mengrider.idMag)
+                            ex.AddParam("idArt", elem.idArt)
+                            ex.AddParam("idMag", elem.idMag)
                             Throw ex
                         End If
-                        dvSeuil(idx)("alarm1") = mengrider.alarm1
-                        dvSeuil(idx)("alarm2") = mengrider.alarm2
-                        dvSeuil(idx)("alarm3") = mengrider.alarm3
+                        dvSeuil(idx)("alarm1") = elem.alarm1
+                        dvSeuil(idx)("alarm2") = elem.alarm2
+                        dvSeuil(idx)("alarm3") = elem.alarm3
                         dvSeuil(idx).EndEdit()
                     End If
                 Next
@@ -435,11 +435,11 @@ Public Class ucCTLSeuil
         ' throwing.
         If gridData(ListIndex, row - 2, col - 2) Is Nothing Then Return Nothing
 
-        Dim mine As gridElemSeuil = gridData(ListIndex, row - 2, col - 2)
+        Dim elem As gridElemSeuil = gridData(ListIndex, row - 2, col - 2)
         Dim searchQuery() As Object = New [Object](2) {}
         searchQuery(0) = idMod
-        searchQuery(1) = mine.idArt
-        searchQuery(2) = mine.idMag
+        searchQuery(1) = elem.idArt
+        searchQuery(2) = elem.idMag
         Dim idx As Integer = dvSeuil.Find(searchQuery)
         If idx < 0 Then
             Return Nothing

@@ -119,11 +119,11 @@ Public Class cBaseImport
             ' each month in the range. For example, mask "ST*.DAT" over March to May 2024
             ' searches ST0324*.DAT, ST0424*.DAT and ST0524*.DAT. Months with no files are
             ' skipped silently, and an empty total is caught by the Count check below.
-            Dim month As String = fileMask.Substring(0, 2)
-            Dim extend As String = cTools.SubstringAfter(fileMask, ".")
+            Dim prefix As String = fileMask.Substring(0, 2)
+            Dim extension As String = cTools.SubstringAfter(fileMask, ".")
             Dim current As Date = defs.importMgr.dateStart
             While current <= defs.importMgr.dateStop
-                currentFile = month & current.ToString("MMyy") & "*." & extend
+                currentFile = prefix & current.ToString("MMyy") & "*." & extension
                 tabFiles = System.IO.Directory.GetFiles(baseDirectory, currentFile)
                 If tabFiles.GetLength(0) <> 0 Then
                     fileTable.AddRange(tabFiles)
@@ -302,12 +302,12 @@ Public Class cBaseImport
                 ' TrimEnd with an empty array strips all trailing white space, and the loop
                 ' pads back to the original length. With a one-character SPACE_REPLACE, "AB  "
                 ' becomes "AB" followed by two SPACE_REPLACE, keeping length 4.
-                Dim isNotOk As String = str.TrimEnd(New Char() {})
-                While isNotOk.Length <> str.Length
-                    isNotOk &= defs.SPACE_REPLACE
+                Dim padded As String = str.TrimEnd(New Char() {})
+                While padded.Length <> str.Length
+                    padded &= defs.SPACE_REPLACE
                 End While
-                DoAddWarning(str & " remplacé par " & isNotOk, defs.warningLevelEnum.Trace)
-                str = isNotOk
+                DoAddWarning(str & " remplacé par " & padded, defs.warningLevelEnum.Trace)
+                str = padded
             End If
         End If
     End Sub
