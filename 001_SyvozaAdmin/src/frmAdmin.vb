@@ -128,8 +128,7 @@ Public Class frmAdmin
         End If
         frmPass.Connecting(False)
         'Read Admin config options
-        Dim o As Object = slconfigmgr.ConfigurationManager.Read("AdminConfig")
-        adminOpt = CType(o, adminOptions)
+        adminOpt = CType(slconfigmgr.ConfigurationManager.Read("AdminConfig"), adminOptions)
         ' An empty script directory is taken as the first run, and defaults are filled in. Only
         ' the two directories are written: showCmd, confirmCommand and visualStyle are set after
         ' Write, so they hold only for this session.

@@ -391,10 +391,6 @@ Partial Public Class frmPostes
     '   renomme un poste ou un magasin
     ' ----------------------------------------------------------------
     Private Sub RenamePoste()
-        ' Same positions as coldef.nom and coldef.nomMag.
-        Const NomColumn As Integer = 2
-        Const NomMagColumn As Integer = 4
-
         Dim newName As String = Nothing
         Dim oldName As String
         Dim col As Integer
@@ -403,9 +399,9 @@ Partial Public Class frmPostes
         Dim DlgEnterName As New frmEnterName
         ' Renaming a caisse row renames its shop, and through it every caisse of that shop.
         If CInt(fgResult.Item(fgResult.Row, coldef.type)) = TypePosteEnum.Caisse Then
-            col = NomMagColumn
+            col = coldef.nomMag
         Else
-            col = NomColumn
+            col = coldef.nom
         End If
 
         oldName = fgResult.Item(fgResult.Row, col)
@@ -428,7 +424,7 @@ Partial Public Class frmPostes
             Exit Sub
         End If
 
-        ' bug 30321 vérification si pas un nom systeme
+        ' vérification si pas un nom systeme
         If IsSystemName(newName) Then Return
 
 
@@ -527,7 +523,7 @@ Partial Public Class frmPostes
             Exit Sub
         End If
 
-        ' bug 30321 vérification si pas un nom systeme
+        ' vérification si pas un nom systeme
         If IsSystemName(newName) Then Return
 
         If lstAddedMag.Contains(newName) Then

@@ -100,8 +100,8 @@ Public Class frmDelete
             row = fgResult.Rows.Add()
             mag = CInt(dvMag.Item(cnt).Item("id"))
 
-            row.Item(0) = mag
-            row.Item(1) = dvMag.Item(cnt).Item("raison_sociale")
+            row.Item(coldef.idMag) = mag
+            row.Item(coldef.mag) = dvMag.Item(cnt).Item("raison_sociale")
         Next
         ComputeSearchDelete(False)
 
@@ -175,21 +175,21 @@ Public Class frmDelete
                     .AddParam("doIt", doIt)
                     .AddParam("from", UcDateSel.StartDateStr, 10, ParameterDirection.Input)
                     .AddParam("to", UcDateSel.EndDateStr(includeTime), 10, ParameterDirection.Input)
-                    .AddParam("idMag", CInt(0))
-                    .AddParam("cnt", CInt(0), ParameterDirection.Output)
+                    .AddParam("idMag", 0)
+                    .AddParam("cnt", 0, ParameterDirection.Output)
 
                     Dim cnt As Integer
 
                     ' Row 0 is the header. The procedure is executed once per shop row, with only
                     ' idMag changed between calls.
                     For cnt = 1 To fgResult.Rows.Count - 1
-                        proc.ChangeParamValue("idMag", fgResult.Item(cnt, 0))
+                        proc.ChangeParamValue("idMag", fgResult.Item(cnt, coldef.idMag))
                         .Exec()
                         ' This must run before the cell is overwritten, because the logged count
                         ' is the one from the preview. Rows whose preview was 0 are not logged,
                         ' and cancelled sales are never logged.
                         If doIt AndAlso CInt(fgResult.Item(cnt, CInt(col))) <> 0 AndAlso col <> coldef.nbrVtAnnul Then
-                            slCommun.Utils.LogOperation(CInt(fgResult.Item(cnt, 0)), String.Format("{0} ({1} -> {2})", procName, UcDateSel.StartDateStr, UcDateSel.EndDateStr), _
+                            slCommun.Utils.LogOperation(CInt(fgResult.Item(cnt, coldef.idMag)), String.Format("{0} ({1} -> {2})", procName, UcDateSel.StartDateStr, UcDateSel.EndDateStr), _
                                                0, CInt(fgResult.Item(cnt, col)), TypeOperation.Suppression_données, 0, False, False)
                         End If
                         'Si c'est MySQL, le resultat ne peut pas ?tre combiné ! =>

@@ -271,8 +271,7 @@ Partial Public Class frmDetail
         If Not MyPoste.IsDistant Then Exit Sub
 
         If System.IO.File.Exists(lastCxFile) Then
-            Dim d As DateTime = Now
-            Dim diff As TimeSpan = d.Subtract(System.IO.File.GetLastWriteTime(lastCxFile))
+            Dim diff As TimeSpan = Now.Subtract(System.IO.File.GetLastWriteTime(lastCxFile))
             Dim span As New TimeSpan(1, 0, 0, 0)
             If diff.CompareTo(span) > 0 Then
                 SyncData()

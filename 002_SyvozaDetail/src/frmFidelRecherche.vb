@@ -244,7 +244,7 @@ Public Class frmFidelRecherche
 
     Protected Overrides Function FillGrid() As Integer
         Dim curNum As Integer
-        Dim fexCmd As C1.Win.C1FlexGrid.Row
+        Dim gridRow As C1.Win.C1FlexGrid.Row
         Dim row As C1DataRow
 
         ' The period view is only used when an amount or visit filter is ticked together with the
@@ -283,35 +283,35 @@ Public Class frmFidelRecherche
 
             row = currentDV(curNum)
 
-            fexCmd = fgResult.Rows.Add()
-            fexCmd(colDef.numero) = row.Item("id")
-            fexCmd(colDef.nom) = slFidele.utils.GetIntitule(row.Item("intitule")) & " " & _
+            gridRow = fgResult.Rows.Add()
+            gridRow(colDef.numero) = row.Item("id")
+            gridRow(colDef.nom) = slFidele.utils.GetIntitule(row.Item("intitule")) & " " & _
                                         row.Item("nom") & " " & _
                                         row.Item("prenom")
-            fexCmd(colDef.magasin) = row.Item("nomMag")
-            fexCmd(colDef.adresse) = row.Item("adr")
-            fexCmd(colDef.cp) = row.Item("cp")
-            fexCmd(colDef.ville) = row.Item("ville")
-            fexCmd(colDef.email) = row.Item("email")
-            fexCmd(colDef.mobile) = row.Item("mobile")
+            gridRow(colDef.magasin) = row.Item("nomMag")
+            gridRow(colDef.adresse) = row.Item("adr")
+            gridRow(colDef.cp) = row.Item("cp")
+            gridRow(colDef.ville) = row.Item("ville")
+            gridRow(colDef.email) = row.Item("email")
+            gridRow(colDef.mobile) = row.Item("mobile")
 
             ' The Per columns are only in the period view, so they are read when FillGrid filled it
             ' above, and the Tot columns of the totals view otherwise.
             If (currentDV Is dvFidelRechPeriode) Then
-                fexCmd(colDef.nbrPassages) = row.Item("nbrPassPer")
-                fexCmd(colDef.nbrArt) = row.Item("nbrArtPer")
-                fexCmd(colDef.montant) = row.Item("montantPer")
+                gridRow(colDef.nbrPassages) = row.Item("nbrPassPer")
+                gridRow(colDef.nbrArt) = row.Item("nbrArtPer")
+                gridRow(colDef.montant) = row.Item("montantPer")
             Else
-                fexCmd(colDef.nbrPassages) = row.Item("nbrPassTot")
-                fexCmd(colDef.nbrArt) = row.Item("nbrArtTot")
-                fexCmd(colDef.montant) = row.Item("montantTot")
+                gridRow(colDef.nbrPassages) = row.Item("nbrPassTot")
+                gridRow(colDef.nbrArt) = row.Item("nbrArtTot")
+                gridRow(colDef.montant) = row.Item("montantTot")
             End If
 
             ' The date columns are only filled for ticked filters. PostFillGrid hides the same
             ' columns when their box is unticked.
             If (chkAnniv.Checked) Then
                 If (row.Item("moisNaiss") Is DBNull.Value) Then
-                    fexCmd(colDef.dateAnniv) = ""
+                    gridRow(colDef.dateAnniv) = ""
                 Else
                     Dim dateNaiss As Integer = CInt(row.Item("moisNaiss"))
                     ' This decodes the month*100+day value. For 314, Mod 100 gives day 14 and \
@@ -320,19 +320,19 @@ Public Class frmFidelRecherche
                     Dim dateNaissStr As String = (dateNaiss Mod 100) & "/" & (dateNaiss \ 100)
                     If (row.Item("anneeNaiss") IsNot DBNull.Value) Then
                         dateNaissStr &= "/" & row.Item("anneeNaiss")
-                        fexCmd(colDef.dateAnniv) = CDate(dateNaissStr)
+                        gridRow(colDef.dateAnniv) = CDate(dateNaissStr)
                     Else
-                        fexCmd(colDef.dateAnniv) = dateNaissStr
+                        gridRow(colDef.dateAnniv) = dateNaissStr
                     End If
                 End If
             End If
 
             If (chkDernVisite.Checked) Then
-                fexCmd(colDef.dateDernierAchat) = row.Item("dernierAchat")
+                gridRow(colDef.dateDernierAchat) = row.Item("dernierAchat")
             End If
 
             If (chkDateCrea.Checked) Then
-                fexCmd(colDef.dateCrea) = row.Item("dateCreation")
+                gridRow(colDef.dateCrea) = row.Item("dateCreation")
             End If
         Next
 
@@ -442,9 +442,9 @@ Public Class frmFidelRecherche
 
         If (dataRows <> 0) Then
 
-            ' Column 0 holds the card number (colDef.numero), which is what gets queued.
+            ' The card number is what gets queued.
             For curRow = firstDataRow To lastDataRow
-                AddFidelPrint(fgResult(curRow, 0), EtiqPrintOpt.EtiqFidel)
+                AddFidelPrint(fgResult(curRow, colDef.numero), EtiqPrintOpt.EtiqFidel)
             Next
 
             slBase.SyvozaMessage.Show(String.Format(My.Resources.TxtFormatCartesDeFidelitesOntEteAjouteesALaListeDImpressionDe, dataRows), My.Resources.TitleCartesDeFidelite, _

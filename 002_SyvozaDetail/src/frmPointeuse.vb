@@ -81,7 +81,7 @@ Partial Public Class frmPointeuse
         Dim evtCur As Integer
         Dim curDate As Date
         Dim LastPointage As Date
-        Dim evtType As typePointage = 0
+        Dim evtType As typePointage = typePointage.tpNone
 
         Dim nTotalAnomalies As Integer
 

@@ -157,9 +157,8 @@ Public Class frmPointeuseDetail
                             If gridRow(fgResult.Col) Is Nothing Then
                                 Using cmdAdd As New cProcExec("AddPointage")
                                     cmdAdd.AddParam("idVendeur", IdVendeur)
-                                    ' Column 1 is evtHeureDebut, so any other editable column
-                                    ' saves as an end punch.
-                                    cmdAdd.AddParam("evtType", IIf(fgResult.Col = 1, cVendeurMgr.typePointage.Debut, cVendeurMgr.typePointage.Fin))
+                                    ' Any editable column other than the start saves as an end punch.
+                                    cmdAdd.AddParam("evtType", IIf(fgResult.Col = colDef.evtHeureDebut, cVendeurMgr.typePointage.Debut, cVendeurMgr.typePointage.Fin))
                                     ' The new time takes the row's day with the entered hour and
                                     ' minute, and seconds set to zero.
                                     cmdAdd.AddParam("evtDate", New Date(heureDebut.Year, heureDebut.Month, heureDebut.Day, frmEnterTime.Result.Hour, frmEnterTime.Result.Minute, 0))
@@ -180,7 +179,7 @@ Public Class frmPointeuseDetail
 
                                 Using cmdChange As New cProcExec("ChangePointage")
                                     cmdChange.AddParam("idVendeur", IdVendeur)
-                                    cmdChange.AddParam("evtType", IIf(fgResult.Col = 1, cVendeurMgr.typePointage.Debut, cVendeurMgr.typePointage.Fin))
+                                    cmdChange.AddParam("evtType", IIf(fgResult.Col = colDef.evtHeureDebut, cVendeurMgr.typePointage.Debut, cVendeurMgr.typePointage.Fin))
                                     cmdChange.AddParam("evtDate", New Date(heureDebut.Year, heureDebut.Month, heureDebut.Day, heureFin.Hour, heureFin.Minute, 0))
                                     cmdChange.AddParam("newEvtDate", New Date(heureDebut.Year, heureDebut.Month, heureDebut.Day, frmEnterTime.Result.Hour, frmEnterTime.Result.Minute, 0))
                                     cmdChange.AddParam("evtMag", IdMag)
@@ -189,19 +188,18 @@ Public Class frmPointeuseDetail
                                 End Using
                             End If
                             ' The old duration is removed before the cell changes and the new one
-                            ' is added after, so the running total stays consistent. Columns 1, 2
-                            ' and 3 are start, end and duration.
-                            If Not gridRow(3) Is Nothing Then
-                                DureeTotalMin -= CInt(CType(gridRow(2), Date).Subtract(gridRow(1)).TotalMinutes)
+                            ' is added after, so the running total stays consistent.
+                            If Not gridRow(colDef.duree) Is Nothing Then
+                                DureeTotalMin -= CInt(CType(gridRow(colDef.evtHeureFin), Date).Subtract(gridRow(colDef.evtHeureDebut)).TotalMinutes)
                             End If
                             If autreJour Then
                                 gridRow(fgResult.Col) = New Date(heureDebut.Year, heureDebut.Month, heureDebut.Day, frmEnterTime.Result.Hour, frmEnterTime.Result.Minute, 0).ToString("dd/MM/yy HH:mm")
                             Else
                                 gridRow(fgResult.Col) = frmEnterTime.Result.ToShortTimeString
                             End If
-                            If Not gridRow(1) Is Nothing AndAlso Not gridRow(2) Is Nothing AndAlso Not FinAutreJour(gridRow(2), heureFin) Then
-                                gridRow(3) = String.Format(My.Resources.TxtFormatH1Min, CType(gridRow(2), Date).Subtract(gridRow(1)).Hours, CType(gridRow(2), Date).Subtract(gridRow(1)).Minutes)
-                                DureeTotalMin += CInt(CType(gridRow(2), Date).Subtract(gridRow(1)).TotalMinutes)
+                            If Not gridRow(colDef.evtHeureDebut) Is Nothing AndAlso Not gridRow(colDef.evtHeureFin) Is Nothing AndAlso Not FinAutreJour(gridRow(colDef.evtHeureFin), heureFin) Then
+                                gridRow(colDef.duree) = String.Format(My.Resources.TxtFormatH1Min, CType(gridRow(colDef.evtHeureFin), Date).Subtract(gridRow(colDef.evtHeureDebut)).Hours, CType(gridRow(colDef.evtHeureFin), Date).Subtract(gridRow(colDef.evtHeureDebut)).Minutes)
+                                DureeTotalMin += CInt(CType(gridRow(colDef.evtHeureFin), Date).Subtract(gridRow(colDef.evtHeureDebut)).TotalMinutes)
                                 lblDureeTotale.Text = String.Format(My.Resources.TxtFormatH1Min, _
                                     CInt(Int(TimeSpan.FromMinutes(DureeTotalMin).TotalHours)), _
                                     TimeSpan.FromMinutes(DureeTotalMin).Minutes)

@@ -56,8 +56,7 @@ Public Class frmReassort
         szDialog.AutoSizeMode = Global.C1.Win.C1Sizer.AutoSizeEnum.Grid
 
         Me.colList = myColList
-        ' 11 is the position of colDef.idMod. Keep it in step if the enum order changes.
-        Me.modelCol = 11
+        Me.modelCol = colDef.idMod
         ' Row 0 carries the merged group titles set in PrepareGrid.
         Me.fixedRows = 2
         Me.fgAllowEdit = True

@@ -767,9 +767,9 @@ Public Class frmDetailFA
                 Me.tbNum.Visible = True
                 Me.lblNum.Visible = True
                 If typeFacture = TypeFact.AvoirInterne Then
-                    dvBon(0).Item("numero") = CalculateNumBon(CType(8, TypeNumerotationBon), Me.idDest).ToString
+                    dvBon(0).Item("numero") = CalculateNumBon(TypeNumerotationBon.FactureInterne, Me.idDest).ToString
                 Else
-                    dvBon(0).Item("numero") = CalculateNumBon(CType(8, TypeNumerotationBon), Me.idSource).ToString
+                    dvBon(0).Item("numero") = CalculateNumBon(TypeNumerotationBon.FactureInterne, Me.idSource).ToString
                 End If
                 dvBon(0).EndEdit()
             End If

@@ -73,13 +73,13 @@ Public Class frmFactDispatch
     End Sub
 
     Private Sub Repartition()
-        Dim iltr As New slCommun.frmEnterNumber
-        Dim res As DialogResult = iltr.ShowDialog("Nombre d'échéances", 10 _
-                            , CInt(2), CInt(5))
+        Dim dlg As New slCommun.frmEnterNumber
+        Dim res As DialogResult = dlg.ShowDialog("Nombre d'échéances", 10 _
+                            , 2, 5)
         ' ech changes only on OK; on Cancel the lines are left as they were.
-        If res = Windows.Forms.DialogResult.OK Then ech = CInt(iltr.Result)
-        iltr.Dispose()
-        iltr = Nothing
+        If res = Windows.Forms.DialogResult.OK Then ech = CInt(dlg.Result)
+        dlg.Dispose()
+        dlg = Nothing
 
         If res = Windows.Forms.DialogResult.Cancel Then Exit Sub
 

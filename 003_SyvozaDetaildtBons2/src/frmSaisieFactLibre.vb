@@ -214,10 +214,9 @@ Public Class frmSaisieFactLibre
 
 
     Private Sub fgSaisie_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgSaisie.AfterEdit
-        ' Column 1 is the quantity and column 2 the unit price; an edit of either recomputes
-        ' the line total as quantity times price.
-        If e.Col = 1 OrElse e.Col = 2 Then
-            fgSaisie(e.Row, 3) = CInt(fgSaisie(e.Row, 1)) * CDbl(fgSaisie(e.Row, 2))
+        ' An edit of the quantity or the unit price recomputes the line total.
+        If e.Col = coldef.qtt OrElse e.Col = coldef.PU Then
+            fgSaisie(e.Row, coldef.PT) = CInt(fgSaisie(e.Row, coldef.qtt)) * CDbl(fgSaisie(e.Row, coldef.PU))
         End If
         ComputeTotal()
         Me.fgSaisie.AutoSizeCols()

@@ -63,9 +63,9 @@ Public Class frmHistMod
         lblNoResult.Visible = False
         ' With one shop selected the shop column adds nothing, so it is hidden.
         If gMagSelector.SelectedElemCount = 1 Then
-            Me.fgResult.Cols(1).Visible = False
+            Me.fgResult.Cols(colDef.nomMag).Visible = False
         Else
-            Me.fgResult.Cols(1).Visible = True
+            Me.fgResult.Cols(colDef.nomMag).Visible = True
         End If
         ucDateSel.Store()
         Return True

@@ -42,7 +42,7 @@ Public Class frmSeuilConsult
     ''' Initial display mode. Only a value set before ShowDialog takes effect, because
     ''' ShowDialog copies it into the display combo.
     ''' </summary>
-    Private _startDisplay As CTLDisplayMode = CType(9, CTLDisplayMode)
+    Private _startDisplay As CTLDisplayMode = CTLDisplayMode.DifSeuil
 #End Region
 
     Public Sub New()
@@ -333,8 +333,7 @@ Public Class frmSeuilConsult
             End If
             UcCTLSeuil1.PrintModeleHeader(Me.idMod)
         Catch ex As Exception
-            Dim solEx As New slBase.Utils.SyvozaException("Erreur d'impression:", ex)
-            Throw solEx
+            Throw New slBase.Utils.SyvozaException("Erreur d'impression:", ex)
         End Try
         tr.TraceFunctionExit()
     End Sub

@@ -37,7 +37,7 @@ Public Class cEtiqOptionManager
         If (etiqOpt.currentCodeType = codeTypeEnum.NONE) Then
             ' pour garantir que les codes affichés sont identiques dans l'éditeur d'étiquette et dans
             ' les commandes d'articles, lorsqu'aucun type de codage n'est mentionné, on prend le code à barres
-            ' en valeur pas défaut (cf. MR287)
+            ' en valeur par défaut
             etiqOpt.currentCodeType = codeTypeEnum.CODE_BARRE
             ' Any code saved with no type is discarded along with it.
             etiqOpt.currentCode = ""

@@ -443,14 +443,14 @@ Friend Class cModelMgr
                 Try
                     With prCrit
                         .ClearParam()
-                        .AddParam("nom", CType(crit, String))
+                        .AddParam("nom", crit)
                         .AddParam("id", 0, ParameterDirection.Output)
                         .Exec()
                     End With
                 Catch ex As Exception
                     importClass.DoRaiseException(ex)
                     importClass.DoAddWarning("AddCritere:", defs.warningLevelEnum.Attention)
-                    importClass.DoAddWarning("    nom: " & CType(crit, String), defs.warningLevelEnum.Attention)
+                    importClass.DoAddWarning("    nom: " & crit, defs.warningLevelEnum.Attention)
                     Return False
                 End Try
                 idCrit = prCrit.IntParamValue("id")
@@ -461,8 +461,8 @@ Friend Class cModelMgr
             Try
                 With prModCrit
                     .ClearParam()
-                    .AddParam("idMod", CType(idMod, Integer))
-                    .AddParam("idCrit", CType(idCrit, Integer))
+                    .AddParam("idMod", idMod)
+                    .AddParam("idCrit", idCrit)
                     .Exec()
                 End With
             Catch ex As Exception

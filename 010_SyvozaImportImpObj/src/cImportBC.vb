@@ -87,7 +87,7 @@ Public Class cImportBC
                         ' preview and stops all remaining files.
                         idMag = MagIdFromFileName(currentFileName, 6)
                         If idMag < 0 Then
-                            DoAddWarning("Magasin non trouvé dans la base. Fichier=" & CStr(currentFileName) & vbCrLf + vbCrLf + "Traitement des bons de commande interrompu.", warningLevelEnum.Fatal)
+                            DoAddWarning("Magasin non trouvé dans la base. Fichier=" & currentFileName & vbCrLf + vbCrLf + "Traitement des bons de commande interrompu.", warningLevelEnum.Fatal)
                             Exit Try
                         End If
                     End If

@@ -326,7 +326,7 @@ Public Module commonFunc
                     FileClose(sourceFile)
                 Catch ex As Exception
                     If sourceFile <> 0 Then FileClose(sourceFile)
-                    SyvozaMessage.Show("Erreur lors de la lecture de " & directoryFile, "Erreur d'environnement", CType(0, SyvozaMessageBoxButtons), MessageBoxIcon.Error)
+                    SyvozaMessage.Show("Erreur lors de la lecture de " & directoryFile, "Erreur d'environnement", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End Try
             Else
@@ -336,7 +336,7 @@ Public Module commonFunc
                 statDir = rootDir
                 ' With no per-workstation file, rootDir must itself hold stockref.dat.
                 If Not File.Exists(IO.Path.Combine(stockDir, "stockref.dat")) Then
-                    SyvozaMessage.Show(String.Format("Erreur lors de la lecture de {0}\stockref.dat.", stockDir), "Verifiez que la variable d'environement poste est definie si vous avez configuré les partitions dans l'application detail", "Erreur d'environnement", CType(0, SyvozaMessageBoxButtons), MessageBoxIcon.Error)
+                    SyvozaMessage.Show(String.Format("Erreur lors de la lecture de {0}\stockref.dat.", stockDir), "Verifiez que la variable d'environement poste est definie si vous avez configuré les partitions dans l'application detail", "Erreur d'environnement", SyvozaMessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
             End If

@@ -108,7 +108,7 @@ Public Class ucDateRange
             Case "s"c
                 ' DayOfWeek counts Sunday as 0. On a Wednesday (3) the start is the Sunday 3 days
                 ' back and the end is the Sunday 4 days ahead.
-                Dim numDay As Integer = CDate(Today).DayOfWeek
+                Dim numDay As Integer = Today.DayOfWeek
                 dtpDu.Value = Today.AddDays(-numDay)
                 dtpAu.Value = Today.AddDays(7 - numDay)
             Case "j"c

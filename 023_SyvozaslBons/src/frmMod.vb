@@ -50,7 +50,7 @@ Public Class frmMod
 
     Private Sub frmMod_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         If DesignMode Then Return
-        FillFournMag(cbFourn, 1)
+        FillFournMag(cbFourn, FournType.Fournisseur)
         BindCombo(cbSCat, "SELECT id, nom FROM SousCategorie ORDER BY nom")
         BindCombo(cbGri, "SELECT id, nom FROM Grille ORDER BY nom")
         clbCoul.DisplayMember = "nom"

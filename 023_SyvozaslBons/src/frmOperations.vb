@@ -62,7 +62,7 @@ Public Class frmOperations
             Case TypeOperation.CreationCommande
                 Dim typeFourn As Object = ExecScalar("SELECT f.type FROM Commande c JOIN FournMag f ON f.id = c.idFourn WHERE c.id = @p0", id)
                 If typeFourn Is Nothing Then Return
-                Using frm As frmDetailBon = If(CInt(typeFourn) = 2, CType(New frmDetailBCInterne, frmDetailBon), New frmDetailBC)
+                Using frm As frmDetailBon = If(CInt(typeFourn) = FournType.Magasin, CType(New frmDetailBCInterne, frmDetailBon), New frmDetailBC)
                     frm.SetReadOnlyMode()
                     frm.ShowDialog(id)
                 End Using

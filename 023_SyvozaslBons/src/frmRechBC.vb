@@ -24,7 +24,7 @@ Public Class frmRechBC
     ''' <summary>Livraison de commande : choisir la commande à livrer.</summary>
     Public Sub SetModeSaisie()
         modeSaisie = True
-        Text = If(fournMagType = 2, "Rétrocession d'une commande interne", "Livraison d'une commande")
+        Text = If(fournMagType = FournType.Magasin, "Rétrocession d'une commande interne", "Livraison d'une commande")
     End Sub
 
     Protected Overrides Function FillGrid() As Integer
@@ -39,7 +39,7 @@ Public Class frmRechBC
     Protected Overrides Sub ZoomGrid(ByVal gridRow As Row)
         Dim id As Integer = CInt(gridRow(1))
         If Not modeSaisie Then
-            Using frm As frmDetailBon = If(fournMagType = 2, CType(New frmDetailBCInterne, frmDetailBon), New frmDetailBC)
+            Using frm As frmDetailBon = If(fournMagType = FournType.Magasin, CType(New frmDetailBCInterne, frmDetailBon), New frmDetailBC)
                 frm.ShowDialog(id)
             End Using
             Return
@@ -52,7 +52,7 @@ Public Class frmRechBC
             cp.Exec()
             idBL = cp.IntParamValue("idBL")
         End Using
-        Using frm As frmDetailBon = If(fournMagType = 2, CType(New frmDetailBLInterne, frmDetailBon), New frmDetailBL)
+        Using frm As frmDetailBon = If(fournMagType = FournType.Magasin, CType(New frmDetailBLInterne, frmDetailBon), New frmDetailBL)
             If frm.ShowDialog(idBL) = DialogResult.OK Then DialogResult = DialogResult.OK Else ProcessStartSearch()
         End Using
     End Sub
@@ -64,7 +64,7 @@ Public Class frmRechBCInterne
 
     Public Sub New()
         Name = "frmRechBCInterne"
-        fournMagType = 2
+        fournMagType = FournType.Magasin
         Label1.Text = "Fourni par"
         Text = "Commandes internes"
         typeBon = TypeBon.InterRetro
@@ -78,7 +78,7 @@ Public Class frmRechBCIG
 
     Public Sub New()
         Name = "frmRechBCIG"
-        fournMagType = 2
+        fournMagType = FournType.Magasin
         magCol = "c.idFourn"
         Label1.Text = "Commandé par"
         Text = "Commandes internes du groupe"

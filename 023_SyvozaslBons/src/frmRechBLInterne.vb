@@ -14,7 +14,7 @@ Public Class frmRechBLInterne
 
     Public Sub New()
         Name = "frmRechBLInterne"
-        fournMagType = 2
+        fournMagType = FournType.Magasin
         Label1.Text = "Destinataire"
         gbFilter.Controls.AddRange(New Control() {Label1, chkAvecFact, lblPointage, cbPointe})
         szDialog.Controls.Add(btCreaStock)

@@ -24,7 +24,7 @@ Public Class frmRechBon
     ''' <summary>Colonne sommée dans le solde (-1 : pas de solde).</summary>
     Protected soldeColPlus As Integer = -1
     ''' <summary>Type des fournisseurs proposés (1) ou des magasins (2) dans cbFournMag ; les bons internes proposent les magasins.</summary>
-    Protected fournMagType As Integer = 1
+    Protected fournMagType As Integer = FournType.Fournisseur
     ''' <summary>Procédure qui supprime un bon (paramètre @idBon).</summary>
     Protected deleteProc As String
     Protected modeSaisie As Boolean
@@ -47,7 +47,7 @@ Public Class frmRechBon
         elemSel.Selector = gMagSelector
         cbFournMag.DisplayMember = "nom"
         cbFournMag.ValueMember = "id"
-        cbFournMag.DataSource = LoadTable("SELECT id, raison_sociale AS nom FROM FournMag WHERE type = @p0 AND id <> 0 ORDER BY raison_sociale", If(modeBon = ModeBon.Interne, 2, fournMagType))
+        cbFournMag.DataSource = LoadTable("SELECT id, raison_sociale AS nom FROM FournMag WHERE type = @p0 AND id <> 0 ORDER BY raison_sociale", If(modeBon = ModeBon.Interne, CInt(FournType.Magasin), fournMagType))
     End Sub
 
     Protected Overrides Function PreProcessSearch() As Boolean

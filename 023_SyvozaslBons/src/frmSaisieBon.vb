@@ -124,7 +124,7 @@ Public Class frmSaisieBon
         dtpDate.Value = Date.Today
         fgRecap.Rows.Count = fgRecap.Rows.Fixed
         Dim stock As Boolean = (typeDeBon = TypeBon.Entree OrElse typeDeBon = TypeBon.Sortie)
-        FillFournMag(cbFourn, If(IsInterne, 2, If(modeClient, CInt(FournType.Client), 1)))
+        FillFournMag(cbFourn, If(IsInterne, CInt(FournType.Magasin), If(modeClient, CInt(FournType.Client), CInt(FournType.Fournisseur))))
         If modeClient Then lblFournT.Text = "Client"
         If typeDeBon = TypeBon.Facture Then lblNum.Text = "N° facture"
         fgRecap.Cols(colPV).AllowEditing = modeClient
