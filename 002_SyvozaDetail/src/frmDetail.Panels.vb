@@ -154,7 +154,8 @@ Partial Public Class frmDetail
     End Sub
 
     Private Sub workerDownLeft_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles workerTraces.DoWork
-        ProcessTracePanel()
+        ' The fill binds lstEvents, so it runs on the UI thread.
+        Me.Invoke(New MethodInvoker(AddressOf ProcessTracePanel))
     End Sub
 
     Private Sub ProcessTracePanel()
