@@ -632,14 +632,8 @@ Partial Public Class frmPostes
         ' already uses: the third caisse of "Lyon" is "Lyon_3". SaveData
         ' and RenamePoste rely on this shape.
         Dim num As Integer = dvPoste.Count + 1
-        Dim i As Integer = 0
-        While i < dvPoste.Count
-            If CStr(dvPoste.Item(i).Item("description")) = nomMag & "_" & num Then
-                num += 1
-                i = 0
-            Else
-                i += 1
-            End If
+        While dvPoste.Find(nomMag & "_" & num) >= 0
+            num += 1
         End While
         nomPoste = nomMag & "_" & num
         rowPoste = dvPoste.AddNew

@@ -243,8 +243,7 @@ Public Class frmBaseDlg
     Protected Function CheckRights(Optional ByVal noMessage As Boolean = False) As Boolean
         ' Captured before any ChangeLevel call, so a revert goes back to the level held on entry.
         oldLevel = gAccessRights.GetLevel
-        ' Marked as checked only when the check passes, so a later ShowDialog on this instance
-        ' will not check again.
+        ' Set to the outcome at the end: only a passed check spares a later ShowDialog the check.
         rightsChecked = False
         CheckRights = True
         If Not gAccessRights.HasLevel(Me.RequiredLevel) Then
