@@ -271,6 +271,7 @@ Public Class frmFidelRecherche
 
 
         If (currentDV.Count = 0) Then
+            Me.EndDatabaseSearch()
             Return 0
         End If
 
@@ -556,8 +557,9 @@ Public Class frmFidelRecherche
             e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "dateCreation < CONVERT(DATETIME, '" & dateCreaAu.AddDays(1).ToShortDateString & "', 103)"))
         End If
         If (chkAnniv.Checked) Then
-            e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss >= " & anniversaireDu))
-            e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss <= " & anniversaireAu))
+            ' A range across the year end, e.g. 20/12 to 10/01, keeps both ends of the year.
+            Dim joint As String = If(anniversaireDu <= anniversaireAu, " AND ", " OR ")
+            e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, "moisNaiss >= " & anniversaireDu & joint & "moisNaiss <= " & anniversaireAu))
         End If
         If (chkDepartement.Checked) Then
             e.Filter.Add(New C1.Data.FilterCondition(DSFidelRech, currentDV.TableViewName, String.Format("dbo.CPIsInRange(cp, {0}, {1})=1", departementDu, departementAu)))

@@ -16,7 +16,7 @@ Public Class frmDetailBCClient
         Me.szDialog.AutoSizeMode = C1.Win.C1Sizer.AutoSizeEnum.Grid
         modeDeBon = ModeBon.CommandeClient
         typeBonText = "commande client"
-        typeDeBon = slBase.TypeBon.Facture
+        typeDeBon = slBase.TypeBon.CommandeClient
     End Sub
 
     Protected Overrides Sub RefreshPrintModeBoundControls()

@@ -155,42 +155,42 @@ Public Class frmFactDispatch
         End While
         'we save new datas
         Dim datarow As C1DataRow
-        ' Only the leading run of non-zero lines is saved. A zero amount drops every line after
-        ' it, e.g. 60, 0, 40 saves only 60.
+        ' Each non-zero line is saved; a line left at zero is skipped, e.g. 60, 0, 40 saves 60
+        ' and 40.
         If CDbl(tbEch1.Value) <> 0 Then
             datarow = dvEch.AddNew
             datarow("montant") = tbEch1.Value
             datarow("dateEch") = CDate(dtp1.Value).ToShortDateString
             datarow("idFact") = idFact
             datarow.EndEdit()
-            If CDbl(tbEch2.Value) <> 0 Then
-                datarow = dvEch.AddNew
-                datarow("montant") = tbEch2.Value
-                datarow("dateEch") = CDate(dtp2.Value).ToShortDateString
-                datarow("idFact") = idFact
-                datarow.EndEdit()
-                If CDbl(tbEch3.Value) <> 0 Then
-                    datarow = dvEch.AddNew
-                    datarow("montant") = tbEch3.Value
-                    datarow("dateEch") = CDate(dtp3.Value).ToShortDateString
-                    datarow("idFact") = idFact
-                    datarow.EndEdit()
-                    If CDbl(tbEch4.Value) <> 0 Then
-                        datarow = dvEch.AddNew
-                        datarow("montant") = tbEch4.Value
-                        datarow("dateEch") = CDate(dtp4.Value).ToShortDateString
-                        datarow("idFact") = idFact
-                        datarow.EndEdit()
-                        If CDbl(tbEch5.Value) <> 0 Then
-                            datarow = dvEch.AddNew
-                            datarow("montant") = tbEch5.Value
-                            datarow("dateEch") = CDate(dtp5.Value).ToShortDateString
-                            datarow("idFact") = idFact
-                            datarow.EndEdit()
-                        End If
-                    End If
-                End If
-            End If
+        End If
+        If CDbl(tbEch2.Value) <> 0 Then
+            datarow = dvEch.AddNew
+            datarow("montant") = tbEch2.Value
+            datarow("dateEch") = CDate(dtp2.Value).ToShortDateString
+            datarow("idFact") = idFact
+            datarow.EndEdit()
+        End If
+        If CDbl(tbEch3.Value) <> 0 Then
+            datarow = dvEch.AddNew
+            datarow("montant") = tbEch3.Value
+            datarow("dateEch") = CDate(dtp3.Value).ToShortDateString
+            datarow("idFact") = idFact
+            datarow.EndEdit()
+        End If
+        If CDbl(tbEch4.Value) <> 0 Then
+            datarow = dvEch.AddNew
+            datarow("montant") = tbEch4.Value
+            datarow("dateEch") = CDate(dtp4.Value).ToShortDateString
+            datarow("idFact") = idFact
+            datarow.EndEdit()
+        End If
+        If CDbl(tbEch5.Value) <> 0 Then
+            datarow = dvEch.AddNew
+            datarow("montant") = tbEch5.Value
+            datarow("dateEch") = CDate(dtp5.Value).ToShortDateString
+            datarow("idFact") = idFact
+            datarow.EndEdit()
         End If
     End Sub
 

@@ -181,7 +181,8 @@ Public Class frmRepartStockComGC
         Try
             ' On affiche les quantités ou les montants. Le label id la valeur secondaire est toujours
             ' constitué par les stocks et la composition.
-            isQte = Me.fgResult.Cols(currentCol).DataType Is GetType(Integer)
+            ' The share column holds quantities too.
+            isQte = currentCol = colDef.percentqteCom OrElse Me.fgResult.Cols(currentCol).DataType Is GetType(Integer)
             If isQte Then
                 gr.SetData(xVal, yVals, "g")
                 gr.SetAxesText("Clients/Magasins", "Quantités")

@@ -22,10 +22,13 @@ Public Class cImportSplCom
         ''' </summary>
         <VBFixedString(11), MarshalAs(UnmanagedType.ByValArray, sizeconst:=11)> _
         Dim obs As String
+        <VBFixedString(10), MarshalAs(UnmanagedType.ByValArray, sizeconst:=10)> _
         Dim num As String
         <VBFixedString(8), MarshalAs(UnmanagedType.ByValArray, sizeconst:=8)> _
         Dim comDate As String
+        <VBFixedString(8), MarshalAs(UnmanagedType.ByValArray, sizeconst:=8)> _
         Dim livdate As String
+        <VBFixedString(16), MarshalAs(UnmanagedType.ByValArray, sizeconst:=16)> _
         Dim agent As String
         <VBFixedString(5), MarshalAs(UnmanagedType.ByValArray, sizeconst:=5)> _
         Dim det As String

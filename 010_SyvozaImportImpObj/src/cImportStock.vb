@@ -160,7 +160,7 @@ Public Class cImportStock
         Dim id As Integer
         Dim lvi As ListViewItem
         For id = 0 To Me.nbrMag - 1
-            theFilesMag(id) = MagIdFromPos(id + 1)
+            theFilesMag(id + 1) = MagIdFromPos(id + 1)
         Next
 
         lsvResult.View = View.Details
@@ -341,6 +341,7 @@ Public Class cImportStock
             DoRaiseException(Ex)
         End Try
         Me.CloseFiles(theFiles)
+        FileClose(theStockRefFile)
         Me.EndProcessing()
     End Sub
     ''' <summary>
@@ -397,6 +398,8 @@ Public Class cImportStock
                 If (importMgr.stopNow = True) Then Exit Do
                 Thread.Sleep(0)
             Loop
+            ' Reached only on a stop: the file is closed and the switch stays.
+            TerminateSingleFile()
         Catch Ex As System.IO.IOException
             ' Only an IOException ends the import normally, closing the file and removing the
             ' switch; any other exception closes the file but keeps the switch.

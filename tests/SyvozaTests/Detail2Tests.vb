@@ -334,6 +334,34 @@ Public Class Detail2Tests
         End Try
     End Sub
 
+    ' J-002-76 : « Anniversaire » du 20/12 au 10/01 passe la fin d'année : 25/12 et 05/01, pas 01/07
+    <Fact>
+    Public Sub FidelRecherche_AnniversaireSurLaFinDAnnee()
+        Dim ids As New List(Of Integer), naiss = {1225, 105, 701}, found As String = Nothing
+        For Each m In naiss
+            ids.Add(CInt(Sql("SELECT ISNULL(MAX(id), 0) + 1 FROM CarteFidel")))
+            Sql("INSERT INTO CarteFidel (id, idMag, intitule, nom, prenom, moisNaiss, dateCreation) VALUES (@p0, @p1, 2, @p2, 'Anne', @p3, GETDATE())", ids.Last(), idMag, Uniq("F").Substring(0, 11), m)
+        Next
+        Try
+            Using f As New frmFidelRecherche,
+                dates = OnEach(Of frmEnterDates)(Sub(d)
+                    d.StartDate = New Date(2026, 12, 20) : d.EndDate = New Date(2027, 1, 10)
+                    SlBaseTests.Ctl(Of Button)(d, "btOK").PerformClick()
+                End Sub),
+                opener = OnEach(Of frmFidelRecherche)(Sub(dlg)
+                    SlBaseTests.Ctl(Of CheckBox)(dlg, "chkAnniv").Checked = True
+                    SlBaseTests.Ctl(Of Button)(dlg, "btSearch").PerformClick()
+                    Dim g = SlBaseTests.Ctl(Of C1FlexGrid)(dlg, "fgResult")
+                    found = String.Join(" ", naiss.Where(Function(m, k) RowsWhere(g, 0, ids(k)).Any()))
+                End Sub)
+                f.ShowDialog()
+            End Using
+            Assert.Equal("1225 105", found)
+        Finally
+            Sql("DELETE FROM CarteFidel WHERE id IN (@p0, @p1, @p2)", ids(0), ids(1), ids(2))
+        End Try
+    End Sub
+
     ' J-002-88
     <Fact>
     Public Sub InventDetail_ShowsTheLogWithItsVariances()

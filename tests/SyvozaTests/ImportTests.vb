@@ -393,8 +393,16 @@ Public Class ImportTests
         Assert.Equal(2, CInt(Scalar("SELECT quantite FROM StockMag WHERE idArt = 4 AND idMag = " & lyon)))
         Assert.Equal(49.9, CDbl(Scalar("SELECT prixVente FROM StockMag WHERE idArt = 2 AND idMag = " & paris)), 2)
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM StockMag WHERE idArt = 3")))
+        File.Open(Path.Combine(dir, "stockref.dat"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose() ' refermé par l'import
         WriteFile("import.ctl", 86, New Rec().I32(0).S("0A0AAAA", 7).S("ESCARPIN", 20).I32(1).S("CUIR|", 20).I16(9).R(39.9).R(0).R(20).R(20).I16(2))
         importMgr.isPartial = True
+        Dim lsv As New ListView
+        Call New cImportStock().Display(lsv, New C1.Win.C1FlexGrid.C1FlexGrid)
+        Assert.Equal(CStr(lyon), lsv.Items(0).SubItems(1).Text) ' magasin n° 2 du fichier
+        importMgr.stopNow = True ' arrêté : import.ctl refermé et gardé
+        Run(New cImportStock)
+        File.Open(Path.Combine(dir, "import.ctl"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+        importMgr.stopNow = False
         Run(New cImportStock)
         Assert.Equal(9, CInt(Scalar("SELECT quantite FROM StockMag WHERE idArt = 1 AND idMag = " & lyon)))
         Assert.False(File.Exists(Path.Combine(dir, "import.ctl")))

@@ -931,7 +931,7 @@ Public Class StockTests
         Assert.StartsWith(n2 & " : 60,00", points(3))
         Assert.StartsWith(n1 & " : 0,25", points(4))
         Assert.StartsWith(n2 & " : 0,75", points(5))
-        Assert.Equal(2, points.Skip(6).Take(2).Intersect({n1 & " : 0,25 €", n2 & " : 0,75 €"}).Count())
+        Assert.Equal(2, points.Skip(6).Take(2).Intersect({n1 & " : 0,25", n2 & " : 0,75"}).Count()) ' des parts, pas des euros
         Assert.Equal({n2 & " : 1", n1 & " : 2"}, points.Skip(8).Take(2))
         Assert.StartsWith(n2 & " : 0,75", points(10))
         Assert.StartsWith(n1 & " : 0,25", points(11))
