@@ -584,62 +584,40 @@ Public Class Bons2FactTests
         Assert.Equal(2.0, CDbl(Sql("SELECT escompte FROM FactureAvoir WHERE id = @p0", idFact)), 3)
     End Sub
 
-    ''' <summary>J-003-11/13 : la répartition (F2) d'une facture de 52,88 en deux échéances (26,88 + 26) est acceptée.</summary>
+    ''' <summary>J-003-11/13 : la répartition (F2) d'une facture de 52,88 en deux échéances (26,88 + 26) est acceptée ; celle de 108 en trois, la deuxième mise à 0 et son montant porté sur la troisième, garde 36 et 72.</summary>
     <Fact>
     Public Sub FinSaisie_RepartitionEnDeuxEcheances_Acceptee()
         Bons2Tests.Tva20(0)
-        Dim idFact As Integer
-        Using frm As New frmFinSaisieFact
-            Using Bons2Tests.OnEach(Sub(f)
-                                        If Bons2Tests.IsMessage(f) Then Return
-                                        If TypeOf f Is frmFinSaisieFact Then
-                                            Bons2Tests.Click(f, "btDispatch")
-                                            Bons2Tests.Click(f, "btOK")
-                                        ElseIf TypeOf f Is frmFactDispatch Then
-                                            Bons2Tests.Click(f, "btRepart")
-                                            Bons2Tests.Click(f, "btOK")
-                                            If f.DialogResult = DialogResult.None Then f.Close()
-                                        ElseIf TypeOf f Is slCommun.frmEnterNumber Then
-                                            f.Controls.OfType(Of TextBox)().First().Text = "2"
-                                            f.AcceptButton.PerformClick()
-                                        End If
-                                    End Sub)
-                Assert.Equal(DialogResult.OK, frm.ShowDialog(Num(), TypeFact.Facture, 52.88, 0, Date.Today.ToShortDateString))
+        For Each c In {New With {.Total = 52.88, .Count = "2", .Max = 26.88D}, New With {.Total = 108.0, .Count = "3", .Max = 72D}}
+            Dim idFact As Integer
+            Using frm As New frmFinSaisieFact
+                Using Bons2Tests.OnEach(Sub(f)
+                                            If Bons2Tests.IsMessage(f) Then Return
+                                            If TypeOf f Is frmFinSaisieFact Then
+                                                Bons2Tests.Click(f, "btDispatch")
+                                                Bons2Tests.Click(f, "btOK")
+                                            ElseIf TypeOf f Is frmFactDispatch Then
+                                                Bons2Tests.Click(f, "btRepart")
+                                                If c.Count = "3" Then
+                                                    Ctl(Of C1.Win.C1Input.C1NumericEdit)(f, "tbEch2").Value = 0
+                                                    Ctl(Of C1.Win.C1Input.C1NumericEdit)(f, "tbEch3").Value = 72
+                                                End If
+                                                Bons2Tests.Click(f, "btOK")
+                                                If f.DialogResult = DialogResult.None Then f.Close()
+                                            ElseIf TypeOf f Is slCommun.frmEnterNumber Then
+                                                f.Controls.OfType(Of TextBox)().First().Text = c.Count
+                                                f.AcceptButton.PerformClick()
+                                            End If
+                                        End Sub)
+                    Assert.Equal(DialogResult.OK, frm.ShowDialog(Num(), TypeFact.Facture, c.Total, 0, Date.Today.ToShortDateString))
+                End Using
+                idFact = frm.idFact
             End Using
-            idFact = frm.idFact
-        End Using
-        Assert.True(Bons2Tests.lastMessage Is Nothing, Bons2Tests.lastMessage)
-        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM EchFact WHERE idFact = @p0", idFact)))
-        Assert.Equal(52.88D, CDec(Sql("SELECT SUM(montant) FROM EchFact WHERE idFact = @p0", idFact)))
-    End Sub
-
-    ''' <summary>J-003-11/13 : trois échéances de 108, la deuxième mise à 0 et son montant porté sur la troisième : 36 et 72 sont gardées.</summary>
-    <Fact>
-    Public Sub FinSaisie_RepartitionAvecEcheanceVide_GardeLesSuivantes()
-        Bons2Tests.Tva20(0)
-        Dim idFact As Integer
-        Using frm As New frmFinSaisieFact
-            Using Bons2Tests.OnEach(Sub(f)
-                                        If Bons2Tests.IsMessage(f) Then Return
-                                        If TypeOf f Is frmFinSaisieFact Then
-                                            Bons2Tests.Click(f, "btDispatch")
-                                            Bons2Tests.Click(f, "btOK")
-                                        ElseIf TypeOf f Is frmFactDispatch Then
-                                            Bons2Tests.Click(f, "btRepart")
-                                            Ctl(Of C1.Win.C1Input.C1NumericEdit)(f, "tbEch2").Value = 0
-                                            Ctl(Of C1.Win.C1Input.C1NumericEdit)(f, "tbEch3").Value = 72
-                                            Bons2Tests.Click(f, "btOK")
-                                        ElseIf TypeOf f Is slCommun.frmEnterNumber Then
-                                            f.Controls.OfType(Of TextBox)().First().Text = "3"
-                                            f.AcceptButton.PerformClick()
-                                        End If
-                                    End Sub)
-                Assert.Equal(DialogResult.OK, frm.ShowDialog(Num(), TypeFact.Facture, 108, 0, Date.Today.ToShortDateString))
-            End Using
-            idFact = frm.idFact
-        End Using
-        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM EchFact WHERE idFact = @p0", idFact)))
-        Assert.Equal(72D, CDec(Sql("SELECT MAX(montant) FROM EchFact WHERE idFact = @p0", idFact)))
+            Assert.True(Bons2Tests.lastMessage Is Nothing, Bons2Tests.lastMessage)
+            Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM EchFact WHERE idFact = @p0", idFact)))
+            Assert.Equal(CDec(c.Total), CDec(Sql("SELECT SUM(montant) FROM EchFact WHERE idFact = @p0", idFact)))
+            Assert.Equal(c.Max, CDec(Sql("SELECT MAX(montant) FROM EchFact WHERE idFact = @p0", idFact)))
+        Next
     End Sub
 
     ''' <summary>J-003-10/31 : 10 tapé dans « Remise % » des totaux d'une facture de 70 est 10 % (HT net 63) ; le transport à 0,196 se lit 19,6 %.</summary>
